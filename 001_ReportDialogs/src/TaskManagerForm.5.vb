@@ -1,0 +1,471 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports Pelvera.Office.Application.Logging
+
+Partial Public Class TaskManagerForm
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows tasks related"
+
+    ''' <summary>
+    ''' Appends label and value pairs to TaskGrid. Each pair grows RowCount by one and then writes
+    ''' to the new last row. Export, publish, email and printer rows appear only when their value is
+    ''' non-empty. File Settings is always added.
+    ''' </summary>
+    Public Sub AddReportOptionRows(ByVal row As System.Windows.Forms.DataGridViewRow)
+        Try
+            If Len(row.Cells("ExportPath").Value) > 0 Then
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Export Path"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("ExportPath").Value
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Export Type"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("ExportFormat").Value
+            End If
+            If Len(row.Cells("PublishPath").Value) > 0 Then
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Publish Path"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("PublishPath").Value
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Publish Type"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("PublishFormat").Value
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Publish Option"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("PublishOption").Value
+            End If
+            TaskGrid.RowCount = TaskGrid.RowCount + 1
+            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "File Settings"
+            Dim fileSettings As String = row.Cells("FileSettings").Value.ToString()
+            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = fileSettings
+            ' The mask rows are shown only for the exact text "Separate File".
+            If fileSettings = "Separate File" Then
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "File Name Mask"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("FileNameMask").Value
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Header Name Masks"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("HeaderNameMasks").Value
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Style.WrapMode = DataGridViewTriState.True
+            End If
+            If Len(row.Cells("EmailOutboundAddress").Value) > 0 Then
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Email Outbound Address"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("EmailOutboundAddress").Value
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Email Attachment Format"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("EmailAttachmentFormat").Value
+            End If
+            ' With late-bound comparison an empty cell equals "", so no printer row is added for
+            ' it.
+            If row.Cells("Print").Value <> "" Then
+                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Printer Name"
+                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("Print").Value
+            End If
+
+        Catch ex As Exception
+            ' Logged under "LoadReportOptions()", so searches in the log must use that name.
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "LoadReportOptions()", ex.Message)
+        End Try
+    End Sub
+
+#End Region
+
+#Region " MOSS tasks related"
+    Public Sub LoadReportRows(ByVal reportsGrid As DataGridView)
+        ' Starts empty, so a first row whose name is empty never gets a header, and nor do any
+        ' other rows with an empty name.
+        Dim reportName As String = ""
+
+        ' Sorting on the report name keeps each report's rows together, so the name-change test
+        ' below adds one header per report. This also reorders the caller's grid.
+        reportsGrid.Sort(reportsGrid.Columns(0), ListSortDirection.Ascending)
+        ' Cleared first so that reloading a task does not add to the rows already shown.
+        TaskGrid.Rows.Clear()
+
+        Try
+            For rowIndex As Integer = 0 To reportsGrid.RowCount - 1
+                If reportsGrid.Item(0, rowIndex).Value <> reportName Then
+                    reportName = reportsGrid.Item(0, rowIndex).Value
+                    TaskGrid.RowCount = TaskGrid.RowCount + 1
+                    TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Report Name"
+                    TaskGrid.Item(0, TaskGrid.RowCount - 1).Style.Font = New Font(TaskGrid.Font, FontStyle.Bold)
+                    TaskGrid.Item(0, TaskGrid.RowCount - 1).Style.BackColor = Color.Silver
+                    TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportName
+                    TaskGrid.Item(1, TaskGrid.RowCount - 1).Style.Font = New Font(TaskGrid.Font, FontStyle.Bold)
+                    TaskGrid.Item(1, TaskGrid.RowCount - 1).Style.BackColor = Color.Silver
+                    ' Lists every scope row of this report from the whole grid. The option rows
+                    ' further down come only from the report's first row after sorting.
+                    For Each reportRow As DataGridViewRow In reportsGrid.Rows
+                        If reportRow.Cells(0).Value = reportName Then
+                            TaskGrid.RowCount = TaskGrid.RowCount + 1
+                            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Scope"
+                            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("Scope").Value
+                            TaskGrid.RowCount = TaskGrid.RowCount + 1
+                            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "URL"
+                            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("URL").Value
+                            TaskGrid.RowCount = TaskGrid.RowCount + 1
+                            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Criteria"
+                            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("Criteria").Value
+                            TaskGrid.Rows(TaskGrid.RowCount - 1).Cells(1).Style.WrapMode = DataGridViewTriState.True
+                            If AppGlobals.AppState.GetReportType(reportName) = "List" Then
+                                TaskGrid.RowCount = TaskGrid.RowCount + 1
+                                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "List Template"
+                                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("ListTemplate").Value
+                            End If
+                        End If
+                    Next
+                    ' rowIndex here is the first row of the current report group.
+                    AddReportOptionRows(reportsGrid.Rows(rowIndex))
+                End If
+            Next
+            TaskGrid.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+            TaskGrid.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            TaskGrid.ClearSelection()
+        Catch ex As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "LoadTaskReportsInTaskManager()", ex.Message)
+        End Try
+        TaskGrid.Refresh()
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Uses a temporary schedule form to build the report object and to supply the grid the
+    ''' settings are loaded from. The Finally disposes it whether loading succeeds or fails.
+    ''' </summary>
+    Public Sub LoadTaskDetails()
+        Dim scheduleForm As New TaskScheduleForm
+        scheduleForm.CreateReportObjectFromTaskname()
+
+        Try
+            ProgressUpdater.OnProcessStatusUpdate("Loading details for '" & AppGlobals.AppInfo.interim_report_name & "'...")
+            AppGlobals.AppInfo.LoadExistingReportSettings(scheduleForm.TaskGrid)
+            LoadReportRows(AppGlobals.AppState.ReportSettingsGrid)
+        Catch ex As Exception
+            ' Loading failures here are shown to the user, while failures inside LoadReportRows
+            ' are only logged.
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, AppGlobals.AppInfo.ApplicationTitle)
+        Finally
+            scheduleForm.Dispose()
+            scheduleForm = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills a TaskInfo whose fields carry other meanings here: TaskName is the run-as account,
+    ''' StartTime the last run, EndTime the next run, Arguments the status and TaskPath the schedule
+    ''' text, as ShowTaskProperties labels them. It also sets _isSchedulerAvailable,
+    ''' _hasUserPermission and _runAsAccount.
+    ''' </summary>
+    Public Function RetrieveScheduleProperties(Optional ByVal runNow As Boolean = False) As TaskInfo
+        ' Any failing statement is skipped and execution continues, so each Err.Clear and
+        ' Err.Number check below marks off the group of calls whose failure it reports.
+        On Error Resume Next
+        Dim details As New TaskInfo
+        Dim hasAccount As Boolean, xlJob As Object = Nothing, xlSchedule As Object = Nothing
+        Dim xlTrigger As Object = Nothing, schedules As Object = Nothing, scheduleList As Object = Nothing
+        hasAccount = False
+        details.Command = AppGlobals.AppInfo.interim_report_name
+        ProgressUpdater.OnProcessStatusUpdate("Retrieving schedule details for '" & AppGlobals.AppInfo.interim_report_name & "'...")
+
+        Err.Clear()
+
+        xlSchedule = CreateObject("VSSSCHEDULEMGR.JobScheduler")
+        xlSchedule.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286"
+
+        ' Covers both creating the scheduler object and setting its handle.
+        If Err.Number <> 0 Then
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskProperties() - creation of object to the scheduler component", Err.Description)
+        Else
+            Err.Clear()
+
+            If runNow = False Then
+                xlJob = xlSchedule.Job(AppGlobals.AppInfo.interim_report_name)
+            Else
+                xlJob = xlSchedule.Job(AppGlobals.AppInfo.interim_report_name & RunNowSuffix)
+            End If
+
+            ' If the job cannot be fetched, the scheduler counts as unavailable and every
+            ' scheduler field is replaced below.
+            If Err.Number <> 0 Then
+                _isSchedulerAvailable = False
+            Else
+                _isSchedulerAvailable = True
+            End If
+
+            If _isSchedulerAvailable = True Then
+                Err.Clear()
+
+                details.TaskName = xlJob.account
+
+                If Err.Number <> 0 Then
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskProperties() - " & AppGlobals.AppInfo.interim_report_name, Err.Description)
+                    hasAccount = False
+                Else
+                    hasAccount = True
+                End If
+
+                Err.Clear()
+
+                ' A next run time of "0/0/0 0:00" means no dated next run, so the label comes from
+                ' the first trigger's type instead. Tabs are replaced before the comparison so the
+                ' text matches.
+                If xlJob.NextRunTime.ToString().Trim.Replace(vbTab, " ") = "0/0/0 0:00" Then
+                    Err.Clear()
+                    ' Reads the first trigger of the job.
+                    xlTrigger = xlJob.EditSchedule(1)
+
+                    ' Only types 7, 6 and 5 get their own label. Every other trigger type shows
+                    ' "Never".
+                    If xlTrigger.ScheduleType = 7 Then
+                        details.EndTime = "When idle"
+                    ElseIf xlTrigger.ScheduleType = 6 Then
+                        details.EndTime = "At Logon"
+                    ElseIf xlTrigger.ScheduleType = 5 Then
+                        details.EndTime = "At System startup"
+                    Else
+                        details.EndTime = "Never"
+                    End If
+
+                    xlTrigger = Nothing
+                Else
+                    details.EndTime = xlJob.NextRunTime.ToString().Trim.Replace(vbTab, " ")
+                End If
+
+
+                If Err.Number <> 0 Then
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskProperties() - NextRunTime - " & AppGlobals.AppInfo.interim_report_name, Err.Description)
+                End If
+
+                Err.Clear()
+                details.StartTime = xlJob.LastRunTime.ToString().Trim.Replace(vbTab, " ")
+
+                If details.StartTime = "0/0/0 0:00" Then
+                    details.StartTime = "Never"
+                End If
+
+                If Err.Number <> 0 Then
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskProperties() - LastRunTime - " & AppGlobals.AppInfo.interim_report_name, Err.Description)
+                End If
+
+                ' Drops the scheduler prefix from the status text, for example
+                ' "SCHED_S_TASK_READY" becomes "READY".
+                details.Arguments = xlJob.Status.ToString().Replace("SCHED_S_TASK_", "").Trim
+
+                If Err.Number <> 0 Then
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskProperties() - Status - " & AppGlobals.AppInfo.interim_report_name, Err.Description)
+                    details.Arguments = ""
+                End If
+
+                ' Only the first schedule's text is shown.
+                schedules = xlJob.GetSchedules(scheduleList)
+
+                details.TaskPath = schedules(0).ToString()
+
+                If Err.Number <> 0 Then
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskProperties() - ScheduleDescription - " & AppGlobals.AppInfo.interim_report_name, Err.Description)
+                End If
+            End If
+        End If
+
+        If xlJob Is Nothing = False Then
+            xlJob = Nothing
+        End If
+
+        If xlSchedule Is Nothing = False Then
+            xlSchedule = Nothing
+        End If
+
+        ' The file values are read before the placeholders below. Source, Created Date and Last
+        ' Modified still show when the scheduler cannot be reached.
+        LoadTaskPropertiesFromDatabase(details)
+        ' Taken before TaskName may be replaced by the placeholder. It is cleared below only when
+        ' the account could not be read.
+        _runAsAccount = Trim(details.TaskName)
+
+        ' Leading spaces indent the placeholder under its bold label in DetailsBox.
+        If _isSchedulerAvailable = False Then
+            details.StartTime = "   [Not available]"
+            details.EndTime = "   [Not available]"
+            details.TaskName = "   [Not available]"
+            details.TaskPath = "   [Not available]"
+            details.Arguments = "   [Not available]"
+        Else
+            If hasAccount = False Then
+                details.TaskName = "   [Not available]"
+                _runAsAccount = ""
+            End If
+        End If
+
+        ' Permission is taken to follow from whether the job's account could be read.
+        _hasUserPermission = hasAccount
+        Return details
+    End Function
+
+    ''' <summary>
+    ''' Reads creation details for the current task from the settings XML. If the file is missing or
+    ''' unreadable, only Description is set below.
+    ''' </summary>
+    Public Sub LoadTaskPropertiesFromDatabase(ByRef details As TaskInfo)
+        Dim ds As New DataSet, getModifiedData As DataTable = New DataTable("TaskProperties")
+        Dim rows As DataRow()
+        ds.Tables.Add(getModifiedData)
+        ' The schema is added before ReadXml so that the file loads into these typed columns.
+        AppPaths.DataTableSchemas.CreateTaskPropertiesSchema(getModifiedData)
+
+        Try
+            If File.Exists(AppPaths.AppPaths.ApplicationPath & "\ARKSPSettings\TaskProperties.xml") = True Then
+                ds.ReadXml(AppPaths.AppPaths.ApplicationPath & "\ARKSPSettings\TaskProperties.xml")
+                getModifiedData = ds.Tables("TaskProperties")
+                If getModifiedData Is Nothing = False Then
+                    ' Single quotes are doubled for the Select filter literal. For example, a'b
+                    ' becomes '[Task Name]='a''b''.
+                    rows = getModifiedData.Select("[Task Name]='" & AppGlobals.AppInfo.interim_report_name.Replace("'", "''") & "'")
+                    If rows Is Nothing = False Then
+                        If rows.Length > 0 Then
+                            ' When more than one row matches, the last one's values win.
+                            For Each dr In rows
+                                details.Schedule2 = dr("Created Date")
+                                details.Account = dr("Last Modified Date")
+                                With dr
+                                    details.Description = IIf(dr("Source") Is DBNull.Value, "", dr("Source").ToString())
+                                End With
+                            Next
+                        End If
+                        rows = Nothing
+                    End If
+                    getModifiedData = Nothing
+                End If
+            End If
+        Catch thisException As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskPropertiesFromDB()", thisException.Message)
+        End Try
+
+        ' An empty or null Source marks a task created from scratch. Any other value is shown as
+        ' "Copy of '<source>'".
+        If details.Description = "" Then
+            details.Description = "New"
+        Else
+            details.Description = "Copy of '" & details.Description & "'"
+        End If
+    End Sub
+
+
+    ''' <summary>
+    ''' Builds the panel as label and value pairs. Each label is set bold and each value regular by
+    ''' selecting the text just appended and setting SelectionFont.
+    ''' </summary>
+    Public Sub ShowTaskProperties(ByRef details As TaskInfo)
+        Dim boldFont As New Font(DetailsBox.Font, FontStyle.Bold)
+        Dim regularFont As New Font(DetailsBox.Font, FontStyle.Regular)
+
+        Try
+            ' Setting Text replaces earlier content, so the panel is rebuilt in full on every
+            ' call.
+            DetailsBox.Text = "Task Name:"
+            DetailsBox.SelectAll()
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.Command)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Command), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Run As:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Run As:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.TaskName)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.TaskName), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Source:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Source:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.Description)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Description), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Created Date:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Created Date:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.Schedule2)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Schedule2), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Last Modified date:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Last Modified date:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.Account)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Account), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Schedule:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Schedule:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.TaskPath)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.TaskPath), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Last Run:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Last Run:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.StartTime)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.StartTime), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Next Run:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Next Run:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.EndTime)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.EndTime), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+            DetailsBox.AppendText(vbCrLf & vbCrLf & "Status:")
+            DetailsBox.Select(DetailsBox.SelectionStart - Len("Status:"), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = boldFont
+            DetailsBox.AppendText(vbCrLf & details.Arguments)
+            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Arguments), DetailsBox.SelectionStart)
+            DetailsBox.SelectionFont = regularFont
+
+
+        Catch xEr23 As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "AddTaskPropertiesintoPanel()", xEr23.Message)
+        End Try
+
+        ' Runs outside the Try, so history loads even if the panel formatting failed.
+        LoadTaskHistoryDetails2()
+
+        HistoryGrid.Columns(2).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+        HistoryGrid.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+        HistoryGrid.Columns(2).DefaultCellStyle.ForeColor = Color.Black
+    End Sub
+
+    ''' <summary>
+    ''' The name must be set first, because UpdateWindowsTaskEnabled looks up the job by it. The
+    ''' server, site and object context is reset so that the previous task's values are not carried
+    ''' over.
+    ''' </summary>
+    Private Sub SelectTask(ByVal taskName As String)
+        AppGlobals.AppInfo.interim_report_name = taskName
+        UpdateWindowsTaskEnabled()
+        AppGlobals.AppState.curr_server_name = ""
+        AppGlobals.AppState.curr_site_url = ""
+        AppGlobals.AppState.curr_object_name = ""
+        ShowTaskData2()
+        SetControlsEnabled(True)
+    End Sub
+
+    Private Sub UpdateWindowsTaskEnabled()
+        Try
+            ' Close is disabled while a job with this name exists and enabled otherwise, including
+            ' after a logged lookup failure leaves it unchanged.
+            If TaskScheduleForm.JobExists(AppGlobals.AppInfo.interim_report_name) Then
+                CloseButton.Enabled = False
+            Else
+                CloseButton.Enabled = True
+            End If
+        Catch ex As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "CreateUnavailableWindowsTask()", ex.Message)
+        End Try
+
+    End Sub
+
+End Class

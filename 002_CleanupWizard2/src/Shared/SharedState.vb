@@ -1,0 +1,19 @@
+Namespace [Shared]
+
+    Public Class SharedState
+
+        Public IsFlagOne As Boolean = False
+        Public IsFlagTwo As Boolean = False
+        Public IsFlagThree As Boolean = False
+
+        'Application Log Folder Path
+        Public Shared AppDataFolder As String
+
+        ''' <summary>
+        ''' Startup stores ProductInfo.ProductVersion here.
+        ''' </summary>
+        Public Shared ConfigurationPath As String
+
+    End Class
+
+End Namespace
