@@ -7,5 +7,6 @@ namespace Pelvera.Office.Application.WindowsManagement
         DomainPassword = 2,
         DomainVisiblePassword = 4,
         DomainCertificate = 3,
+        ApplicationDefined = Generic,
     }
 }

@@ -91,7 +91,7 @@ Public Class CheckNamesDialog
                 Else
 
                     MessageBox.Show("You must select a name if you want to choose from the list below.",
-                           AppCommon.ProductInfo.Tool_Title,
+                           AppCommon.ProductInfo.ProductTitle,
                            MessageBoxButtons.OK,
                            MessageBoxIcon.Information)
                     ' Leaves the dialog open with no result so the user can pick a name.

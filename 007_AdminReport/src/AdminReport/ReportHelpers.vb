@@ -17,7 +17,7 @@ Public Module ReportHelpers
         Dim dbConn As SqlClient.SqlConnection = Nothing
 
         Try
-            dbConn = DatabaseUtilities.OpenConnection2(AppCommon.AppPaths.DatabasePath, False, "", "")
+            dbConn = DatabaseUtilities.OpenConnection2(AppCommon.AppPaths.DataFolder, False, "", "")
             If dbConn IsNot Nothing Then
                 If dbConn.State = ConnectionState.Open Then
                     ' The table name is bracket-quoted, with any "]" doubled so it cannot close
