@@ -184,17 +184,17 @@ Namespace Licensing
                             result = True
                         End If
                     Else
-                        result = True
+                        result = False
                     End If
                 Else
-                    result = True
+                    result = False
                 End If
 
                 If productCode = PackedStringTable.BlockedCode() Or productCode = PackedStringTable.BlockedCodeLower() Then result = False
 
                 If expiryDateText <> "" Then
                     If SetupHelpers.IsExpired(expiryDateText) = True Then
-                        result = True
+                        result = False
                     End If
                 End If
 
@@ -439,7 +439,7 @@ ErrorHandler:
                 ExchangeProductData(3, PackedStringTable.ReadCommand(), SetupHelpers.WorkFolder, licenseName, licenseCode)
                 statusCode = checker.ReadStatusCode(licenseName, licenseCode)
                 If statusCode = 3 Or statusCode = 4 Or statusCode = 5 Or statusCode = 6 Then
-                    RunActivation = ActivationResult.Success
+                    RunActivation = ActivationResult.InvalidKey
                     checker = Nothing
                     activationDialog.Close()
                     activationDialog = Nothing
@@ -523,7 +523,7 @@ ErrorHandler:
                                 SetupHelpers.UseBackup = False
                             End If
                         Else
-                            RunActivation = ActivationResult.Success
+                            RunActivation = SetupHelpers.ParseState(productCode, SetupHelpers.SetupState.NotActivated)
                             Exit Do
                         End If
                     Loop
@@ -552,7 +552,7 @@ ErrorHandler:
                             RunActivation = ActivationResult.Success
                             SetupHelpers.UseBackup = False
                         Else
-                            RunActivation = ActivationResult.Success
+                            RunActivation = SetupHelpers.ParseState(productCode, SetupHelpers.SetupState.NotActivated)
                             Exit Do
                         End If
                     Loop
@@ -873,6 +873,7 @@ ErrorHandler:  If Err.Number > 0 Then Exit Sub
 
         Public Sub RaiseActivated()
             RaiseEvent Activated()
+            If SetupHelpers.ProgressCallbackHandler IsNot Nothing Then SetupHelpers.ProgressCallbackHandler(SetupHelpers.LastResult)
         End Sub
     End Class
 End Namespace

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Namespace Licensing
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Friend Class LicenseViewForm
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Friend Class LicenseViewForm
 #Region "Windows Form Designer generated code "
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
 		MyBase.New()

@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.Compatibility
 Namespace Licensing
-Friend Class LicenseViewForm
+Partial Friend Class LicenseViewForm
     Inherits System.Windows.Forms.Form
 
     Public LicenseFilePath As String

@@ -1,0 +1,11 @@
+Namespace Licensing
+    ''' <summary>The licence text viewer, showing the licence agreement that sits in the program folder.</summary>
+    Friend Class TextViewerForm
+        Inherits LicenseViewForm
+
+        Public Sub ConfigureView()
+            LicenseFilePath = LicenseAgreementFile
+            AddHandler Shown, Sub() LoadLicenseFile(IO.Path.Combine(Application.StartupPath, LicenseAgreementFile))
+        End Sub
+    End Class
+End Namespace
