@@ -17,12 +17,14 @@ service slapd stop >/dev/null 2>&1 || true
 [ -f "$DIR/slapd.pid" ] && kill "$(cat "$DIR/slapd.pid")" 2>/dev/null && sleep 1
 rm -rf "$DIR"; mkdir -p "$DIR/db"
 S=/etc/ldap/schema
+# AD matches objectSid by equality; Debian's msuser schema gives it no equality rule.
+sed "/NAME 'objectSid'/a\\	EQUALITY octetStringMatch" $S/msuser.schema > "$DIR/msuser.schema"
 cat > "$DIR/slapd.conf" <<CONF
 include $S/core.schema
 include $S/cosine.schema
 include $S/inetorgperson.schema
 include $S/nis.schema
-include $S/msuser.schema
+include $DIR/msuser.schema
 modulepath /usr/lib/ldap
 moduleload back_mdb
 pidfile $DIR/slapd.pid

@@ -1,0 +1,75 @@
+Imports AdminReport
+Imports App.SettingsCopy
+Imports Pelvera.Office.Application.WindowsManagement
+
+''' <summary>The application layer's dialogs, opened and answered as a user would.</summary>
+Public Class AppScreensTests
+
+    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True).Single(), T)
+    End Function
+
+    <Fact>
+    Public Sub TruncationDialogReturnsTheDaysAndTheDisableChoice()
+        Using dialog As New DatabaseTruncationDialog() With {.SelectedDays = 10}
+            dialog.Show()
+            Assert.Equal(10D, Find(Of NumericUpDown)(dialog, "truncationDaysUpDown").Value)
+            Find(Of NumericUpDown)(dialog, "truncationDaysUpDown").Value = 30
+            Find(Of CheckBox)(dialog, "chkDisableTruncation").Checked = True
+            Assert.False(Find(Of NumericUpDown)(dialog, "truncationDaysUpDown").Enabled)
+            Find(Of Button)(dialog, "cmdOK").PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+            Assert.Equal(30, dialog.SelectedDays)
+            Assert.True(dialog.DisableTruncationEnabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CheckNamesResolvesAChosenMatchAndRefusesAnUnknownName()
+        Using dialog As New CheckNamesDialog("Ann Lee [ann.lee@arksp.test];Anne Roy [anne.roy@arksp.test];", "Ann")
+            dialog.Show()
+            Find(Of ListBox)(dialog, "NameList").ClearSelected()
+            Find(Of ListBox)(dialog, "NameList").SelectedIndex = 1
+            Find(Of RadioButton)(dialog, "optChange").Checked = True
+            Find(Of Button)(dialog, "cmdOK").PerformClick()
+            Assert.True(dialog._changeSelected)
+            Assert.Equal("Anne Roy", dialog._selectedName)
+            Assert.Equal("anne.roy@arksp.test", AppCommon.SettingsCache("Anne Roy"))
+        End Using
+
+        Using dialog As New CheckNamesDialog("", "Zed")
+            dialog.Show()
+            Assert.False(Find(Of RadioButton)(dialog, "optChange").Enabled)
+            Find(Of Button)(dialog, "cmdOK").PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+            Assert.False(dialog._changeSelected)
+            Assert.Equal("", dialog._selectedName)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopyMoveConfirmationReturnsTheChoice()
+        Using form As New CopyMoveConfirmationForm()
+            form.Show()
+            Assert.Equal(CopyMoveChoice.Cancel, form.Choice)
+            Find(Of Button)(form, "MoveButton").PerformClick()
+            Assert.Equal(CopyMoveChoice.Move, form.Choice)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProfileManagerListsTheStoredProfiles()
+        Dim profile As String = "ARKSPTEST\user" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        WindowsProfileStore.AddCredential(profile, "secret")
+        Try
+            Using form As New ProfileManagerForm()
+                form.Show()
+                Assert.Contains(profile, Find(Of ListBox)(form, "ProfileList").Items.Cast(Of String)())
+                Assert.True(Find(Of Button)(form, "RemoveButton").Enabled)
+            End Using
+        Finally
+            StoredCredential.Delete(profile, StoredCredentialType.ApplicationDefined)
+        End Try
+    End Sub
+
+End Class
