@@ -57,19 +57,45 @@ Public Class AppScreensTests
         End Using
     End Sub
 
+    ''' <summary>Answers the next message box: Yes where it asks, else OK.</summary>
+    Private Shared Sub AnswerNextMessageBox()
+        Dim timer As New Timer() With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                       timer.Stop()
+                                       box.DialogResult = If(box.Controls.OfType(Of Button)().Any(Function(b) b.Text.Replace("&", "") = "Yes"), DialogResult.Yes, DialogResult.OK)
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
+
     <Fact>
-    Public Sub ProfileManagerListsTheStoredProfiles()
+    Public Sub ProfileManagerListsAddsAndRemovesStoredProfiles()
         Dim profile As String = "ARKSPTEST\user" & Guid.NewGuid().ToString("N").Substring(0, 6)
-        WindowsProfileStore.AddCredential(profile, "secret")
-        Try
-            Using form As New ProfileManagerForm()
-                form.Show()
-                Assert.Contains(profile, Find(Of ListBox)(form, "ProfileList").Items.Cast(Of String)())
-                Assert.True(Find(Of Button)(form, "RemoveButton").Enabled)
-            End Using
-        Finally
-            StoredCredential.Delete(profile, StoredCredentialType.ApplicationDefined)
-        End Try
+        Using add As New AddProfileDialog()
+            add.Show()
+            Find(Of TextBox)(add, "UserNameTextBox").Text = profile
+            Find(Of TextBox)(add, "PasswordTextBox").Text = "secret"
+            Find(Of TextBox)(add, "ConfirmTextBox").Text = "other"
+            AnswerNextMessageBox()
+            Find(Of Button)(add, "OkButton").PerformClick()
+            Assert.False(WindowsProfileStore.CredentialExists(profile))
+            Find(Of TextBox)(add, "ConfirmTextBox").Text = "secret"
+            Find(Of Button)(add, "OkButton").PerformClick()
+            Assert.Equal(DialogResult.OK, add.DialogResult)
+            Assert.Equal(profile, add.ProfileName)
+        End Using
+
+        Using form As New ProfileManagerForm()
+            form.Show()
+            Dim list As ListBox = Find(Of ListBox)(form, "ProfileList")
+            Assert.Contains(profile, list.Items.Cast(Of String)())
+            list.SelectedItem = profile
+            AnswerNextMessageBox()
+            Find(Of Button)(form, "RemoveButton").PerformClick()
+            Assert.DoesNotContain(profile, list.Items.Cast(Of String)())
+        End Using
+        Assert.False(WindowsProfileStore.CredentialExists(profile))
     End Sub
 
 End Class

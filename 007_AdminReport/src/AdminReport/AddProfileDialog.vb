@@ -8,11 +8,11 @@ Namespace AdminReport
     Public Class AddProfileDialog
         Inherits System.Windows.Forms.Form
 
-        Friend WithEvents UserNameTextBox As New TextBox()
-        Friend WithEvents PasswordTextBox As New TextBox()
-        Friend WithEvents ConfirmTextBox As New TextBox()
-        Friend WithEvents OkButton As New Button()
-        Friend WithEvents CmdCancelButton As New Button()
+        Friend WithEvents UserNameTextBox As New TextBox() With {.Name = "UserNameTextBox"}
+        Friend WithEvents PasswordTextBox As New TextBox() With {.Name = "PasswordTextBox"}
+        Friend WithEvents ConfirmTextBox As New TextBox() With {.Name = "ConfirmTextBox"}
+        Friend WithEvents OkButton As New Button() With {.Name = "OkButton"}
+        Friend WithEvents CmdCancelButton As New Button() With {.Name = "CmdCancelButton"}
         Private _profileName As String = ""
 
         Public Sub New()
