@@ -93,7 +93,7 @@ Public Class UninstallWizardForm
         ' Only a close without OK asks for confirmation. Button2 (No) is the default, so pressing
         ' Enter keeps the wizard open.
         If Me.DialogResult <> DialogResult.OK Then
-            If MessageBox.Show(Strings.IDS_CLEANUP_CANCEL_MESSAGE, GenericConstants.ApplicationName & " Uninstall Wizard", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.No Then
+            If MessageBox.Show(Strings.IDS_CLEANUP_CANCEL_MESSAGE, AdminReport.AppCommon.ProductFullTitle & " Uninstall Wizard", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.No Then
                 e.Cancel = True
             End If
         End If
@@ -125,7 +125,7 @@ Public Class UninstallWizardForm
     End Sub
     Public Delegate Sub UninstallInvokeHandler(ByVal uninstallInvoke As Boolean)
     Public Sub OnUninstallInvoked(ByVal uninstallInvoke As Boolean)
-            MyServices.Application.ARKSPUninstallFlag = uninstallInvoke
+            My.Application._uninstallRequested = uninstallInvoke
     End Sub
 #End Region
 End Class

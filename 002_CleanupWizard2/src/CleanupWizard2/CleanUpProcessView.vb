@@ -468,7 +468,7 @@ Friend Class CleanupProcessView
             TasksXMLFile = System.IO.Path.Combine(SharedState.ConfigurationPath, "ARKSPSettings\TaskProperties.xml")
 
             If File.Exists(TasksXMLFile) Then
-                TaskTables.CreateTasksTable(oDT)
+                AdminReport.ReportTableManager.AddTaskScheduleColumns(oDT)
                 oDatSet.ReadXml(TasksXMLFile)
                 oDT = oDatSet.Tables("TaskProperties")
                 If oDT IsNot Nothing AndAlso oDT.Rows.Count >= 1 Then

@@ -24,8 +24,10 @@ Namespace My
                     If ProductInfo.ApplicationType = ProductInfo.AppType.ProductionVersion Then
                         ' Process.Start does not wait, so removal carries on after this process
                         ' exits; a failure to launch goes to the Catch below.
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskCleaner.Shutdown", "Startup_Shutdown", "Starting MsiExec.exe /uninstall {F16A82F5-161D-4CA0-96AB-F5DD82E047D2} /qr")
                         Process.Start("MsiExec.exe", "/uninstall {F16A82F5-161D-4CA0-96AB-F5DD82E047D2} /qr")
                     ElseIf ProductInfo.ApplicationType = ProductInfo.AppType.EvaluationVersion Then
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskCleaner.Shutdown", "Startup_Shutdown", "Starting MsiExec.exe /uninstall {D8F69A8E-89D3-4EC2-985F-955FFAF1387A} /qr")
                         Process.Start("MsiExec.exe", "/uninstall {D8F69A8E-89D3-4EC2-985F-955FFAF1387A} /qr")
                     End If
                 Catch ex As Exception
@@ -68,7 +70,7 @@ Namespace My
 
             ' Must be set before InitializeErrorLog, which builds the log path from it.
             SharedState.AppDataFolder = appLogFolderPath
-            SharedState.ConfigurationPath = ProductInfo.ProductVersion
+            SharedState.ConfigurationPath = AdminReport.AppCommon.GetAppDataPath()
 
             If Not String.IsNullOrEmpty(errorMessage) Then
                 Dim vendorInfo As ProductInfo.VendorInformation = ProductInfo.GetVendorInformation()

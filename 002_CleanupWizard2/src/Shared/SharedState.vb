@@ -10,7 +10,7 @@ Namespace [Shared]
         Public Shared AppDataFolder As String
 
         ''' <summary>
-        ''' Startup stores ProductInfo.ProductVersion here.
+        ''' The data root that holds Log, Export, PowerReports and ARKSPSettings (AppCommon.GetAppDataPath).
         ''' </summary>
         Public Shared ConfigurationPath As String
 
