@@ -86,10 +86,10 @@ Partial Public Class ListReportGenerator
                     serverName = ""
                     logFileName = ""
                 End While
-                ' Cleared so only paths missing in this run are reported. EmptyLogPaths is not
+                ' Cleared so only paths missing in this run are reported. _listResults is not
                 ' cleared here.
-                If MissingLogPaths.Count > 0 Then
-                    MissingLogPaths.Clear()
+                If _folderResults.Count > 0 Then
+                    _folderResults.Clear()
                 End If
                 _hadErrors = False
 
@@ -152,13 +152,13 @@ Partial Public Class ListReportGenerator
                                     oLogFiles = Nothing
                                 Else
                                     _hadErrors = True
-                                    EmptyLogPaths.Add(logFilepath)
+                                    _listResults.Add(logFilepath)
                                 End If
                             Else
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListLastDeletedItemsInformation()", "The path specified " & logFilepath & " does not exist.")
                                 _hadErrors = True
-                                If MissingLogPaths.Contains(logFilepath) = False Then
-                                    MissingLogPaths.Add(logFilepath)
+                                If _folderResults.Contains(logFilepath) = False Then
+                                    _folderResults.Add(logFilepath)
                                 End If
                             End If
 

@@ -218,7 +218,7 @@ ErrorHandler:
 
 #Region " ReportProgress() ..."
 
-    Private Sub ReportProgress(ByVal message As String, ByVal percent As Integer)
+    Private Sub ReportProgress(ByVal message As String, Optional ByVal percent As Integer = 0)
         If String.IsNullOrEmpty(LicenseKey) Then
             ' A percent of 0 or less switches the bar to marquee style, because no total is
             ' known yet. The database path passes the value through unchanged.
@@ -296,7 +296,7 @@ ErrorHandler:
                         Case "List General Settings"
                             CollectListGeneralSettings()
                         Case "List Views"
-                            ExportListViews()
+                            WriteListViewsReportInfoIntoDB()
                         Case "List Columns"
                             ExportListColumns()
                         Case "File Types"
@@ -308,7 +308,7 @@ ErrorHandler:
                         Case "List Workflow Status - Completed", "List Workflow Status - In Progress", "List Workflow Status - Not Started", "List Workflow Status - Failed", "List Workflow Status - Error Occurred", "List Workflow Status - Canceled"
                             StartListItemReport()
                         Case "List Item Summary"
-                            ExportListItemSummary()
+                            WriteItemLevelPermissionsInfoIntoDB()
                         Case "List Item Security"
                             StartListReport()
                         Case "List Folders Security"
@@ -456,7 +456,7 @@ ErrorHandler:
         drSPGeneric("Web Title") = web.Title
         drSPGeneric("Base Template") = list.BaseTemplate.ToString
         drSPGeneric("List Name") = listTitle
-        drSPGeneric("Number of Columns") = GetListColumns(list)
+        drSPGeneric("Number of Columns") = GetColCount(list)
         drSPGeneric("Number of Users") = GetUserCount2(list)
 
         If IsLibrary2(list) = True Then

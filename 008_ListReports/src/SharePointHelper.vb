@@ -2947,7 +2947,7 @@ ErrHandler:
                 End If
                 If dt IsNot Nothing AndAlso dt.Columns.Count > 0 Then
                     For Each col As DataColumn In dt.Columns
-                        If col.DataType.ToString Is System.Type.GetType("System.String").ToString Then
+                        If col.DataType.ToString = System.Type.GetType("System.String").ToString Then
                             str1 &= "[" & col.ColumnName & "]" & " nVarchar(1800)" & ","
                         ElseIf col.DataType.ToString = System.Type.GetType("System.DateTime").ToString Then
                             str1 &= "[" & col.ColumnName & "]" & " DateTime" & ","

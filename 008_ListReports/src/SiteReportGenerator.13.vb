@@ -686,6 +686,7 @@ LogError:
         WebApplication = 1
         SiteCollection = 2
         Site = 3
+        FirstAndLastActivity = 4
     End Enum
 
 End Class

@@ -4,7 +4,7 @@ Imports Pelvera.ARKSP.Macro
 Imports Pelvera.Office.Application.License
 Imports Microsoft.SharePoint
 Imports STSLogParser
-Imports Interop.IISLog
+Imports IISLog
 Imports System.Web
 Imports System.Xml
 

@@ -261,8 +261,8 @@ L0:
                     strDirName = ""
                 Next
                 ' Emptied so it lists only the directories missing in this run, each once.
-                If ArrListArePathToDisplay.Count > 0 Then
-                    ArrListArePathToDisplay.Clear()
+                If _reportRows.Count > 0 Then
+                    _reportRows.Clear()
                 End If
                 ' IsBusy is cleared here and set whenever a log directory is missing, so after the
                 ' walk it tells whether any path could not be read.
@@ -315,13 +315,13 @@ L0:
                                     strIISLogFilesToProcess = Nothing
                                 Else
                                     IsBusy = True
-                                    alPathDoesNotExists.Add(sresult)
+                                    Results.Add(sresult)
                                 End If
                             Else
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetSiteLogonUsersInformationUsingIISLogFiles()", "The path specified " & sresult & " does not exist.")
                                 IsBusy = True
-                                If ArrListArePathToDisplay.Contains(sresult) = False Then
-                                    ArrListArePathToDisplay.Add(sresult)
+                                If _reportRows.Contains(sresult) = False Then
+                                    _reportRows.Add(sresult)
                                 End If
                             End If
                         End If

@@ -311,6 +311,8 @@ Partial Public Class SiteReportGenerator
 
                                     GetSiteAuditDetails2()
 
+                                Case "Site User Logon"
+                                    LoadIisLogUsage()
 
                                 Case Else
                                     'Retrieves the details of the sites
@@ -562,7 +564,7 @@ ErrorHandler:
                 Case "Site Group Settings"
 
                     ' Collects Site Group Settings
-                    WriteSiteGroupInfo(currentWebType)
+                    WriteSiteGroupsandUsersInfoIntoDB(currentWebType)
 
                 Case "Site Permissions"
 
@@ -571,7 +573,7 @@ ErrorHandler:
 
                 Case "Invited Users - Feature Status"
 
-                    WriteInvitedUsersInfo(currentWebType)
+                    WriteSiteInvitedUsersFeatureStatusInfoIntoDB(currentWebType)
 
                 Case "Site Permission Levels"
 
@@ -580,12 +582,12 @@ ErrorHandler:
                 Case "Alerts"
 
                     ' Collects Alerts Information
-                    WriteAlertsInfo(currentWebType)
+                    WriteSiteAlertsInfoIntoDB(currentWebType)
 
                 Case "List Templates"
 
                     'Collects List Templates
-                    WebSiteTemplates(currentWebType)
+                    WriteListTemplatesInfoIntoDB(currentWebType)
 
                 Case "Web Parts"
 

@@ -39,6 +39,9 @@ Public Class ConnectForm
     ''' <summary>
     ''' tempVar sets blnFirstLoad, and the RecordState passed in is kept as Options.
     ''' </summary>
+    ' The page that opened the dialog.
+    Public hv, ShowOwned, ParentPage As Control
+
     Public Sub New(ByVal objtest As RecordState, Optional ByVal tempVar As Boolean = False)
         MyBase.New()
         _options = objtest

@@ -173,7 +173,7 @@ Partial Public Class CriteriaPage
         ' did not throw.
         If DoesPageContainValidData2() Then
 
-            Dim ApplyDialog As ApplyToForm = New ApplyToForm(ReportManager.CurrentReport.ReportName, "CriteriaPage")
+            Dim ApplyDialog As ApplyToForm = New ApplyToForm(ReportManager.CurrentReport.ReportName, "Criteria")
 
             Try
                 ApplyDialog.ShowDialog()

@@ -6,9 +6,9 @@ Public Class CriteriaPage2
 #Region "Constructor"
 
     Public Sub New(ByVal blnEditMode As Boolean)
-        MyBase.AfterDisplay = New UiFramework.PageEventHandler(AddressOf Page_AfterDisplay)
-        MyBase.BeforeExit = New UiFramework.PageEventHandler(AddressOf CriteriaPage_BeforeExit)
-        MyBase.BeforeDisplay = New UiFramework.PageEventHandler(AddressOf Page_BeforeDisplay)
+        AddHandler MyBase.AfterDisplay, AddressOf Page_AfterDisplay
+        AddHandler MyBase.BeforeExit, AddressOf CriteriaPage_BeforeExit
+        AddHandler MyBase.BeforeDisplay, AddressOf Page_BeforeDisplay
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.

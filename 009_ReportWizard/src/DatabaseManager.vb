@@ -1327,9 +1327,9 @@ Public Module DatabaseManager
                             scheduleObj.EndDate = ""
                         End If
                         If icmObj.IsHidden Then
-                            scheduleObj.SetRepeatTask(icmObj.Owner, icmObj.Tag, icmObj.RetryCount)
-                            val2 = icmObj.Owner
-                            val1 = icmObj.Tag
+                            scheduleObj.SetRepeatTask(icmObj.Tag, icmObj.Owner, icmObj.RetryCount)
+                            val2 = icmObj.Tag
+                            val1 = icmObj.Owner
                             val4 = icmObj.RetryCount
                             scheduleObj.SetRepeatTask(val2, val1, val4)
                         Else

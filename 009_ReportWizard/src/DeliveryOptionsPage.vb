@@ -1009,4 +1009,17 @@ Partial Public Class DeliveryOptionsPage
             IsValidMailAddress = isValid
         End Try
     End Function
+    ' Page Setup: edits the report's paper, orientation and margins.
+    Private Sub PageSetupButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim settings As New PageSettings
+        settings.Margins = ReportManager.CurrentReport.MarginsPaper
+        settings.Landscape = ReportManager.CurrentReport.IsLandscape
+        settings.PaperSize = ReportManager.CurrentReport.PaperSize
+        PrinterPageSetup.PageSettings = settings
+        If PrinterPageSetup.ShowDialog() = DialogResult.OK Then
+            ReportManager.CurrentReport.MarginsPaper = settings.Margins
+            ReportManager.CurrentReport.IsLandscape = settings.Landscape
+            ReportManager.CurrentReport.PaperSize = settings.PaperSize
+        End If
+    End Sub
 End Class

@@ -66,6 +66,112 @@ Public Class ReportOptions
     End Property
 
 
+    ' The names the custom-report pages use for the options above.
+    Public Property ReportTitle() As String
+        Get
+            Return Title
+        End Get
+        Set(ByVal value As String)
+            Title = value
+        End Set
+    End Property
+    Public Property ReportName() As String
+        Get
+            Return Title
+        End Get
+        Set(ByVal value As String)
+            Title = value
+        End Set
+    End Property
+    Public Property ReportDisplayName() As String
+        Get
+            Return Title
+        End Get
+        Set(ByVal value As String)
+            Title = value
+        End Set
+    End Property
+    Public Property ReportType() As String
+        Get
+            Return Subtitle
+        End Get
+        Set(ByVal value As String)
+            Subtitle = value
+        End Set
+    End Property
+    Public Property SelectedColumns() As String
+        Get
+            Return Author
+        End Get
+        Set(ByVal value As String)
+            Author = value
+        End Set
+    End Property
+    Public Property FilterSettings() As String
+        Get
+            Return Description
+        End Get
+        Set(ByVal value As String)
+            Description = value
+        End Set
+    End Property
+    Public Property ConditionStr() As String
+        Get
+            Return Description
+        End Get
+        Set(ByVal value As String)
+            Description = value
+        End Set
+    End Property
+    Public Property NewFilter() As String
+        Get
+            Return Description
+        End Get
+        Set(ByVal value As String)
+            Description = value
+        End Set
+    End Property
+    Public Property DefaultCRTitle() As String
+        Get
+            Return Footer
+        End Get
+        Set(ByVal value As String)
+            Footer = value
+        End Set
+    End Property
+    Public Property DefaultCRDescription() As String
+        Get
+            Return Version
+        End Get
+        Set(ByVal value As String)
+            Version = value
+        End Set
+    End Property
+    Public Property DefaultCRSource() As String
+        Get
+            Return Title
+        End Get
+        Set(ByVal value As String)
+            Title = value
+        End Set
+    End Property
+    Public Property DefaultCRFields() As String
+        Get
+            Return Author
+        End Get
+        Set(ByVal value As String)
+            Author = value
+        End Set
+    End Property
+    Public Property DefaultCRCriteria() As String
+        Get
+            Return Description
+        End Get
+        Set(ByVal value As String)
+            Description = value
+        End Set
+    End Property
+
 End Class
 
 Public Class ReportWindow
@@ -83,5 +189,11 @@ Public Class ReportWindow
     ''' object.
     ''' </summary>
     Public Shared DefaultOptions As New ReportOptions
+
+    Public Shared ReadOnly Property ReportState() As ReportOptions
+        Get
+            Return DefaultOptions
+        End Get
+    End Property
 
 End Class

@@ -10,7 +10,8 @@ Partial Public Class PageContainer2
     Private pagePagesPages As ScopeAndUrlPage
     Private pageSiteCollectionSetup As DeliveryOptionsPage
     Private pageMetaDataNavigation As FileSettingsPage
-    Private _eventSearchRelevancePage As SearchRelevance
+    Private _eventSearchRelevancePage As PRReportSummaryPage
+    Public Shared WzPageScopeandURL As ScopeAndUrlPage
     Public Sub New(ByRef bSourceGrid As DataGridView, ByVal bMode As Boolean, ByVal bCheckBoxCheckedStatusValue As Boolean)
         bPageVisibility = bMode
         dataGridViewSourceGrid = bSourceGrid
@@ -45,6 +46,7 @@ Partial Public Class PageContainer2
             If bShowScopePage = True Then
                 pagePagesPages = New ScopeAndUrlPage()
                 AddChildControl(pagePagesPages)
+                WzPageScopeandURL = pagePagesPages
             End If
             pageGeneralSettings = New CriteriaPage(bPageVisibility, bCheckBoxCheckedStatus)
             AddChildControl(pageGeneralSettings)
@@ -52,7 +54,7 @@ Partial Public Class PageContainer2
             AddChildControl(pageSiteCollectionSetup)
             pageMetaDataNavigation = New FileSettingsPage()
             AddChildControl(pageMetaDataNavigation)
-            _eventSearchRelevancePage = New SearchRelevance(False)
+            _eventSearchRelevancePage = New PRReportSummaryPage(False)
             AddChildControl(_eventSearchRelevancePage)
 
         Catch exp As Exception

@@ -11,7 +11,7 @@ Partial Public Class QuickReportsWizardContainer : Inherits UiFramework.Containe
 
     Private Sub m_SelectReportsPage_StatusChanged(ByVal sender As WizardPageBase) Handles m_SelectReportsPage.StatusChanged
         On Error GoTo ErrHand
-        Dim objWizardForm As New WizardForm
+        Dim objWizardForm As WizardForm = FindForm()
 
         ' Tooltip carries the report's scope and Label the report name. A tooltip matching no case
         ' leaves the caption and every page's skip state as they were.

@@ -11,7 +11,7 @@ Public Class ReportManager
 	Public Shared ListNames As String
 	Public Shared IsExportEnabled As Boolean
 	Public Shared PendingReportCount As Integer
-	Public Shared CurrentReport As ReportSettings
+	Public Shared CurrentReport As New ReportSettings
 	Private Const ReportManagerLog As String = "ReportManager"
 	Public Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As Long) As Long
 	Public Shared ReportGrid As New DataGridView
@@ -85,7 +85,7 @@ Public Class ReportManager
 			eModeFlag = False
 		End If
 		Try
-			PageContainer2.WzPageScopeandURL.SkipPage = eModeFlag
+			PageContainer2.WzPageScopeandURL.SkipPage(eModeFlag)
 			PageContainer2.WzPageScopeandURL.Refresh()
 			' If updating the page throws, ScopeUrlSkipped keeps its previous value.
 			ScopeUrlSkipped = eModeFlag
@@ -564,4 +564,18 @@ Public Class ReportManager
 			Me.PrinterName = newPrinterName
 		End Sub
 	End Structure
+	' The collector a scheduled task runs for one report: part 008's web application, site or list
+	' report, given the database, scope key, scope option, URL, list template, days and run flags.
+	Public Shared Function GetReportCategoryInstance(ByVal database As String, ByVal category As String, ByVal scope As Integer, ByVal url As String, ByVal listTemplate As String, ByVal days As Integer, ByVal flag As Boolean, ByVal isRunNow As Boolean, ByVal taskName As String) As Object
+		Select Case category
+			Case "WEBAPPLICATION"
+				Return New ListReports.WebApplicationReport(database, category, scope, url, days, flag, isRunNow, taskName)
+			Case "SITE"
+				Return New ListReports.SiteReport(database, category, scope, url, days, flag, isRunNow, taskName)
+			Case "LIST"
+				Return New ListReports.ListReport(database, category, scope, url, listTemplate, days, flag, isRunNow, taskName)
+		End Select
+		Return Nothing
+	End Function
+
 End Class

@@ -313,4 +313,216 @@ Public Class ReportSettings
         End Set
     End Property
 
+    ' The names the pages and dialogs use for the settings above.
+    Public Property ExportToFiles() As String
+        Get
+            Return Author
+        End Get
+        Set(ByVal value As String)
+            Author = value
+        End Set
+    End Property
+    Public Property ExportAs() As String
+        Get
+            Return Subject
+        End Get
+        Set(ByVal value As String)
+            Subject = value
+        End Set
+    End Property
+    Public Property PublishToWebPath() As String
+        Get
+            Return Keywords
+        End Get
+        Set(ByVal value As String)
+            Keywords = value
+        End Set
+    End Property
+    Public Property PublishAs() As String
+        Get
+            Return Comments
+        End Get
+        Set(ByVal value As String)
+            Comments = value
+        End Set
+    End Property
+    Public Property PublishFormat() As String
+        Get
+            Return Company
+        End Get
+        Set(ByVal value As String)
+            Company = value
+        End Set
+    End Property
+    Public Property PrintToPrinter() As String
+        Get
+            Return Footer
+        End Get
+        Set(ByVal value As String)
+            Footer = value
+        End Set
+    End Property
+    Public Property FileNameMask() As String
+        Get
+            Return Watermark
+        End Get
+        Set(ByVal value As String)
+            Watermark = value
+        End Set
+    End Property
+    Public Property EmailSmtpServer() As String
+        Get
+            Return PrinterName
+        End Get
+        Set(ByVal value As String)
+            PrinterName = value
+        End Set
+    End Property
+    Public Property EmailSenderAddress() As String
+        Get
+            Return OutputFolder
+        End Get
+        Set(ByVal value As String)
+            OutputFolder = value
+        End Set
+    End Property
+    Public Property EmailReportTo() As String
+        Get
+            Return Format
+        End Get
+        Set(ByVal value As String)
+            Format = value
+        End Set
+    End Property
+    Public Property ToMailAddress() As String
+        Get
+            Return Format
+        End Get
+        Set(ByVal value As String)
+            Format = value
+        End Set
+    End Property
+    Public Property EmailSubject() As String
+        Get
+            Return Filter
+        End Get
+        Set(ByVal value As String)
+            Filter = value
+        End Set
+    End Property
+    Public Property SubjectMail() As String
+        Get
+            Return Filter
+        End Get
+        Set(ByVal value As String)
+            Filter = value
+        End Set
+    End Property
+    Public Property EmailBody() As String
+        Get
+            Return GroupBy
+        End Get
+        Set(ByVal value As String)
+            GroupBy = value
+        End Set
+    End Property
+    Public Property BodyText() As String
+        Get
+            Return GroupBy
+        End Get
+        Set(ByVal value As String)
+            GroupBy = value
+        End Set
+    End Property
+    Public Property EmailReport() As String
+        Get
+            Return SummaryText
+        End Get
+        Set(ByVal value As String)
+            SummaryText = value
+        End Set
+    End Property
+    Public Property MailAttachZipped() As Boolean
+        Get
+            Return PrintToFile
+        End Get
+        Set(ByVal value As Boolean)
+            PrintToFile = value
+        End Set
+    End Property
+    Public Property MarginsPaper() As Printing.Margins
+        Get
+            Return PageMargins
+        End Get
+        Set(ByVal value As Printing.Margins)
+            PageMargins = value
+        End Set
+    End Property
+    Public Property PaperSize() As Printing.PaperSize
+        Get
+            Return SelectedPaperSize
+        End Get
+        Set(ByVal value As Printing.PaperSize)
+            SelectedPaperSize = value
+        End Set
+    End Property
+    Public Property PaperSource() As Printing.PaperSource
+        Get
+            Return SelectedPaperSource
+        End Get
+        Set(ByVal value As Printing.PaperSource)
+            SelectedPaperSource = value
+        End Set
+    End Property
+    Public Property PrinterRange() As Printing.PrintRange
+        Get
+            Return SelectedPrintRange
+        End Get
+        Set(ByVal value As Printing.PrintRange)
+            SelectedPrintRange = value
+        End Set
+    End Property
+    Public Property ReportCategory() As String
+        Get
+            Return ReportName
+        End Get
+        Set(ByVal value As String)
+            ReportName = value
+        End Set
+    End Property
+    Public Property AvilableColumns() As String
+        Get
+            Return ReportName
+        End Get
+        Set(ByVal value As String)
+            ReportName = value
+        End Set
+    End Property
+    Public Property ReportType() As String
+        Get
+            Return ReportPath
+        End Get
+        Set(ByVal value As String)
+            ReportPath = value
+        End Set
+    End Property
+    Public Property wizardType() As String
+        Get
+            Return ReportPath
+        End Get
+        Set(ByVal value As String)
+            ReportPath = value
+        End Set
+    End Property
+    Public Property ReportNameMOSS() As String
+        Get
+            Return ReportPath
+        End Get
+        Set(ByVal value As String)
+            ReportPath = value
+        End Set
+    End Property
+    Public EmailCarbonCopyReportTo As String = ""
+    Public IncludeDashboardImageInMail As Boolean
+
 End Class

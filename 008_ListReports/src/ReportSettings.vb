@@ -1,0 +1,271 @@
+Imports System.Data.SqlClient
+Imports AdminReport
+
+Namespace ReportSettings
+
+    ''' <summary>
+    ''' Progress of a scheduled collection, raised to the task runner through the events of
+    ''' ProgressNotifier. The collectors call its marquee switch and its status report under
+    ''' several names.
+    ''' </summary>
+    Public Class ReportContext
+        Inherits ProgressNotifier
+
+        Public Sub SetWorking(ByVal marquee As Boolean)
+
+            RaiseMarquee(marquee)
+
+        End Sub
+        Public Sub MarkProgress(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub SetDBCancelFlag(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub m_ListReportSearch(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub BackupSettingProperty(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub CreateWebUserCollection(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub Initialize(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub VerifyLicense(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub SetEvaluationMode(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub Refresh(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub OpenFinalSummaryLogfile(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub UpdateStsMessageForWebAppReporting(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub SetBusy(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub UpdateStatus(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub GetModuleAuditData(ByVal marquee As Boolean)
+            RaiseMarquee(marquee)
+        End Sub
+        Public Sub SetCancelEnabled(ByVal canAllowCancel As Boolean)
+            RaiseCancelState(canAllowCancel)
+        End Sub
+
+        Public Sub ReportProgress(ByVal message As String, ByVal percent As Integer)
+
+            RaiseStatus(message, percent)
+
+        End Sub
+        Public Sub UpdateProcessState(ByVal message As String, ByVal percent As Integer)
+            RaiseStatus(message, percent)
+        End Sub
+        Public Sub UpdateProgressStatus(ByVal message As String, ByVal percent As Integer)
+            RaiseStatus(message, percent)
+        End Sub
+    End Class
+
+    ''' <summary>The report database helpers under the collectors' names, handed on to DatabaseUtilities.</summary>
+    Public Class DatabaseHelper
+
+        Public Shared ReportFilter As String = ""
+
+        Public Shared Function OpenConnection(ByVal databaseName As String, ByVal adminTask As Boolean, ByVal taskName As String, ByVal caller As String) As SqlConnection
+            Return DatabaseUtilities.OpenConnection2(databaseName, adminTask, taskName, caller)
+        End Function
+        Public Shared Function GetDBConnection(ByVal databaseName As String, ByVal adminTask As Boolean, ByVal taskName As String, ByVal caller As String) As SqlConnection
+            Return DatabaseUtilities.OpenConnection2(databaseName, adminTask, taskName, caller)
+        End Function
+
+        Public Shared Function ExecuteNonQuery(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Boolean
+            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
+        End Function
+        Public Shared Function ExecuteNonQuerySQL(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Boolean
+            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
+        End Function
+        Public Shared Function CommitCommand(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Boolean
+            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
+        End Function
+
+        Public Shared Function ExecuteDataTable(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
+            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+        End Function
+        Public Shared Function ExecuteSelectQuerySQL(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
+            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+        End Function
+        Public Shared Function GetDataTableFromSelectQuery(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
+            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+        End Function
+        Public Shared Function OpenRecordset(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
+            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+        End Function
+        Public Shared Function GetRecordSet(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
+            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+        End Function
+        Public Shared Function UsarDbConnect(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
+            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+        End Function
+
+        Public Shared Function ExecuteScalar(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Object
+            Return DatabaseUtilities.ExecuteScalarQuery(sql, connection, caller)
+        End Function
+
+        Public Shared Function CheckTableExistence(ByVal connection As SqlConnection, ByVal tableName As String, ByVal caller As String) As Boolean
+            Return DatabaseUtilities.TableExists(connection, tableName, caller)
+        End Function
+        ''' <summary>Whether the table exists; its caller then adds the column.</summary>
+        Public Shared Function IsColumnExistsInTable(ByVal connection As SqlConnection, ByVal tableName As String, ByVal caller As String) As Boolean
+            Return DatabaseUtilities.TableExists(connection, tableName, caller)
+        End Function
+
+        Public Shared Sub DropTables(ByVal connection As SqlConnection, ByVal pattern As String, ByVal caller As String)
+            DatabaseUtilities.DeleteSqlTablesByPattern(connection, pattern, caller)
+        End Sub
+        Public Shared Sub DeleteTableIfExists(ByVal connection As SqlConnection, ByVal pattern As String, ByVal caller As String)
+            DatabaseUtilities.DeleteSqlTablesByPattern(connection, pattern, caller)
+        End Sub
+
+        Public Shared Sub GetSiteCreationDate(ByVal webApplicationUrl As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
+            DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(webApplicationUrl, lastRun, neverRun, useExpirationTime, expirationTime)
+        End Sub
+        Public Shared Sub GetLogStartInfo(ByVal webApplicationUrl As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
+            DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(webApplicationUrl, lastRun, neverRun, useExpirationTime, expirationTime)
+        End Sub
+    End Class
+
+    ''' <summary>The report table helpers under the collectors' names, handed on to ReportTableManager.</summary>
+    Public Class DataUtilities
+
+        Public Shared Function GetTableName(ByVal scope As String, ByVal reportName As String) As Object
+            Return ReportTableManager.GetTableName(scope, reportName)
+        End Function
+        Public Shared Function CleanReportName(ByVal scope As String, ByVal reportName As String) As Object
+            Return ReportTableManager.GetTableName(scope, reportName)
+        End Function
+        Public Shared Function ResolveTableName(ByVal scope As String, ByVal reportName As String) As Object
+            Return ReportTableManager.GetTableName(scope, reportName)
+        End Function
+
+        ''' <summary>Empties the report table before a collection.</summary>
+        Public Shared Sub PrepareTable(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.ClearRequestedTable2(connection, tableName)
+        End Sub
+        Public Shared Sub CreateReportTable(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.ClearRequestedTable2(connection, tableName)
+        End Sub
+        Public Shared Sub DeleteIfExists(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.ClearRequestedTable2(connection, tableName)
+        End Sub
+
+        ''' <summary>Drops a hits work table when it exists.</summary>
+        Public Shared Sub DropTable(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.DropRequestedTable2(connection, tableName)
+        End Sub
+        Public Shared Sub CreateHitsTable(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.DropRequestedTable2(connection, tableName)
+        End Sub
+        Public Shared Sub DeleteTableObjects(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.DropRequestedTable2(connection, tableName)
+        End Sub
+        Public Shared Sub PopulateSiteDetails(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.DropRequestedTable2(connection, tableName)
+        End Sub
+        Public Shared Sub CheckTableExistence(ByVal connection As SqlConnection, ByVal tableName As String)
+            ReportTableManager.DropRequestedTable2(connection, tableName)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Options and state shared by the collectors. The date windows default to no limit; the
+    ''' front-end server names are one value; the settings folder is the application data folder.
+    ''' </summary>
+    Public Class ReportGlobals
+
+        Public Shared MINDATE As Date = #1/1/1900#
+        Public Shared MAXDATE As Date = #12/31/9998#
+        Public Shared DefaultStartDate As Date = MINDATE, DefaultEndDate As Date = MAXDATE
+        Public Shared StartDate As Date = MINDATE, EndDate As Date = MAXDATE.AddDays(-1)
+        Public Shared FromDate As Date = MINDATE, ToDate As Date = MAXDATE
+        Public Shared LogStartDate As Date = MINDATE, LogEndDate As Date = MAXDATE
+        Public Shared FirstDate As Date = MINDATE, LastDate As Date = MAXDATE
+        Public Shared SelectedDate As Date = MINDATE, SelectedToDate As Date = MAXDATE
+        Public Shared ReportFromDateTime As Date = MINDATE, ReportToDateTime As Date = MAXDATE.AddDays(-1)
+        Public Shared ExportStartDate As Date, FirstLogDate As Date
+
+        Public Shared DaysBack, NumberOfDays, LastDaysCount, LogDays, LogonDays, SelectedDays, RetentionDays, NoOfDaysProcess, DaysToSubtract, DEFAULTRECENTMONTH As Integer
+
+        Public Shared UseDaysBack, UseDaysFilter, IsDaysFilterSet, IsDaysBackSpecified, UseLogDays, OverrideLogDays, UseDefaultLogonDays, UseNoOfDaysProcess, UseRecentDays, UseRetentionDays, UseSelectedDays As Boolean
+        Public Shared LastDaysOptionSelected, AdvancedOptionSpecified, IsDefaultEnd, IsSelectedDate, IsIISLogFile, ISRECENTMONTHS, ISDEFAULTRECENTMONTHS, AdjustDate, LogFromDateTime, CancelRequested As Boolean
+
+        Public Shared PermissionErrorFound, PermissionErrorsFound, HasErrorOccurred, gInsufficientPermission, Bracket As Boolean
+        Public Shared StatusMessage As String = ""
+
+        Public Shared FrontEndServerName As String = ""
+        Public Shared Property CurrentServerName() As String
+            Get
+                Return FrontEndServerName
+            End Get
+            Set(ByVal value As String)
+                FrontEndServerName = value
+            End Set
+        End Property
+        Public Shared Property CurrentServer() As String
+            Get
+                Return FrontEndServerName
+            End Get
+            Set(ByVal value As String)
+                FrontEndServerName = value
+            End Set
+        End Property
+        Public Shared ReadOnly Property FrontendWebServer() As String
+            Get
+                Return FrontEndServerName
+            End Get
+        End Property
+        Public Shared ReadOnly Property ServerName() As String
+            Get
+                Return FrontEndServerName
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property ConfigPath() As String
+            Get
+                Return AppCommon.AppDataPath
+            End Get
+        End Property
+        Public Shared ReadOnly Property arkspPath() As String
+            Get
+                Return AppCommon.AppDataPath
+            End Get
+        End Property
+
+        Public Shared Sub GetDomainSettings(ByVal path As String, ByRef server As String, ByRef authentication As String, ByRef sqlUser As String, ByRef sqlPassword As String, ByRef smtpServer As String, ByRef email As String, ByRef directoryServer As String, ByRef directoryOption As String, ByRef directoryUser As String, ByRef directoryPassword As String, ByRef truncationDays As Integer, ByRef lastTruncation As Date, ByRef truncationDisabled As Boolean)
+            AppCommon.ReadServerSettingsFromXml(path, server, authentication, sqlUser, sqlPassword, smtpServer, email, directoryServer, directoryOption, directoryUser, directoryPassword, truncationDays, lastTruncation, truncationDisabled)
+        End Sub
+
+        Public Shared Sub GetADUserInfo(ByVal domain As String, ByVal user As String, ByVal password As String, ByVal name As String, ByVal sid As String, ByRef fullName As String, ByRef userName As String, ByRef title As String, ByRef company As String, ByRef failed As Boolean)
+            AppCommon.GetAdUserProperties(domain, user, password, name, sid, fullName, userName, title, company, failed)
+        End Sub
+
+        ''' <summary>Obfuscated in the first commit; what it does is not decoded here.</summary>
+        Public Shared Sub TOXUzZ(ByVal a1 As String, ByRef a2 As String, ByRef a3 As String, ByRef a4 As String, ByRef a5 As String, ByRef a6 As String, ByRef a7 As String, ByRef a8 As String, ByRef a9 As String, ByRef a10 As String, ByRef a11 As String, ByRef a12 As Integer, ByRef a13 As Date, ByRef a14 As Boolean)
+            Throw New NotSupportedException("TOXUzZ")
+        End Sub
+
+        ''' <summary>Obfuscated in the first commit; what it does is not decoded here.</summary>
+        Public Shared Sub c2BWL(ByVal a1 As String, ByVal a2 As String, ByVal a3 As String, ByVal a4 As String, ByVal a5 As String, ByRef a6 As List(Of String))
+            Throw New NotSupportedException("c2BWL")
+        End Sub
+    End Class
+
+End Namespace
