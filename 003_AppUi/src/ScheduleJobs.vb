@@ -248,11 +248,16 @@ Module ScheduleJobs
 
 
     ''' <summary>
-    ''' Returns True for a full licence and also for a licence whose check code is rejected. It
-    ''' returns False for an evaluation licence or when the licence check throws.
+    ''' Returns True for a full licence only. It returns False for an evaluation licence, a
+    ''' rejected check code or when the licence check throws.
     ''' </summary>
     Public Function IsEvaluationValid() As Boolean
         Return CheckEvaluationPeriodOrInstalled()
+    End Function
+
+    ''' <summary>True when the last licence check found a trial or no valid licence.</summary>
+    Public Function EvalPeriodExpired() As Boolean
+        Return IsTrialLicense Or IsLicenseInvalid
     End Function
 
     Public Sub ShowSchedulerBusy()
@@ -279,7 +284,7 @@ Module ScheduleJobs
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function IsDifferentUserContextRun() As Boolean
+    Public Function DetermineScheduledRun() As Boolean
         Dim ds As New DataSet
         Dim dt As New DataTable("TaskProperties")
         Dim userContextStr As String = ""
@@ -328,12 +333,12 @@ Module ScheduleJobs
                 objLicenseOps.SetMessageName("Admin Report Kit for SharePoint 2007")
                 objLicenseOps.SetInstallKey("ARKSP2007")
                 objLicenseOps.SetVersion("4.1")
-                objLicenseOps.SetLicensePath(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Fabrikam\ARKSP2007"))
+                objLicenseOps.SetLicensePath(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Pelvera\ARKSP2007"))
 
                 ''Checks the license files, if they are there, proceed. Otherwise error
                 Dim errorCode As Integer = CInt(objLicenseOps.CheckLicenseFiles("ARKSP2007", "4.1", 1))
                 ' Codes 0 and 1 are accepted. Any other code sets IsLicenseInvalid and returns
-                ' True.
+                ' False.
                 Select Case errorCode
                     Case 0, 1
                         IsLicenseInvalid = False
@@ -343,7 +348,7 @@ Module ScheduleJobs
                     Case Else
                         IsLicenseInvalid = True
                         IsTrialLicense = False
-                        check = True
+                        check = False
                 End Select
 
                 EvaluationNoticeText = "This is a " & CType(objLicenseOps.GetdaystoExpire(), Integer) & " evaluation copy of Admin Report Kit for SharePoint 2007. It exports and prints only the first " & objLicenseOps.GetMaxEvaluationRecords() & " records."
@@ -583,7 +588,7 @@ Module ScheduleJobs
                                     ' can differ if the clock moves on in between.
                                     Dim attachmentName As String = GetReportExportName(exportSequenceNumber, scopeText, mailReportFileName)
 
-                                    mailStatus = General.RuntimeConfig.SendReportMail(True, Path.Combine(ErrorLog.ActiveErrorLogWriter.ErrorLogPath, ErrorLog.ActiveErrorLogWriter.ErrorLogFile), Not IsLicenseInvalid, EvaluationRecordLimit, System.Environment.MachineName, scopeText, CurrentSettings.ReportName, attachmentName, ScheduledTasks(exportSequenceNumber).ReportScope, ScheduledTasks(exportSequenceNumber).ReportUrl, mailCriteria, mailListTemplate, reportSource, ScheduledTasks(exportSequenceNumber).DaysRange, DateTime.MinValue, DateTime.MinValue, srcData, CurrentSettings.EmailTo, CurrentSettings.EmailCc, CurrentSettings.EmailRecipients, CurrentSettings.EmailSubject, CurrentSettings.EmailAttachmentName, attachmentFormat, fullexportpath, CurrentSettings.IsEmailEnabled, CurrentSettings.ReportHeaders)
+                                    mailStatus = General.RuntimeConfig.SendReportMail(True, Path.Combine(ErrorLog.ActiveErrorLogWriter.ErrorLogPath, ErrorLog.ActiveErrorLogWriter.ErrorLogFile), IsLicenseInvalid, EvaluationRecordLimit, System.Environment.MachineName, scopeText, CurrentSettings.ReportName, attachmentName, ScheduledTasks(exportSequenceNumber).ReportScope, ScheduledTasks(exportSequenceNumber).ReportUrl, mailCriteria, mailListTemplate, reportSource, ScheduledTasks(exportSequenceNumber).DaysRange, DateTime.MinValue, DateTime.MinValue, srcData, CurrentSettings.EmailTo, CurrentSettings.EmailCc, CurrentSettings.EmailRecipients, CurrentSettings.EmailSubject, CurrentSettings.EmailAttachmentName, attachmentFormat, fullexportpath, CurrentSettings.IsEmailEnabled, CurrentSettings.ReportHeaders)
                                     ' In VB each Case stands alone. Statuses 1, -1 and 2 log
                                     ' nothing; only 0 logs success and 3 logs the error.
                                     Select Case mailStatus
@@ -601,7 +606,7 @@ Module ScheduleJobs
                                 'Export with Formatting
                                 If CurrentSettings.ExportFormatName <> "" Or CurrentSettings.PublishFormatName <> "" Or CurrentSettings.PrinterName.Length > 0 Then
                                     'Building ReportViewer And Instance
-                                    arkspReportViewer = New Pelvera.ReportViewer.Manager.Main("Fabrikam's Admin Report Kit for SharePoint 2007", "4.1", "ARKSP2007", My.Application.Info.DirectoryPath, ErrorLog.ActiveErrorLogWriter.ErrorLogFile, Not IsLicenseInvalid, EvaluationNoticeText, EvaluationRecordLimit, False, False, False, False)
+                                    arkspReportViewer = New Pelvera.ReportViewer.Manager.Main("Fabrikam's Admin Report Kit for SharePoint 2007", "4.1", "ARKSP2007", My.Application.Info.DirectoryPath, ErrorLog.ActiveErrorLogWriter.ErrorLogFile, IsLicenseInvalid, EvaluationNoticeText, EvaluationRecordLimit, False, False, False, False)
                                     ' The viewer is only built when an export format, a publish
                                     ' format or a printer is set. PrinterName must not be Nothing,
                                     ' or the Length test throws.
@@ -615,10 +620,10 @@ Module ScheduleJobs
                                         totalRowCount = srcData.Rows.Count()
                                         If (totalRowCount > 0) Then
                                             ' totalRowCount is capped at EvaluationRecordLimit
-                                            ' whenever IsLicenseInvalid is False. Example: 250
+                                            ' whenever IsLicenseInvalid is True. Example: 250
                                             ' rows with a limit of 100 shows 100. The cap only
                                             ' changes the <Number of records> header, not srcData.
-                                            If (IsLicenseInvalid = False) Then
+                                            If (IsLicenseInvalid = True) Then
 
                                                 If (totalRowCount > EvaluationRecordLimit) Then
                                                     totalRowCount = EvaluationRecordLimit

@@ -62,6 +62,8 @@ Public Class TaskRunnerForm
     ''' </summary>
     Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
         Try
+            ' Mono raises Shown even for a form that closed itself in Load; that form runs nothing.
+            If IsDisposed Then Return
             td.Name = "ARKSPTaskRunnerProcess"
             'set the priority of the thread to the above normal
             td.Priority = ThreadPriority.AboveNormal
@@ -78,10 +80,11 @@ Public Class TaskRunnerForm
     ''' <summary>
     ''' While the worker is alive, closing is never silent: the worker is suspended during the
     ''' prompt so it does not move on while the user decides, and every branch resumes it. If the
-    ''' worker has already ended, the close goes ahead unchanged.
+    ''' worker has already ended, or closes the window itself, the close goes ahead unchanged.
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
-        If td.IsAlive Then
+        ' The worker ends the run itself through Application.Exit; that close must not suspend it.
+        If td.IsAlive AndAlso Thread.CurrentThread IsNot td Then
             ' Every path below must reach Resume. Otherwise the worker stays suspended and the run
             ' never finishes.
             td.Suspend()
@@ -740,16 +743,16 @@ Public Class TaskRunnerForm
                              ScheduleJobs.ScheduledTasks(intCntCanceledReport).Criteria, _
                              ScheduleJobs.ScheduledTasks(intCntCanceledReport).GroupByColumn, _
                              ScheduleJobs.ScheduledTasks(intCntCanceledReport).DaysRange, _
-                             ScheduleJobs.CurrentSettings.ExportedPath, _
-                             ScheduleJobs.CurrentSettings.ExportedFormat, _
-                             ScheduleJobs.CurrentSettings.PublishedPath, _
-                             ScheduleJobs.CurrentSettings.PublishedFormat, _
-                             ScheduleJobs.CurrentSettings.PublishedOption, _
-                             ScheduleJobs.CurrentSettings.strSenderEmailAddress, _
+                             ScheduleJobs.CurrentSettings.ExportFolder, _
+                             ScheduleJobs.CurrentSettings.ExportFormatName, _
+                             ScheduleJobs.CurrentSettings.PublishFolder, _
+                             ScheduleJobs.CurrentSettings.PublishFormatName, _
+                             ScheduleJobs.CurrentSettings.PublishOwner, _
+                             ScheduleJobs.CurrentSettings.PrinterName, _
                              ErrorLog.ActiveErrorLogWriter.ErrorLogFile, _
                              "Evaluation period expired.", _
-                             ScheduleJobs.CurrentSettings.PrinterName, _
-                             ScheduleJobs.CurrentSettings.strNotificationAttachFormat))
+                             ScheduleJobs.CurrentSettings.EmailRecipients, _
+                             ScheduleJobs.CurrentSettings.AttachmentFormatName))
                 ' Assign Task Status as Evaluation period expired
                 ScheduleJobs.ReportScope = "Evaluation period expired."
             ElseIf taskRunnerCancelStatus Then
@@ -761,16 +764,16 @@ Public Class TaskRunnerForm
                          ScheduleJobs.ScheduledTasks(intCntCanceledReport).Criteria, _
                          ScheduleJobs.ScheduledTasks(intCntCanceledReport).GroupByColumn, _
                          ScheduleJobs.ScheduledTasks(intCntCanceledReport).DaysRange, _
-                         ScheduleJobs.CurrentSettings.ExportedPath, _
-                         ScheduleJobs.CurrentSettings.ExportedFormat, _
-                         ScheduleJobs.CurrentSettings.PublishedPath, _
-                         ScheduleJobs.CurrentSettings.PublishedFormat, _
-                         ScheduleJobs.CurrentSettings.PublishedOption, _
-                         ScheduleJobs.CurrentSettings.strSenderEmailAddress, _
+                         ScheduleJobs.CurrentSettings.ExportFolder, _
+                         ScheduleJobs.CurrentSettings.ExportFormatName, _
+                         ScheduleJobs.CurrentSettings.PublishFolder, _
+                         ScheduleJobs.CurrentSettings.PublishFormatName, _
+                         ScheduleJobs.CurrentSettings.PublishOwner, _
+                         ScheduleJobs.CurrentSettings.PrinterName, _
                          ErrorLog.ActiveErrorLogWriter.ErrorLogFile, _
                          "Running", _
-                         ScheduleJobs.CurrentSettings.PrinterName, _
-                         ScheduleJobs.CurrentSettings.strNotificationAttachFormat))
+                         ScheduleJobs.CurrentSettings.EmailRecipients, _
+                         ScheduleJobs.CurrentSettings.AttachmentFormatName))
             Else
                 ScheduleJobs.ExportedReportRecords.Add(New ScheduleJobs.ExportedReport _
                         (ScheduleJobs.ScheduledTasks(intCntCanceledReport).ReportName, _
@@ -780,16 +783,16 @@ Public Class TaskRunnerForm
                          ScheduleJobs.ScheduledTasks(intCntCanceledReport).Criteria, _
                          ScheduleJobs.ScheduledTasks(intCntCanceledReport).GroupByColumn, _
                          ScheduleJobs.ScheduledTasks(intCntCanceledReport).DaysRange, _
-                         ScheduleJobs.CurrentSettings.ExportedPath, _
-                         ScheduleJobs.CurrentSettings.ExportedFormat, _
-                         ScheduleJobs.CurrentSettings.PublishedPath, _
-                         ScheduleJobs.CurrentSettings.PublishedFormat, _
-                         ScheduleJobs.CurrentSettings.PublishedOption, _
-                         ScheduleJobs.CurrentSettings.strSenderEmailAddress, _
+                         ScheduleJobs.CurrentSettings.ExportFolder, _
+                         ScheduleJobs.CurrentSettings.ExportFormatName, _
+                         ScheduleJobs.CurrentSettings.PublishFolder, _
+                         ScheduleJobs.CurrentSettings.PublishFormatName, _
+                         ScheduleJobs.CurrentSettings.PublishOwner, _
+                         ScheduleJobs.CurrentSettings.PrinterName, _
                          ErrorLog.ActiveErrorLogWriter.ErrorLogFile, _
                          " -> Canceled by the user.", _
-                         ScheduleJobs.CurrentSettings.PrinterName, _
-                         ScheduleJobs.CurrentSettings.strNotificationAttachFormat))
+                         ScheduleJobs.CurrentSettings.EmailRecipients, _
+                         ScheduleJobs.CurrentSettings.AttachmentFormatName))
                 ' Assign Task Status as canceled by the user
                 ScheduleJobs.ReportScope = " -> Canceled by the user."
             End If
@@ -1068,13 +1071,13 @@ Public Class TaskRunnerForm
 
                         RetrieveTaskDetailsFromDB(ScheduleJobs.ScheduledTasks(iCntReport).ReportName, iCntReport)
                         ' Proceed if any delivery option (export path, publish path, mail or printer) is given
-                        If Not (ScheduleJobs.CurrentSettings.ExportedPath = "") Or _
-                           Not (ScheduleJobs.CurrentSettings.PublishedPath = "") Or _
-                           Not (ScheduleJobs.CurrentSettings.strSenderEmailAddress = "") Or _
+                        If Not (ScheduleJobs.CurrentSettings.ExportFolder = "") Or _
+                           Not (ScheduleJobs.CurrentSettings.PublishFolder = "") Or _
+                           Not (ScheduleJobs.CurrentSettings.EmailRecipients = "") Or _
                            Not (ScheduleJobs.CurrentSettings.PrinterName = "") Then
                             ' Check if the export path has read/write permission
-                            If ScheduleJobs.CurrentSettings.ExportedPath <> "" Then
-                                If ScheduleJobs.VerifyWritePermissionOnFolder2(ScheduleJobs.CurrentSettings.ExportedPath) Then
+                            If ScheduleJobs.CurrentSettings.ExportFolder <> "" Then
+                                If ScheduleJobs.VerifyWritePermissionOnFolder2(ScheduleJobs.CurrentSettings.ExportFolder) Then
                                     flgLogPath = True
                                 Else
                                     ScheduleJobs.RunWarnings = ScheduleJobs.RunWarnings + vbCr + vbLf + vbCr + vbLf + " -> Unable to create file on export path. Ensure the path existence.Verify the edit permission on the export path."
@@ -1083,8 +1086,8 @@ Public Class TaskRunnerForm
                             End If
 
                             ' If export path is not usable, check the publish url
-                            If Not flgLogPath AndAlso ScheduleJobs.CurrentSettings.PublishedPath <> "" Then
-                                If CBool(ScheduleJobs.IsValidLibraryToPublish2(ScheduleJobs.CurrentSettings.PublishedPath)) Then
+                            If Not flgLogPath AndAlso ScheduleJobs.CurrentSettings.PublishFolder <> "" Then
+                                If CBool(ScheduleJobs.IsValidLibraryToPublish2(ScheduleJobs.CurrentSettings.PublishFolder)) Then
                                     flgLogPath = True
                                 Else
                                     ScheduleJobs.RunWarnings = ScheduleJobs.RunWarnings + vbCr + vbLf + vbCr + vbLf + " -> Unable to publish the report in the specified url. Refer the log file."
@@ -1092,7 +1095,7 @@ Public Class TaskRunnerForm
                                 End If
                             End If
 
-                            If Not flgLogPath AndAlso ScheduleJobs.CurrentSettings.strSenderEmailAddress <> "" Then
+                            If Not flgLogPath AndAlso ScheduleJobs.CurrentSettings.EmailRecipients <> "" Then
                                 flgLogPath = True
                             End If
 

@@ -20,7 +20,7 @@ Namespace My
 
         RuntimeConfig.g_ARKSPPath = System.Windows.Forms.Application.StartupPath
 
-        RuntimeConfig.g_ARKSPUserDataPath = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), "Fabrikam\ARKSP2007")
+        RuntimeConfig.g_ARKSPUserDataPath = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), "Pelvera\ARKSP2007")
 
         'Config xml file path
         RuntimeConfig.g_ARKSPConfigFilePath = Path.Combine(RuntimeConfig.g_ARKSPUserDataPath, "ARKSP2007Configuration.xml")
