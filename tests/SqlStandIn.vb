@@ -19,7 +19,10 @@ Public Module SqlStandIn
     Public Port As Integer
 
     Public Function EnsureStarted() As String
-        If _dataFolder IsNot Nothing Then Return _dataFolder
+        If _dataFolder IsNot Nothing Then
+            AppCommon.AppDataPath = _dataFolder
+            Return _dataFolder
+        End If
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Port = CType(listener.LocalEndpoint, IPEndPoint).Port
