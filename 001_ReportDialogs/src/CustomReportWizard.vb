@@ -153,12 +153,12 @@ Public Class CustomReportWizard
                 If isEditMode Then 'Delete the existing row from the xml
                     'Check the file is available
                     If AppGlobals.AppInfo.NameAlreadyExists(AppGlobals.Tasks.oWizardDataASP.CustomReportName) Then
-                        If System.IO.File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml") Then
+                        If System.IO.File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml") Then
                             ' The table and its columns are set up before ReadXml so the file's
                             ' rows load into this schema.
                             objDataSet.Tables.Add(dtCusRptSettings)
                             AppPaths.DataTableSchemas.AddDefaultCustomRptSettingTableColumns(dtCusRptSettings)
-                            objDataSet.ReadXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml")
+                            objDataSet.ReadXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml")
                             dtCusRptSettings = objDataSet.Tables("CustomReportSettings")
 
                             ' Single quotes are doubled so a name such as O'Brien's stays one
@@ -167,7 +167,7 @@ Public Class CustomReportWizard
                             For Each drSel In drDel
                                 dtCusRptSettings.Rows.Remove(drSel)
                             Next
-                            objDataSet.Tables(0).WriteXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml", System.Data.XmlWriteMode.IgnoreSchema)
+                            objDataSet.Tables(0).WriteXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml", System.Data.XmlWriteMode.IgnoreSchema)
                             dtCusRptSettings = Nothing
                             objDataSet = Nothing
                         End If
@@ -181,8 +181,8 @@ Public Class CustomReportWizard
                     dtCusRptSettings = New DataTable("CustomReportSettings")
                     AppPaths.DataTableSchemas.AddDefaultCustomRptSettingTableColumns(dtCusRptSettings)
                     objDataSet.Tables.Add(dtCusRptSettings)
-                    If System.IO.File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml") Then
-                        objDataSet.ReadXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml")
+                    If System.IO.File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml") Then
+                        objDataSet.ReadXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml")
                         dtCusRptSettings = objDataSet.Tables("CustomReportSettings")
                     End If
 
@@ -205,7 +205,7 @@ Public Class CustomReportWizard
                     'save the datatable
                     dtCusRptSettings.AcceptChanges()
                     drNew = Nothing
-                    objDataSet.Tables(0).WriteXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml")
+                    objDataSet.Tables(0).WriteXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml")
                     blnUpdTemplate = True
                 Else
                     ' A name that is already in the list is refused and the file is left

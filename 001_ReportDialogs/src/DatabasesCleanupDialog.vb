@@ -38,4 +38,19 @@ Public Class DatabasesCleanupDialog
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The Delete Database button of a row drops that database, once confirmed, and lists the
+    ''' databases again.
+    ''' </summary>
+    Private Sub DatabasesGrid_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DatabasesGrid.CellContentClick
+        If e.RowIndex < 0 OrElse e.ColumnIndex <> DeleteDatabaseColumn.Index Then Exit Sub
+        Dim name As String = DatabasesGrid.Rows(e.RowIndex).Cells(DatabaseNameColumn.Index).Value.ToString()
+        If MessageBox.Show("Are you sure you want to delete the database '" & name & "'?", Trim(Text), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
+            If Not AppPaths.DatabaseHelper.DropDatabase(name, False, "") Then
+                MsgBox("Unable to delete the database '" & name & "'.", MsgBoxStyle.Information, Trim(Text))
+            End If
+            LoadAllExistingDBS()
+        End If
+    End Sub
+
 End Class

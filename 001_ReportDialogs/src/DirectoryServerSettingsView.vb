@@ -172,7 +172,7 @@ Public Class DirectoryServerSettingsView
                 ' Reset after the controls are filled so a freshly loaded page starts clean.
                 Me.IsDirty = False
                 Navigator.IsDirty = False
-                WizObj.IsModified = False
+                WizObj.Modified = False
             Catch ex As Exception
                 Call ErrorLog.ActiveErrorLogWriter.WriteToLog("DirectoryServerSettingsView", "Load()", ex.Message)
             End Try
@@ -194,7 +194,7 @@ Public Class DirectoryServerSettingsView
         If m_blnInitialized = True Then
             Me.IsDirty = True
             Navigator.IsDirty = True
-            WizObj.IsModified = True
+            WizObj.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
@@ -218,7 +218,7 @@ Public Class DirectoryServerSettingsView
         If m_blnInitialized = True Then
             Me.IsDirty = True
             Navigator.IsDirty = True
-            WizObj.IsModified = True
+            WizObj.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
@@ -230,7 +230,7 @@ Public Class DirectoryServerSettingsView
         If m_blnInitialized = True Then
             Me.IsDirty = True
             Navigator.IsDirty = True
-            WizObj.IsModified = True
+            WizObj.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
@@ -260,7 +260,7 @@ Public Class DirectoryServerSettingsView
         If m_blnInitialized = True Then
             Me.IsDirty = True
             Navigator.IsDirty = True
-            WizObj.IsModified = True
+            WizObj.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
 
@@ -270,7 +270,7 @@ Public Class DirectoryServerSettingsView
         If m_blnInitialized = True Then
             Me.IsDirty = True
             Navigator.IsDirty = True
-            WizObj.IsModified = True
+            WizObj.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub

@@ -146,7 +146,7 @@ Partial Public Class EmailSettingsView
                 Me.IsDirty = False
                 Me.Navigator.IsDirty = False
                 'set the changed flag as false
-                Me.ajp.IsChanged = False
+                Me.ajp.Modified = False
             Catch exp As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettingsView", "Load()", exp.Message)
             End Try
@@ -159,7 +159,7 @@ Partial Public Class EmailSettingsView
         If ajq Then
             Me.IsDirty = True
             Navigator.IsDirty = True
-            Me.ajp.IsChanged = True
+            Me.ajp.Modified = True
 
             ' Lets the navigator re-query SupportsFinish, which follows IsDirty.
             Navigator.SendInvalidateRequest(Me)
@@ -170,7 +170,7 @@ Partial Public Class EmailSettingsView
             Me.IsDirty = True
             Navigator.IsDirty = True
             'set the changed flag
-            Me.ajp.IsChanged = True
+            Me.ajp.Modified = True
             ' Lets the navigator re-query SupportsFinish, which follows IsDirty.
             Navigator.SendInvalidateRequest(Me)
         End If

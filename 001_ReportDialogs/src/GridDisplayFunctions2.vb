@@ -168,14 +168,14 @@ Friend Module GridDisplayFunctions2
                                 MainForm2.PrintAll.Enabled = False
                                 MainForm2.ClearFilter.Enabled = False
                                 MainForm2.ClearFilter.Enabled = False
-                                MainForm2.FindTextInGrid.Enabled = False
+                                MainForm2.FindButton.Enabled = False
                                 MainForm2.FindNext.Enabled = False
                             Else
                                 MainForm2.ExportToBtn.Enabled = True
                                 MainForm2.ExportAll.Enabled = True
                                 MainForm2.PrintAll.Enabled = True
                                 MainForm2.ClearFilter.Enabled = True
-                                MainForm2.FindTextInGrid.Enabled = True
+                                MainForm2.FindButton.Enabled = True
                                 MainForm2.FindNext.Enabled = True
                             End If
                         End If
@@ -185,7 +185,7 @@ Friend Module GridDisplayFunctions2
                     MainForm2.ExportAll.Enabled = True
                     MainForm2.PrintAll.Enabled = True
                     MainForm2.ClearFilter.Enabled = True
-                    MainForm2.FindTextInGrid.Enabled = True
+                    MainForm2.FindButton.Enabled = True
                     MainForm2.FindNext.Enabled = True
                 End If
 
@@ -506,7 +506,7 @@ ErrorHandler:
         MainForm2.Addbtn.Enabled = bEnable
         MainForm2.editbtn.Enabled = bEnable
         MainForm2.PreviousStepBtn.Enabled = bEnable
-        MainForm2.FindTextInGrid.Enabled = bEnable
+        MainForm2.FindButton.Enabled = bEnable
         MainForm2.FindNext.Enabled = bEnable
         MainForm2.PrintHTML.Enabled = bEnable
         MainForm2.PrintAll.Enabled = bEnable

@@ -120,7 +120,7 @@ Public Class IisLogFilesDirectoryView
             ' before the page is shown.
             IsDirty = False
             Navigator.IsDirty = False
-            settings.IsServerDataChanged = False
+            settings.Modified = False
             GridDisplayFunctions2.LockWindowUpdate(0)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("IISLogFilesDirectoryView", "Load()", ex.Message)
@@ -143,7 +143,7 @@ Public Class IisLogFilesDirectoryView
         If dataGridLoading = True Then
             IsDirty = True
             Navigator.IsDirty = True
-            settings.IsServerDataChanged = True
+            settings.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
@@ -157,7 +157,7 @@ Public Class IisLogFilesDirectoryView
         If dataGridLoading = True Then
             IsDirty = True
             Navigator.IsDirty = True
-            settings.IsServerDataChanged = True
+            settings.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub

@@ -928,7 +928,7 @@ err1:
                 _groupbyText = BuildQuery(True, True)
 
                 Dim refresh As Integer = 0
-                If ListGrid.SortOrder = SortOrder.None Then
+                If ListGrid.SortOrder = System.Windows.Forms.SortOrder.None Then
                     refresh = 1
                 Else
                     refresh = 2

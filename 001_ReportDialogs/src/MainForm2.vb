@@ -10,7 +10,7 @@ Public Class MainForm2
     ''' Custom View call the current instance.
     ''' </summary>
     Dim _webApplicationForm As New WebApplicationForm
-    Dim _siteForm As New SiteReportForm
+    Dim _siteForm As New SiteForm
     Dim _listForm As New ListForm
     Public _filterExpression As String
     Public _statusText As String
@@ -86,6 +86,7 @@ Public Class MainForm2
             If AppPaths.AppPaths.GetAppIdentity().IsExpired = True Or AppPaths.AppPaths.GetAppIdentity().LicenseType = "0" Or AppPaths.AppPaths.GetAppIdentity().LicenseKey = "" Then
                 Me.Close()
                 Me.Dispose()
+                Exit Sub
             End If
         End If
         _processStatusUpdater.StartProcess(Me, "Starting Events", Nothing)
@@ -881,6 +882,7 @@ L0:
         End If
         'load the chosen record set definition
         _reportContext = _quickReportsWizard.GetSelectedReport().Clone
+        PublishReportState()
         _quickReportsWizard.Dispose()
         objPrReportsDataAccess = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.DatabaseName, False, "", "LoadQuickReportsWizard()")
         _newPopulationTableName = AppPaths.DataTableSchemas.GetPopulationTableName(_reportContext.GetReportCategory(), _reportContext.GetReportName())
@@ -944,7 +946,7 @@ L0:
                     ActiveMdiChild.Close()
                 End If
             End If
-            _siteForm = New SiteReportForm
+            _siteForm = New SiteForm
             _siteForm.Context = _reportContext
             _siteForm.MdiParent = Me
             _siteForm.Show()
@@ -1094,8 +1096,6 @@ L0:
                 If DBConnection.State = ConnectionState.Open Then
                     SqlDataTableNameForReport = AppPaths.DatabaseHelper.GetReportData(GridDisplayFunctions2.SourceName, DBConnection, "QR Email Export")
                     If Not SqlDataTableNameForReport Is Nothing Then
-                        ' Fills ReportName and Scheduler from the settings file for the e-mail
-                        ' step.
                         AppPaths.AppPaths.ReadServerSettings("", "", "", "", "", ReportName, Scheduler)
                         DBExportEmailStatus = AppPaths.AppPaths.ExportAndEmailReport(False, ErrorLogPath, AppPaths.AppPaths.GetAppIdentity().IsEvaluation, AppPaths.AppPaths.GetAppIdentity().MaxEvaluationRows, _
                                                      System.Environment.MachineName, _
@@ -1108,7 +1108,7 @@ L0:
                                                      AppPaths.AppPaths.ReportTitle, _
                                                      AppPaths.AppPaths.LastDays, _
                                                      AppPaths.AppPaths.DateFrom.Date, _
-                                                     AppPaths.AppPaths.DateTo.Date, SqlDataTableNameForReport, ReportName, Scheduler, "", "", "", "", ReportExportDirectory, False)
+                                                     AppPaths.AppPaths.DateTo.Date, SqlDataTableNameForReport, AppPaths.AppPaths.ReportTitle, "", "", "", "", "", ReportExportDirectory, False)
                         ' Select Case does not fall through. Only ReportEMailedSuccessfully shows
                         ' a message; the other listed statuses and the initial -1 pass silently.
                         Select Case DBExportEmailStatus

@@ -90,6 +90,7 @@ End Class
 ''' </summary>
 Public Class AuditSettings
     Implements IWelcomeContract
+    Public s3WBlZ As Boolean
     Private _modified As Boolean
     Public Property Modified() As Boolean
         Get

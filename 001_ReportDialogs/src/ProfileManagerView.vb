@@ -7,9 +7,9 @@ Partial Public Class ProfileManagerView
     Inherits FormView
     Implements Pelvera.Office.Application.UI.IWizardViewTransition
 
-    Private wizControl1 As HInwr
+    Private wizControl1 As ProfileManagerSettings
 
-    Friend Sub New(ByVal key As String, ByRef wizControl As HInwr)
+    Friend Sub New(ByVal key As String, ByRef wizControl As ProfileManagerSettings)
         MyBase.New(key)
         Me.wizControl1 = wizControl
         ' This call is required by the Windows Form Designer.

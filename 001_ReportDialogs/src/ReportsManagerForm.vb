@@ -10,7 +10,7 @@ Public Class ReportsManagerForm
     Private Sub frmCustomReportsManager_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Reports load only when ServerSettings.xml exists. Otherwise the settings dialog is shown
         ' and the list is not filled in this call, so the buttons keep their designer state.
-        If File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\ServerSettings.xml") = True Then
+        If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\ServerSettings.xml") = True Then
             LoadCustomReports()
         Else
             Dim objConnect As New SettingsDialog("")
@@ -46,8 +46,8 @@ Public Class ReportsManagerForm
             ' The schema is applied before ReadXml so the expected columns exist even when the
             ' file lacks some of them or is missing.
             AppPaths.DataTableSchemas.InitializeCustomReportTable(myDataTable)
-            If File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
-                myDataSet.ReadXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml")
+            If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
+                myDataSet.ReadXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml")
 
                 myDataTable = myDataSet.Tables("CustomReportSettings")
                 If Not myDataTable Is Nothing Then
@@ -131,8 +131,8 @@ Public Class ReportsManagerForm
             myDataSet.Tables.Add(myDataTable)
             AppPaths.DataTableSchemas.InitializeCustomReportTable(myDataTable)
             Dim foundRows() As DataRow
-            If File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
-                myDataSet.ReadXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml")
+            If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
+                myDataSet.ReadXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml")
                 myDataTable = myDataSet.Tables("CustomReportSettings")
                 'Loading the report settings to dataset from xml file
                 foundRows = myDataTable.Select("[Custom Report Name]=" & "'" & Replace(strCustomReportName, "'", "''") & "'")
@@ -353,7 +353,7 @@ Public Class ReportsManagerForm
 
     Private Sub EditReportInTasks()
         Dim objEditCustomReportInTasks As ApplyToTasksForm = Nothing
-        objEditCustomReportInTasks = New ApplyToTasksForm(AppGlobals.Tasks.ReportSelection.GetCustomReportName(), AppGlobals.Tasks.ReportSelection.GetReportName())
+        objEditCustomReportInTasks = New ApplyToTasksForm(AppGlobals.Tasks.ReportSelection.GetCustomReportName(), AppGlobals.Tasks.ReportSelection.Criteria)
         If objEditCustomReportInTasks.ShowDialog() = Windows.Forms.DialogResult.OK Then
             MsgBox("Current settings of the report has been applied to the selected URLs.", MsgBoxStyle.Information, AppGlobals.AppInfo.MessageCaption)
         End If
@@ -388,8 +388,8 @@ Public Class ReportsManagerForm
         Try
             myDataSet.Tables.Add(myDataTable)
             AppPaths.DataTableSchemas.InitializeTable(myDataTable)
-            If File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\ReportSettings.xml") = True Then
-                myDataSet.ReadXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\ReportSettings.xml")
+            If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\ReportSettings.xml") = True Then
+                myDataSet.ReadXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\ReportSettings.xml")
                 myDataTable = myDataSet.Tables("ReportSettings")
 
                 If Not myDataTable Is Nothing Then
@@ -484,8 +484,8 @@ Public Class ReportsManagerForm
         Try
             myDataSet.Tables.Add(myDataTable)
             AppPaths.DataTableSchemas.InitializeCustomReportTable(myDataTable)
-            If File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
-                myDataSet.ReadXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml")
+            If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
+                myDataSet.ReadXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml")
                 myDataTable = myDataSet.Tables("CustomReportSettings")
             End If
             foundRows = myDataTable.Select("[Custom Report Name]=" & "'" & Replace(strCustomReportName, "'", "''") & "'")
@@ -501,7 +501,7 @@ Public Class ReportsManagerForm
                 blnSuccess = True
 
                 'Writing information to Xml
-                myDataSet.Tables(0).WriteXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml", XmlWriteMode.IgnoreSchema)
+                myDataSet.Tables(0).WriteXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml", XmlWriteMode.IgnoreSchema)
             End If
         Catch SPexp As System.Exception
             blnSuccess = False
@@ -545,7 +545,7 @@ Public Class ReportsManagerForm
 
             objCopyReport = New CopyReportForm(strCustomReportName)
             If objCopyReport.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim strNewCustomReportName As String = objCopyReport.NewCustomReportName
+                Dim strNewCustomReportName As String = objCopyReport.SaveAs
                 strDescription = objCopyReport.NewReportDescription
                 ' Names longer than 255 characters are cut. Example: a 300-character name keeps
                 ' its first 255.
@@ -589,8 +589,8 @@ Public Class ReportsManagerForm
         Try
             myDataSet.Tables.Add(myDataTable)
             AppPaths.DataTableSchemas.InitializeCustomReportTable(myDataTable)
-            If File.Exists(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
-                myDataSet.ReadXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml")
+            If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml") = True Then
+                myDataSet.ReadXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml")
                 myDataTable = myDataSet.Tables("CustomReportSettings")
                 foundRows = myDataTable.Select("[Custom Report Name]=" & "'" & Replace(strReportSettingsName, "'", "''") & "'")
                 If foundRows IsNot Nothing AndAlso foundRows.Length > 0 Then
@@ -613,7 +613,7 @@ Public Class ReportsManagerForm
                 myDataTable.Rows.Add(newCurRow)
                 newCurRow = Nothing
                 'Writing information to Xml
-                myDataSet.Tables(0).WriteXml(AppPaths.AppPaths.StartupPath & "\ARKSPSettings\CustomReportSettings.xml", XmlWriteMode.IgnoreSchema)
+                myDataSet.Tables(0).WriteXml(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\CustomReportSettings.xml", XmlWriteMode.IgnoreSchema)
                 blnIsCopied = True
             End If
 

@@ -188,8 +188,8 @@ Public Class RunAsForm
             ' The per-task run-now file takes precedence over the general ServerSettings.xml. If
             ' neither exists, the fields stay empty and the designer default (Windows mode)
             ' remains.
-            If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\" & AppGlobals.AppInfo.TaskName & "-ARKSP-RUNNOW.xml") Then
-                AppPaths.AppPaths.ReadServerSettings(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\" & AppGlobals.AppInfo.TaskName & "-ARKSP-RUNNOW.xml", strServerName, strAuthMode, strSQLUserName, "", "", strOption1, strOption2, strOption3, "", "", 2, #1/1/1111#, False)
+            If File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\ARKSP-" & AppGlobals.AppInfo.TaskName & "-RUNNOW.xml") Then
+                AppPaths.AppPaths.ReadServerSettings(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\ARKSP-" & AppGlobals.AppInfo.TaskName & "-RUNNOW.xml", strServerName, strAuthMode, strSQLUserName, "", "", strOption1, strOption2, strOption3, "", "", 2, #1/1/1111#, False)
             ElseIf File.Exists(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\ServerSettings.xml") Then
                 AppPaths.AppPaths.ReadServerSettings(AppPaths.AppPaths.AppDataPath & "\ARKSPSettings\ServerSettings.xml", strServerName, strAuthMode, strSQLUserName, "", "", strOption1, strOption2, strOption3, "", "", 2, #1/1/1111#, False)
             End If

@@ -22,7 +22,7 @@ Public Class SettingsDialog
     Private DirectoryServerSetting As DirectoryServerSettings = New DirectoryServerSettings()
     Private EmailSetting As EmailSettings = New EmailSettings()
     Private IISLogFiles As IisLogSettings = New IisLogSettings()
-    Private ProfileManagerForm As ProfileManager = New ProfileManager()
+    Private ProfileManagerForm As ProfileManagerSettings = New ProfileManagerSettings()
     Dim strText As String = ""
     Public SelectedView As String
     Private Sub Navigator_ViewActivated(ByVal sender As Object, ByVal e As Pelvera.Office.Application.UI.ViewActivatedEventArgs) Handles Navigator.ViewActivated
@@ -137,30 +137,30 @@ ErrHandler:
     ''' </summary>
     Private Sub SaveSettings()
         Try
-            If SQLServerSetting.IsSettingsDirty Then
+            If SQLServerSetting.Modified Then
                 ' Each registry call passes 1, 2 or 3 here together with only that page's fields;
                 ' the other field slots are passed empty.
                 Dim smtpServerType As Integer = 1
                 Call AppPaths.AppPaths.WriteToRegistry("", GridDisplayFunctions2.StatusUpdater, smtpServerType, SQLServerSetting.ServerName, SQLServerSetting.DatabaseName, SQLServerSetting.UserName, SQLServerSetting.Password, "", "", "", "", "", "", 2, #1/1/1111#, False)
-                SQLServerSetting.IsSettingsDirty = False
+                SQLServerSetting.Modified = False
             End If
-            If EmailSetting.IsSettingsDirty Then
+            If EmailSetting.Modified Then
                 Dim smtpServerType As Integer = 2
                 Call AppPaths.AppPaths.WriteToRegistry("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", EmailSetting.SmtpServer, EmailSetting.SenderAddress, "", "", "", "", 2, #1/1/1111#, False)
                 SetTasksReportsExportSettings()
-                EmailSetting.IsSettingsDirty = False
+                EmailSetting.Modified = False
             End If
-            If DirectoryServerSetting.IsSettingsDirty Then
+            If DirectoryServerSetting.Modified Then
                 Dim smtpServerType As Integer = 3
                 Call AppPaths.AppPaths.WriteToRegistry("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", "", "", DirectoryServerSetting.ServerAddress, DirectoryServerSetting.SearchBase, DirectoryServerSetting.UserName, DirectoryServerSetting.Domain, 2, #1/1/1111#, False)
-                DirectoryServerSetting.IsSettingsDirty = False
+                DirectoryServerSetting.Modified = False
             End If
-            If IISLogFiles.IsSettingsDirty Then
+            If IISLogFiles.Modified Then
                 Dim Path As String = ""
                 ' For example <ApplicationDataDirectory>\ARKSPSettings\IISLogFilesDirectory.xml.
                 Path = System.IO.Path.Combine(System.IO.Path.Combine(AppPaths.AppPaths.ApplicationDataDirectory, "ARKSPSettings"), "IISLogFilesDirectory.xml")
                 IISLogFiles.LogData.Tables(0).WriteXml(Path)
-                IISLogFiles.IsSettingsDirty = False
+                IISLogFiles.Modified = False
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ARKSPSettingsDialog", "SaveSettings()", ex.Message)

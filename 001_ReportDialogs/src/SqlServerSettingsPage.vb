@@ -180,7 +180,7 @@ Public Class SqlServerSettingsPage
             ' dirty flag, so the page always opens clean.
             MyBase.Load()
             loadedAlready = True
-            stgs.SettingsChanged = False
+            stgs.Modified = False
             MyBase.IsDirty = False
             Navigator.IsDirty = False
         End Try
@@ -290,7 +290,7 @@ Public Class SqlServerSettingsPage
             If loadedAlready = True Then
                 MyBase.IsDirty = True
                 Navigator.IsDirty = True
-                stgs.SettingsChanged = True
+                stgs.Modified = True
                 Navigator.SendInvalidateRequest(Me)
             End If
         Catch ex As Exception
@@ -302,7 +302,7 @@ Public Class SqlServerSettingsPage
         If loadedAlready = True Then
             MyBase.IsDirty = True
             Navigator.IsDirty = True
-            stgs.SettingsChanged = True
+            stgs.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
@@ -311,7 +311,7 @@ Public Class SqlServerSettingsPage
         If loadedAlready = True Then
             MyBase.IsDirty = True
             Navigator.IsDirty = True
-            stgs.SettingsChanged = True
+            stgs.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
@@ -320,7 +320,7 @@ Public Class SqlServerSettingsPage
         If loadedAlready = True Then
             MyBase.IsDirty = True
             Navigator.IsDirty = True
-            stgs.SettingsChanged = True
+            stgs.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
@@ -329,7 +329,7 @@ Public Class SqlServerSettingsPage
         If loadedAlready = True Then
             MyBase.IsDirty = True
             Navigator.IsDirty = True
-            stgs.SettingsChanged = True
+            stgs.Modified = True
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub

@@ -8,6 +8,7 @@ Partial Public Class TaskActivityViewerForm
     ''' exception is only logged.
     ''' </summary>
     Private dtgReportsInfo As System.Windows.Forms.DataGridView
+    Private SearchParams As AppGlobals.ActivityEntry
     Private Const c_strModuleName As String = "TaskActivityViewer"
     Private showAllRep As Boolean
     ''' <summary>

@@ -86,6 +86,7 @@ Partial Public Class TaskManagerForm
         ' These shared values are reset on every click, before ShowDialog, which blocks until the
         ' dialog closes.
         AppGlobals.AppState.eGFajZ = False
+        AppGlobals.AppState.boolIsNotCreateTaskDialog = False
         Try
             Using objNewTaskDialog
                 AppGlobals.AppState.__nfd3c1b486ae3826f3cecb5db = ""

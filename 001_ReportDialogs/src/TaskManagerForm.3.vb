@@ -35,7 +35,7 @@ Partial Public Class TaskManagerForm
     End Sub
 
 
-    Private Sub OnCopyTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyTaskButton.Click
+    Private Sub OnCopyTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteTaskButton.Click
 
         Dim treeNewNode As New TreeNode
 
@@ -57,7 +57,7 @@ Partial Public Class TaskManagerForm
 
     End Sub
 
-    Private Sub OnDeleteTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteTaskButton.Click
+    Private Sub OnDeleteTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyTaskButton.Click
         AppGlobals.AppState.boolIsNotCreateTaskDialog = False
         If Me.TaskTree.Nodes.Count > 0 Then
             Me.DeleteTask()

@@ -226,7 +226,7 @@ Partial Public Class TaskManagerForm
         strtemp = RetrieveScheduleProperties(blnSilent)
         ' Surrounding spaces and letter case are ignored, so " running" still counts as running.
         ' blnSilent is only passed on to RetrieveScheduleProperties.
-        If UCase(Trim(strtemp.TaskStatus)) = "RUNNING" Then
+        If UCase(Trim(strtemp.Arguments)) = "RUNNING" Then
             IsTaskRunning = True
         Else
             IsTaskRunning = False
@@ -421,7 +421,7 @@ Partial Public Class TaskManagerForm
         FilterPanel.BackgroundImage = IconList.Images.Item(16)
         ProgressPanel.BackgroundImage = IconList.Images.Item(16)
         FilterLabel.BackColor = StatusLabel.BackColor
-        CaptionLabel.BackColor = StatusLabel.BackColor
+        TitleLabel.BackColor = StatusLabel.BackColor
     End Sub
 
     Private Sub SetControlsEnabled(ByVal Flag As Boolean)

@@ -11,7 +11,7 @@ Partial Public Class TaskManagerForm
     ''' Auto refresh is switched off before the prompt. No is the default button, so pressing Enter
     ''' keeps the history.
     ''' </summary>
-    Private Sub OnCleanupHistoryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CleanupHistoryButton.Click
+    Private Sub OnCleanupHistoryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImportButton.Click
         AppGlobals.AppState.AutoRefreshEnabled = False
         Dim bCleanUp As Boolean
         If MessageBox.Show("Are you sure you want to clean up the history details?", _
@@ -473,7 +473,7 @@ Partial Public Class TaskManagerForm
 
     End Sub
 #Region "   Dropdown menu handle events"
-    Private Sub OnShowMainPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseSearchButton.Click
+    Private Sub OnShowMainPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
         SearchPanel.Visible = False
         OuterSplitter.Dock = DockStyle.Fill
         AppLauncher.AppServices.Forms.MainForm2.SearchMenuItem.Enabled = True
@@ -517,7 +517,7 @@ Partial Public Class TaskManagerForm
 #End Region
 
 
-    Private Sub OnShowAboutDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles RecentTasksButton.Click
+    Private Sub OnShowAboutDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpButton.Click
         Dim tg As New TaskStatusForm
         ' The status form is disposed as soon as ShowRecentTasks returns.
         tg.ShowRecentTasks(True)
@@ -527,7 +527,7 @@ Partial Public Class TaskManagerForm
 
     End Sub
 
-    Private Sub OnRunTaskAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles RecreateTaskButton.Click
+    Private Sub OnRunTaskAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
         ' The task is reselected after recreation so the grids reload its new details.
         ScheduleTaskManager.RecreateWindowsTask2(AppGlobals.AppInfo.CurrentTaskName, True, False, "")
         SelectTask(AppGlobals.AppInfo.CurrentTaskName)

@@ -268,13 +268,13 @@ Partial Public Class TaskScheduleForm
     ''' Return Value:    none
     ''' Exceptions:      none
     ''' </summary>
-    Private Sub HandleCancelClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+    Private Sub HandleCancelClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
         ' When the form is shown as a dialog, this closes it through HandleFormClosing, which may
         ' ask for confirmation.
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
-    Private Sub HandleAddClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd.Click
+    Private Sub HandleAddClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
         ' Reset so that rows are copied back below only if the criteria dialog sets Result.
         AppState.Result = False
         Dim ObjCriteriaView As ArsCriteriaProperties

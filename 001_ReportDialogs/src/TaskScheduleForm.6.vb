@@ -15,7 +15,7 @@ Partial Public Class TaskScheduleForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnOkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
+    Private Sub OnOkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionsButton.Click
         Dim userName As String = ""
         Dim password As String = ""
         Dim databaseConnectionType As String = ""
@@ -151,7 +151,7 @@ Partial Public Class TaskScheduleForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnPasswordClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PasswordButton.Click
+    Private Sub OnPasswordClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SecondaryButton.Click
         ShowPasswordDialog()
     End Sub
 

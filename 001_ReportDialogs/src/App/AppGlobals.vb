@@ -1,0 +1,261 @@
+' The application's global state and helpers (AppGlobals), written from the calls of part 001;
+' members hand on to the application layer of 007/009 where that holds the same job.
+Namespace Global.AppGlobals
+
+    Public Class ReportContext
+        Inherits Global.ReportDialogs.ReportContext
+        Public Sub New()
+        End Sub
+        Public Sub New(ByVal state As ReportWizard.RecordState)
+            MyBase.New(state)
+        End Sub
+    End Class
+
+    ''' <summary>The Quick Reports wizard (009 WizardForm); its result is the chosen report.</summary>
+    Public Class QuickReportsWizard
+        Inherits ReportWizard.WizardForm
+        Public Function GetSelectedReport() As ReportContext
+            Return New ReportContext(Context)
+        End Function
+    End Class
+
+    ''' <summary>The custom-report wizard's page host (009 PageContainer).</summary>
+    Public Class WizardPageHost
+        Inherits ReportWizard.PageContainer
+        Implements WizardFramework.IWizardPage
+        Public Event PageActivated(ByVal canGoBack As Boolean, ByVal canGoNext As Boolean, ByVal ec As WizardFramework.PageState)
+        Public Event PageMoved(ByVal canGoBack As Boolean, ByVal canGoNext As Boolean, ByVal ec As WizardFramework.PageState)
+        Public Sub New(ByVal isEditMode As Boolean)
+            MyBase.New(isEditMode)
+            AddHandler NavigationStateChanged, AddressOf OnPageShown
+        End Sub
+        ' The form's buttons follow which end of the page list the shown page is at.
+        Private Sub OnPageShown(ByVal isFirstPage As Boolean, ByVal isLastPage As Boolean, ByVal page As Wizard.WizardPage)
+            RaiseEvent PageActivated(isFirstPage, isLastPage, Nothing)
+        End Sub
+        Public Shadows ReadOnly Property ActivePage() As Object Implements WizardFramework.IWizardPage.ActivePage
+            Get
+                Return New WizardPageView(CurrentPage)
+            End Get
+        End Property
+        ''' <summary>Shows the first page.</summary>
+        Public Sub SetActivated() Implements WizardFramework.IWizardPage.SetActivated
+            Visible = True
+            Dock = DockStyle.Fill
+            MyBase.Navigate(UiFramework.NavigationDirection.Next)
+        End Sub
+        Public Overloads Sub Navigate(ByVal direction As WizardFramework.PageDirection) Implements WizardFramework.IWizardPage.Navigate
+            MyBase.Navigate(If(direction = WizardFramework.PageDirection.Back, UiFramework.NavigationDirection.Previous, UiFramework.NavigationDirection.Next))
+        End Sub
+    End Class
+
+    Public Interface IExportJob
+        ReadOnly Property StartTime() As Object
+        ReadOnly Property EndTime() As Object
+        ReadOnly Property IsUpDisabled() As Boolean
+        ReadOnly Property IsDownDisabled() As Boolean
+        Sub GetNextRecord()
+        Sub GetPreviousRecord()
+    End Interface
+
+    Public Class ActivityEntry
+        Public Shared ActivityList As DataGridView
+        Public Shared SourceGrid As DataGridView
+        Public StartTime As Object
+        Public EndTime As Object
+        Public TaskName As String
+        Public LogID As String
+        Public IsUpDisabled As Boolean
+        Public IsDownDisabled As Boolean
+        Public ShowAll As Boolean
+        Public Sub New(ByVal showAll As Boolean)
+            Me.ShowAll = showAll
+        End Sub
+        Public Sub SetTaskName(ByVal value As String)
+            TaskName = value
+        End Sub
+        Public Sub SetLogID(ByVal value As String)
+            LogID = value
+        End Sub
+        Public Sub SetStartTime(ByVal value As Object)
+            StartTime = value
+        End Sub
+        Public Sub SetEndTime(ByVal value As Object)
+            EndTime = value
+        End Sub
+        Public Sub ShowNextButton(ByVal value As Boolean)
+            IsDownDisabled = Not value
+        End Sub
+        Public Sub ShowPreviousButton(ByVal value As Boolean)
+            IsUpDisabled = Not value
+        End Sub
+        Public Sub bIsFirstRowSelected(ByVal value As Boolean)
+            IsUpDisabled = value
+        End Sub
+        Public Sub bIsLastRowSelected(ByVal value As Boolean)
+            IsDownDisabled = value
+        End Sub
+    End Class
+
+    Public Class RepeatSettings
+        Inherits ReportWizard.ScheduleSettings
+        Public RunAs As String
+        Public ScheduleType As Integer
+        Public StartDate As Object
+        Public EndDate As Object
+        Public HasEndDate As Boolean
+        Public IsRepeat As Boolean
+        Public RepeatInterval As Object
+        Public RepeatDuration As Object
+        Public RepeatMode As Object
+        Public ConnectionType As Object
+    End Class
+
+    Public Class MonthSelectionForm
+        Inherits ReportWizard.MonthSelectionForm
+        Public Sub New(ByVal isModify As Boolean, ByVal months As String)
+            MyBase.New(isModify, months)
+        End Sub
+    End Class
+
+    Public Class AdvancedOptionsForm
+        Inherits ReportWizard.AdvancedScheduleForm
+        Public Sub New(ByVal settings As RepeatSettings)
+            MyBase.New(settings)
+        End Sub
+    End Class
+
+    Public Class ScheduleSettings
+        Public Shared StartDate, EndDate, HasEndDate, RepeatInterval, RepeatUnit, RepeatTask, RepeatDuration As Object
+    End Class
+End Namespace
+
+Namespace Global.WizardFramework
+    Public Enum PageDirection
+        Back
+        [Next]
+    End Enum
+    Public Class PageState
+    End Class
+    Public Interface IWizardPage
+        ReadOnly Property ActivePage() As Object
+        Sub SetActivated()
+        Sub Navigate(ByVal direction As PageDirection)
+    End Interface
+End Namespace
+
+Namespace Global.AppGlobals
+    ''' <summary>The running session of the main program.</summary>
+    Partial Public Class AppInfo
+        Public Shared LogErrorTaskName As String = ""
+
+        ''' <summary>Prepares the application layer: product details, data folder, its settings folder and the error log.</summary>
+        Public Shared Sub InitializeSession()
+            If String.IsNullOrEmpty(AdminReport.AppCommon.ProductInfo.ProductCode) Then AdminReport.AppCommon.InitializeAppInfo()
+            System.IO.Directory.CreateDirectory(System.IO.Path.Combine(AppPaths.AppPaths.AppDataPath, "ARKSPSettings"))
+            AdminReport.AppCommon.InitializeErrorLog(Nothing)
+        End Sub
+        Public Shared Sub UpdateSessionState(ByVal a0 As Boolean, ByVal a1 As Integer, ByVal a2 As Boolean, ByVal starting As Boolean)
+        End Sub
+        Public Shared Sub CheckLicenseFile(ByVal refresh As Boolean)
+            If refresh Then AppPaths.AppPaths.RefreshAppIdentity()
+        End Sub
+        Public Shared ReadOnly Property ApplicationTitle() As String
+            Get
+                Return AppPaths.AppPaths.GetAppIdentity().ShortName
+            End Get
+        End Property
+        Public Shared ReadOnly Property ApplicationName() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        ''' <summary>1 when the task status shows at start-up (009 DatabaseManager).</summary>
+        Public Shared Function GetToShowReportAtLaunchCurrentUserSetting() As Integer
+            Return ReportWizard.DatabaseManager.GetRecentTaskSummaryFlag2()
+        End Function
+        Public Shared Sub SetShowTaskHistoryAtLaunch(ByVal show As Boolean)
+            ReportWizard.DatabaseManager.SetRecentTaskSummaryFlag2(show)
+        End Sub
+#Region "Members no screen of the main window's start-up uses yet"
+        Public Shared ActiveTaskName As Object
+        Public Shared Function AddExportPropValue(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared AppName As Object
+        Public Shared Function ClearFilterCollection(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared CriteriaData As Object
+        Public Shared FlagEditExport As Object
+        Public Shared Function InitializeTaskGrid(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared IsTreeViewClicked As Object
+        Public Shared MessageBoxTitle As Object
+        Public Shared MessageCaption As Object
+        Public Shared MsgTitle As Object
+        Public Shared Msg_Com As Object
+        Public Shared Function OpenLicense() As Object
+            Return Nothing
+        End Function
+        Public Shared ParentApplicationView As Object
+        Public Shared ProductTitle As Object
+        Public Shared ProjectName As Object
+        Public Shared ReportToGridStr As Object
+        Public Shared ReportToGridValStr As Object
+        Public Shared Function ResetFolderAttributes(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared SelectedTaskName As Object
+        Public Shared Function SplashScreen(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Title As Object
+        Public Shared UIMessageTitle As Object
+#End Region
+    End Class
+    Partial Public Class AppState
+        Public Shared AutoRefreshEnabled As Object
+        Public Shared CallFromHistoryTab As Object
+        Public Shared CallFromPublicFolderView As Object
+        Public Shared CallFromReportHistoryView As Object
+        Public Shared Function CopyGridView(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function GetCriteria(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function GetReportLevel(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function GetReportType(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared IndexCriteria As Object
+        Public Shared ListSelectedStr As Object
+        Public Shared ReportGrid As Object
+        Public Shared ReportSettingsGrid As Object
+        Public Shared ReportToFlag As Object
+        Public Shared Result As Object
+        Public Shared Function SetActiveWindowHandle(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function SetCriteria(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared SiteCollectionSelectedStr As Object
+        Public Shared TaskName As Object
+        Public Shared WebApplicationSelectedStr As Object
+        Public Shared __n37deecf46cc1521f7e711df3 As Object
+        Public Shared __nf0b0c133a42aea3bb483b034 As Object
+        Public Shared __nfd3c1b486ae3826f3cecb5db As Object
+        Public Shared boolIsNotCreateTaskDialog As Object
+        Public Shared curr_object_name As Object
+        Public Shared curr_server_name As Object
+        Public Shared curr_site_url As Object
+        Public Shared eGFajZ As Object
+    End Class
+    Partial Public Class Tasks
+    End Class
+End Namespace

@@ -1,0 +1,73 @@
+' The settings screens' names for the application layer.
+Namespace AppNamespace
+    ''' <summary>The settings screens' names for the application layer (AppPaths.AppPaths).</summary>
+    Public Class AppInfo
+        Public Shared ReadOnly Property WindowTitle() As AppPaths.AppPaths.AppIdentity
+            Get
+                Return AppPaths.AppPaths.GetAppIdentity()
+            End Get
+        End Property
+        Public Shared Function RegisterClass() As AppPaths.AppPaths.AppIdentity
+            Return AppPaths.AppPaths.GetAppIdentity()
+        End Function
+        Public Shared Function GetMessageInfo() As AppPaths.AppPaths.AppIdentity
+            Return AppPaths.AppPaths.GetAppIdentity()
+        End Function
+        Public Shared Function getInstance() As AppPaths.AppPaths.AppIdentity
+            Return AppPaths.AppPaths.GetAppIdentity()
+        End Function
+        Public Shared Function GetApplicationInfo() As AppPaths.AppPaths.AppIdentity
+            Return AppPaths.AppPaths.GetAppIdentity()
+        End Function
+        Public Shared Function GetProductInfo() As AppPaths.AppPaths.AppIdentity
+            Return AppPaths.AppPaths.GetAppIdentity()
+        End Function
+        Public Shared Function GetGeneralMessages() As AppPaths.AppPaths.AppIdentity
+            Return AppPaths.AppPaths.GetAppIdentity()
+        End Function
+        Public Shared ReadOnly Property ApplicationDataFolderPath() As String
+            Get
+                Return AppPaths.AppPaths.AppDataPath
+            End Get
+        End Property
+        Public Shared ReadOnly Property ApplicationDataPath() As String
+            Get
+                Return AppPaths.AppPaths.AppDataPath
+            End Get
+        End Property
+        Public Shared ReadOnly Property ApplicationPath() As String
+            Get
+                Return AppPaths.AppPaths.StartupPath
+            End Get
+        End Property
+        Public Shared Function IsValidEmailAddress(ByVal addresses As String, Optional ByVal showMessage As Boolean = False) As Boolean
+            Return AdminReport.AppCommon.ValidateEmailAddresses(addresses, showMessage)
+        End Function
+        Public Shared Function GetSecuritySettings(ByVal path As String, Optional ByRef server As String = "", Optional ByRef authMode As String = "", Optional ByRef user As String = "", Optional ByRef password As String = "", Optional ByRef smtp As String = "", Optional ByRef sender As String = "", Optional ByRef dirServer As String = "", Optional ByRef dirOption As String = "", Optional ByRef dirUser As String = "", Optional ByRef dirPassword As String = "", Optional ByRef truncDays As Integer = 2, Optional ByRef lastTruncDate As Date = #1/1/1111#, Optional ByRef truncDisabled As Boolean = False) As Boolean
+            Return AppPaths.AppPaths.ReadServerSettings(path, server, authMode, user, password, smtp, sender, dirServer, dirOption, dirUser, dirPassword, truncDays, lastTruncDate, truncDisabled)
+        End Function
+        Public Shared Function GetEmailSettings(ByVal path As String, Optional ByRef server As String = "", Optional ByRef authMode As String = "", Optional ByRef user As String = "", Optional ByRef password As String = "", Optional ByRef smtp As String = "", Optional ByRef sender As String = "", Optional ByRef dirServer As String = "", Optional ByRef dirOption As String = "", Optional ByRef dirUser As String = "", Optional ByRef dirPassword As String = "", Optional ByRef truncDays As Integer = 2, Optional ByRef lastTruncDate As Date = #1/1/1111#, Optional ByRef truncDisabled As Boolean = False) As Boolean
+            Return AppPaths.AppPaths.ReadServerSettings(path, server, authMode, user, password, smtp, sender, dirServer, dirOption, dirUser, dirPassword, truncDays, lastTruncDate, truncDisabled)
+        End Function
+        Public Shared Function GetDirectoryServerParameter(ByVal path As String, Optional ByRef server As String = "", Optional ByRef authMode As String = "", Optional ByRef user As String = "", Optional ByRef password As String = "", Optional ByRef smtp As String = "", Optional ByRef sender As String = "", Optional ByRef dirServer As String = "", Optional ByRef dirOption As String = "", Optional ByRef dirUser As String = "", Optional ByRef dirPassword As String = "", Optional ByRef truncDays As Integer = 2, Optional ByRef lastTruncDate As Date = #1/1/1111#, Optional ByRef truncDisabled As Boolean = False) As Boolean
+            Return AppPaths.AppPaths.ReadServerSettings(path, server, authMode, user, password, smtp, sender, dirServer, dirOption, dirUser, dirPassword, truncDays, lastTruncDate, truncDisabled)
+        End Function
+        Public Shared Function getSQLServerProfileInfo(ByVal path As String, Optional ByRef server As String = "", Optional ByRef authMode As String = "", Optional ByRef user As String = "", Optional ByRef password As String = "", Optional ByRef smtp As String = "", Optional ByRef sender As String = "", Optional ByRef dirServer As String = "", Optional ByRef dirOption As String = "", Optional ByRef dirUser As String = "", Optional ByRef dirPassword As String = "", Optional ByRef truncDays As Integer = 2, Optional ByRef lastTruncDate As Date = #1/1/1111#, Optional ByRef truncDisabled As Boolean = False) As Boolean
+            Return AppPaths.AppPaths.ReadServerSettings(path, server, authMode, user, password, smtp, sender, dirServer, dirOption, dirUser, dirPassword, truncDays, lastTruncDate, truncDisabled)
+        End Function
+        Public Shared Function SaveSecuritySettings(ByVal path As String, ByVal statusUpdater As Pelvera.Office.Application.UI.ProcessStatusUpdater, ByVal settingType As Integer, ByVal server As String, ByVal authMode As String, ByVal user As String, ByVal password As String, Optional ByVal smtp As String = "", Optional ByVal sender As String = "", Optional ByVal dirServer As String = "", Optional ByVal dirOption As String = "", Optional ByVal dirUser As String = "", Optional ByVal dirPassword As String = "", Optional ByVal truncDays As Integer = 2, Optional ByVal lastTruncDate As Date = #1/1/1111#, Optional ByVal truncDisabled As Boolean = False) As Boolean
+            Return AppPaths.AppPaths.SaveServerSettings(path, statusUpdater, settingType, server, authMode, user, password, smtp, sender, dirServer, dirOption, dirUser, dirPassword, truncDays, lastTruncDate, truncDisabled)
+        End Function
+        Public Shared Function AddDirectoryServerParameter(ByVal path As String, ByVal statusUpdater As Pelvera.Office.Application.UI.ProcessStatusUpdater, ByVal settingType As Integer, ByVal server As String, ByVal authMode As String, ByVal user As String, ByVal password As String, Optional ByVal smtp As String = "", Optional ByVal sender As String = "", Optional ByVal dirServer As String = "", Optional ByVal dirOption As String = "", Optional ByVal dirUser As String = "", Optional ByVal dirPassword As String = "", Optional ByVal truncDays As Integer = 2, Optional ByVal lastTruncDate As Date = #1/1/1111#, Optional ByVal truncDisabled As Boolean = False) As Boolean
+            Return AppPaths.AppPaths.SaveServerSettings(path, statusUpdater, settingType, server, authMode, user, password, smtp, sender, dirServer, dirOption, dirUser, dirPassword, truncDays, lastTruncDate, truncDisabled)
+        End Function
+#Region "Members no screen of the main window's start-up uses yet"
+        Public Shared Function InsertProfileRecord(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function SpecialCharCheck(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+#End Region
+    End Class
+End Namespace

@@ -1,0 +1,16 @@
+' The task manager's and task editor's members of the application layer (AppPaths).
+Namespace Global.AppPaths
+    Partial Public Class DataTableSchemas
+        ''' <summary>The task history columns that the task runner writes (007 ReportTableManager).</summary>
+        Public Shared Sub GetLogColumns(ByVal table As DataTable)
+            AdminReport.ReportTableManager.AddTaskLogColumns(table)
+        End Sub
+    End Class
+
+    Partial Public Class GroupByOptionsProvider
+        ''' <summary>A time as the scheduler keeps it, e.g. "2:05 PM" gives "14:05".</summary>
+        Public Shared Function ConvertTo24Time(ByVal time As String) As String
+            Return CDate(time).ToString("HH:mm")
+        End Function
+    End Class
+End Namespace

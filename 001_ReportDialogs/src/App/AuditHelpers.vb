@@ -1,0 +1,48 @@
+' Report-session state and SharePoint checks of the report windows and the audit settings (AuditHelpers);
+' members hand on to the collectors' helpers (008 SharePointHelper) where those hold the same job.
+Namespace Global.AuditHelpers
+    Public Class SessionState
+        ''' <summary>The audit flags as text (008 SharePointHelper).</summary>
+        Public Shared Function GetAuditFlagsText(ByVal flags As Double) As String
+            Return ListReports.SharePointHelper.AuditFlagsToString(flags)
+        End Function
+        ''' <summary>True when the URL opens a web of the farm (008 SharePointHelper).</summary>
+        Public Shared Function UrlExists(ByVal url As String, ByVal showError As Boolean, ByVal isSiteAdministration As Boolean) As Boolean
+            Return ListReports.SharePointHelper.ValidateSiteUrl(url, showError, isSiteAdministration)
+        End Function
+        ''' <summary>True when the URL is a top-level site collection (008 SharePointHelper).</summary>
+        Public Shared Function CheckSubsiteURL(ByVal url As String) As Boolean
+            Return ListReports.SharePointHelper.IsValidSiteCollectionUrl(url)
+        End Function
+        Public Shared EndMonth As Object
+        Public Shared Function IsSiteAccessible(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function MonthColumns(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared MonthsInReport As Object
+        Public Shared Function ReplaceString(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function ReportMonths(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared StartMonth As Object
+        Public Shared __n4f31bdb9eafa9efce7445fd2 As Object
+        Public Shared Function __naad393a5c0bc6eed100bad56(ByVal url As String) As Boolean
+            Return CheckSubsiteURL(url)
+        End Function
+        Public Shared Function __nbbe2eea1c91be778dfb28396(Optional ByVal a0 As Object = Nothing) As Object
+            Return Nothing
+        End Function
+        Public Shared Function b0kDGZ(ByVal url As String, ByVal showError As Boolean, ByVal isSiteAdministration As Boolean) As Boolean
+            Return UrlExists(url, showError, isSiteAdministration)
+        End Function
+        Public Shared gJmK6Z As Object
+        Public Shared oValues As Object
+        Public Shared Function rEIeWZ(ByVal flags As Double) As String
+            Return GetAuditFlagsText(flags)
+        End Function
+    End Class
+End Namespace

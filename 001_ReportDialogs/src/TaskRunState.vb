@@ -1,0 +1,21 @@
+' The Power Reports task manager window as the main window's code names it (My.Forms.TaskRunState).
+Public Class TaskRunState
+    Inherits TaskManagerForm
+End Class
+Partial Public Class TaskManagerForm
+    Public EvalEndDate As Date
+    Public DefaultEndTime As Object
+    Public ReadOnly Property TaskTreeView() As TreeView
+        Get
+            Return TaskTree
+        End Get
+    End Property
+    Public Function IsProcessRunningNow(ByVal silent As Boolean) As Boolean
+        Return IsTaskRunning(silent)
+    End Function
+    Public Sub UpdateTaskStatusConditionally(ByVal status As String, ByVal startTime As Date, ByVal endTime As String)
+        UpdateTaskStatus2(status, startTime, endTime)
+    End Sub
+    Public Sub DeleteXMLFile(Optional ByVal a As Object = Nothing)
+    End Sub
+End Class
