@@ -100,6 +100,8 @@ Partial Public Class MainForm2
         AppPaths.AppPaths.HeadingName = _reportContext.GetReportName()
         AdminReport.AppCommon.SelectedDomainName = _reportContext.GetReportName()
         AppPaths.AppPaths.SelectedItemName = _reportContext.GetReportName()
+        AppPaths.AppPaths.gstrDisplayName = _reportContext.GetReportName()
+        AppPaths.AppPaths.gstrReportListName = _reportContext.GetReportCategory()
         AppPaths.AppPaths.ScopeName = GridDisplayFunctions2.NormalizeReportType(_reportContext.GetReportScope())
         AppPaths.AppPaths.ScopeUrl = _reportContext.GetUrl()
         AppPaths.AppPaths.ReportUrl = _reportContext.GetUrl()

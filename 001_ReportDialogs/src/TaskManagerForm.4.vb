@@ -315,10 +315,9 @@ Partial Public Class TaskManagerForm
         Try
             Select Case e.ProcessName
                 Case "Load Reports"
-                    ' EndInvoke blocks until LoadTaskDetails has finished on TaskGrid's UI thread.
+                    ' Invoke runs LoadTaskDetails on TaskGrid's UI thread and returns when it has finished.
                     Dim del As New LoadReportsCallback(AddressOf LoadTaskDetails)
-                    Dim asynchronousResult As IAsyncResult = TaskGrid.BeginInvoke(del)
-                    TaskGrid.EndInvoke(asynchronousResult)
+                    TaskGrid.Invoke(del)
                     del = Nothing
                 Case "Load Task Properties"
                     Dim propertiesCallback As LoadTaskPropertiesCallback = New LoadTaskPropertiesCallback(AddressOf ShowTaskProperties)

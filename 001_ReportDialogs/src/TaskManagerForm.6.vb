@@ -183,7 +183,7 @@ Partial Public Class TaskManagerForm
                 ' The index is assigned after the text, so the index decides the selected
                 ' frequency.
                 t.FrequencyComboBox.SelectedIndex = 3
-                t.StartDatePicker.Text = Now.ToLongTimeString
+                t.StartDatePicker.Value = Now
                 res = t.CreateSchedule2(True)
             End If
         Catch ex As Exception

@@ -16,7 +16,8 @@ Namespace Global.UiFramework
     Public Class WizardPageBase
         Inherits Wizard.WizardPage
 
-        Friend MovingForward As Boolean = True
+        ' The direction of the navigation in progress: the page shown is told whether it was reached going forward.
+        Friend Shared MovingForward As Boolean = True
         Private _isEdited As Boolean
 
         ' Raised when the page is about to show.
@@ -37,6 +38,7 @@ Namespace Global.UiFramework
         Public Event BeforeLeave As PageEventHandler
         Public Event PageExit As PageEventHandler
         Public Shadows Event LostFocus As PageEventHandler
+        ' Raised when the page is about to show, by the direction it was reached in.
         Public Event WizardMovedForward As PageEventHandler
         Public Event WizardMovedBackward As PageEventHandler
         ' Raised by UpdateNavigation.
@@ -54,6 +56,7 @@ Namespace Global.UiFramework
             RaiseEvent PageInitialize(Me) : RaiseEvent Initialize(Me) : RaiseEvent PageLoading(Me)
             RaiseEvent WizardPageCancel(Me) : RaiseEvent BeforeDisplay(Me)
             RaiseEvent BeforeEnter(Me) : RaiseEvent PageEnter(Me)
+            If MovingForward Then RaiseEvent WizardMovedForward(Me) Else RaiseEvent WizardMovedBackward(Me)
         End Sub
 
         Private Sub PageShown(ByVal page As Wizard.WizardPage)
@@ -64,7 +67,6 @@ Namespace Global.UiFramework
         Private Sub PageHiding(ByVal page As Wizard.WizardPage)
             RaiseEvent BeforeExit(Me) : RaiseEvent BeforeLeave(Me) : RaiseEvent PageExit(Me)
             RaiseEvent LostFocus(Me)
-            If MovingForward Then RaiseEvent WizardMovedForward(Me) Else RaiseEvent WizardMovedBackward(Me)
             SaveSettings()
         End Sub
 
@@ -305,7 +307,7 @@ Namespace Global.UiFramework
         End Function
 
         Public Shadows Sub Navigate(ByVal direction As NavigationDirection)
-            If CurrentPage IsNot Nothing Then CurrentPage.MovingForward = (direction = NavigationDirection.Next)
+            WizardPageBase.MovingForward = (direction = NavigationDirection.Next)
             MyBase.Navigate(CType(direction, Wizard.NavigationDirection))
         End Sub
         Public Sub MoveFocus(ByVal direction As NavigationDirection)

@@ -18,6 +18,10 @@ Namespace Global.AppPaths
             Return New ReportDatabase
         End Function
 
+        Public Function GetPath() As ConnectionInfo
+            Return GetConnectionInfo()
+        End Function
+
         ''' <summary>The site window's connection details.</summary>
         Public Class SiteConnection
             Public ReadOnly Property FN1JHZ() As String
@@ -109,6 +113,12 @@ Namespace Global.AppPaths
         Public Shared Function GetColumnDataType(ByVal category As String, ByVal tableName As String, ByVal fieldName As String) As String
             Return ReportTableManager.GetFieldDataType2(category, tableName, fieldName)
         End Function
+        Public Shared Function GetFieldDataType(ByVal category As String, ByVal tableName As String, ByVal fieldName As String) As String
+            Return GetColumnDataType(category, tableName, fieldName)
+        End Function
+        Public Shared Function ConfiguredFields(ByVal category As String, ByVal reportName As String, ByVal showVersionInfo As Boolean) As String
+            Return GetFieldName(category, reportName, showVersionInfo)
+        End Function
         Public Shared Function GetReportFields(ByVal category As String, ByVal reportName As String, ByVal showVersionInfo As Boolean) As String
             Return GetFieldName(category, reportName, showVersionInfo)
         End Function
@@ -119,9 +129,9 @@ Namespace Global.AppPaths
     End Class
 
     Partial Public Class GroupByOptionsProvider
-        ''' <summary>True when the text holds characters that a SQL name cannot.</summary>
-        Public Shared Function ConvertSpecialCharaters(ByVal text As String) As Boolean
-            Return System.Text.RegularExpressions.Regex.IsMatch(text, "[\[\]'""]")
+        ''' <summary>The grid and the filter ask under this name whether the report is a monthly usage report.</summary>
+        Public Shared Function ConvertSpecialCharaters(ByVal reportName As String) As Boolean
+            Return IsMonthlyUsageReport(reportName)
         End Function
         ''' <summary>"" asks about the current report (007 ReportHelpers).</summary>
         Public Shared Function IsMonthlyUsageReport(ByVal reportName As String) As Boolean
@@ -133,6 +143,13 @@ Namespace Global.AppPaths
         End Function
         Public Shared Function IsDataSinceReport(ByVal reportName As String) As Boolean
             Return ReportHelpers.IsActivityReport(reportName)
+        End Function
+        Public Shared Function SelectConnectedWeb(ByVal reportName As String) As Boolean
+            Return IsMonthlyUsageReport(reportName)
+        End Function
+        ''' <summary>The report's group-by fields, which a custom view always keeps (007 ReportHelpers).</summary>
+        Public Shared Function GetReportGroupByInfo(ByVal reportName As String, ByVal isSite As Boolean) As String
+            Return ReportHelpers.GetReportColumns(reportName, isSite)
         End Function
         Public Shared Function WebApplicationGroupByFields(ByVal reportName As String, ByVal isSite As Boolean) As String
             Return ReportHelpers.GetReportColumns(reportName, isSite)

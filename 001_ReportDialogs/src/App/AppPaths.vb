@@ -377,6 +377,7 @@ Namespace Global.AppPaths
             info.ServerName = server
             info.ConnectionString = builder.ConnectionString
             info.DatabasePath = server
+            info.ARKSPTablesPath = DatabaseName
             Return info
         End Function
         Public Function GetConnectionString() As ConnectionInfo
@@ -447,9 +448,6 @@ Namespace Global.AppPaths
         End Function
         Public FlagCustomized As Object
         Public FromDate As Object
-        Public Function GetPath() As Object
-            Return Nothing
-        End Function
         Public HasReportCustomizeTable As Object
         Public HeadingName As Object
         Public Function IsAnalyticsDirConfigured() As Object
@@ -590,9 +588,6 @@ Namespace Global.AppPaths
         Public Shared Function ClearTable(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public Shared Function ConfiguredFields(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing) As Object
-            Return Nothing
-        End Function
         Public Shared Function CreateReportExportSettingsSchema(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
@@ -600,9 +595,6 @@ Namespace Global.AppPaths
             Return Nothing
         End Function
         Public Shared Function CreateTaskPropertiesSchema(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function GetFieldDataType(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing) As Object
             Return Nothing
         End Function
 #End Region
@@ -616,9 +608,6 @@ Namespace Global.AppPaths
             Return Nothing
         End Function
         Public Shared Function GetGroupbyFieldsFromXML(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function GetReportGroupByInfo(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
             Return Nothing
         End Function
         Public Shared Function HasDataAvailableSince(Optional ByVal a0 As Object = Nothing) As Object
@@ -637,9 +626,6 @@ Namespace Global.AppPaths
             Return Nothing
         End Function
         Public Shared Function S5kgu(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function SelectConnectedWeb(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
         Public Shared Function __n110de6848b66dd97d07ffea5(Optional ByVal a0 As Object = Nothing) As Object

@@ -2,6 +2,13 @@
 ' for its scope's collector, which 009 ReportManager builds from part 008, names the report and
 ' collects it into the application database.
 Namespace Global.AuditHelpers
+    Partial Public Class SessionState
+        ''' <summary>True when the URL opens a document library of the farm (008 SharePointHelper).</summary>
+        Public Shared Function IsSiteAccessible(ByVal libraryUrl As String) As Boolean
+            Return ListReports.SharePointHelper.IsValidLibraryUrl(libraryUrl)
+        End Function
+    End Class
+
     Public Class ReportDataFactory
         ''' <summary>The web application collector.</summary>
         Public Shared Function CreateReportData(ByVal database As String, ByVal category As String, ByVal scope As Integer, ByVal url As String, ByVal connection As String, ByVal days As Object, ByVal flag As Boolean, ByVal isRunNow As Boolean, ByVal taskName As String) As Object

@@ -1,7 +1,7 @@
 ' Report-session state and SharePoint checks of the report windows and the audit settings (AuditHelpers);
 ' members hand on to the collectors' helpers (008 SharePointHelper) where those hold the same job.
 Namespace Global.AuditHelpers
-    Public Class SessionState
+    Partial Public Class SessionState
         ''' <summary>The audit flags as text (008 SharePointHelper).</summary>
         Public Shared Function GetAuditFlagsText(ByVal flags As Double) As String
             Return ListReports.SharePointHelper.AuditFlagsToString(flags)
@@ -15,9 +15,6 @@ Namespace Global.AuditHelpers
             Return ListReports.SharePointHelper.IsValidSiteCollectionUrl(url)
         End Function
         Public Shared EndMonth As Object
-        Public Shared Function IsSiteAccessible(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
         Public Shared Function MonthColumns(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function

@@ -1,0 +1,297 @@
+Imports System.Data
+Imports System.Reflection
+Imports AdminReport
+Imports ReportDialogs
+
+' Part 001: the Custom Reports manager and its wizard over 009's custom-report pages, copy,
+' delete and apply-to-tasks; the database clean-up dialog; the screens nothing else opens.
+Public Class CustomReportsTests
+    Implements IDisposable
+
+    Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "CustomReports-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly messages As New List(Of String)
+    Private ReadOnly handlers As New Dictionary(Of Type, Func(Of Form, Boolean))
+    Private ReadOnly handled As New HashSet(Of Form)
+    Private ReadOnly failures As New List(Of Exception)
+    Private WithEvents driver As New Timer With {.Interval = 50}
+    Private ReadOnly savedDataPath As String
+
+    Public Sub New()
+        Dim sqlFolder As String = SqlStandIn.EnsureStarted()
+        savedDataPath = AppCommon.AppDataPath
+        Directory.CreateDirectory(Path.Combine(root, "ARKSPSettings"))
+        File.Copy(Path.Combine(sqlFolder, "ARKSPSettings", "ServerSettings.xml"), Path.Combine(root, "ARKSPSettings", "ServerSettings.xml"))
+        AppCommon.AppDataPath = root
+        driver.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        driver.Stop()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
+        AppCommon.AppDataPath = savedDataPath
+        Directory.Delete(root, True)
+    End Sub
+
+    ' Answers each message box (Yes where it asks) and runs the step registered for each dialog;
+    ' a step may open a further dialog, which the nested ticks drive.
+    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                If handled.Add(f) Then
+                    messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                    f.DialogResult = If(f.Controls.OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = "Yes"), DialogResult.Yes, DialogResult.OK)
+                End If
+            ElseIf f.Visible AndAlso handlers.ContainsKey(f.GetType()) AndAlso handled.Add(f) Then
+                ' The step runs from the message loop, so the ticks go on while a dialog it opens is up.
+                f.BeginInvoke(New MethodInvoker(Sub()
+                                                    Try
+                                                        If Not handlers(f.GetType())(f) Then handled.Remove(f)
+                                                    Catch ex As Exception
+                                                        failures.Add(ex)
+                                                        f.Close()
+                                                    End Try
+                                                End Sub))
+            End If
+        Next
+    End Sub
+
+    Private Shared Function Find(Of T)(owner As Object, name As String) As T
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+        Dim prop = owner.GetType().GetProperty(name, flags)
+        Return CType(If(prop IsNot Nothing, prop.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner)), T)
+    End Function
+
+    Private Shared Sub Run(owner As Object, handler As String, ParamArray args As Object())
+        owner.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, args)
+    End Sub
+
+    Private Function Rows(file As String, table As String) As DataRow()
+        Dim ds As New DataSet()
+        ds.ReadXml(Path.Combine(root, "ARKSPSettings", file))
+        Return ds.Tables(table).Rows.Cast(Of DataRow).ToArray()
+    End Function
+
+    Private Sub WriteReport(name As String, fields As String, criteria As String)
+        Dim ds As New DataSet()
+        Dim table As New DataTable("CustomReportSettings")
+        ds.Tables.Add(table)
+        AppPaths.DataTableSchemas.InitializeCustomReportTable(table)
+        Dim file As String = Path.Combine(root, "ARKSPSettings", "CustomReportSettings.xml")
+        If IO.File.Exists(file) Then ds.ReadXml(file)
+        table.Rows.Add(name, "About " & name, "Site Summary", fields, criteria)
+        ds.WriteXml(file)
+    End Sub
+
+    Private Sub WriteTask(task As String, report As String, criteria As String)
+        Dim ds As New DataSet()
+        Dim table As New DataTable("ReportSettings")
+        ds.Tables.Add(table)
+        AppPaths.DataTableSchemas.InitializeTable(table)
+        table.Rows.Add(task, report, "http://localhost/sites/a", "Site", "", criteria, "", "")
+        ds.WriteXml(Path.Combine(root, "ARKSPSettings", "ReportSettings.xml"))
+    End Sub
+
+    Private Shared Function Node(tree As TreeView, text As String) As TreeNode
+        Return tree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = text)
+    End Function
+
+    ' The manager opened as the program opens it, with one step to run in it before it closes.
+    Private Function ShowManager(steps As Action(Of Form)) As List(Of String)
+        Dim listed As New List(Of String)
+        handlers(GetType(ReportsManagerForm)) = Function(f As Form)
+                                                    steps(f)
+                                                    listed.AddRange(Find(Of TreeView)(f, "CustomReportsTree").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                                                    f.Close()
+                                                    Return True
+                                                End Function
+        Using main As New MainForm2()
+            Run(main, "CustomReportsButton_Click", Nothing, EventArgs.Empty)
+        End Using
+        handled.Clear()
+        If failures.Count > 0 Then Throw New InvalidOperationException("A dialog step failed.", failures(0))
+        Return listed
+    End Function
+
+    <Fact>
+    Public Sub WizardMakesACustomReportThatIsSavedListedAndEdited()
+        Dim fields As New List(Of String)
+        handlers(GetType(ReportWizard.CriteriaForm)) = Function(f As Form)
+                                                           Dim c As ReportWizard.CriteriaForm = CType(f, ReportWizard.CriteriaForm)
+                                                           c.FieldCombo.SelectedIndex = 0
+                                                           c.OperatorCombo.SelectedIndex = 0
+                                                           c.FilterValueTextBox.Text = "Projects"
+                                                           c.AndButton.PerformClick()
+                                                           c.OkButton.PerformClick()
+                                                           Return True
+                                                       End Function
+        handlers(GetType(CustomReportWizard)) = Function(f As Form)
+                                                    Dim host As AppGlobals.WizardPageHost = Find(Of AppGlobals.WizardPageHost)(f, "currentPage")
+                                                    Dim tree As TreeView = Find(Of TreeView)(host.CurrentPage, "ReportTree")
+                                                    If tree.Nodes.Count = 0 Then Return False
+                                                    Dim site As TreeNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Site")
+                                                    tree.SelectedNode = site.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Site Summary")
+                                                    Find(Of Button)(f, "NextButton").PerformClick()
+                                                    Dim available As ListBox = Find(Of ListBox)(host.CurrentPage, "AvailableFieldsList")
+                                                    For i As Integer = 1 To 3
+                                                        available.SelectedIndex = 0
+                                                        fields.Add(CStr(available.SelectedItem))
+                                                        Find(Of Button)(host.CurrentPage, "AddFieldButton").PerformClick()
+                                                    Next
+                                                    Find(Of Button)(f, "NextButton").PerformClick()
+                                                    Find(Of Button)(host.CurrentPage, "EditButton").PerformClick()
+                                                    Find(Of Button)(f, "NextButton").PerformClick()
+                                                    Find(Of TextBox)(host.CurrentPage, "TemplateNameTextBox").Text = "Sites/A"
+                                                    Find(Of TextBox)(host.CurrentPage, "DescriptionTextBox").Text = "Three fields of the sites"
+                                                    Find(Of Button)(f, "FinishButton").PerformClick()
+                                                    Assert.True(f.Visible)
+                                                    Find(Of TextBox)(host.CurrentPage, "TemplateNameTextBox").Text = "Sites A"
+                                                    Find(Of Button)(f, "FinishButton").PerformClick()
+                                                    Return True
+                                                End Function
+        Dim listed As List(Of String) = ShowManager(Sub(m) Find(Of ToolStripButton)(m, "CreateButton").PerformClick())
+
+        Assert.Contains("Enter a valid custom report name.", messages)
+        Assert.Equal({"Sites A"}, listed)
+        Dim row As DataRow = Rows("CustomReportSettings.xml", "CustomReportSettings").Single()
+        Assert.Equal({"Sites A", "Three fields of the sites", "Site Summary", String.Join(vbCrLf, fields)}, {row("Custom Report Name"), row("Description"), row("Report Name"), row("Selected Fields")})
+        Assert.Contains("'Projects'", CStr(row("Criteria")))
+
+        ' Edit opens on the saved fields; dropping the last one and finishing saves two.
+        handlers(GetType(CustomReportWizard)) = Function(f As Form)
+                                                    Dim host As AppGlobals.WizardPageHost = Find(Of AppGlobals.WizardPageHost)(f, "currentPage")
+                                                    Dim selected As ListBox = Find(Of ListBox)(host.CurrentPage, "SelectedFieldsList")
+                                                    Assert.Equal(fields, selected.Items.Cast(Of String)())
+                                                    selected.ClearSelected()
+                                                    selected.SelectedIndex = 2
+                                                    Find(Of Button)(host.CurrentPage, "RemoveFieldButton").PerformClick()
+                                                    Find(Of Button)(f, "FinishButton").PerformClick()
+                                                    Return True
+                                                End Function
+        ShowManager(Sub(m)
+                        Dim tree As TreeView = Find(Of TreeView)(m, "CustomReportsTree")
+                        tree.SelectedNode = Node(tree, "Sites A")
+                        Find(Of ToolStripButton)(m, "EditButton").PerformClick()
+                    End Sub)
+        row = Rows("CustomReportSettings.xml", "CustomReportSettings").Single()
+        Assert.Equal(String.Join(vbCrLf, fields.Take(2)), row("Selected Fields"))
+        Assert.Equal("Three fields of the sites", row("Description"))
+    End Sub
+
+    <Fact>
+    Public Sub EditAppliesTheNewCriteriaToTheTasksThatUseTheReport()
+        WriteReport("Weekly", "Title", "AND [Title] Contains 'a'")
+        WriteTask("Monday", "Weekly", "AND [Title] Contains 'a'")
+        handlers(GetType(ReportWizard.CriteriaForm)) = Function(f As Form)
+                                                           Dim c As ReportWizard.CriteriaForm = CType(f, ReportWizard.CriteriaForm)
+                                                           c.ClearAllButton.PerformClick()
+                                                           c.FieldCombo.SelectedIndex = 0
+                                                           c.OperatorCombo.SelectedIndex = 0
+                                                           c.FilterValueTextBox.Text = "b"
+                                                           c.AndButton.PerformClick()
+                                                           c.OkButton.PerformClick()
+                                                           Return True
+                                                       End Function
+        handlers(GetType(CustomReportWizard)) = Function(f As Form)
+                                                    Dim host As AppGlobals.WizardPageHost = Find(Of AppGlobals.WizardPageHost)(f, "currentPage")
+                                                    Find(Of Button)(f, "NextButton").PerformClick()
+                                                    Find(Of Button)(host.CurrentPage, "EditButton").PerformClick()
+                                                    Find(Of Button)(f, "FinishButton").PerformClick()
+                                                    Return True
+                                                End Function
+        handlers(GetType(ApplyToTasksForm)) = Function(f As Form)
+                                                  Find(Of TreeView)(f, "TaskTree").Nodes(0).Checked = True
+                                                  Find(Of Button)(f, "OkButton").PerformClick()
+                                                  Return True
+                                              End Function
+        ShowManager(Sub(m)
+                        Dim tree As TreeView = Find(Of TreeView)(m, "CustomReportsTree")
+                        tree.SelectedNode = Node(tree, "Weekly")
+                        Find(Of ToolStripButton)(m, "EditButton").PerformClick()
+                    End Sub)
+        Dim saved As String = CStr(Rows("CustomReportSettings.xml", "CustomReportSettings").Single()("Criteria"))
+        Assert.Contains("'b'", saved)
+        Assert.Equal(saved, Rows("ReportSettings.xml", "ReportSettings").Single()("Criteria"))
+    End Sub
+
+    <Fact>
+    Public Sub CopyMakesASecondReportUnderANewNameOnly()
+        WriteReport("Base", "Title" & vbCrLf & "Url", "AND [Title] Contains 'x'")
+        handlers(GetType(CopyReportForm)) = Function(f As Form)
+                                                Find(Of TextBox)(f, "SaveAsTextBox").Text = "Base"
+                                                Find(Of TextBox)(f, "DescriptionTextBox").Text = "A copy"
+                                                Find(Of Button)(f, "OkButton").PerformClick()
+                                                Assert.Equal(DialogResult.None, f.DialogResult)
+                                                Find(Of TextBox)(f, "SaveAsTextBox").Text = "Base copy"
+                                                Find(Of Button)(f, "OkButton").PerformClick()
+                                                Return True
+                                            End Function
+        Dim listed As List(Of String) = ShowManager(Sub(m)
+                                                        Dim tree As TreeView = Find(Of TreeView)(m, "CustomReportsTree")
+                                                        tree.SelectedNode = Node(tree, "Base")
+                                                        Find(Of ToolStripButton)(m, "CopyButton").PerformClick()
+                                                    End Sub)
+        Assert.Contains("Specified report 'Base' already exists. Enter a different name.", messages)
+        Assert.Equal({"Base", "Base copy"}, listed)
+        Dim copy As DataRow = Rows("CustomReportSettings.xml", "CustomReportSettings")(1)
+        Assert.Equal({"Base copy", "A copy", "Site Summary", "Title" & vbCrLf & "Url", "AND [Title] Contains 'x'"}, copy.ItemArray.Select(Function(v) CStr(v)))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteIsRefusedWhileATaskUsesTheReportAndRemovesAnUnusedOne()
+        WriteReport("Used", "Title", "")
+        WriteReport("Unused", "Title", "")
+        WriteTask("Monday", "Used", "")
+        Dim listed As List(Of String) = ShowManager(Sub(m)
+                                                        Dim tree As TreeView = Find(Of TreeView)(m, "CustomReportsTree")
+                                                        For Each name As String In {"Used", "Unused"}
+                                                            tree.SelectedNode = Node(tree, name)
+                                                            Find(Of ToolStripButton)(m, "DeleteButton").PerformClick()
+                                                        Next
+                                                    End Sub)
+        Assert.Contains(messages, Function(m) m.StartsWith("Unable to delete the custom report 'Used'."))
+        Assert.Equal({"Used"}, listed)
+        Assert.Equal("Used", Rows("CustomReportSettings.xml", "CustomReportSettings").Single()("Custom Report Name"))
+    End Sub
+
+    <Fact>
+    Public Sub CleanupDialogListsTheProgramDatabasesAndDropsTheChosenOne()
+        Dim names As String() = {"ARKSPData-Keep" & Guid.NewGuid().ToString("N").Substring(0, 6), "ARKSPData-Drop" & Guid.NewGuid().ToString("N").Substring(0, 6)}
+        For Each name As String In names
+            Call New AppPaths.DataTableSchemas().EnsureDatabaseSchema(name)
+        Next
+        Dim listed As New List(Of String)
+        handlers(GetType(DatabasesCleanupDialog)) = Function(f As Form)
+                                                        Dim grid As DataGridView = Find(Of DataGridView)(f, "DatabasesGrid")
+                                                        Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = names(1))
+                                                        Run(f, "DatabasesGrid_CellContentClick", grid, New DataGridViewCellEventArgs(4, row.Index))
+                                                        listed.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+                                                        f.Close()
+                                                        Return True
+                                                    End Function
+        Using main As New MainForm2()
+            Run(main, "DatabaseCleanupMenuItem_Click", Nothing, EventArgs.Empty)
+        End Using
+        If failures.Count > 0 Then Throw New InvalidOperationException("A dialog step failed.", failures(0))
+        Assert.Equal({"Are you sure you want to delete the database '" & names(1) & "'?"}, messages)
+        Assert.Contains(names(0), listed)
+        Assert.DoesNotContain(names(1), listed)
+        Assert.False(DatabaseUtilities.DoesDatabaseExist(names(1)))
+        Assert.True(DatabaseUtilities.DeleteDatabase(names(0)))
+    End Sub
+
+    <Fact>
+    Public Sub ScreensNothingElseOpensOpenWithTheirResources()
+        For Each screen As Form In New Form() {New EmailSettingsForm(), New ReportDialogs.CheckNamesDialog("Ann Lee [ann@example.com];Anna Lee [anna@example.com]", "ann"), New EmailServerSettingsForm(),
+                                               New DirectoryServerSettingsForm(), New LogFilePathSettingsForm(), New AuditSettingsForm()}
+            Using screen
+                screen.Show()
+                Application.DoEvents()
+                Assert.True(screen.Visible, screen.GetType().Name)
+                screen.Close()
+            End Using
+        Next
+    End Sub
+
+End Class

@@ -1,0 +1,291 @@
+Imports System.Data
+Imports System.Reflection
+Imports System.Xml.Linq
+Imports AdminReport
+Imports ReportDialogs
+
+' Part 001's quick reports: a report window collects its report from the SharePoint stand-in's
+' sample farm into the SQL Server stand-in and shows the rows; the main window's tools then work
+' on the window.
+Public Class QuickReportsTests
+    Implements IDisposable
+
+    Private ReadOnly _farmBefore As String = Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE")
+    Private ReadOnly messages As New List(Of String)
+    Private ReadOnly handlers As New Dictionary(Of Type, Action(Of Form))
+    Private ReadOnly handled As New HashSet(Of Form)
+    Private WithEvents driver As New Timer With {.Interval = 50}
+    Private _farm As XDocument
+
+    Public Sub New()
+        SqlStandIn.EnsureStarted()
+        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", ".."))
+        Dim copy As String = Path.Combine(Path.GetTempPath(), "farm-" & Guid.NewGuid().ToString("N") & ".xml")
+        _farm = XDocument.Load(Path.Combine(root, "stubs", "SharePoint", "SampleFarm.xml"))
+        _farm.Save(copy)
+        Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", copy)
+        Call New AppPaths.DataTableSchemas().EnsureDatabaseSchema(AppPaths.AppPaths.DatabaseName)
+        driver.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        driver.Stop()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
+        Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", _farmBefore)
+    End Sub
+
+    ' Answers each message box (keeping its text) and runs the registered step once for each dialog.
+    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Visible OrElse Not handled.Add(f) Then Continue For
+            If f.GetType().Name = "MessageBoxForm" Then
+                messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = DialogResult.OK
+            ElseIf handlers.ContainsKey(f.GetType()) Then
+                handlers(f.GetType())(f)
+            Else
+                handled.Remove(f)
+            End If
+        Next
+    End Sub
+
+    Private Shared Sub Pump(Optional times As Integer = 20)
+        For i As Integer = 1 To times
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Next
+    End Sub
+
+    ' The chosen report handed to the main window as the Quick Reports wizard hands it, with its
+    ' report table created as the main window creates it.
+    Private Shared Function ChooseReport(main As MainForm2, category As String, report As String, Optional scope As Integer = 1, Optional url As String = "") As AppGlobals.ReportContext
+        Dim context As New AppGlobals.ReportContext With {.NameOfReport = report, .Category = category, .ScopeOfReport = scope, .GetVariable = url}
+        GetType(MainForm2).GetField("_reportContext", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, context)
+        GetType(MainForm2).GetMethod("PublishReportState", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
+        Using connection = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.DatabaseName)
+            AppPaths.DatabaseHelper.ExecuteCommand("DELETE FROM FilterTable", connection)
+            AppPaths.DatabaseHelper.ExecuteCommand("DELETE FROM ReportCustomizeTable", connection)
+            Dim table As String = AppPaths.DataTableSchemas.GetPopulationTableName(category, report)
+            AppPaths.DataTableSchemas.DropTable(connection, table)
+            AppPaths.DataTableSchemas.CreatePopulationTable(connection, report, category, table)
+        End Using
+        Return context
+    End Function
+
+    ' A control or field of a form by its name in the code (WithEvents fields are properties).
+    Private Shared Function Find(Of T)(owner As Object, name As String) As T
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+        Dim prop = owner.GetType().GetProperty(name, flags)
+        Return CType(If(prop IsNot Nothing, prop.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner)), T)
+    End Function
+
+    ' The main window as the program runs it: the default instance that the report windows and
+    ' tools reach through My.Forms.
+    Private Shared Function DefaultMain() As MainForm2
+        Dim my = GetType(MainForm2).Assembly.GetType("ReportDialogs.My.MyProject")
+        Dim forms = my.GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Return CType(forms.GetType().GetProperty("MainForm2").GetValue(forms), MainForm2)
+    End Function
+
+    Private Shared Function GridValues(grid As DataGridView, column As String) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(column).Value)).OrderBy(Function(s) s).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub WebApplicationQuickReportShowsTheFarmsWebApplications()
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New WebApplicationForm()
+            window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+            window.Show()
+            Pump(40)
+            Dim shown = GridValues(Find(Of DataGridView)(window, "GridVirtualServer"), "Web Application")
+            Assert.Equal(_farm.Root.Elements("WebApplication").Count(), shown.Length)
+            Assert.Subset(New HashSet(Of String)(shown), New HashSet(Of String)({"SharePoint - 80", "SharePoint - 8080"}))
+            Dim tools = {main.FilterButton, main.CustomizeButton, main.FindButton, main.RefreshButton, main.PublishButton, main.ExportButton, main.EmailButton, main.ReportViewerButton}
+            Activate(window, "WebApplicationForm_Activated")
+            Assert.All(tools, Sub(b) Assert.True(b.Enabled, b.Name))
+            Activate(window, "WebApplicationForm_Deactivate")
+            Assert.All(tools, Sub(b) Assert.False(b.Enabled, b.Name))
+        End Using
+    End Sub
+
+    ' Sets the quick filter's field, operator and value, then presses OK.
+    Private Sub FilterWith(field As String, op As String, value As String)
+        handlers(GetType(QuickFilterForm)) = Sub(f As Form)
+                                                 Find(Of ComboBox)(f, "FieldNameComboBox").SelectedItem = field
+                                                 Find(Of ComboBox)(f, "OperatorComboBox").SelectedItem = op
+                                                 Find(Of TextBox)(f, "FilterTextBox").Text = value
+                                                 Find(Of Button)(f, "OkButton").PerformClick()
+                                             End Sub
+    End Sub
+
+    <Fact>
+    Public Sub QuickFilterNarrowsTheRowsAndSurvivesRefresh()
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New WebApplicationForm()
+            window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+            window.Show()
+            Pump(40)
+            Dim grid = Find(Of DataGridView)(window, "GridVirtualServer")
+            FilterWith("Web Application", "=", "SharePoint - 80")
+            ' As the Quick Filter button does: the dialog's query, bound to the report window.
+            main._filterExpression = ""
+            Using filter As New QuickFilterForm()
+                Assert.Equal(DialogResult.OK, filter.ShowDialog())
+            End Using
+            window.BindGrid(main._filterExpression)
+            Assert.Equal({"SharePoint - 80"}, GridValues(grid, "Web Application"))
+            window.LoadReportData()
+            Assert.Equal({"SharePoint - 80"}, GridValues(grid, "Web Application"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QuickFilterRefusesTextForANumberField()
+        Dim main As MainForm2 = DefaultMain()
+        ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+        Using filter As New QuickFilterForm()
+            Dim result As DialogResult = DialogResult.None
+            ' The press runs outside the driver's tick, so the driver can answer the message box.
+            handlers(GetType(QuickFilterForm)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                      Find(Of ComboBox)(f, "FieldNameComboBox").SelectedItem = "Port Number"
+                                                                                                      Find(Of TextBox)(f, "FilterTextBox").Text = "eighty"
+                                                                                                      Find(Of Button)(f, "OkButton").PerformClick()
+                                                                                                      result = f.DialogResult
+                                                                                                      f.DialogResult = DialogResult.Cancel
+                                                                                                  End Sub))
+            filter.ShowDialog()
+            Assert.Equal(DialogResult.None, result)
+        End Using
+        Assert.Contains("Invalid Number.", messages)
+    End Sub
+
+    <Fact>
+    Public Sub SiteQuickReportShowsTheSitesWebs()
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New SiteForm()
+            window.Context = ChooseReport(main, "SITE", "Site Summary", 2, "http://localhost")
+            window.Show()
+            Pump(40)
+            Dim grid = Find(Of DataGridView)(window, "SiteGrid")
+            Assert.Contains("http://localhost", GridValues(grid, "Web URL"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListQuickReportShowsTheListsViews()
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New ListForm()
+            window.ReportContext = ChooseReport(main, "LIST", "List Views", 2, "http://localhost")
+            window.Show()
+            Pump(40)
+            Dim grid = Find(Of DataGridView)(window, "ListGrid")
+            Dim root = _farm.Descendants("Web").First(Function(w) CStr(w.Attribute("Url")) = "http://localhost")
+            Dim expected = root.Elements("List").SelectMany(Function(l) l.Elements("View").Select(Function(v) CStr(l.Attribute("Title")) & "/" & CStr(v.Attribute("Title")))).OrderBy(Function(x) x).ToArray()
+            Assert.Equal(expected, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("List Name").Value) & "/" & CStr(r.Cells("View Name").Value)).OrderBy(Function(x) x).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomViewHidesAnUncheckedColumn()
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New WebApplicationForm()
+            window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+            window.Show()
+            Pump(40)
+            Dim grid = Find(Of DataGridView)(window, "GridVirtualServer")
+            Assert.True(grid.Columns.Contains("Version"))
+            handlers(GetType(CustomizeForm)) = Sub(f As Form)
+                                                   Find(Of TreeView)(f, "FieldsTreeView").Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Version").Checked = False
+                                                   Find(Of Button)(f, "OkButton").PerformClick()
+                                               End Sub
+            ' As the Custom View button does: OK rebuilds the report window's query.
+            Using customize As New CustomizeForm()
+                Assert.Equal(DialogResult.OK, customize.ShowDialog())
+            End Using
+            window.BindGrid(window.BuildQuery())
+            Assert.False(grid.Columns.Contains("Version"))
+            Assert.True(grid.Columns.Contains("Host Name"))
+        End Using
+    End Sub
+
+    ' A toolbar button's handler of the main window, run as its click runs it.
+    Private Shared Sub Click(main As MainForm2, handler As String)
+        GetType(MainForm2).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
+    End Sub
+
+    ' The report window's activation, as the main window's MDI activation raises it.
+    Private Shared Sub Activate(window As Form, handler As String)
+        window.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, {window, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub EmailButtonMailsTheReportUnderItsTitle()
+        Dim main As MainForm2 = DefaultMain()
+        AppCommon.WriteServerSettingsToXml("", Nothing, 2, "", "", "", "", "127.0.0.1", "reports@arksp.test")
+        Using window As New WebApplicationForm()
+            window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+            window.Show()
+            Pump(40)
+            Dim fields As New Dictionary(Of String, String)
+            handlers(GetType(Form)) = Sub(f As Form)
+                                          For Each box In f.Controls.OfType(Of TextBox)()
+                                              fields(f.Controls.OfType(Of Label)().Single(Function(l) l.Top = box.Top + 3).Text) = box.Text
+                                          Next
+                                          f.DialogResult = DialogResult.Cancel
+                                      End Sub
+            Click(main, "EmailButton_Click")
+            Assert.Equal("Web Application Summary", fields("Subject:"))
+            Assert.Equal("", fields("Message:"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewShowsTheReportRowsUnderItsHeaders()
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New WebApplicationForm()
+            window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+            window.Show()
+            Pump(40)
+            Dim headers As String = Nothing, rows As Integer = -1
+            handlers(GetType(Pelvera.ReportViewer.Manager.Main).Assembly.GetType("Pelvera.ReportViewer.Manager.ViewerForm")) = Sub(f As Form)
+                                                                                                                            headers = f.Controls.OfType(Of Label)().Single().Text
+                                                                                                                            rows = f.Controls.OfType(Of DataGridView)().Single().Rows.Count
+                                                                                                                            f.DialogResult = DialogResult.Cancel
+                                                                                                                        End Sub
+            Activate(window, "WebApplicationForm_Activated")
+            Click(main, "ReportViewerButton_Click")
+            Assert.Contains("Report Name: Web Application Summary", headers)
+            Assert.Equal(_farm.Root.Elements("WebApplication").Count(), rows)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("HTML")>
+    <InlineData("CSV")>
+    Public Sub PublishExportsTheReportAndUploadsItIntoTheLibrary(fileType As String)
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New WebApplicationForm()
+            window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+            window.Show()
+            Pump(40)
+            Activate(window, "WebApplicationForm_Activated")
+            handlers(GetType(PublishReportForm)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                          Find(Of ComboBox)(f, "FileTypeComboBox").SelectedItem = fileType
+                                                                                                          Find(Of TextBox)(f, "ExportFileNameTextBox").Text = "Farm" & fileType
+                                                                                                          Find(Of ComboBox)(f, "PublishToComboBox").Text = "http://localhost/Shared Documents"
+                                                                                                          Find(Of Button)(f, "PublishButton").PerformClick()
+                                                                                                          f.DialogResult = DialogResult.OK
+                                                                                                      End Sub))
+            Click(main, "PublishButton_Click")
+        End Using
+        Assert.Contains("Published successfully.", messages)
+        Dim library = XDocument.Load(Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE")).Descendants("List").First(Function(l) CStr(l.Attribute("Title")) = "Shared Documents")
+        Assert.Single(library.Descendants("File"), Function(x) String.Equals(CStr(x.Attribute("Name")), "Farm" & fileType & "." & fileType, StringComparison.OrdinalIgnoreCase))
+        ' The farm stand-in keeps an uploaded file's content beside its farm file.
+        Dim exported As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Path.GetDirectoryName(Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE")), "files", "Shared Documents"), "Farm" & fileType & ".*").Single())
+        Assert.Contains("SharePoint - 8080", exported)
+    End Sub
+End Class

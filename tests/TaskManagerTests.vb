@@ -1,0 +1,299 @@
+Imports System.Data
+Imports System.Reflection
+Imports AdminReport
+Imports Pelvera.Office.Application.Schedule
+Imports ReportDialogs
+Imports ReportWizard
+
+' Part 001's Power Reports task manager and task editor, driven through their buttons against the
+' scheduler stand-in (jobs in ARKSP_SCHEDULER_DIR) and 009's task settings files.
+Public Class TaskManagerTests
+    Implements IDisposable
+
+    Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "TaskManager-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly messages As New List(Of String)
+    Private ReadOnly handlers As New Dictionary(Of Type, Func(Of Form, Boolean))
+    Private ReadOnly handled As New HashSet(Of Form)
+    Private WithEvents driver As New Timer With {.Interval = 50}
+    Private busy As Boolean
+    Private ReadOnly savedDataPath As String = AppCommon.AppDataPath
+    Private ReadOnly savedJobs As String = Environment.GetEnvironmentVariable("ARKSP_SCHEDULER_DIR")
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(root, "ARKSPSettings"))
+        Environment.SetEnvironmentVariable("ARKSP_SCHEDULER_DIR", Path.Combine(root, "jobs"))
+        AppCommon.AppDataPath = root
+        DatabaseManager.IsExistingReport = False
+        AppGlobals.AppState.boolIsNotCreateTaskDialog = False
+        handlers(GetType(PasswordDialog)) = Password("secret", "secret")
+        driver.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        driver.Stop()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
+        AppCommon.AppDataPath = savedDataPath
+        Environment.SetEnvironmentVariable("ARKSP_SCHEDULER_DIR", savedJobs)
+        Try
+            Directory.Delete(root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    ' Answers each message box (Yes where offered) and runs the step registered for each dialog.
+    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
+        If busy Then Return
+        busy = True
+        Try
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                If f.GetType().Name = "MessageBoxForm" Then
+                    If handled.Add(f) Then
+                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                        f.DialogResult = If(f.Controls.OfType(Of Button).Any(Function(b) b.DialogResult = DialogResult.Yes OrElse b.Text.Replace("&", "") = "Yes"), DialogResult.Yes, DialogResult.OK)
+                    End If
+                ElseIf handlers.ContainsKey(f.GetType()) AndAlso Not handled.Contains(f) AndAlso f.Visible Then
+                    If handlers(f.GetType())(f) Then handled.Add(f)
+                End If
+            Next
+        Finally
+            busy = False
+        End Try
+    End Sub
+
+    Private Shared Sub Pump(Optional times As Integer = 20)
+        For i As Integer = 1 To times
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Next
+    End Sub
+
+    ' Runs a dialog's button after the driver's tick, so that the boxes it opens are answered.
+    Private Shared Sub Later(f As Form, action As Action)
+        f.BeginInvoke(New MethodInvoker(Sub() action()))
+    End Sub
+
+    Private Shared Function Password(first As String, confirm As String) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   Dim dialog As SetPasswordForm = CType(f, SetPasswordForm)
+                   dialog.PasswordBox.Text = first
+                   dialog.ConfirmPasswordBox.Text = confirm
+                   Later(dialog, Sub()
+                                     dialog.OkButton.PerformClick()
+                                     If dialog.DialogResult <> DialogResult.OK Then dialog.DialogResult = DialogResult.Cancel
+                                 End Sub)
+                   Return True
+               End Function
+    End Function
+
+    ' The report that 009's Reports Wizard leaves when the user finishes it.
+    Private Shared Function Report(name As String, url As String) As ReportSettings
+        Dim settings As New ReportSettings() With {.ReportPath = name, .FieldNames = New String() {}, .Header = "Separate File", .Watermark = "<ReportName>", .ReportData = New DataTable("Report")}
+        ReportManager.SetReportTableProperties2(settings.ReportData)
+        settings.ReportData.Rows.Add(ReportManager.GetReportScope(name), url, "", "", "7", "")
+        Return settings
+    End Function
+
+    ' New Task: name, weekly schedule, the reports added through Add, OK (password asked and given).
+    Private Function NewTask(name As String, ParamArray reports As String()) As TaskScheduleForm
+        Dim editor As New TaskScheduleForm("New Task", "")
+        editor.Show()
+        Pump()
+        editor.TaskNameTextBox.Text = name
+        editor.FrequencyComboBox.SelectedIndex = 1
+        For Each reportName As String In reports
+            handlers(GetType(ArsCriteriaProperties)) = Function(f As Form)
+                                                           ReportManager.CurrentReport = Report(reportName, "http://localhost")
+                                                           f.DialogResult = DialogResult.OK
+                                                           Return True
+                                                       End Function
+            editor.BrowseButton.PerformClick()
+        Next
+        editor.OptionsButton.PerformClick()
+        Return editor
+    End Function
+
+    Private Function Settings(file As String, table As String) As DataTable
+        Dim data As New DataSet()
+        data.ReadXml(Path.Combine(root, "ARKSPSettings", file))
+        Return data.Tables(table)
+    End Function
+
+    Private Function Rows(taskName As String) As Integer
+        Return Settings("ReportSettings.xml", "ReportSettings").Select("[Task Name] = '" & taskName & "'").Length
+    End Function
+
+    Private Shared Function Jobs() As String()
+        Dim status As Object = Nothing
+        Return CType(CreateObject("VSSSCHEDULEMGR.JobScheduler").GetTasks(status), String())
+    End Function
+
+    Private Shared Function Job(name As String) As Object
+        Return CreateObject("VSSSCHEDULEMGR.JobScheduler").Job(name)
+    End Function
+
+    Private Function OpenManager(selected As String) As TaskManagerForm
+        Dim manager As New TaskManagerForm()
+        manager.Show()
+        Pump()
+        manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = selected)
+        Pump()
+        Return manager
+    End Function
+
+    <Fact>
+    Public Sub NewWeeklyTaskWithTwoReportsIsSavedScheduledAndListed()
+        Using editor As TaskScheduleForm = NewTask("Weekly", "Site Summary", "List Summary")
+            Assert.Equal(DialogResult.OK, editor.DialogResult)
+        End Using
+        Assert.Equal(2, Rows("Weekly"))
+        Assert.Contains("Weekly.job", Jobs())
+        Dim weekly As Object = Job("Weekly")
+        Assert.Equal(1, CInt(weekly.Schedule(1).ScheduleType))
+        Assert.Equal("""Weekly"" ""0""", CStr(weekly.Parameters))
+        Assert.EndsWith("ARKSPTaskRunner.exe""", CStr(weekly.ApplicationName))
+        ' The schedule settings that ScheduleTaskManager saved read back equal.
+        Dim saved As ScheduleTaskSettings = XmlSerializationManager(Of ScheduleTaskSettings).Deserialize(Path.Combine(root, "ARKSPSettings", "Scheduled Tasks Details", "Weekly", "ScheduleDetails.XML"))
+        Assert.Equal("Weekly", saved.ScheduleTaskName)
+        Assert.Equal("""Weekly"" ""0""", saved.ScheduleParameter)
+
+        Using manager As TaskManagerForm = OpenManager("Weekly")
+            Assert.Equal({"List Summary", "Site Summary"}, manager.TaskGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells(0).Value) = "Report Name").Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
+            Assert.Contains("Weekly", AppGlobals.AppInfo.GetTaskNames())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditingTheScheduleChangesTheJob()
+        NewTask("Edited", "Site Summary").Dispose()
+        Assert.Equal(1, CInt(Job("Edited").Schedule(1).ScheduleType))
+        Using manager As TaskManagerForm = OpenManager("Edited")
+            handlers(GetType(TaskScheduleForm)) = Function(f As Form)
+                                                      Dim editor As TaskScheduleForm = CType(f, TaskScheduleForm)
+                                                      editor.FrequencyComboBox.SelectedIndex = 0
+                                                      editor.DailyIntervalUpDown.Value = 3
+                                                      editor.RunAsCredentials.Password = "secret"
+                                                      Later(editor, Sub()
+                                                                        editor.OptionsButton.PerformClick()
+                                                                        If editor.DialogResult <> DialogResult.OK Then editor.DialogResult = DialogResult.Cancel
+                                                                    End Sub)
+                                                      Return True
+                                                  End Function
+            manager.EditTaskButton.PerformClick()
+        End Using
+        Dim interval As Object = Nothing
+        Job("Edited").Schedule(1).GetDaysInterval(interval)
+        Assert.Equal(0, CInt(Job("Edited").Schedule(1).ScheduleType))
+        Assert.Equal(3, CInt(interval))
+        Assert.Equal(1, Rows("Edited"))
+    End Sub
+
+    <Fact>
+    Public Sub CopyMakesASecondTaskWithTheSameReportsAndDeleteRemovesTaskSettingsAndJob()
+        NewTask("Source", "Site Summary", "List Summary").Dispose()
+        Using manager As TaskManagerForm = OpenManager("Source")
+            handlers(GetType(CopyTaskForm)) = Function(f As Form)
+                                                  Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
+                                                  copy.TxtSaveAs.Text = "Source copy"
+                                                  copy.TxtPassword.Text = "secret"
+                                                  Later(copy, Sub() copy.CmdOk.PerformClick())
+                                                  Return True
+                                              End Function
+            ' The button that shows "Copy".
+            manager.DeleteTaskButton.PerformClick()
+            Assert.Contains(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source copy")
+            Assert.Equal(2, Rows("Source copy"))
+            Assert.Contains("Source copy.job", Jobs())
+
+            ' The button that shows "Delete", on the selected task.
+            manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Source")
+            Pump()
+            manager.CopyTaskButton.PerformClick()
+            Assert.DoesNotContain(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source")
+        End Using
+        Assert.DoesNotContain("Source.job", Jobs())
+        Assert.Contains("Source copy.job", Jobs())
+        Assert.Equal(0, Rows("Source"))
+        Assert.Equal(2, Rows("Source copy"))
+        Assert.False(Directory.Exists(Path.Combine(root, "ARKSPSettings", "Scheduled Tasks Details", "Source")))
+    End Sub
+
+    <Fact>
+    Public Sub NamelessDuplicateAndMismatchedPasswordTasksAreRefused()
+        Using editor As TaskScheduleForm = NewTask("", "Site Summary")
+            Assert.NotEqual(DialogResult.OK, editor.DialogResult)
+        End Using
+        Assert.Contains("Task name should not be empty.", messages)
+        NewTask("Twice", "Site Summary").Dispose()
+        Using editor As TaskScheduleForm = NewTask("Twice", "List Summary")
+            Assert.NotEqual(DialogResult.OK, editor.DialogResult)
+        End Using
+        Assert.Contains("Task name 'Twice' already exists in Windows scheduler.", messages)
+        Assert.Equal(1, Rows("Twice"))
+        handlers(GetType(PasswordDialog)) = Password("secret", "other")
+        Using editor As TaskScheduleForm = NewTask("Mismatch", "Site Summary")
+            Assert.NotEqual(DialogResult.OK, editor.DialogResult)
+        End Using
+        Assert.Contains("Password and confirm password must be same", messages)
+        Assert.DoesNotContain("Mismatch.job", Jobs())
+    End Sub
+
+    <Fact>
+    Public Sub RunNowRemembersTheRunAsSettingsAndStartsTheRunnerForTheTask()
+        Dim data As String = SqlStandIn.EnsureStarted()
+        Try
+            NewTask("Nightly", "Site Summary").Dispose()
+            Using manager As TaskManagerForm = OpenManager("Nightly")
+                handlers(GetType(RunAsForm)) = Function(f As Form)
+                                                   Dim runAs As RunAsForm = CType(f, RunAsForm)
+                                                   runAs.SharePointUserNameBox.Text = "CONTOSO\svc"
+                                                   runAs.SharePointPasswordBox.Text = "pw"
+                                                   runAs.SqlPasswordBox.Text = "secret"
+                                                   Later(runAs, Sub() runAs.OkButton.PerformClick())
+                                                   Return True
+                                               End Function
+                manager.ExportButton.PerformClick()
+            End Using
+            Dim runNow As Object = Job("Nightly-ARKSP-RUNNOW")
+            Assert.Equal("""Nightly"" ""1""", CStr(runNow.Parameters))
+            Assert.EndsWith("ARKSPTaskRunner.exe""", CStr(runNow.ApplicationName))
+            Assert.NotEqual("Never", CStr(runNow.LastRunTime))
+            Assert.True(File.Exists(Path.Combine(data, "ARKSPSettings", "ARKSP-Nightly-RUNNOW.xml")))
+            ' The next Run As dialog of the task reads the remembered settings back.
+            AppGlobals.AppInfo.TaskName = "Nightly"
+            File.Move(Path.Combine(data, "ARKSPSettings", "ServerSettings.xml"), Path.Combine(root, "ServerSettings.xml"))
+            Using runAs As New RunAsForm("Nightly")
+                runAs.Show()
+                Pump()
+                Assert.Equal("127.0.0.1," & SqlStandIn.Port, runAs.SqlServerNameBox.Text)
+                Assert.True(runAs.SqlAuthRadio.Checked)
+            End Using
+        Finally
+            If File.Exists(Path.Combine(root, "ServerSettings.xml")) Then File.Move(Path.Combine(root, "ServerSettings.xml"), Path.Combine(data, "ARKSPSettings", "ServerSettings.xml"))
+            DatabaseManager.DeleteTaskSettings("Nightly")
+            AppCommon.AppDataPath = savedDataPath
+        End Try
+    End Sub
+    <Fact>
+    Public Sub HistoryOfAFinishedRunShowsInTheHistoryGrid()
+        NewTask("Audited", "Site Summary").Dispose()
+        Dim history As New DataTable("TaskHistory")
+        ReportTableManager.AddTaskLogColumns(history)
+        Dim run As DataRow = history.NewRow()
+        run("Task Name") = "Audited"
+        run("Start Time") = #12/1/2026 10:00:00 AM#
+        run("End Time") = #12/1/2026 10:05:00 AM#
+        run("Task Status") = "Completed"
+        run("Log File Path") = ""
+        history.Rows.Add(run)
+        Dim folder As String = Path.Combine(root, "ARKSPSettings", "TaskHistory", "Audited", "20261201100000")
+        Directory.CreateDirectory(folder)
+        Dim data As New DataSet()
+        data.Tables.Add(history)
+        data.WriteXml(Path.Combine(folder, "TaskHistory.xml"))
+        Using manager As TaskManagerForm = OpenManager("Audited")
+            Assert.Equal({"Completed"}, manager.HistoryGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("StatusColumn").Value)).ToArray())
+        End Using
+    End Sub
+End Class
