@@ -21,6 +21,7 @@ Public Module SqlStandIn
     Public Function EnsureStarted() As String
         If _dataFolder IsNot Nothing Then
             AppCommon.AppDataPath = _dataFolder
+            WriteSettings()
             Return _dataFolder
         End If
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
@@ -39,10 +40,15 @@ Public Module SqlStandIn
 
         AppCommon.AppDataPath = folder
         Directory.CreateDirectory(Path.Combine(folder, "ARKSPSettings"))
-        AppCommon.WriteServerSettingsToXml("", Nothing, 1, "127.0.0.1," & Port, "SQL Authentication", Login, "secret")
+        WriteSettings()
         _dataFolder = folder
         Return folder
     End Function
+
+    ''' <summary>The server settings and the login's password, as the program saves them.</summary>
+    Private Sub WriteSettings()
+        AppCommon.WriteServerSettingsToXml("", Nothing, 1, "127.0.0.1," & Port, "SQL Authentication", Login, "secret")
+    End Sub
 
     Private Sub StopServer(ByVal sender As Object, ByVal e As EventArgs)
         If Not _server.HasExited Then _server.Kill()
