@@ -230,16 +230,99 @@ Public Class QuickReportsTests
             window.Show()
             Pump(40)
             Dim fields As New Dictionary(Of String, String)
+            Dim recipient As String = Guid.NewGuid().ToString("N") & "@arksp.test"
             handlers(GetType(Form)) = Sub(f As Form)
                                           For Each box In f.Controls.OfType(Of TextBox)()
-                                              fields(f.Controls.OfType(Of Label)().Single(Function(l) l.Top = box.Top + 3).Text) = box.Text
+                                              Dim caption As String = f.Controls.OfType(Of Label)().Single(Function(l) l.Top = box.Top + 3).Text
+                                              fields(caption) = box.Text
+                                              If caption = "To:" Then box.Text = recipient
                                           Next
-                                          f.DialogResult = DialogResult.Cancel
+                                          f.DialogResult = DialogResult.OK
                                       End Sub
             Click(main, "EmailButton_Click")
             Assert.Equal("Web Application Summary", fields("Subject:"))
             Assert.Equal("", fields("Message:"))
+            ' The mail goes to the SMTP server of the program's configuration.
+            Dim folder As String = If(Environment.GetEnvironmentVariable("SMTP_SINK_DIR"), "/tmp/arksp-mail")
+            Dim message As String = Directory.GetFiles(folder, "*.eml").Select(Function(f) File.ReadAllText(f)).Single(Function(m) m.Contains(recipient))
+            Assert.Contains("Subject: Web Application Summary", message)
+            Assert.Contains("Report e-mailed successfully.", messages)
         End Using
+    End Sub
+
+    ' Find searches the grid of the main window's active report window, as the quick report
+    ' opens it (MDI child, kept in the main window's field). An empty text matches the empty
+    ' cells, as the code compares whole cells.
+    <Theory>
+    <InlineData("*8080*", 3)>
+    <InlineData("", 2)>
+    Public Sub FindHighlightsAndCountsTheMatchingCells(text As String, found As Integer)
+        Dim main As MainForm2 = DefaultMain()
+        Dim shown As FieldInfo() = {GetType(Control).GetField("is_visible", BindingFlags.NonPublic Or BindingFlags.Instance), GetType(Form).GetField("has_been_visible", BindingFlags.NonPublic Or BindingFlags.Instance)}
+        Try
+            ' The main window counts as shown; its start-up, with the licence check, is not run.
+            Dim handle As IntPtr = main.Handle
+            shown(0).SetValue(main, True)
+            shown(1).SetValue(main, True)
+            Using window As New WebApplicationForm()
+                window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+                window.MdiParent = main
+                window.Show()
+                Pump(40)
+                GetType(MainForm2).GetField("_webApplicationForm", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, window)
+                Activate(window, "WebApplicationForm_Activated")
+                handlers(GetType(FindForm)) = Sub(f As Form)
+                                                  Find(Of TextBox)(f, "KeyTextBox").Text = text
+                                                  Find(Of Button)(f, "FindAllButton").PerformClick()
+                                              End Sub
+                Click(main, "FindButton_Click")
+                Dim highlighted As Integer = window.GridVirtualServer.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)()).Count(Function(c) c.Style.BackColor = Drawing.Color.LightYellow)
+                Assert.Equal(found, highlighted)
+                Assert.Contains(found & " occurrences of '" & text.Trim("*"c) & "' found.", messages)
+            End Using
+        Finally
+            shown(0).SetValue(main, False)
+            shown(1).SetValue(main, False)
+        End Try
+    End Sub
+
+    ' Export asks for the file and its type in the save dialog, then writes the rows there.
+    <Theory>
+    <InlineData(1, "html")>
+    <InlineData(4, "csv")>
+    Public Sub ExportWritesTheReportRowsToTheChosenFile(filterIndex As Integer, extension As String)
+        Dim main As MainForm2 = DefaultMain()
+        Dim target As String = Path.Combine(Path.GetTempPath(), "export-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(target)
+        Using window As New WebApplicationForm()
+            window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+            window.Show()
+            Pump(40)
+            Activate(window, "WebApplicationForm_Activated")
+            handlers(GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)) =
+                Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                   Dim all As New List(Of Control)
+                                                                   Dim walk As Action(Of Control) = Sub(c As Control)
+                                                                                                        all.Add(c)
+                                                                                                        For Each child As Control In c.Controls
+                                                                                                            walk(child)
+                                                                                                        Next
+                                                                                                    End Sub
+                                                                   walk(f)
+                                                                   Dim boxes = all.OfType(Of ComboBox)()
+                                                                   boxes.Single(Function(b) b.DropDownStyle = ComboBoxStyle.DropDownList AndAlso b.Items.Count = 6).SelectedIndex = filterIndex - 1
+                                                                   boxes.Single(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown AndAlso b.Visible).Text = Path.Combine(target, "Farm." & extension)
+                                                                   all.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+                                                               End Sub))
+            Click(main, "ExportButton_Click")
+        End Using
+        Dim written As String = File.ReadAllText(Path.Combine(target, "Farm." & extension))
+        ' The farm's web applications, the central administration under its own title.
+        Assert.Contains("Central Administration", written)
+        For Each name As String In _farm.Root.Elements("WebApplication").Where(Function(w) w.Attribute("IsAdministrationWebApplication") Is Nothing).Select(Function(w) CStr(w.Attribute("Name")))
+            Assert.Contains(name, written)
+        Next
+        Directory.Delete(target, True)
     End Sub
 
     <Fact>

@@ -275,25 +275,112 @@ Public Class TaskManagerTests
             AppCommon.AppDataPath = savedDataPath
         End Try
     End Sub
+    ' A run finished an hour ago, with one report, as the task runner writes its history.
     <Fact>
-    Public Sub HistoryOfAFinishedRunShowsInTheHistoryGrid()
+    Public Sub HistoryOfAFinishedRunShowsInTheGridTaskStatusAndActivityViewAndItsExport()
         NewTask("Audited", "Site Summary").Dispose()
+        Dim started As Date = Date.Today.AddHours(10)
         Dim history As New DataTable("TaskHistory")
         ReportTableManager.AddTaskLogColumns(history)
         Dim run As DataRow = history.NewRow()
         run("Task Name") = "Audited"
-        run("Start Time") = #12/1/2026 10:00:00 AM#
-        run("End Time") = #12/1/2026 10:05:00 AM#
+        run("Start Time") = started
+        run("End Time") = started.AddMinutes(5)
         run("Task Status") = "Completed"
+        run("Report Name") = "Site Summary"
+        run("URL") = "http://localhost"
+        run("Report Status") = TaskActivityViewerForm.CompletedStatus
         run("Log File Path") = ""
         history.Rows.Add(run)
-        Dim folder As String = Path.Combine(root, "ARKSPSettings", "TaskHistory", "Audited", "20261201100000")
+        Dim folder As String = Path.Combine(root, "ARKSPSettings", "TaskHistory", "Audited", started.ToString("yyyyMMddhhmmss"))
         Directory.CreateDirectory(folder)
         Dim data As New DataSet()
         data.Tables.Add(history)
         data.WriteXml(Path.Combine(folder, "TaskHistory.xml"))
+        Dim shown As New List(Of String)
+        Dim html As String = Path.Combine(root, "activity.html")
+        handlers(GetType(TaskActivityViewerForm)) = Function(f As Form)
+                                                        Dim viewer As TaskActivityViewerForm = CType(f, TaskActivityViewerForm)
+                                                        shown.Add(viewer.TaskNameBox.Text & ": " & String.Join(", ", viewer.ReportGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Report Name").Value) & " " & CStr(r.Cells("Report Status").Value))))
+                                                        viewer.ExportAsHtml2(html)
+                                                        viewer.Close()
+                                                        Return True
+                                                    End Function
+        Dim expected As String = "Audited: Site Summary " & TaskActivityViewerForm.CompletedStatus
         Using manager As TaskManagerForm = OpenManager("Audited")
             Assert.Equal({"Completed"}, manager.HistoryGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("StatusColumn").Value)).ToArray())
+            manager.HistoryGrid.Rows(0).Selected = True
+            manager.GetType().GetMethod("ShowActivityViewer2", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(manager, Nothing)
+        End Using
+        Assert.Equal({expected}, shown.ToArray())
+        Dim text As String = File.ReadAllText(html)
+        Assert.Contains("Audited", text)
+        Assert.Contains("Site Summary", text)
+        Assert.Contains(TaskActivityViewerForm.CompletedStatus, text)
+        handled.Clear()
+        Using status As New TaskStatusForm()
+            status.Show()
+            Pump()
+            Assert.Equal({"Audited Completed"}, status.TaskStatusGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value) & " " & CStr(r.Cells("StatusColumn").Value)).ToArray())
+            status.TaskStatusGrid.Rows(0).Selected = True
+            status.GetType().GetMethod("ShowActivityViewer", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(status, Nothing)
+        End Using
+        Assert.Equal({expected, expected}, shown.ToArray())
+    End Sub
+
+    ' Edit in the task editor opens the Reports Wizard on the selected report and puts the edited report in its place.
+    <Fact>
+    Public Sub EditReplacesTheSelectedReportWithTheEditedOne()
+        Using editor As New TaskScheduleForm("New Task", "")
+            editor.Show()
+            Pump()
+            handlers(GetType(ArsCriteriaProperties)) = Function(f As Form)
+                                                           ReportManager.CurrentReport = Report("Site Summary", "http://localhost")
+                                                           f.DialogResult = DialogResult.OK
+                                                           Return True
+                                                       End Function
+            editor.BrowseButton.PerformClick()
+            Dim edited As String = ""
+            handlers(GetType(ReportPropertiesDialog)) = Function(f As Form)
+                                                            edited = ReportManager.CurrentReport.ReportPath
+                                                            ReportManager.CurrentReport = Report("Site Summary", "http://edited")
+                                                            f.DialogResult = DialogResult.OK
+                                                            Return True
+                                                        End Function
+            editor.TaskGrid.Rows(0).Selected = True
+            editor.EditButton.Enabled = True
+            editor.EditButton.PerformClick()
+            Assert.Equal("Site Summary", edited)
+            Dim cells As String() = editor.TaskGrid.Rows.Cast(Of DataGridViewRow).SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)).Select(Function(c) CStr(c.Value)).ToArray()
+            Assert.Contains("http://edited", cells)
+            Assert.DoesNotContain("http://localhost", cells)
+            Assert.Equal(1, cells.Count(Function(c) c = "Site Summary"))
+        End Using
+    End Sub
+
+    ' View Report Settings shows the selected report's summary.
+    <Fact>
+    Public Sub ViewReportSettingsShowsTheSelectedReport()
+        Using editor As TaskScheduleForm = NewTask("Viewed", "Site Summary")
+            Dim summary As New List(Of String)
+            handlers(GetType(TaskReportForm)) = Function(f As Form)
+                                                    Dim grids As New List(Of DataGridView)
+                                                    Dim walk As Action(Of Control) = Sub(c)
+                                                                                         If TypeOf c Is DataGridView Then grids.Add(CType(c, DataGridView))
+                                                                                         For Each child As Control In c.Controls
+                                                                                             walk(child)
+                                                                                         Next
+                                                                                     End Sub
+                                                    walk(f)
+                                                    summary.AddRange(grids.SelectMany(Function(g) g.Rows.Cast(Of DataGridViewRow)).SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)).Select(Function(c) CStr(c.Value)))
+                                                    f.Close()
+                                                    Return True
+                                                End Function
+            editor.TaskGrid.Rows(0).Selected = True
+            editor.ScheduleButton.Enabled = True
+            editor.ScheduleButton.PerformClick()
+            Assert.Contains("Site Summary", summary)
+            Assert.Contains("http://localhost", summary)
         End Using
     End Sub
 End Class

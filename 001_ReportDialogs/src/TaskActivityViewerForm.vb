@@ -789,24 +789,24 @@ Partial Public Class TaskActivityViewerForm
 
                 colReportStatus.Name = "Report Status"
                 colReportStatus.HeaderText = "Report Status"
+                ReportGrid.Columns.Add(colReportStatus)
                 colReportStatus.ActiveLinkColor = Color.Blue
                 colReportStatus.VisitedLinkColor = Color.Maroon
                 colReportStatus.Resizable = DataGridViewTriState.True
-                ReportGrid.Columns.Add(colReportStatus)
 
                 colExportedPath.Name = "Exported Path"
                 colExportedPath.HeaderText = "Exported Path"
+                ReportGrid.Columns.Add(colExportedPath)
                 colExportedPath.ActiveLinkColor = Color.Blue
                 colExportedPath.VisitedLinkColor = Color.Maroon
                 colExportedPath.Resizable = DataGridViewTriState.True
-                ReportGrid.Columns.Add(colExportedPath)
 
                 colPublishedPath.Name = "Published Path"
                 colPublishedPath.HeaderText = "Published Path"
+                ReportGrid.Columns.Add(colPublishedPath)
                 colPublishedPath.ActiveLinkColor = Color.Blue
                 colPublishedPath.VisitedLinkColor = Color.Maroon
                 colPublishedPath.Resizable = DataGridViewTriState.True
-                ReportGrid.Columns.Add(colPublishedPath)
 
                 ReportGrid.Columns.Add("Email Outbound Address", "Email Outbound Address")
                 ReportGrid.Columns.Add("Email Attachment Format", "Email Attachment Format")

@@ -226,7 +226,7 @@ Partial Public Class TaskManagerForm
                 clsHistory.bIsLastRowSelected(False)
             End If
 
-            ' Column 0 holds the task name and column 1 the log ID.
+            ' Column 0 holds the start time and column 1 the end time.
             clsHistory.SetTaskName(CStr(HistoryGrid.SelectedRows(0).Cells(0).Value))
 
             clsHistory.SetLogID(CStr(HistoryGrid.SelectedRows(0).Cells(1).Value))

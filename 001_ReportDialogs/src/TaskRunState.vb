@@ -4,7 +4,12 @@ Public Class TaskRunState
 End Class
 Partial Public Class TaskManagerForm
     Public EvalEndDate As Date
-    Public DefaultEndTime As Object
+    ''' <summary>The end time that a run not yet finished keeps in its history.</summary>
+    Public ReadOnly Property DefaultEndTime() As Date
+        Get
+            Return LastRun
+        End Get
+    End Property
     Public ReadOnly Property TaskTreeView() As TreeView
         Get
             Return TaskTree

@@ -459,7 +459,7 @@ Partial Public Class TaskScheduleForm
     ''' <remarks></remarks>
     Private Sub RemoveRowsByName(ByVal reportName As String)
         For i As Integer = 0 To TaskGrid.RowCount - 1
-            For Each row As DataGridViewRow In TaskGrid.Rows
+            For Each row As DataGridViewRow In TaskGrid.Rows.Cast(Of DataGridViewRow)().ToList()
                 If (row.Cells(0).Value = reportName) Then
                     TaskGrid.Rows.Remove(row)
                 End If

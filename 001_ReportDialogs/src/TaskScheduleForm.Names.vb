@@ -46,8 +46,14 @@ Public Class PasswordDialog
     End Sub
 End Class
 
+''' <summary>View Report Settings: the selected report's summary, as 009's summary page shows it in its view mode.</summary>
 Public Class TaskReportForm
     Inherits Form
+    Public Sub New()
+        Text = "View Report Settings"
+        Size = New Size(640, 480)
+        Controls.Add(New ReportWizard.PRReportSummaryPage(True) With {.Dock = DockStyle.Fill})
+    End Sub
 End Class
 
 ''' <summary>The report that the task editor's report dialogs work on (009 ReportManager.CurrentReport).</summary>
@@ -58,6 +64,9 @@ Public Class ReportSelection
         Return If(ReportWizard.DatabaseManager.IsExistingReport, report.OutputFileName, report.ReportPath)
     End Function
     Public Function GetFriendlyFilterTextReportView() As String
+        Return GetFriendlyFilterText()
+    End Function
+    Public Function getReportName() As String
         Return GetFriendlyFilterText()
     End Function
 End Class

@@ -18,6 +18,23 @@ Namespace Global.AppGlobals
                 Return interim_report_name
             End Get
         End Property
+        ''' <summary>The task whose history the task status and the activity view show; the same task as TaskName.</summary>
+        Public Shared Property ActiveTaskName() As Object
+            Get
+                Return interim_report_name
+            End Get
+            Set(ByVal value As Object)
+                interim_report_name = value
+            End Set
+        End Property
+        Public Shared Property LogErrorTaskName() As String
+            Get
+                Return CStr(interim_report_name)
+            End Get
+            Set(ByVal value As String)
+                interim_report_name = value
+            End Set
+        End Property
         Public Shared ReadOnly Property __nd7a56a788dd993b7c6d4a99f() As Object
             Get
                 Return interim_report_name
@@ -90,6 +107,20 @@ Namespace Global.AppGlobals
         ''' <summary>Adds the rows of the report that the dialog left (ReportManager.CurrentReport) to the grid.</summary>
         Public Shared Sub FillFilterCriteriaDetails(ByVal details As Global.ReportDialogs.ReportSelection, ByVal grid As DataGridView)
             ReportWizard.ReportManager.LoadReportDetailsIntoTaskGrid2(ReportWizard.ReportManager.CurrentReport, grid)
+        End Sub
+
+        ''' <summary>The report that the Edit dialog works on, under the names that the task editor's Edit uses.</summary>
+        Public Shared IndexCriteria As Object
+        Public Shared Function GetCriteria(ByVal grid As DataGridView, ByVal rowIndex As Integer, ByVal selected As Boolean) As Global.ReportDialogs.ReportSelection
+            Return GetFriendlyFilterCriteria(grid, rowIndex, selected)
+        End Function
+        Public Shared Sub SetCriteria(ByVal details As Global.ReportDialogs.ReportSelection, ByVal grid As DataGridView)
+            FillFilterCriteriaDetails(details, grid)
+        End Sub
+        Public Shared Sub CopyGridView(ByVal source As DataGridView, ByRef target As Object)
+            If target Is source Then Return
+            If target Is Nothing Then target = New DataGridView With {.AllowUserToAddRows = False}
+            CopyGridRows(source, CType(target, DataGridView))
         End Sub
 
         Public Shared Sub CopyGridRows(ByVal source As DataGridView, ByVal target As DataGridView)

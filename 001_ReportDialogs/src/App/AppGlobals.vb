@@ -63,19 +63,18 @@ Namespace Global.AppGlobals
         Public Shared SourceGrid As DataGridView
         Public StartTime As Object
         Public EndTime As Object
-        Public TaskName As String
-        Public LogID As String
         Public IsUpDisabled As Boolean
         Public IsDownDisabled As Boolean
         Public ShowAll As Boolean
         Public Sub New(ByVal showAll As Boolean)
             Me.ShowAll = showAll
         End Sub
+        ''' <summary>The task manager's history row gives its start time (column 0) and end time (column 1) under these names.</summary>
         Public Sub SetTaskName(ByVal value As String)
-            TaskName = value
+            StartTime = value
         End Sub
         Public Sub SetLogID(ByVal value As String)
-            LogID = value
+            EndTime = value
         End Sub
         Public Sub SetStartTime(ByVal value As Object)
             StartTime = value
@@ -147,7 +146,6 @@ End Namespace
 Namespace Global.AppGlobals
     ''' <summary>The running session of the main program.</summary>
     Partial Public Class AppInfo
-        Public Shared LogErrorTaskName As String = ""
 
         ''' <summary>Prepares the application layer: product details, data folder, its settings folder and the error log.</summary>
         Public Shared Sub InitializeSession()
@@ -178,7 +176,6 @@ Namespace Global.AppGlobals
             ReportWizard.DatabaseManager.SetRecentTaskSummaryFlag2(show)
         End Sub
 #Region "Members no screen of the main window's start-up uses yet"
-        Public Shared ActiveTaskName As Object
         Public Shared Function AddExportPropValue(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
             Return Nothing
         End Function
@@ -220,28 +217,18 @@ Namespace Global.AppGlobals
         Public Shared CallFromHistoryTab As Object
         Public Shared CallFromPublicFolderView As Object
         Public Shared CallFromReportHistoryView As Object
-        Public Shared Function CopyGridView(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function GetCriteria(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing) As Object
-            Return Nothing
-        End Function
         Public Shared Function GetReportLevel(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
         Public Shared Function GetReportType(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public Shared IndexCriteria As Object
         Public Shared ListSelectedStr As Object
         Public Shared ReportGrid As Object
         Public Shared ReportSettingsGrid As Object
         Public Shared ReportToFlag As Object
         Public Shared Result As Object
         Public Shared Function SetActiveWindowHandle(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function SetCriteria(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
             Return Nothing
         End Function
         Public Shared SiteCollectionSelectedStr As Object

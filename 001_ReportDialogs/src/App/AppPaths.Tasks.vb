@@ -5,6 +5,13 @@ Namespace Global.AppPaths
         Public Shared Sub GetLogColumns(ByVal table As DataTable)
             AdminReport.ReportTableManager.AddTaskLogColumns(table)
         End Sub
+        ''' <summary>The columns of a run's TaskHistory.xml and of ReportExportSettings.xml, before they are read.</summary>
+        Public Shared Sub CreateTaskHistorySchema(ByVal table As DataTable)
+            GetTaskHistoryStructure(table)
+        End Sub
+        Public Shared Sub CreateReportExportSettingsSchema(ByVal table As DataTable)
+            CreateDataTableSchema(table)
+        End Sub
     End Class
 
     Partial Public Class GroupByOptionsProvider

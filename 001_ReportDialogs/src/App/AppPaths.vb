@@ -588,12 +588,6 @@ Namespace Global.AppPaths
         Public Shared Function ClearTable(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public Shared Function CreateReportExportSettingsSchema(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function CreateTaskHistorySchema(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
         Public Shared Function CreateTaskPropertiesSchema(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
