@@ -56,15 +56,15 @@ Public Class SiteForm
     ''' stay in step.
     ''' </summary>
     Private Sub ChangeControlsOnForm_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        AppLauncher.AppServices.Forms.MainForm2.CollapseToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.ExpandToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.PrintToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.ZoomInToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.ZoomOutToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.FindToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.ExportExcelToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.SaveTreeToolStripButton.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.LblRowCount.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
+        AppLauncher.AppServices.Forms.MainForm2.qoNLZ.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.yyEGNZ.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.aym.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.ayl.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.ayh.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.pTFyE.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.ayj.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.azo.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.QUp2OZ.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
 
     End Sub
 
@@ -72,15 +72,15 @@ Public Class SiteForm
     ''' Also clears the row count shown for this form.
     ''' </summary>
     Private Sub ChangeControlsOnForm_ToolBarEnable(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        AppLauncher.AppServices.Forms.MainForm2.CollapseToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.ExpandToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.PrintToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.ZoomInToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.ZoomOutToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.FindToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.ExportExcelToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.SaveTreeToolStripButton.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.LblRowCount.Text = ""
+        AppLauncher.AppServices.Forms.MainForm2.qoNLZ.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.yyEGNZ.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.aym.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.ayl.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.ayh.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.pTFyE.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.ayj.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.azo.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.QUp2OZ.Text = ""
     End Sub
 
     ''' <summary>
@@ -93,7 +93,7 @@ Public Class SiteForm
     Private Sub SiteForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         AppPaths.AppPaths.__n15855cf8f6847e122f40851d = False
         Me.WindowState = FormWindowState.Maximized
-        AppLauncher.AppServices.Forms.MainForm2.LblRowCount.Text = ""
+        AppLauncher.AppServices.Forms.MainForm2.QUp2OZ.Text = ""
     End Sub
 
     Private Sub SiteForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
