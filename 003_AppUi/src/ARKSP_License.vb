@@ -1,50 +1,52 @@
+Imports Pelvera.ARKSP.ProductConfiguration
+
 Namespace Global.Licensing
 
     ''' <summary>
-    ''' The runner's licence check, answered by the licence engine (LicenseManager) without its
-    ''' dialogs: licensed when activated, a trial while the trial lasts, else no licence.
+    ''' The runner's licence check under the name it uses, answered by the application layer's
+    ''' EvaluationManager (the licence engine, without its dialogs): 0 licensed, 1 a running trial,
+    ''' 2 no valid licence.
     ''' </summary>
     Public Class ARKSP_License
 
-        ''' <summary>The rows an evaluation copy exports and prints.</summary>
-        Private Const EvaluationRowLimit As Integer = 100
-
-        Private ReadOnly _engine As New LicenseManager()
+        Private ReadOnly _evaluation As New EvaluationManager()
 
         Public Sub SetMessageName(ByVal productName As String)
-            _engine.ErrorMessage = productName
+            _evaluation.InitializeEvaluation(productName)
         End Sub
 
         Public Sub SetInstallKey(ByVal productCode As String)
-            _engine.SupportInfo = productCode
+            _evaluation.SetProductCode(productCode)
         End Sub
 
         Public Sub SetVersion(ByVal version As String)
-            _engine.SupportEmail = version
+            _evaluation.SetProductVersion(version)
         End Sub
 
         Public Sub SetLicensePath(ByVal folder As String)
-            _engine.SetDataFolder(folder)
+            _evaluation.SetEvaluationFolderPath(folder)
         End Sub
 
-        ''' <summary>0 licensed, 1 a running trial, 2 no valid licence.</summary>
         Public Function CheckLicenseFiles(ByVal productCode As String, ByVal version As String, ByVal mode As Integer) As Integer
-            If _engine.IsActivated Then Return 0
-            If _engine.IsTrialValid Then Return 1
+            Select Case _evaluation.GetAppLicenseStatus(productCode, version, CShort(mode))
+                Case EvaluationManager.LicenseChangeState.Licensed
+                    Return 0
+                Case EvaluationManager.LicenseChangeState.TrialByDays
+                    Return 1
+            End Select
             Return 2
         End Function
 
         Public Function IsEvaluation() As Boolean
-            Return Not _engine.IsActivated
+            Return _evaluation.IsEvaluationVersion()
         End Function
 
         Public Function GetdaystoExpire() As Integer
-            If _engine.ExpiryDate = "" Then Return 0
-            Return _engine.GetDaysRemaining()
+            Return _evaluation.GetEvaluationDays()
         End Function
 
         Public Function GetMaxEvaluationRecords() As Integer
-            Return EvaluationRowLimit
+            Return _evaluation.GetMaxRecords()
         End Function
 
     End Class
