@@ -211,6 +211,44 @@ Public Class QuickReportsTests
         End Using
     End Sub
 
+    ' Modify: the day count chosen in the day or date-range dialog re-runs the report over those
+    ' days when Go is pressed; a count beyond the change log's retention is refused.
+    <Fact>
+    Public Sub ModifyWithSevenDaysRerunsTheReportOverTheLastWeek()
+        ' An announcement added 20 days ago and updated 3 days ago, under a 60-day change log.
+        Dim changes = _farm.Descendants("List").Single(Function(l) CStr(l.Attribute("Title")) = "Announcements").Elements("ChangeItem").ToList()
+        changes(0).SetAttributeValue("Time", DateTime.UtcNow.AddDays(-20).ToString("s") & "Z")
+        changes(1).Remove()
+        changes(2).SetAttributeValue("Time", DateTime.UtcNow.AddDays(-3).ToString("s") & "Z")
+        _farm.Descendants("JobDefinition").First().SetAttributeValue("LastRunTime", DateTime.UtcNow.AddHours(-1).ToString("s") & "Z")
+        _farm.Descendants().First(Function(e) e.Attribute("ChangeLogRetentionPeriod") IsNot Nothing).SetAttributeValue("ChangeLogRetentionPeriod", "60.00:00:00")
+        _farm.Save(Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE"))
+        Dim main As MainForm2 = DefaultMain()
+        Using window As New ListForm()
+            window.ReportContext = ChooseReport(main, "LIST", "List Activity", 2, "http://localhost")
+            window.Show()
+            Pump(40)
+            Dim grid = Find(Of DataGridView)(window, "ListGrid")
+            Dim modify = Sub(days As Integer())
+                             handlers(GetType(ReportDaysDateRangeDialog)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                                                 For Each count In days
+                                                                                                                                     Find(Of NumericUpDown)(f, "DaysUpDown").Value = count
+                                                                                                                                     Find(Of Button)(f, "CmdOk").PerformClick()
+                                                                                                                                 Next
+                                                                                                                             End Sub))
+                             Find(Of Button)(window, "CmdModify").PerformClick()
+                             Find(Of Button)(window, "CmdGo").PerformClick()
+                         End Sub
+            Dim firstActivity = Function() CDate(grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells("List Name").Value) = "Announcements").Cells("First Activity Date").Value)
+            modify({90, 30})
+            Assert.Contains("As per the Change Log configuration, List Activity report can be generated for 60 days only. Refer Change Log Reports help section for more information.", messages)
+            Assert.Equal(DateTime.Today.AddDays(-20), firstActivity().Date)
+            modify({7})
+            Assert.Equal("Last 7 days", Find(Of Label)(window, "LblLast").Text)
+            Assert.Equal(DateTime.Today.AddDays(-3), firstActivity().Date)
+        End Using
+    End Sub
+
     ' A toolbar button's handler of the main window, run as its click runs it.
     Private Shared Sub Click(main As MainForm2, handler As String)
         GetType(MainForm2).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})

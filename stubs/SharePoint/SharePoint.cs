@@ -648,7 +648,7 @@ namespace Microsoft.SharePoint
     public class SPChangeQuery
     {
         readonly bool _allChangeTypes, _allObjectTypes;
-        public SPChangeQuery(bool allChangeTypes, bool allObjectTypes) { _allChangeTypes = allChangeTypes; _allObjectTypes = allObjectTypes; }
+        public SPChangeQuery(bool allObjectTypes, bool allChangeTypes) { _allObjectTypes = allObjectTypes; _allChangeTypes = allChangeTypes; }
         public SPChangeToken ChangeTokenStart { get; set; }
         public SPChangeToken ChangeTokenEnd { get; set; }
         public bool Add { get; set; }

@@ -425,6 +425,57 @@ Namespace Global.AppPaths
             Return AppCommon.ValidateEmailAddresses(addresses, showMessage)
         End Function
 
+        Public Function RM() As AppIdentity
+            Return GetAppIdentity()
+        End Function
+
+#Region "The report windows' day or date-range choice (ReportDaysDateRangeDialog)"
+        Public useDays As Boolean = True
+        Public rddok As Boolean
+        Public reportdays As Integer = 7
+        Public reportStartDate As Date
+        Public reportEndDate As Date
+        ''' <summary>The chosen day count under the names the report windows read.</summary>
+        Public Property Days() As Integer
+            Get
+                Return reportdays
+            End Get
+            Set(ByVal value As Integer)
+                reportdays = value
+            End Set
+        End Property
+        Public Property icdays() As Integer
+            Get
+                Return reportdays
+            End Get
+            Set(ByVal value As Integer)
+                reportdays = value
+            End Set
+        End Property
+        Public ReadOnly Property sWebAppDays() As Boolean
+            Get
+                Return useDays
+            End Get
+        End Property
+        ''' <summary>The chosen date range; the dialog opens on it again.</summary>
+        Public Property fromDt() As Date
+            Get
+                Return reportStartDate
+            End Get
+            Set(ByVal value As Date)
+                reportStartDate = value
+            End Set
+        End Property
+        Public Property endDt() As Date
+            Get
+                Return reportEndDate
+            End Get
+            Set(ByVal value As Date)
+                reportEndDate = value
+            End Set
+        End Property
+#End Region
+
 #Region "Members no screen of the main window's start-up uses yet"
         Public ABORT_OPERATION As Object
         Public ArkyURL As Object
@@ -438,7 +489,6 @@ Namespace Global.AppPaths
         Public DataAvailableSince As Object
         Public DateFrom As Object
         Public DateTo As Object
-        Public Days As Object
         Public DisplayGroupByFields As Object
         Public EmailByName As Object
         Public EmailSendStatus As Object
@@ -460,9 +510,6 @@ Namespace Global.AppPaths
         Public IsSelectAllListsReportsForAdmin As Object
         Public IsTaskManagerContext As Object
         Public LastDays As Object
-        Public Function RM() As Object
-            Return Nothing
-        End Function
         Public ReportCategory As Object
         Public ReportName As Object
         Public ReportScope As Object
@@ -497,24 +544,15 @@ Namespace Global.AppPaths
         Public bWindowChildInstances As Object
         Public dateIntervalValue As Object
         Public deploymentDate As Object
-        Public endDt As Object
-        Public fromDt As Object
         Public gstrDisplayName As Object
         Public gstrReportListName As Object
-        Public icdays As Object
         Public ow4oUZ As Object
-        Public rddok As Object
-        Public reportEndDate As Object
-        Public reportStartDate As Object
-        Public reportdays As Object
         Public rsAjUZ As Object
         Public sDaysChange As Object
-        Public sWebAppDays As Object
         Public strQueryName As Object
         Public strReportCategory As Object
         Public strScope As Object
         Public strSiteURL As Object
-        Public useDays As Object
 #End Region
     End Module
 
@@ -533,6 +571,10 @@ Namespace Global.AppPaths
         Public Shared Function TableExists(ByRef connection As System.Data.SqlClient.SqlConnection, ByVal tableName As String, Optional ByVal caller As String = "") As Boolean
             Return DatabaseUtilities.TableExists(connection, tableName, caller)
         End Function
+        ''' <summary>The change log's last expiry run and the earliest change it keeps (007 DatabaseUtilities).</summary>
+        Public Shared Sub GetChangeLogLimitationDate(ByVal url As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
+            DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(url, lastRun, neverRun, useExpirationTime, expirationTime)
+        End Sub
 #Region "Members no screen of the main window's start-up uses yet"
         Public Shared Function ExecuteDataTable(ByVal sql As String, ByRef connection As System.Data.SqlClient.SqlConnection, Optional ByVal caller As String = "") As DataTable
             Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
@@ -542,9 +584,6 @@ Namespace Global.AppPaths
         End Function
         Public Function DateChecker(ByVal startTime As Object, ByVal endTime As Object, ByVal taskName As Object, ByVal flag As Boolean) As Boolean
             Return False
-        End Function
-        Public Shared Function GetChangeLogLimitationDate(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
-            Return Nothing
         End Function
         Public Shared SelectedPageName As Object
         Public Shared SortName As Object
