@@ -376,7 +376,7 @@ Namespace Global.AppPaths
             info.DatabaseName = DatabaseName
             info.ServerName = server
             info.ConnectionString = builder.ConnectionString
-            info.DatabasePath = server
+            info.DatabasePath = DatabaseName
             info.ARKSPTablesPath = DatabaseName
             Return info
         End Function
