@@ -249,6 +249,41 @@ Public Class QuickReportsTests
         End Using
     End Sub
 
+    ' Modify of a monthly usage report: Go re-runs it over the month range chosen; a start month
+    ' after the end month is refused.
+    <Fact>
+    Public Sub ModifyOfAMonthlyUsageReportShowsTheChosenMonths()
+        Dim logs As String = Path.Combine(Path.GetTempPath(), "usage-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(logs)
+        File.WriteAllLines(Path.Combine(logs, "usage.log"), {70, 40, 35, 10, 2}.Select(Function(d) DateTime.Now.AddDays(-d).ToString("yyyy-MM-dd HH:mm:ss") & vbTab & "http://localhost" & vbTab & "Lists/Announcements/AllItems.aspx" & vbTab & "CONTOSO\jane"))
+        Environment.SetEnvironmentVariable("STS_USAGE_LOG_DIR", logs)
+        Try
+            Dim main As MainForm2 = DefaultMain()
+            Using window As New ListForm()
+                window.ReportContext = ChooseReport(main, "LIST", "List Hits - Monthly Usage", 2, "http://localhost")
+                window.Show()
+                Pump(40)
+                Dim grid = Find(Of DataGridView)(window, "ListGrid")
+                Dim months = AuditHelpers.SessionState.MonthColumns.Cast(Of String)().ToArray()
+                Dim lastTwo As Integer = CInt(grid.Rows(0).Cells(months(0)).Value) + CInt(grid.Rows(0).Cells(months(1)).Value)
+                handlers(GetType(MonthRangeDialog)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                           For Each range In {New String() {months(0), months(1)}, New String() {months(1), months(0)}}
+                                                                                                               Find(Of ComboBox)(f, "StartMonthCombo").SelectedItem = range(0)
+                                                                                                               Find(Of ComboBox)(f, "EndMonthCombo").SelectedItem = range(1)
+                                                                                                               Find(Of Button)(f, "OkButton").PerformClick()
+                                                                                                           Next
+                                                                                                       End Sub))
+                Find(Of Button)(window, "CmdModify").PerformClick()
+                Find(Of Button)(window, "CmdGo").PerformClick()
+                Assert.Contains("Start month should be less than End month.", messages)
+                Assert.Equal({"Web URL", "Web Title", "List Name", "Total Hits", months(0), months(1)}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Name).ToArray())
+                Assert.Equal(lastTwo, CInt(grid.Rows(0).Cells("Total Hits").Value))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("STS_USAGE_LOG_DIR", Nothing)
+        End Try
+    End Sub
+
     ' The error report: after a list report collected by a user who may not manage the list, the
     ' error alert's View shows the permission errors; its check box turns the alert off.
     <Fact>

@@ -147,6 +147,9 @@ Namespace Global.AppPaths
         Public Shared Function SelectConnectedWeb(ByVal reportName As String) As Boolean
             Return IsMonthlyUsageReport(reportName)
         End Function
+        Public Shared Function IsSTSReport(ByVal reportName As String) As Boolean
+            Return IsMonthlyUsageReport(reportName)
+        End Function
         ''' <summary>The report's group-by fields, which a custom view always keeps (007 ReportHelpers).</summary>
         Public Shared Function GetReportGroupByInfo(ByVal reportName As String, ByVal isSite As Boolean) As String
             Return ReportHelpers.GetReportColumns(reportName, isSite)

@@ -649,9 +649,6 @@ Namespace Global.AppPaths
         Public Shared Function HasDaysOption(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public Shared Function IsSTSReport(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
         Public Shared Function IsUpdateConfigureTable(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function

@@ -15,16 +15,21 @@ Namespace Global.AuditHelpers
             Return ListReports.SharePointHelper.IsValidSiteCollectionUrl(url)
         End Function
         Public Shared EndMonth As Object
-        Public Shared Function MonthColumns(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
+        ''' <summary>The month columns of the last monthly usage collection, newest first (008 SharePointHelper).</summary>
+        Public Shared ReadOnly Property MonthColumns() As ArrayList
+            Get
+                Return ListReports.SharePointHelper.KnownColumnNames
+            End Get
+        End Property
         Public Shared MonthsInReport As Object
         Public Shared Function ReplaceString(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public Shared Function ReportMonths(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
+        Public Shared ReadOnly Property ReportMonths() As ArrayList
+            Get
+                Return MonthColumns
+            End Get
+        End Property
         Public Shared StartMonth As Object
         Public Shared __n4f31bdb9eafa9efce7445fd2 As Object
         Public Shared Function __naad393a5c0bc6eed100bad56(ByVal url As String) As Boolean
