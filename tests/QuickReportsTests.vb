@@ -175,7 +175,7 @@ Public Class QuickReportsTests
     End Sub
 
     <Fact>
-    Public Sub ListQuickReportShowsTheListsViews()
+    Public Sub ListQuickReportShowsTheListsViewsAndGroupsThem()
         Dim main As MainForm2 = DefaultMain()
         Using window As New ListForm()
             window.ReportContext = ChooseReport(main, "LIST", "List Views", 2, "http://localhost")
@@ -185,6 +185,11 @@ Public Class QuickReportsTests
             Dim root = _farm.Descendants("Web").First(Function(w) CStr(w.Attribute("Url")) = "http://localhost")
             Dim expected = root.Elements("List").SelectMany(Function(l) l.Elements("View").Select(Function(v) CStr(l.Attribute("Title")) & "/" & CStr(v.Attribute("Title")))).OrderBy(Function(x) x).ToArray()
             Assert.Equal(expected, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("List Name").Value) & "/" & CStr(r.Cells("View Name").Value)).OrderBy(Function(x) x).ToArray())
+            Dim groupBy = Find(Of ComboBox)(window, "CmbGrpBy")
+            ' Group by: the report's group-by fields, the chosen one shown first.
+            Assert.Equal({"Web URL", "Base Template", "List Name"}, groupBy.Items.Cast(Of String)().ToArray())
+            groupBy.SelectedItem = "List Name"
+            Assert.Equal("List Name", grid.Columns.Cast(Of DataGridViewColumn)().OrderBy(Function(c) c.DisplayIndex).First().Name)
         End Using
     End Sub
 

@@ -157,5 +157,24 @@ Namespace Global.AppPaths
         Public Shared Function WebApplicationGroupByFields(ByVal reportName As String, ByVal isSite As Boolean) As String
             Return ReportHelpers.GetReportColumns(reportName, isSite)
         End Function
+        Public Shared Function GetGroupbyFieldsFromXML(ByVal reportName As String, ByVal isSite As Boolean) As String
+            Return ReportHelpers.GetReportColumns(reportName, isSite)
+        End Function
+        Public Shared Function HasDataAvailableSince(ByVal reportName As String) As Boolean
+            Return IsDataSinceReport(reportName)
+        End Function
+        Public Shared Function IsUpdateConfigureTable(ByVal reportName As String) As Boolean
+            Return IsDataSinceReport(reportName)
+        End Function
+        Public Shared Function HasDaysOption(ByVal reportName As String) As Boolean
+            Return IsDateRangeReport(reportName)
+        End Function
+        ''' <summary>The .NET type name of a monthly usage report's field (007 ReportHelpers).</summary>
+        Public Shared Function GetFieldType(ByVal fieldName As String) As String
+            Return ReportHelpers.GetReportFieldDataType(fieldName)
+        End Function
+        Public Shared Function GetColumnDataType(ByVal fieldName As String) As String
+            Return ReportHelpers.GetReportFieldDataType(fieldName)
+        End Function
     End Class
 End Namespace

@@ -634,24 +634,6 @@ Namespace Global.AppPaths
     End Class
 
     Partial Public Class GroupByOptionsProvider
-        Public Shared Function GetColumnDataType(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function GetFieldType(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function GetGroupbyFieldsFromXML(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function HasDataAvailableSince(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function HasDaysOption(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function IsUpdateConfigureTable(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
         Public Shared Function Oq9N9Z(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
             Return Nothing
         End Function
