@@ -220,11 +220,15 @@ Public Class TaskManagerTests
     End Sub
 
     <Fact>
-    Public Sub NamelessDuplicateAndMismatchedPasswordTasksAreRefused()
+    Public Sub NamelessSpecialCharacterDuplicateAndMismatchedPasswordTasksAreRefused()
         Using editor As TaskScheduleForm = NewTask("", "Site Summary")
             Assert.NotEqual(DialogResult.OK, editor.DialogResult)
         End Using
         Assert.Contains("Task name should not be empty.", messages)
+        Using editor As TaskScheduleForm = NewTask("Weekly/Monthly", "Site Summary")
+            Assert.NotEqual(DialogResult.OK, editor.DialogResult)
+        End Using
+        Assert.Contains("Task name should not contain special characters" & vbNewLine & "eg. / \ : * ? "" > < |. etc,", messages)
         NewTask("Twice", "Site Summary").Dispose()
         Using editor As TaskScheduleForm = NewTask("Twice", "List Summary")
             Assert.NotEqual(DialogResult.OK, editor.DialogResult)

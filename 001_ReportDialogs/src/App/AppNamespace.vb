@@ -61,11 +61,12 @@ Namespace AppNamespace
         Public Shared Function AddDirectoryServerParameter(ByVal path As String, ByVal statusUpdater As Pelvera.Office.Application.UI.ProcessStatusUpdater, ByVal settingType As Integer, ByVal server As String, ByVal authMode As String, ByVal user As String, ByVal password As String, Optional ByVal smtp As String = "", Optional ByVal sender As String = "", Optional ByVal dirServer As String = "", Optional ByVal dirOption As String = "", Optional ByVal dirUser As String = "", Optional ByVal dirPassword As String = "", Optional ByVal truncDays As Integer = 2, Optional ByVal lastTruncDate As Date = #1/1/1111#, Optional ByVal truncDisabled As Boolean = False) As Boolean
             Return AppPaths.AppPaths.SaveServerSettings(path, statusUpdater, settingType, server, authMode, user, password, smtp, sender, dirServer, dirOption, dirUser, dirPassword, truncDays, lastTruncDate, truncDisabled)
         End Function
+        ''' <summary>True when the name holds a character a file name may not (007 AppCommon).</summary>
+        Public Shared Function SpecialCharCheck(ByVal name As String) As Boolean
+            Return AdminReport.AppCommon.ValidateFileNameCharacters(name, False)
+        End Function
 #Region "Members no screen of the main window's start-up uses yet"
         Public Shared Function InsertProfileRecord(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function SpecialCharCheck(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
 #End Region

@@ -665,8 +665,8 @@ Namespace Global.AppPaths
         Public Shared Sub UpdateProfile(ByVal userName As String, ByVal password As String)
             Pelvera.Office.Application.WindowsManagement.WindowsProfileStore.UpdateCredential(userName, password)
         End Sub
-        Public Shared Function InvokeRuntimeVerification(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared Function InvokeRuntimeVerification(ByVal userName As String) As Boolean
+            Return ProfileExists(userName)
         End Function
     End Class
     ''' <summary>Application Database Truncation Settings (007 DatabaseTruncationDialog).</summary>
