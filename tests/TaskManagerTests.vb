@@ -160,6 +160,8 @@ Public Class TaskManagerTests
 
         Using manager As TaskManagerForm = OpenManager("Weekly")
             Assert.Equal({"List Summary", "Site Summary"}, manager.TaskGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells(0).Value) = "Report Name").Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
+            ' Only the list report has a list template.
+            Assert.Equal(1, manager.TaskGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(0).Value) = "List Template"))
             Assert.Contains("Weekly", AppGlobals.AppInfo.GetTaskNames())
         End Using
     End Sub

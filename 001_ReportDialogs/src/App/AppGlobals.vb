@@ -217,11 +217,12 @@ Namespace Global.AppGlobals
         Public Shared CallFromHistoryTab As Object
         Public Shared CallFromPublicFolderView As Object
         Public Shared CallFromReportHistoryView As Object
-        Public Shared Function GetReportLevel(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>The report's scope: "Web Application", "Site" or "List" (009 ReportManager).</summary>
+        Public Shared Function GetReportType(ByVal reportName As String) As String
+            Return ReportWizard.ReportManager.GetReportScope(reportName)
         End Function
-        Public Shared Function GetReportType(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared Function GetReportLevel(ByVal reportName As String) As String
+            Return GetReportType(reportName)
         End Function
         Public Shared ListSelectedStr As Object
         Public Shared ReportGrid As Object
