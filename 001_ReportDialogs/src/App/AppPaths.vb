@@ -614,6 +614,12 @@ Namespace Global.AppPaths
         Public Shared Sub GetTaskHistoryStructure(ByVal table As DataTable)
             AppCore.ReportCatalog.GetTaskHistoryTableStructure(table)
         End Sub
+        Public Shared Sub CreateTaskPropertiesSchema(ByVal table As DataTable)
+            AppCore.ReportCatalog.GetTaskPropertiesTableStructure(table)
+        End Sub
+        Public Shared Sub ClearTable(ByVal table As DataTable)
+            table.Clear()
+        End Sub
         Public Shared Sub __n1ab95aef8c9569b8b7229327(ByVal table As DataTable)
             table.Columns.Add("Url")
         End Sub
@@ -622,12 +628,6 @@ Namespace Global.AppPaths
             __n1ab95aef8c9569b8b7229327(table)
         End Sub
         Public Shared Function AddSchema(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function ClearTable(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
-        Public Shared Function CreateTaskPropertiesSchema(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
 #End Region
