@@ -283,7 +283,7 @@ Public Class TaskManagerTests
     End Sub
     ' A run finished an hour ago, with one report, as the task runner writes its history.
     <Fact>
-    Public Sub HistoryOfAFinishedRunShowsInTheGridTaskStatusAndActivityViewAndItsExport()
+    Public Sub HistoryOfAFinishedRunShowsInTheGridTaskStatusAndActivityViewAndItsExportAndIsCleanedUp()
         NewTask("Audited", "Site Summary").Dispose()
         Dim started As Date = Date.Today.AddHours(10)
         Dim history As New DataTable("TaskHistory")
@@ -332,6 +332,14 @@ Public Class TaskManagerTests
             status.GetType().GetMethod("ShowActivityViewer", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(status, Nothing)
         End Using
         Assert.Equal({expected, expected}, shown.ToArray())
+        ' Clean up history deletes the task's run history, read-only files too.
+        File.SetAttributes(Path.Combine(folder, "TaskHistory.xml"), FileAttributes.ReadOnly)
+        Using manager As TaskManagerForm = OpenManager("Audited")
+            manager.ImportButton.PerformClick()
+            Assert.Empty(manager.HistoryGrid.Rows)
+        End Using
+        Assert.False(Directory.Exists(Path.GetDirectoryName(folder)))
+        Assert.Contains("History details has been cleaned up completely.", messages)
     End Sub
 
     ' Edit in the task editor opens the Reports Wizard on the selected report and puts the edited report in its place.

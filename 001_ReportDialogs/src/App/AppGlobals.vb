@@ -175,6 +175,12 @@ Namespace Global.AppGlobals
         Public Shared Sub SetShowTaskHistoryAtLaunch(ByVal show As Boolean)
             ReportWizard.DatabaseManager.SetRecentTaskSummaryFlag2(show)
         End Sub
+        ''' <summary>Makes every file below the folder writable, so that the folder can be deleted.</summary>
+        Public Shared Sub ResetFolderAttributes(ByVal folder As String)
+            For Each file As String In System.IO.Directory.GetFiles(folder, "*", System.IO.SearchOption.AllDirectories)
+                System.IO.File.SetAttributes(file, System.IO.FileAttributes.Normal)
+            Next
+        End Sub
 #Region "Members no screen of the main window's start-up uses yet"
         Public Shared Function AddExportPropValue(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
             Return Nothing
@@ -201,9 +207,6 @@ Namespace Global.AppGlobals
         Public Shared ProjectName As Object
         Public Shared ReportToGridStr As Object
         Public Shared ReportToGridValStr As Object
-        Public Shared Function ResetFolderAttributes(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
         Public Shared SelectedTaskName As Object
         Public Shared Function SplashScreen(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
             Return Nothing
