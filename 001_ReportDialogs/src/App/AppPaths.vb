@@ -425,6 +425,14 @@ Namespace Global.AppPaths
             Return AppCommon.ValidateEmailAddresses(addresses, showMessage)
         End Function
 
+        ''' <summary>"" when the farm can be read, else the message to show (007 AppCommon).</summary>
+        Public Function CheckPermissionforUser() As String
+            Return AppCommon.CheckContentServicePermission()
+        End Function
+        ''' <summary>Whether the IIS log folders are configured (007 AppCommon).</summary>
+        Public Function IsAnalyticsDirConfigured() As Boolean
+            Return AppCommon.CheckIisLogUsageSettings()
+        End Function
         Public Function RM() As AppIdentity
             Return GetAppIdentity()
         End Function
@@ -479,9 +487,6 @@ Namespace Global.AppPaths
 #Region "Members no screen of the main window's start-up uses yet"
         Public ABORT_OPERATION As Object
         Public ArkyURL As Object
-        Public Function CheckPermissionforUser() As Object
-            Return Nothing
-        End Function
         Public Function CreateUserProfile(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
             Return Nothing
         End Function
@@ -500,9 +505,6 @@ Namespace Global.AppPaths
         Public FromDate As Object
         Public HasReportCustomizeTable As Object
         Public HeadingName As Object
-        Public Function IsAnalyticsDirConfigured() As Object
-            Return Nothing
-        End Function
         Public IsEditField As Object
         Public IsLastDateCheckBox As Object
         Public IsPaging As Object
