@@ -163,7 +163,7 @@ Public Class QuickReportsTests
     End Sub
 
     <Fact>
-    Public Sub SiteQuickReportShowsTheSitesWebs()
+    Public Sub SiteQuickReportShowsTheSitesWebsAndGroupsThem()
         Dim main As MainForm2 = DefaultMain()
         Using window As New SiteForm()
             window.Context = ChooseReport(main, "SITE", "Site Summary", 2, "http://localhost")
@@ -171,6 +171,11 @@ Public Class QuickReportsTests
             Pump(40)
             Dim grid = Find(Of DataGridView)(window, "SiteGrid")
             Assert.Contains("http://localhost", GridValues(grid, "Web URL"))
+            Dim groupBy = Find(Of ComboBox)(window, "GroupByCombo")
+            Assert.Equal({"Web URL", "Author"}, groupBy.Items.Cast(Of String)().ToArray())
+            groupBy.SelectedItem = "Author"
+            Pump(20)
+            Assert.Equal("Author", grid.Columns.Cast(Of DataGridViewColumn)().OrderBy(Function(c) c.DisplayIndex).First().Name)
         End Using
     End Sub
 

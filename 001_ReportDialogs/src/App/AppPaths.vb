@@ -636,14 +636,14 @@ Namespace Global.AppPaths
     End Class
 
     Partial Public Class GroupByOptionsProvider
-        Public Shared Function Oq9N9Z(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared Function Oq9N9Z(ByVal reportName As String, ByVal isSite As Boolean) As String
+            Return GetGroupbyFieldsFromXML(reportName, isSite)
         End Function
-        Public Shared Function S5kgu(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared Function S5kgu(ByVal reportName As String) As Boolean
+            Return IsSTSReport(reportName)
         End Function
-        Public Shared Function __n110de6848b66dd97d07ffea5(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared Function __n110de6848b66dd97d07ffea5(ByVal reportName As String) As Boolean
+            Return IsUpdateConfigureTable(reportName)
         End Function
     End Class
 

@@ -31,17 +31,33 @@ Namespace Global.AuditHelpers
             End Get
         End Property
         Public Shared StartMonth As Object
-        Public Shared __n4f31bdb9eafa9efce7445fd2 As Object
+        Public Shared Property __n4f31bdb9eafa9efce7445fd2() As Object
+            Get
+                Return StartMonth
+            End Get
+            Set(ByVal value As Object)
+                StartMonth = value
+            End Set
+        End Property
         Public Shared Function __naad393a5c0bc6eed100bad56(ByVal url As String) As Boolean
             Return CheckSubsiteURL(url)
         End Function
-        Public Shared Function __nbbe2eea1c91be778dfb28396(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
+        Public Shared ReadOnly Property __nbbe2eea1c91be778dfb28396() As ArrayList
+            Get
+                Return MonthColumns
+            End Get
+        End Property
         Public Shared Function b0kDGZ(ByVal url As String, ByVal showError As Boolean, ByVal isSiteAdministration As Boolean) As Boolean
             Return UrlExists(url, showError, isSiteAdministration)
         End Function
-        Public Shared gJmK6Z As Object
+        Public Shared Property gJmK6Z() As Object
+            Get
+                Return EndMonth
+            End Get
+            Set(ByVal value As Object)
+                EndMonth = value
+            End Set
+        End Property
         Public Shared oValues As Object
         Public Shared Function rEIeWZ(ByVal flags As Double) As String
             Return GetAuditFlagsText(flags)
