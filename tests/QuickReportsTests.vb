@@ -256,6 +256,15 @@ Public Class QuickReportsTests
             modify({7})
             Assert.Equal("Last 7 days", Find(Of Label)(window, "LblLast").Text)
             Assert.Equal(DateTime.Today.AddDays(-3), firstActivity().Date)
+            ' The report's printout names the range.
+            Dim headers As String = Nothing
+            handlers(GetType(Pelvera.ReportViewer.Manager.Main).Assembly.GetType("Pelvera.ReportViewer.Manager.ViewerForm")) = Sub(f As Form)
+                                                                                                                            headers = f.Controls.OfType(Of Label)().Single().Text
+                                                                                                                            f.DialogResult = DialogResult.Cancel
+                                                                                                                        End Sub
+            Activate(window, "ListForm_Activated")
+            Click(main, "ReportViewerButton_Click")
+            Assert.Contains("Date range: Last 7 days", headers)
         End Using
     End Sub
 

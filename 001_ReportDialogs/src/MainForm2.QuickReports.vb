@@ -105,8 +105,5 @@ Partial Public Class MainForm2
         AppPaths.AppPaths.ScopeName = GridDisplayFunctions2.NormalizeReportType(_reportContext.GetReportScope())
         AppPaths.AppPaths.ScopeUrl = _reportContext.GetUrl()
         AppPaths.AppPaths.ReportUrl = _reportContext.GetUrl()
-        If AppPaths.AppPaths.DateFrom Is Nothing Then AppPaths.AppPaths.DateFrom = Today
-        If AppPaths.AppPaths.DateTo Is Nothing Then AppPaths.AppPaths.DateTo = Today
-        If AppPaths.AppPaths.LastDays Is Nothing Then AppPaths.AppPaths.LastDays = 0
     End Sub
 End Class

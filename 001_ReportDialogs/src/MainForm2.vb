@@ -1031,10 +1031,10 @@ L0:
                             ' Date headers appear only for date-range reports. Relative ranges
                             ' print "Last N days"; absolute ranges print both dates.
                             If AppPaths.GroupByOptionsProvider.IsDateRangeReport(ReportName) Then
-                                If AppPaths.AppPaths.UseRelativeDateRange Then
-                                    objReportViewer.AddReportHeader("Date range", "Last " & AppPaths.AppPaths.LastDays & " days")
+                                If AppPaths.AppPaths.useDays Then
+                                    objReportViewer.AddReportHeader("Date range", "Last " & AppPaths.AppPaths.reportdays & " days")
                                 Else
-                                    objReportViewer.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.DateFrom.Date & " and " & AppPaths.AppPaths.DateTo.Date)
+                                    objReportViewer.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.reportStartDate.Date & " and " & AppPaths.AppPaths.reportEndDate.Date)
                                 End If
                                 If AppPaths.GroupByOptionsProvider.IsDataSinceReport(ReportName) Then
                                     objReportViewer.AddReportHeader("Report available since", AppPaths.AppPaths.DataAvailableSince)
@@ -1106,9 +1106,9 @@ L0:
                                                      AppPaths.AppPaths.ScopeUrl, _
                                                      "", "", _
                                                      AppPaths.AppPaths.ReportTitle, _
-                                                     AppPaths.AppPaths.LastDays, _
-                                                     AppPaths.AppPaths.DateFrom.Date, _
-                                                     AppPaths.AppPaths.DateTo.Date, SqlDataTableNameForReport, AppPaths.AppPaths.ReportTitle, "", "", "", "", "", ReportExportDirectory, False)
+                                                     AppPaths.AppPaths.reportdays, _
+                                                     AppPaths.AppPaths.reportStartDate.Date, _
+                                                     AppPaths.AppPaths.reportEndDate.Date, SqlDataTableNameForReport, AppPaths.AppPaths.ReportTitle, "", "", "", "", "", ReportExportDirectory, False)
                         ' Select Case does not fall through. Only ReportEMailedSuccessfully shows
                         ' a message; the other listed statuses and the initial -1 pass silently.
                         Select Case DBExportEmailStatus
@@ -1163,10 +1163,10 @@ L0:
                         objReportViewer.AddReportHeader("Scope", AppPaths.AppPaths.ScopeName)
                         objReportViewer.AddReportHeader("URL", AppPaths.AppPaths.ScopeUrl)
                         If AppPaths.GroupByOptionsProvider.IsDateRangeReport(ReportName) Then
-                            If AppPaths.AppPaths.UseRelativeDateRange Then
-                                objReportViewer.AddReportHeader("Date range", "Last " & AppPaths.AppPaths.LastDays & " days")
+                            If AppPaths.AppPaths.useDays Then
+                                objReportViewer.AddReportHeader("Date range", "Last " & AppPaths.AppPaths.reportdays & " days")
                             Else
-                                objReportViewer.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.DateFrom.Date & " and " & AppPaths.AppPaths.DateTo.Date)
+                                objReportViewer.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.reportStartDate.Date & " and " & AppPaths.AppPaths.reportEndDate.Date)
                             End If
                             If AppPaths.GroupByOptionsProvider.IsDataSinceReport(ReportName) Then
                                 objReportViewer.AddReportHeader("Data available since", AppPaths.AppPaths.DataAvailableSince)

@@ -265,10 +265,10 @@ ErrorHandler:
                     reportManager.AddReportHeader("Scope", AppPaths.AppPaths.ReportScope)
                     reportManager.AddReportHeader("URL", AppPaths.AppPaths.ReportUrl)
                     If AppPaths.GroupByOptionsProvider.IsDateRangeReport(AppPaths.AppPaths.ReportName) Then
-                        If AppPaths.AppPaths.UseLastDays Then
-                            reportManager.AddReportHeader("Date range", "Last " & AppPaths.AppPaths.LastDays & " days")
+                        If AppPaths.AppPaths.useDays Then
+                            reportManager.AddReportHeader("Date range", "Last " & AppPaths.AppPaths.reportdays & " days")
                         Else
-                            reportManager.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.FromDate.Date & " and " & AppPaths.AppPaths.ToDate.Date)
+                            reportManager.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.reportStartDate.Date & " and " & AppPaths.AppPaths.reportEndDate.Date)
                         End If
                         If AppPaths.GroupByOptionsProvider.HasDataAvailableSince(AppPaths.AppPaths.ReportName) Then
                             reportManager.AddReportHeader("Data available since", CStr(AppPaths.AppPaths.DataAvailableSince))

@@ -492,8 +492,6 @@ Namespace Global.AppPaths
         End Function
         Public CurrentReportName As Object
         Public DataAvailableSince As Object
-        Public DateFrom As Object
-        Public DateTo As Object
         Public DisplayGroupByFields As Object
         Public EmailByName As Object
         Public EmailSendStatus As Object
@@ -502,7 +500,6 @@ Namespace Global.AppPaths
             Return Nothing
         End Function
         Public FlagCustomized As Object
-        Public FromDate As Object
         Public HasReportCustomizeTable As Object
         Public HeadingName As Object
         Public IsEditField As Object
@@ -511,7 +508,6 @@ Namespace Global.AppPaths
         Public IsReportCustomized As Object
         Public IsSelectAllListsReportsForAdmin As Object
         Public IsTaskManagerContext As Object
-        Public LastDays As Object
         Public ReportCategory As Object
         Public ReportName As Object
         Public ReportScope As Object
@@ -529,11 +525,8 @@ Namespace Global.AppPaths
             Return Nothing
         End Function
         Public StartDate As Object
-        Public ToDate As Object
         Public ToStopConfigTable As Object
         Public URLTextFromPlanner As Object
-        Public UseLastDays As Object
-        Public UseRelativeDateRange As Object
         Public ZFl8jZ As Object
         Public __n04e7996b538f9a1922ed7a8b As Object
         Public __n10c63c5851a26f5fdee69a81 As Object
