@@ -334,11 +334,11 @@ err1:
         If ShowsDataSinceDate Then
             LblReportAvailableSinceDate.Text = ""
         End If
-        ' CreateAuditReport reads AppPaths.Days, so _days has to be copied there first.
-        AppPaths.AppPaths.Days = _days
+        ' CreateAuditReport reads AppPaths.reportdays, so _days has to be copied there first.
+        AppPaths.AppPaths.reportdays = _days
 
         Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetGlobalConnectionComponents()
-        Dim objAuditReport As CachedItem = CType(ReportDataFactory.CreateAuditReport(objccc.strSQLConnection, ReportContext.GetReportCategory(), ReportContext.GetScope(), ReportContext.GetUrl(), ReportContext.GetUrlRecursiveAll(), AppPaths.AppPaths.Days, False, False, ""), CachedItem)
+        Dim objAuditReport As CachedItem = CType(ReportDataFactory.CreateAuditReport(objccc.strSQLConnection, ReportContext.GetReportCategory(), ReportContext.GetScope(), ReportContext.GetUrl(), ReportContext.GetUrlRecursiveAll(), AppPaths.AppPaths.reportdays, False, False, ""), CachedItem)
         objAuditReport.SetListName(TxtReportName.Text)
 
         With objAuditReport
@@ -404,7 +404,7 @@ err1:
                                                                             ReportContext.GetScope(), _
                                                                             ReportContext.GetUrl(), _
                                                                             ReportContext.GetUrlRecursiveAll(), _
-                                                                            AppPaths.AppPaths.Days, _
+                                                                            AppPaths.AppPaths.reportdays, _
                                                                             False, False, ""), CachedItem)
             _objAuditReport.SetListName(TxtReportName.Text)
             With _objAuditReport
@@ -967,13 +967,13 @@ err1:
                 If AppPaths.AppPaths.DisplayGroupByFields Then
                     DaysPanel.Width = 212
                     LblLast.Text = "Last " & frmDateRange.Days & " days"
-                    ' CmdGo_Click passes AppPaths.Days, not _days. _days reaches AppPaths.Days
-                    ' only in LoadReportData.
+                    ' CmdGo_Click passes AppPaths.reportdays, which the dialog has set; _days
+                    ' reaches it again in LoadReportData.
                     If AppPaths.AppPaths.HasReportCustomizeTable Then
 
                         _days = frmDateRange.Days
                     Else
-                        _days = AppPaths.AppPaths.Days
+                        _days = AppPaths.AppPaths.reportdays
                     End If
 
                 Else

@@ -167,7 +167,7 @@ Public Class WebApplicationForm
         Dim objSharePointData As ReportDataSource2
         Try
             Me.GridVirtualServer.DataSource = Nothing
-            objSharePointData = CType(ReportDataFactory.CreateReportData(AppPaths.objRepComboObjects().DatabaseFolder, Context.Category, Context.ScopeOfReport, Context.GetVariable, Context.GetConnectionString, AppPaths.icdays, False, False, ""), ReportDataSource2)
+            objSharePointData = CType(ReportDataFactory.CreateReportData(AppPaths.objRepComboObjects().DatabaseFolder, Context.Category, Context.ScopeOfReport, Context.GetVariable, Context.GetConnectionString, AppPaths.reportdays, False, False, ""), ReportDataSource2)
             objSharePointData.AddReportsName(TextReportName.Text)
 
             With objSharePointData
@@ -292,7 +292,7 @@ ErrorHandler:
         Me.GridVirtualServer.DataSource = Nothing
         Dim objSharePointData As ReportDataSource2
         Try
-            objSharePointData = CType(ReportDataFactory.CreateReportData(AppPaths.objRepComboObjects().DatabaseFolder, Context.Category, Context.ScopeOfReport, Context.GetVariable, Context.GetConnectionString, AppPaths.icdays, False, False, ""), ReportDataSource2)
+            objSharePointData = CType(ReportDataFactory.CreateReportData(AppPaths.objRepComboObjects().DatabaseFolder, Context.Category, Context.ScopeOfReport, Context.GetVariable, Context.GetConnectionString, AppPaths.reportdays, False, False, ""), ReportDataSource2)
             objSharePointData.AddReportsName(TextReportName.Text)
 
             With objSharePointData
@@ -316,7 +316,7 @@ ErrorHandler:
             count.Close()
             ' In days mode the narrower panel fits "Last n days". In date-range mode it widens
             ' to 320 to fit both dates.
-            If AppPaths.sWebAppDays Then
+            If AppPaths.useDays Then
                 PanelDays.Width = 212
                 Me.LabelLast.Text = "Last " & count.Days & " days"
                 If AppPaths.sDaysChange Then
@@ -324,13 +324,13 @@ ErrorHandler:
                     ' opens with the last chosen day count.
                     iResolutionWidth = count.Days
                 Else
-                    iResolutionWidth = AppPaths.icdays
+                    iResolutionWidth = AppPaths.reportdays
                 End If
             Else
                 PanelDays.Width = 320
-                AppPaths.fromDt = count.StartDate
-                AppPaths.endDt = count.EndDate
-                Me.LabelLast.Text = "Between " & AppPaths.fromDt & " and " & AppPaths.endDt
+                AppPaths.reportStartDate = count.StartDate
+                AppPaths.reportEndDate = count.EndDate
+                Me.LabelLast.Text = "Between " & AppPaths.reportStartDate & " and " & AppPaths.reportEndDate
             End If
             ' Changing the range does not reload the grid. The new range is applied when Go is
             ' pressed.

@@ -443,45 +443,6 @@ Namespace Global.AppPaths
         Public reportdays As Integer = 7
         Public reportStartDate As Date
         Public reportEndDate As Date
-        ''' <summary>The chosen day count under the names the report windows read.</summary>
-        Public Property Days() As Integer
-            Get
-                Return reportdays
-            End Get
-            Set(ByVal value As Integer)
-                reportdays = value
-            End Set
-        End Property
-        Public Property icdays() As Integer
-            Get
-                Return reportdays
-            End Get
-            Set(ByVal value As Integer)
-                reportdays = value
-            End Set
-        End Property
-        Public ReadOnly Property sWebAppDays() As Boolean
-            Get
-                Return useDays
-            End Get
-        End Property
-        ''' <summary>The chosen date range; the dialog opens on it again.</summary>
-        Public Property fromDt() As Date
-            Get
-                Return reportStartDate
-            End Get
-            Set(ByVal value As Date)
-                reportStartDate = value
-            End Set
-        End Property
-        Public Property endDt() As Date
-            Get
-                Return reportEndDate
-            End Get
-            Set(ByVal value As Date)
-                reportEndDate = value
-            End Set
-        End Property
 #End Region
 
 #Region "Members no screen of the main window's start-up uses yet"
