@@ -50,7 +50,7 @@ Public Class DirectoryServerSettingsForm
                 Me.connectOption = "Use currently logged on user"
             End If
 
-            AppNamespace.AppInfo.AddDirectoryServerParameter("", Me.processStatusUpdater, parameterType, param1, param2, param3, "", param4, param5, Me.directoryServer, Me.connectOption, Me.userName, Me.userPassword, 2, #1/1/1111#, False)
+            AppPaths.AppPaths.SaveServerSettings("", Me.processStatusUpdater, parameterType, param1, param2, param3, "", param4, param5, Me.directoryServer, Me.connectOption, Me.userName, Me.userPassword, 2, #1/1/1111#, False)
             Me.DialogResult = DialogResult.OK
             Me.Close()
             processStatusUpdater.MarqueeStyle = False
@@ -72,7 +72,7 @@ Public Class DirectoryServerSettingsForm
         Dim param6 As String = ""
         Dim parameterType As Integer = 2, defaultDate As Date = #1/1/1111#, isEnabled As Boolean = False
 
-        AppNamespace.AppInfo.GetDirectoryServerParameter(parameterName, param1, param2, param3, param4, param5, param6, serverName, connectMode, loginName, loginPassword, parameterType, defaultDate, isEnabled)
+        AppPaths.AppPaths.ReadServerSettings(parameterName, param1, param2, param3, param4, param5, param6, serverName, connectMode, loginName, loginPassword, parameterType, defaultDate, isEnabled)
 
         Me.DirectoryServerNameBox.Text = serverName
         ' The mode strings must match the ones saved in OkButton_Click exactly. Any other value

@@ -151,7 +151,7 @@ Public Class DirectoryServerSettingsView
                 ' Cleared before the controls are filled, because setting the text and option
                 ' below fires the change handlers.
                 m_blnInitialized = False
-                Call AppPaths.AppPaths.ToggleForms("", "", "", "", "", "", "", strHost, strDB, strUser, strPass, 2, #1/1/1111#, False)
+                Call AppPaths.AppPaths.ReadServerSettings("", "", "", "", "", "", "", strHost, strDB, strUser, strPass, 2, #1/1/1111#, False)
                 Me.DirectoryServerNameTextBox.Text = strHost
                 Call LoadProfiles()
 

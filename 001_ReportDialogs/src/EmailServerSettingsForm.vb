@@ -38,7 +38,7 @@ Public Class EmailServerSettingsForm
         '  Obtain the values for the controls
 
 
-        AppPaths.AppPaths.GetReportExportSettingsData(sSharePointWSSPwd, strWSSSiteUrl, strWSSUserName, strWSSPassword, strWSSNTDomainName, strMailServer, strFromAddress, strToAddress, strMailSubject, strBody, strSMTPServerPort, intLastSelectedOption, dateLastExecuted, bUnAttendedExportEnable)
+        AppPaths.AppPaths.ReadServerSettings(sSharePointWSSPwd, strWSSSiteUrl, strWSSUserName, strWSSPassword, strWSSNTDomainName, strMailServer, strFromAddress, strToAddress, strMailSubject, strBody, strSMTPServerPort, intLastSelectedOption, dateLastExecuted, bUnAttendedExportEnable)
 
         SmtpServerTextBox.Text = strMailServer
         txtEmailFromAddress.Text = strFromAddress
@@ -123,7 +123,7 @@ Public Class EmailServerSettingsForm
 
                         ' Dialog result OK is set only after both saves, so any exception leaves
                         ' the dialog open and is only logged.
-                        AppPaths.AppPaths.SaveReportExportSettingsData("", GridDisplayFunctions2.StatusUpdater, intLastSelectedOption, "", "", "", "", strMailServer, strFromAddress, "", "", "", "", 2, #1/1/1111#, False)
+                        AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, intLastSelectedOption, "", "", "", "", strMailServer, strFromAddress, "", "", "", "", 2, #1/1/1111#, False)
                         ' Writes the two values into the existing settings file. Its own errors
                         ' are logged and not rethrown, so the dialog still closes with OK if it
                         ' fails.

@@ -67,7 +67,7 @@ Public Class EmailSettingsForm
       Dim intMaxRowsCount = 2
       Dim datLastSelectedDate As Date = #1/1/1111#
       Dim bLastSelectedFlag As Boolean = False
-      AppPaths.AppPaths.GetEmailSettings(strReportName, strWhereCondition, strDateCondition, strStartDateCondition, strEndDateCondition, strSMTPServerName, strSenderAddress, strOrderby, strSiteURL, strColumns, strGroupBy, intMaxRowsCount, datLastSelectedDate, bLastSelectedFlag)
+      AppPaths.AppPaths.ReadServerSettings(strReportName, strWhereCondition, strDateCondition, strStartDateCondition, strEndDateCondition, strSMTPServerName, strSenderAddress, strOrderby, strSiteURL, strColumns, strGroupBy, intMaxRowsCount, datLastSelectedDate, bLastSelectedFlag)
       If (Not String.IsNullOrEmpty(strSMTPServerName)) Then
 
         'Populate saved smtp server name

@@ -136,7 +136,7 @@ Partial Public Class EmailSettingsView
                 Dim intForecastPeriod As Int32 = 2
                 Dim dtScheduledStartDate As DateTime = #1/1/1111#
                 Dim bUseStartDateAsOneTime As Boolean = False
-                AppNamespace.AppInfo.GetEmailSettings(strEmailTitle, strEmailToAddress, strEmailCCAddress, strEmailBCCAddress, strEmailSubject, strSmtpServer, strEmailFromAddress, strEmailBody, strTolerance, strTargetFolder, strReportFormat, intForecastPeriod, dtScheduledStartDate, bUseStartDateAsOneTime)
+                AppPaths.AppPaths.ReadServerSettings(strEmailTitle, strEmailToAddress, strEmailCCAddress, strEmailBCCAddress, strEmailSubject, strSmtpServer, strEmailFromAddress, strEmailBody, strTolerance, strTargetFolder, strReportFormat, intForecastPeriod, dtScheduledStartDate, bUseStartDateAsOneTime)
                 Me.SmtpServerTextBox.Text = strSmtpServer
                 Me.FromAddressTextBox.Text = strEmailFromAddress
                 GridDisplayFunctions2.LockWindowUpdate(0)

@@ -88,7 +88,7 @@ Public Class RunAsForm
                         AppPaths.AppPaths.ReadServerSettings("", "", "", "", "", "", "", strDirectoryServer, strDirectoryAccountMode, strDirectoryUserName, strDirectoryPassword, 2, #1/1/1111#, False)
                         ' No password variable is passed to the writer. Passwords reach only the
                         ' profile calls below.
-                        AppPaths.AppPaths.WriteServerSettings(strSettingsFile, GridDisplayFunctions2.StatusUpdater, intRunMode, strServerName, strAuthMode, strSQLUserName, "", strOption1, strOption2, strDirectoryServer, strDirectoryAccountMode, strDirectoryUserName, "", 2, #1/1/1111#, False)
+                        AppPaths.AppPaths.SaveServerSettings(strSettingsFile, GridDisplayFunctions2.StatusUpdater, intRunMode, strServerName, strAuthMode, strSQLUserName, "", strOption1, strOption2, strDirectoryServer, strDirectoryAccountMode, strDirectoryUserName, "", 2, #1/1/1111#, False)
 
                         strUser = ""
                         strDomain = ""

@@ -64,7 +64,7 @@ Public Class ServerSettingsForm
                 End If
                 ' The count 2 and the date #1/1/1111# are the same defaults ServerSettings_Load
                 ' starts from.
-                AppInfo.SaveSecuritySettings("", processStatusUpdater, processCount, strSQLServerName, SQLAuthenticationMode, strSQLUserName, strSQLPassword, "", "", "", "", "", "", 2, #1/1/1111#, False)
+                AppPaths.AppPaths.SaveServerSettings("", processStatusUpdater, processCount, strSQLServerName, SQLAuthenticationMode, strSQLUserName, strSQLPassword, "", "", "", "", "", "", 2, #1/1/1111#, False)
                 ' DialogResult is OK only after the test passed and the settings were saved.
                 ' Cancel closes without saving.
                 Me.DialogResult = DialogResult.OK
@@ -190,7 +190,7 @@ Public Class ServerSettingsForm
         Dim dateLastNotificationSend As Date = #1/1/1111#
         Dim isStaticExchangeMailbox As Boolean = False
 
-        AppInfo.GetSecuritySettings(strExchangeServerName, strSQLServerName, strSQLAuthenticationMode, strSQLUserName, strSQLPassword, strPublicMappingAlias, strSharedMailbox, strNotificationMailbox, strSelectedDatabaseName, strMSAccessPassword, strWebPortalURL, intNotificationFrequencyDate, dateLastNotificationSend, isStaticExchangeMailbox)
+        AppPaths.AppPaths.ReadServerSettings(strExchangeServerName, strSQLServerName, strSQLAuthenticationMode, strSQLUserName, strSQLPassword, strPublicMappingAlias, strSharedMailbox, strNotificationMailbox, strSelectedDatabaseName, strMSAccessPassword, strWebPortalURL, intNotificationFrequencyDate, dateLastNotificationSend, isStaticExchangeMailbox)
         ServerNameTextBox.Text = strSQLServerName
         If strSQLAuthenticationMode = "SQL Authentication" Then
             SqlAuthRadio.Checked = True

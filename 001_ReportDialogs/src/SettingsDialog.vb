@@ -141,18 +141,18 @@ ErrHandler:
                 ' Each registry call passes 1, 2 or 3 here together with only that page's fields;
                 ' the other field slots are passed empty.
                 Dim smtpServerType As Integer = 1
-                Call AppPaths.AppPaths.WriteToRegistry("", GridDisplayFunctions2.StatusUpdater, smtpServerType, SQLServerSetting.ServerName, SQLServerSetting.DatabaseName, SQLServerSetting.UserName, SQLServerSetting.Password, "", "", "", "", "", "", 2, #1/1/1111#, False)
+                Call AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, SQLServerSetting.ServerName, SQLServerSetting.DatabaseName, SQLServerSetting.UserName, SQLServerSetting.Password, "", "", "", "", "", "", 2, #1/1/1111#, False)
                 SQLServerSetting.Modified = False
             End If
             If EmailSetting.Modified Then
                 Dim smtpServerType As Integer = 2
-                Call AppPaths.AppPaths.WriteToRegistry("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", EmailSetting.SmtpServer, EmailSetting.SenderAddress, "", "", "", "", 2, #1/1/1111#, False)
+                Call AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", EmailSetting.SmtpServer, EmailSetting.SenderAddress, "", "", "", "", 2, #1/1/1111#, False)
                 SetTasksReportsExportSettings()
                 EmailSetting.Modified = False
             End If
             If DirectoryServerSetting.Modified Then
                 Dim smtpServerType As Integer = 3
-                Call AppPaths.AppPaths.WriteToRegistry("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", "", "", DirectoryServerSetting.ServerAddress, DirectoryServerSetting.SearchBase, DirectoryServerSetting.UserName, DirectoryServerSetting.Domain, 2, #1/1/1111#, False)
+                Call AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", "", "", DirectoryServerSetting.ServerAddress, DirectoryServerSetting.SearchBase, DirectoryServerSetting.UserName, DirectoryServerSetting.Domain, 2, #1/1/1111#, False)
                 DirectoryServerSetting.Modified = False
             End If
             If IISLogFiles.Modified Then

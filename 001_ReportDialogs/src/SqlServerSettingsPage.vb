@@ -153,7 +153,7 @@ Public Class SqlServerSettingsPage
             ' The settings come back by position. Only the server name, authentication mode, user
             ' name and password are read afterwards. The other arguments only fill the parameter
             ' list.
-            AppPaths.AppPaths.LoadCachedSettings(empty1, strServerName, strAuthentication, savedUserName, savedPassword, empty2, empty3, empty4, empty5, empty6, empty7, iBlobMode, emptyDate, boolExportGlobalLibsForOutputs)
+            AppPaths.AppPaths.ReadServerSettings(empty1, strServerName, strAuthentication, savedUserName, savedPassword, empty2, empty3, empty4, empty5, empty6, empty7, iBlobMode, emptyDate, boolExportGlobalLibsForOutputs)
 
             ServerNameTextBox.Text = strServerName
 

@@ -89,7 +89,7 @@ Partial Public Class TaskScheduleForm
                 Dim dateMode As DateTime = #1/1/1111#
                 Dim useLiveStatus As Boolean = False
 
-                AppNamespace.AppInfo.getSQLServerProfileInfo(updateProfileName, server, databaseConnectionType, userName, password, databaseConnectionWindowsUserName, databaseConnectionWindowsPassword, directoryServerName, directoryServerConnectionType, directoryServerUserName, directoryServerPassword, accessPollInterval, dateMode, useLiveStatus) 'ID#VIS-331 Get the profile information from profile name
+                AppPaths.AppPaths.ReadServerSettings(updateProfileName, server, databaseConnectionType, userName, password, databaseConnectionWindowsUserName, databaseConnectionWindowsPassword, directoryServerName, directoryServerConnectionType, directoryServerUserName, directoryServerPassword, accessPollInterval, dateMode, useLiveStatus) 'ID#VIS-331 Get the profile information from profile name
 
                 If databaseConnectionType = "SQL Authentication" Then ' The task is having the database profile
 
