@@ -342,6 +342,24 @@ Public Class TaskManagerTests
         Assert.Contains("History details has been cleaned up completely.", messages)
     End Sub
 
+    ' The actions pane that the task manager hides is shown again from the main window.
+    <Fact>
+    Public Sub ActionsPaneHiddenInTheTaskManagerIsShownAgainFromTheMainWindow()
+        Dim my = GetType(MainForm2).Assembly.GetType("ReportDialogs.My.MyProject")
+        Dim forms = my.GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim main = CType(forms.GetType().GetProperty("MainForm2").GetValue(forms), MainForm2)
+        Using manager = CType(forms.GetType().GetProperty("TaskRunState").GetValue(forms), TaskManagerForm)
+            manager.Show()
+            Pump()
+            manager.RefreshButton.PerformClick()
+            Assert.False(manager.SearchPanel.Visible)
+            Assert.True(main.ShowActionsPaneStripItem.Enabled)
+            GetType(MainForm2).GetMethod("ShowActionsPane_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
+            Assert.True(manager.SearchPanel.Visible)
+            Assert.False(main.ShowActionsPaneStripItem.Enabled)
+        End Using
+    End Sub
+
     ' Edit in the task editor opens the Reports Wizard on the selected report and puts the edited report in its place.
     <Fact>
     Public Sub EditReplacesTheSelectedReportWithTheEditedOne()

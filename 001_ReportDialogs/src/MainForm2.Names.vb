@@ -15,7 +15,7 @@ Partial Public Class MainForm2
             Return ImageListIcons
         End Get
     End Property
-    Friend Addbtn, CancelRunMenuItem, ClearFilter, ClearFilterToolStripButton, CopyMenuItem, DateRange, DeleteTaskMenuItem, EventViewer, ExportAll, ExportToBtn, FindNext, NextStepBtn, POLeftNavigator, PreviousStepBtn, PrintAll, PrintExcel, PrintGrid, PrintHTML, PrintMenuItem, PropertiesMenuItem, ReportTaskSummaryButton, ReportWithDate, RunNowMenuItem, SaveMenuItem, SearchMenuItem, SearchToolButton, SendMailBtn, StopLoadingMenuItem, UseInScope, ViewHistoryMenuItem, btnCompilePR, btnDeleteHistory, btnNewPR, btnShowActivity, btnTMHelp, btnTMLogOff, btnTMLogOn, btnTMNew, btnTMOptions, cmdGo, editbtn, fieldCustomise, lblFilter, qtbTaskMgr, staticLaunchTaskManager, tbStatusLabel As New ToolStripButton
+    Friend Addbtn, CancelRunMenuItem, ClearFilter, ClearFilterToolStripButton, CopyMenuItem, DateRange, DeleteTaskMenuItem, EventViewer, ExportAll, ExportToBtn, FindNext, NextStepBtn, POLeftNavigator, PreviousStepBtn, PrintAll, PrintExcel, PrintGrid, PrintHTML, PrintMenuItem, PropertiesMenuItem, ReportTaskSummaryButton, ReportWithDate, RunNowMenuItem, SaveMenuItem, SendMailBtn, StopLoadingMenuItem, UseInScope, ViewHistoryMenuItem, btnCompilePR, btnDeleteHistory, btnNewPR, btnShowActivity, btnTMHelp, btnTMLogOff, btnTMLogOn, btnTMNew, btnTMOptions, cmdGo, editbtn, fieldCustomise, lblFilter, qtbTaskMgr, staticLaunchTaskManager, tbStatusLabel As New ToolStripButton
     Friend l4ruu As New ToolStripButton
     ' SiteForm enables the report tools under these names, in the order WebApplicationForm enables them by
     ' its readable names.

@@ -476,8 +476,8 @@ Partial Public Class TaskManagerForm
     Private Sub OnShowMainPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
         SearchPanel.Visible = False
         OuterSplitter.Dock = DockStyle.Fill
-        AppLauncher.AppServices.Forms.MainForm2.SearchMenuItem.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.SearchToolButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.ShowActionsPaneMenuItem.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.ShowActionsPaneStripItem.Enabled = True
 
     End Sub
 
