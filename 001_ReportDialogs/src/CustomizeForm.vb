@@ -258,7 +258,7 @@ Err_Handler:
         Dim fieldName As New TreeNode("")
         Dim strFields As String
 
-        strFields = GroupByOptionsProvider.GetReportGroupByInfo(gstrDisplayName, False)
+        strFields = GroupByOptionsProvider.WebApplicationGroupByFields(gstrDisplayName, False)
         If strFields <> "" Then
             arrFields = Split(strFields, "|")
             If arrFields IsNot Nothing Then
@@ -352,7 +352,7 @@ Err_Handler:
         Dim FieldName As New TreeNode
 
         ' When this returns True the built-in list is used and the configured fields are not read.
-        If GroupByOptionsProvider.SelectConnectedWeb("") Then
+        If GroupByOptionsProvider.IsMonthlyUsageReport("") Then
             DefaultFields()
             Exit Sub
         End If

@@ -445,7 +445,7 @@ Public Class EmailSettingsForm
                             reportviewer.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.StartDate.Date & " and " & AppPaths.AppPaths.EndDate.Date)
                         End If
 
-                        If (AppPaths.GroupByOptionsProvider.HasDataAvailableSince(AppPaths.AppPaths.strQueryName)) Then
+                        If (AppPaths.GroupByOptionsProvider.IsDataSinceReport(AppPaths.AppPaths.strQueryName)) Then
                             reportviewer.AddReportHeader("Data available since", CStr(AppPaths.AppPaths.deploymentDate))
                         End If
                     End If

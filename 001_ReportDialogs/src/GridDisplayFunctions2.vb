@@ -55,7 +55,7 @@ Friend Module GridDisplayFunctions2
                     dDataGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                     dDataGrid.AllowUserToResizeColumns = True
 
-                    If AppPaths.GroupByOptionsProvider.ConvertSpecialCharaters("") Then
+                    If AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport("") Then
                         If AppPaths.DatabaseHelper.CheckTableExist(Innercon, "SiteMonthlyHitsTable", "GridDisplayFunctions()") Then
                             Gridview = AppPaths.DatabaseHelper.GetTable(SourceName, Innercon, "FillGridUsingLoop")
                         End If
@@ -455,8 +455,8 @@ ErrorHandler:
         ElseIf (lCondition = "Is Null") Or (lCondition = "Is Not Null") Then
             sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "] " & lCondition
         Else
-            If AppPaths.GroupByOptionsProvider.ConvertSpecialCharaters("") Then
-                scolumntype = AppPaths.GroupByOptionsProvider.GetColumnDataType(lwhereFieldname)
+            If AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport("") Then
+                scolumntype = AppPaths.GroupByOptionsProvider.GetFieldType(lwhereFieldname)
             Else
                 scolumntype = AppPaths.DataTableSchemas.GetFieldDataType(AppPaths.AppPaths.ReportCategory, ltablename, lwhereFieldname)
             End If

@@ -36,7 +36,7 @@ Public Class ListForm
     ''' </summary>
     Public ReadOnly Property ShowsDataSinceDate() As Boolean
         Get
-            Return GroupByOptionsProvider.IsUpdateConfigureTable(ReportContext.GetReportName())
+            Return GroupByOptionsProvider.IsDataSinceReport(ReportContext.GetReportName())
         End Get
     End Property
 
@@ -380,7 +380,7 @@ err1:
         ' If no month range has been chosen yet, the query is rebuilt from the stored month
         ' columns. With no month columns at all, the rights message is shown and the grid stays
         ' empty.
-        If GroupByOptionsProvider.IsSTSReport(ReportContext.GetReportName()) Then
+        If GroupByOptionsProvider.IsMonthlyUsageReport(ReportContext.GetReportName()) Then
             Try
                 If Not _isSTSExecuted Then
                     If SessionState.MonthColumns IsNot Nothing AndAlso SessionState.MonthColumns.Count > 0 Then
@@ -411,7 +411,7 @@ err1:
                 .MakeQuery(False, False)
             End With
             _fullrptname = DataTableSchemas.GetArkspStsName(ReportContext.GetReportCategory(), ReportContext.GetReportName())
-            If GroupByOptionsProvider.IsSTSReport("") Then
+            If GroupByOptionsProvider.IsMonthlyUsageReport("") Then
                 ' When a month range was chosen, this report's ReportCustomizeTable row is deleted
                 ' and IsReportCustomized is reset before the prebuilt month query runs. That flag
                 ' also steers MakeListGroupByFields.
@@ -459,7 +459,7 @@ err1:
         CmbGrpBy.Items.Clear()
         Dim tmpReportColumnName As String = ""
         Dim columnNames() As String = Nothing
-        tmpReportColumnName = GroupByOptionsProvider.GetGroupbyFieldsFromXML(ReportContext.GetReportName(), False)
+        tmpReportColumnName = GroupByOptionsProvider.WebApplicationGroupByFields(ReportContext.GetReportName(), False)
         If tmpReportColumnName <> "" Then
             columnNames = Split(tmpReportColumnName, "|")
             If Not columnNames Is Nothing Then
@@ -491,7 +491,7 @@ err1:
 
         ' blalldata chooses between the STS month-column field list and the plain report field
         ' list.
-        blalldata = GroupByOptionsProvider.IsSTSReport("")
+        blalldata = GroupByOptionsProvider.IsMonthlyUsageReport("")
         If AppPaths.AppPaths.CurrentReportName = "List Visits" And Not AppPaths.AppPaths.IsReportCustomized Then
             strTemp = MakeListGroupByFieldsForListVisitsReport(strGroupbyName)
         Else
@@ -909,7 +909,7 @@ err1:
     ''' column is passed to PaintGridCell on each cell paint event.
     ''' </summary>
     Private Sub ListGrid_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles ListGrid.CellPainting
-        If Not (AppPaths.AppPaths.CurrentReportName = "List Visits" Or GroupByOptionsProvider.IsSTSReport("")) Then
+        If Not (AppPaths.AppPaths.CurrentReportName = "List Visits" Or GroupByOptionsProvider.IsMonthlyUsageReport("")) Then
             For index As Integer = 0 To ListGrid.Columns.Count - 1
                 GridDisplayFunctions2.PaintGridCell(sender, index, e)
             Next
@@ -954,7 +954,7 @@ err1:
     ''' dialog. _isSTSExecuted is cleared so that CmdGo_Click rebuilds the query with BuildQuery.
     ''' </summary>
     Private Sub CmdModify_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdModify.Click
-        If Not GroupByOptionsProvider.IsSTSReport("") Then
+        If Not GroupByOptionsProvider.IsMonthlyUsageReport("") Then
             _isSTSExecuted = False
             Dim frmDateRange As ReportDaysDateRangeDialog = New ReportDaysDateRangeDialog(ReportContext.GetReportName(), mintdays, ReportContext.GetUrl(), _days)
             frmDateRange.ShowDialog()

@@ -270,7 +270,7 @@ ErrorHandler:
                         Else
                             reportManager.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.reportStartDate.Date & " and " & AppPaths.AppPaths.reportEndDate.Date)
                         End If
-                        If AppPaths.GroupByOptionsProvider.HasDataAvailableSince(AppPaths.AppPaths.ReportName) Then
+                        If AppPaths.GroupByOptionsProvider.IsDataSinceReport(AppPaths.AppPaths.ReportName) Then
                             reportManager.AddReportHeader("Data available since", CStr(AppPaths.AppPaths.DataAvailableSince))
                         End If
                     End If

@@ -602,7 +602,7 @@ Partial Public Class TaskActivityViewerForm
                         If Not IsDBNull(drTask("Group By")) Then
                             strGroupBy = CStr(drTask("Group By"))
                         End If
-                        If AppPaths.GroupByOptionsProvider.HasDaysOption(strReportName) AndAlso Not IsDBNull(drTask("Days")) Then
+                        If AppPaths.GroupByOptionsProvider.IsDateRangeReport(strReportName) AndAlso Not IsDBNull(drTask("Days")) Then
                             intDays = CInt(drTask("Days"))
                         End If
 

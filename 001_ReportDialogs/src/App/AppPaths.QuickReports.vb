@@ -129,10 +129,6 @@ Namespace Global.AppPaths
     End Class
 
     Partial Public Class GroupByOptionsProvider
-        ''' <summary>The grid and the filter ask under this name whether the report is a monthly usage report.</summary>
-        Public Shared Function ConvertSpecialCharaters(ByVal reportName As String) As Boolean
-            Return IsMonthlyUsageReport(reportName)
-        End Function
         ''' <summary>"" asks about the current report (007 ReportHelpers).</summary>
         Public Shared Function IsMonthlyUsageReport(ByVal reportName As String) As Boolean
             Return ReportHelpers.IsMonthlyUsageReport(reportName)
@@ -144,36 +140,12 @@ Namespace Global.AppPaths
         Public Shared Function IsDataSinceReport(ByVal reportName As String) As Boolean
             Return ReportHelpers.IsActivityReport(reportName)
         End Function
-        Public Shared Function SelectConnectedWeb(ByVal reportName As String) As Boolean
-            Return IsMonthlyUsageReport(reportName)
-        End Function
-        Public Shared Function IsSTSReport(ByVal reportName As String) As Boolean
-            Return IsMonthlyUsageReport(reportName)
-        End Function
-        ''' <summary>The report's group-by fields, which a custom view always keeps (007 ReportHelpers).</summary>
-        Public Shared Function GetReportGroupByInfo(ByVal reportName As String, ByVal isSite As Boolean) As String
-            Return ReportHelpers.GetReportColumns(reportName, isSite)
-        End Function
+        ''' <summary>The report's group-by fields, "|"-separated (007 ReportHelpers).</summary>
         Public Shared Function WebApplicationGroupByFields(ByVal reportName As String, ByVal isSite As Boolean) As String
             Return ReportHelpers.GetReportColumns(reportName, isSite)
         End Function
-        Public Shared Function GetGroupbyFieldsFromXML(ByVal reportName As String, ByVal isSite As Boolean) As String
-            Return ReportHelpers.GetReportColumns(reportName, isSite)
-        End Function
-        Public Shared Function HasDataAvailableSince(ByVal reportName As String) As Boolean
-            Return IsDataSinceReport(reportName)
-        End Function
-        Public Shared Function IsUpdateConfigureTable(ByVal reportName As String) As Boolean
-            Return IsDataSinceReport(reportName)
-        End Function
-        Public Shared Function HasDaysOption(ByVal reportName As String) As Boolean
-            Return IsDateRangeReport(reportName)
-        End Function
         ''' <summary>The .NET type name of a monthly usage report's field (007 ReportHelpers).</summary>
         Public Shared Function GetFieldType(ByVal fieldName As String) As String
-            Return ReportHelpers.GetReportFieldDataType(fieldName)
-        End Function
-        Public Shared Function GetColumnDataType(ByVal fieldName As String) As String
             Return ReportHelpers.GetReportFieldDataType(fieldName)
         End Function
     End Class

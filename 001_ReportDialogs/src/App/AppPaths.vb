@@ -570,13 +570,13 @@ Namespace Global.AppPaths
 
     Partial Public Class GroupByOptionsProvider
         Public Shared Function Oq9N9Z(ByVal reportName As String, ByVal isSite As Boolean) As String
-            Return GetGroupbyFieldsFromXML(reportName, isSite)
+            Return WebApplicationGroupByFields(reportName, isSite)
         End Function
         Public Shared Function S5kgu(ByVal reportName As String) As Boolean
-            Return IsSTSReport(reportName)
+            Return IsMonthlyUsageReport(reportName)
         End Function
         Public Shared Function __n110de6848b66dd97d07ffea5(ByVal reportName As String) As Boolean
-            Return IsUpdateConfigureTable(reportName)
+            Return IsDataSinceReport(reportName)
         End Function
     End Class
 
