@@ -98,7 +98,7 @@ err_Handler:
         Dim commandBuilder As SqlClient.SqlCommandBuilder
         Dim row As DataRow
         Dim objPath As ConnectionInfo
-        objPath = GetPath()
+        objPath = GetConnectionInfo()
         dbconnection = DatabaseHelper.OpenConnection(objPath.ARKSPTablesPath, False, "", "AddorDeleteFieldsFromDB")
         If Err.Number <> 0 Then
             ErrorLog.ActiveErrorLogWriter.WriteToLog("Customize", "AddorDeleteFieldsFromDB() - Open connection object", Err.Number & vbTab & Err.Description)
@@ -122,7 +122,7 @@ err_Handler:
                         Err.Clear()
                         ' Any earlier row for this report is removed first, so this method leaves
                         ' at most one row per report.
-                        DatabaseHelper.CommandExecute("Delete FROM ReportCustomizeTable WHERE [Report Name]='" & Replace(gstrDisplayName, "'", "''") & "'", dbconnection, "")
+                        DatabaseHelper.ExecuteCommand("Delete FROM ReportCustomizeTable WHERE [Report Name]='" & Replace(gstrDisplayName, "'", "''") & "'", dbconnection, "")
 
                         If Err.Number <> 0 Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("Customize", "AddorDeleteFieldsFromDB() - Delete Recordset", Err.Number & vbTab & Err.Description)
@@ -216,7 +216,7 @@ Err_Handler:
         Err.Clear()
 
         Dim objPath As ConnectionInfo
-        objPath = GetPath()
+        objPath = GetConnectionInfo()
         objSqlDB = DatabaseHelper.OpenConnection(objPath.ARKSPTablesPath, False, "", "GetCustomViewFieldsfromDB")
 
         If Err.Number <> 0 Then
@@ -225,7 +225,7 @@ Err_Handler:
         ElseIf Not objSqlDB Is Nothing Then
             If objSqlDB.State = ConnectionState.Open Then
                 Err.Clear()
-                rsCustomizeFields = DatabaseHelper.GetTable("SELECT * FROM ReportCustomizeTable WHERE [Report Name]='" & Replace(gstrDisplayName, "'", "''") & "'", objSqlDB, "")
+                rsCustomizeFields = DatabaseHelper.GetDataTable("SELECT * FROM ReportCustomizeTable WHERE [Report Name]='" & Replace(gstrDisplayName, "'", "''") & "'", objSqlDB, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("Customize", "GetCustomViewFieldsfromDB() - Open recordset object", Err.Number & vbTab & Err.Description)
 
@@ -357,7 +357,7 @@ Err_Handler:
             Exit Sub
         End If
 
-        strFields = DataTableSchemas.ConfiguredFields(gstrReportListName, gstrDisplayName, False)
+        strFields = DataTableSchemas.GetFieldName(gstrReportListName, gstrDisplayName, False)
         ' An empty configuration leaves the tree empty, and OK then refuses to close.
         If strFields <> "" Then
             objFields = Split(strFields, "|")

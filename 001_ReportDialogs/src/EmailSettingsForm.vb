@@ -416,7 +416,7 @@ Public Class EmailSettingsForm
         Me.Cursor = Cursors.WaitCursor
         Try
 
-            sqlConn = AppPaths.DatabaseHelper.GetSQLConnection(AppPaths.AppPaths.GetServerConnectionDetail().ServerName, False, "", "ExportButton_Click")
+            sqlConn = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionInfo().ServerName, False, "", "ExportButton_Click")
             If Not sqlConn Is Nothing Then
                 If sqlConn.State = ConnectionState.Open Then
 
@@ -428,7 +428,7 @@ Public Class EmailSettingsForm
                     reportviewer = New Pelvera.ReportViewer.Manager.Main(AppPaths.AppPaths.GetAppIdentity().companyName, _
                         AppPaths.AppPaths.GetAppIdentity().primaryContact, _
                         AppPaths.AppPaths.GetAppIdentity().productName, _
-                        AppPaths.AppPaths.GetServerConnectionDetail().DatabaseName, _
+                        AppPaths.AppPaths.GetConnectionInfo().DatabaseName, _
                         IO.Path.Combine(AppPaths.AppPaths.DataDirectory, "log\arksperrorlog.txt"), _
                         AppPaths.AppPaths.GetAppIdentity().isEvaluation, _
                         AppPaths.AppPaths.GetAppIdentity().productVersion, _

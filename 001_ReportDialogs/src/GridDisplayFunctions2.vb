@@ -50,17 +50,17 @@ Friend Module GridDisplayFunctions2
         Try
             If sFieldName <> "" Then
                 SourceName = sFieldName
-                Innercon = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionString().ConnectionString, False, "", "FillGridUsingLoop")
+                Innercon = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionInfo().ConnectionString, False, "", "FillGridUsingLoop")
                 If (Innercon IsNot Nothing) AndAlso (Innercon.State = ConnectionState.Open) Then
                     dDataGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                     dDataGrid.AllowUserToResizeColumns = True
 
                     If AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport("") Then
-                        If AppPaths.DatabaseHelper.CheckTableExist(Innercon, "SiteMonthlyHitsTable", "GridDisplayFunctions()") Then
-                            Gridview = AppPaths.DatabaseHelper.GetTable(SourceName, Innercon, "FillGridUsingLoop")
+                        If AppPaths.DatabaseHelper.TableExists(Innercon, "SiteMonthlyHitsTable", "GridDisplayFunctions()") Then
+                            Gridview = AppPaths.DatabaseHelper.GetDataTable(SourceName, Innercon, "FillGridUsingLoop")
                         End If
                     Else
-                        Gridview = AppPaths.DatabaseHelper.GetTable(SourceName, Innercon, "FillGridUsingLoop")
+                        Gridview = AppPaths.DatabaseHelper.GetDataTable(SourceName, Innercon, "FillGridUsingLoop")
                     End If
                     dDataGrid.DataSource = Nothing
                     dDataGrid.RowCount = 0
@@ -157,9 +157,9 @@ Friend Module GridDisplayFunctions2
                         dDataGrid.RowCount = 1
                     End If
                     dDataGrid.Item(0, 0).Value = "No record found"
-                    Innercon = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionString().ConnectionString, False, "", "FillGridUsingLoop")
+                    Innercon = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionInfo().ConnectionString, False, "", "FillGridUsingLoop")
                     If Innercon IsNot Nothing AndAlso Innercon.State = ConnectionState.Open Then
-                        dTemp = AppPaths.DatabaseHelper.GetTable("SELECT * FROM FilterTable WHERE [Report Category]='" & Replace(AppPaths.AppPaths.ReportCategory, "'", "''") & "' AND [Report Name]='" & Replace(AppPaths.AppPaths.HeadingName, "'", "''") & "'", Innercon, "FillGridUsingLoop")
+                        dTemp = AppPaths.DatabaseHelper.GetDataTable("SELECT * FROM FilterTable WHERE [Report Category]='" & Replace(AppPaths.AppPaths.ReportCategory, "'", "''") & "' AND [Report Name]='" & Replace(AppPaths.AppPaths.HeadingName, "'", "''") & "'", Innercon, "FillGridUsingLoop")
 
                         If Not dTemp Is Nothing Then
                             If dTemp.Rows.Count <= 0 Then
@@ -458,7 +458,7 @@ ErrorHandler:
             If AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport("") Then
                 scolumntype = AppPaths.GroupByOptionsProvider.GetFieldType(lwhereFieldname)
             Else
-                scolumntype = AppPaths.DataTableSchemas.GetFieldDataType(AppPaths.AppPaths.ReportCategory, ltablename, lwhereFieldname)
+                scolumntype = AppPaths.DataTableSchemas.GetColumnDataType(AppPaths.AppPaths.ReportCategory, ltablename, lwhereFieldname)
             End If
             If Not scolumntype Is Nothing Then
                 If scolumntype = "System.Object" Then
@@ -567,14 +567,14 @@ ErrorHandler:
         Dim sfieldname As String = ""
 
         Err.Clear()
-        Dim connobj As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionString()
+        Dim connobj As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
         Innercon = AppPaths.DatabaseHelper.OpenConnection(connobj.ConnectionString, False, "", "GetReportFields()")
         If Err.Number <> 0 Then
             ErrorLog.ActiveErrorLogWriter.WriteToLog("GridDisplayFunctions", "GetReportFields() - Open connection object", Err.Number & vbTab & Err.Description)
         ElseIf Not Innercon Is Nothing Then
             If Innercon.State = ConnectionState.Open Then
                 Err.Clear()
-                dTemp = AppPaths.DatabaseHelper.GetTable("SELECT * FROM ReportCustomizeTable WHERE [Report Name]='" & Replace(AppPaths.AppPaths.HeadingName, "'", "''") & "'", Innercon, "GetReportFields()")
+                dTemp = AppPaths.DatabaseHelper.GetDataTable("SELECT * FROM ReportCustomizeTable WHERE [Report Name]='" & Replace(AppPaths.AppPaths.HeadingName, "'", "''") & "'", Innercon, "GetReportFields()")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("GridDisplayFunctions", "GetReportFields() - Open Table object", Err.Number & vbTab & Err.Description)
                 Else

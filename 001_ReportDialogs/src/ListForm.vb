@@ -185,15 +185,15 @@ err1:
         Dim RowFilter As DataRow
         Dim strGroupbyName As String
 
-        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetGlobalConnectionComponents()
-        objtemp = DatabaseHelper.GetSPConnection(objccc.strSQLConnection, False, "", "ListForm-MakeQuery()")
+        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
+        objtemp = DatabaseHelper.OpenConnection(objccc.strSQLConnection, False, "", "ListForm-MakeQuery()")
         ' UpdateVisitCounts chooses its counting mode from SelectedPageName.
         DatabaseHelper.SelectedPageName = CmbGrpBy.Text
         If Not objtemp Is Nothing Then
             If objtemp.State = ConnectionState.Open Then
                 ' Single quotes in category and report names are doubled so they stay inside the
                 ' SQL literals.
-                rstQueries = DatabaseHelper.GetDataTableFromSqlQry( _
+                rstQueries = DatabaseHelper.GetDataTable( _
                         "SELECT * FROM FilterTable WHERE [Report Category]='" & Replace(ReportContext.GetReportCategory(), "'", "''") & _
                         "' AND [Report Name]='" & Replace(ReportContext.GetReportName(), "'", "''") & "'", objtemp, "ListForm-MakeQuery()")
                 If Not rstQueries Is Nothing Then
@@ -211,7 +211,7 @@ err1:
                             ' That writes the sum of the chosen month columns into [Total Hits] on
                             ' every row before the report is read.
                             strSTSGroupBy = strSTSGroupBy.Replace("(Select", "Update SiteMonthlyHitsTable Set [Total Hits]=(")
-                            DatabaseHelper.UpdateFromSQLQry(strSTSGroupBy, objtemp, "makequery -STS filter")
+                            DatabaseHelper.ExecuteCommand(strSTSGroupBy, objtemp, "makequery -STS filter")
                         End If
                         GridDisplayFunctions2.FilterText = strGroupBy
                         ' Only the first FilterTable row is used.
@@ -337,7 +337,7 @@ err1:
         ' CreateAuditReport reads AppPaths.reportdays, so _days has to be copied there first.
         AppPaths.AppPaths.reportdays = _days
 
-        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetGlobalConnectionComponents()
+        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
         Dim objAuditReport As CachedItem = CType(ReportDataFactory.CreateAuditReport(objccc.strSQLConnection, ReportContext.GetReportCategory(), ReportContext.GetScope(), ReportContext.GetUrl(), ReportContext.GetUrlRecursiveAll(), AppPaths.AppPaths.reportdays, False, False, ""), CachedItem)
         objAuditReport.SetListName(TxtReportName.Text)
 
@@ -347,7 +347,7 @@ err1:
 
         ' BuildQuery and ConstructSelectQueryWithGroupByFields read _fullrptname, so it must be
         ' set before the query is built.
-        _fullrptname = DataTableSchemas.GetArkspStsName(ReportContext.GetReportCategory(), ReportContext.GetReportName())
+        _fullrptname = DataTableSchemas.Filters(ReportContext.GetReportCategory(), ReportContext.GetReportName())
         Query = BuildQuery(False, True)
 
         BindGrid(Query)
@@ -399,7 +399,7 @@ err1:
             LblReportAvailableSinceDate.Text = ""
         End If
         Try
-            _objAuditReport = CType(ReportDataFactory.CreateAuditReport(AppPaths.AppPaths.GetGlobalConnectionComponents().strSQLConnection, _
+            _objAuditReport = CType(ReportDataFactory.CreateAuditReport(AppPaths.AppPaths.GetConnectionInfo().strSQLConnection, _
                                                                             ReportContext.GetReportCategory(), _
                                                                             ReportContext.GetScope(), _
                                                                             ReportContext.GetUrl(), _
@@ -410,7 +410,7 @@ err1:
             With _objAuditReport
                 .MakeQuery(False, False)
             End With
-            _fullrptname = DataTableSchemas.GetArkspStsName(ReportContext.GetReportCategory(), ReportContext.GetReportName())
+            _fullrptname = DataTableSchemas.Filters(ReportContext.GetReportCategory(), ReportContext.GetReportName())
             If GroupByOptionsProvider.IsMonthlyUsageReport("") Then
                 ' When a month range was chosen, this report's ReportCustomizeTable row is deleted
                 ' and IsReportCustomized is reset before the prebuilt month query runs. That flag
@@ -418,12 +418,12 @@ err1:
                 If _isSTSExecuted Then
                     Dim dbconn As SqlConnection = Nothing
                     Try
-                        dbconn = DatabaseHelper.GetSPConnection(AppPaths.AppPaths.GetGlobalConnectionComponents().strSQLConnection, False, "", "")
+                        dbconn = DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionInfo().strSQLConnection, False, "", "")
                         If Not dbconn Is Nothing Then
                             If dbconn.State = ConnectionState.Open Then
                                 ' Single quotes in the report name are doubled so the name stays
                                 ' inside the SQL literal.
-                                DatabaseHelper.UpdateFromSQLQry("Delete from ReportCustomizeTable WHERE [Report Name]='" & Replace(ReportContext.GetReportName(), "'", "''") & "'", dbconn, "")
+                                DatabaseHelper.ExecuteCommand("Delete from ReportCustomizeTable WHERE [Report Name]='" & Replace(ReportContext.GetReportName(), "'", "''") & "'", dbconn, "")
                                 AppPaths.AppPaths.IsReportCustomized = False
                             End If
                         End If
@@ -678,16 +678,16 @@ err1:
         Dim strFullRptName As String = ""
         Err.Clear()
         Dim objTempDataTable4 As DataTable
-        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetGlobalConnectionComponents()
-        objTempAdoCon = DatabaseHelper.GetSPConnection(objccc.strSQLConnection, False, "", "")
-        strFullRptName = DataTableSchemas.GetArkspStsName(ReportContext.GetReportCategory(), ReportContext.GetReportName())
+        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
+        objTempAdoCon = DatabaseHelper.OpenConnection(objccc.strSQLConnection, False, "", "")
+        strFullRptName = DataTableSchemas.Filters(ReportContext.GetReportCategory(), ReportContext.GetReportName())
         ' Both count columns are cleared first so that rows no update matches end up null rather
         ' than keeping counts from an earlier grouping.
         strSQLQuery = "UPDATE " & strFullRptName & " SET [Visit Count] = null"
-        DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "1GetListItemsVisitsCount()")
+        DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "1GetListItemsVisitsCount()")
         Err.Clear()
         strSQLQuery = "UPDATE " & strFullRptName & " SET [Total Visit Count] = null"
-        DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "2GetListItemsVisitsCount()")
+        DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "2GetListItemsVisitsCount()")
         strSQLQuery = ""
 
         ' For each grouping, [Total Visit Count] is the number of rows sharing the group value,
@@ -696,7 +696,7 @@ err1:
         ' and Visit Count 2, 2 and 1.
         Select Case DatabaseHelper.SelectedPageName
             Case "Visited Date"
-                objTempDataTable = DatabaseHelper.GetDataTableFromSqlQry("Select [Visited Date], count([Visited Date]) as DatewiseHits from " & strFullRptName & " Group By [Visited Date]", objTempAdoCon, "")
+                objTempDataTable = DatabaseHelper.GetDataTable("Select [Visited Date], count([Visited Date]) as DatewiseHits from " & strFullRptName & " Group By [Visited Date]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -706,7 +706,7 @@ err1:
                                 If Not IsDBNull(objTempDataRow("Visited Date").ToString()) Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Total Visit Count] = " & objTempDataRow("DatewiseHits") & " WHERE [Visited Date] = '" & objTempDataRow("Visited Date") & "'"
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited Date1)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited Date1)")
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
                                     End If
@@ -721,7 +721,7 @@ err1:
                 If Not objTempDataTable Is Nothing Then
                     objTempDataTable = Nothing
                 End If
-                objTempDataTable = DatabaseHelper.GetDataTableFromSqlQry("Select [Item URL],[Visited Date], count([Visited Date]) as DatewiseHits from " & strFullRptName & " Group By [Visited Date],[Item URL]", objTempAdoCon, "")
+                objTempDataTable = DatabaseHelper.GetDataTable("Select [Item URL],[Visited Date], count([Visited Date]) as DatewiseHits from " & strFullRptName & " Group By [Visited Date],[Item URL]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -731,7 +731,7 @@ err1:
                                 If Not IsDBNull(objTempDataRow("Visited Date").ToString()) Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Visit Count] = " & objTempDataRow("DatewiseHits") & " WHERE [Visited Date] = '" & objTempDataRow("Visited Date") & "' and [Item URL] = " & StringFormat.Quotes(objTempDataRow("Item URL"))
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited Date2)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited Date2)")
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
                                     End If
@@ -747,7 +747,7 @@ err1:
                     objTempDataTable = Nothing
                 End If
             Case "Visited By"
-                objTempDataTable4 = DatabaseHelper.GetDataTableFromSqlQry("Select [Visited By], count([Visited By]) as UserwiseHits from " & strFullRptName & " Group By [Visited By]", objTempAdoCon, "")
+                objTempDataTable4 = DatabaseHelper.GetDataTable("Select [Visited By], count([Visited By]) as UserwiseHits from " & strFullRptName & " Group By [Visited By]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -757,7 +757,7 @@ err1:
                                 If Not IsDBNull(objTempDataRow("Visited By").ToString()) Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Total Visit Count] = " & objTempDataRow("UserwiseHits") & " WHERE [Visited By] = '" & objTempDataRow("Visited By").ToString().Replace("'", "''") & "'"
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited By1)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited By1)")
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
                                     End If
@@ -770,7 +770,7 @@ err1:
                 If Not objTempDataTable4 Is Nothing Then
                     objTempDataTable4 = Nothing
                 End If
-                objTempDataTable4 = DatabaseHelper.GetDataTableFromSqlQry("Select [Item URL],[Visited By], count([Visited By]) as UserwiseHits from " & strFullRptName & " Group By [Visited By],[Item URL]", objTempAdoCon, "")
+                objTempDataTable4 = DatabaseHelper.GetDataTable("Select [Item URL],[Visited By], count([Visited By]) as UserwiseHits from " & strFullRptName & " Group By [Visited By],[Item URL]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -780,7 +780,7 @@ err1:
                                 If Not IsDBNull(objTempDataRow("Visited By").ToString()) Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Visit Count] = " & objTempDataRow("UserwiseHits") & " WHERE [Visited By] = '" & objTempDataRow("Visited By").ToString().Replace("'", "''") & "' and [Item URL] = " & StringFormat.Quotes(objTempDataRow("Item URL"))
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited By2)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Visited By2)")
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
                                     End If
@@ -794,7 +794,7 @@ err1:
                     objTempDataTable4 = Nothing
                 End If
             Case "Item Name"
-                objTempDataTable2 = DatabaseHelper.GetDataTableFromSqlQry("Select [Item URL],[Item Name], count([Item Name]) as TitleHits from " & strFullRptName & " Group By [Item Name],[Item URL]", objTempAdoCon, "")
+                objTempDataTable2 = DatabaseHelper.GetDataTable("Select [Item URL],[Item Name], count([Item Name]) as TitleHits from " & strFullRptName & " Group By [Item Name],[Item URL]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -804,7 +804,7 @@ err1:
                                 If objTempDataRow("Item Name").ToString() <> "" Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Total Visit Count] = " & objTempDataRow("TitleHits") & " WHERE [Item Name] = " & StringFormat.Quotes(objTempDataRow("Item Name")) & " and [Item URL] = " & StringFormat.Quotes(objTempDataRow("Item URL"))
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item Title1)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item Title1)")
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
                                     End If
@@ -818,7 +818,7 @@ err1:
                 If Not objTempDataTable2 Is Nothing Then
                     objTempDataTable2 = Nothing
                 End If
-                objTempDataTable2 = DatabaseHelper.GetDataTableFromSqlQry("Select [Item Name],[Item Visit URL], count([Item Visit URL]) as TitleHits from " & strFullRptName & " Group By [Item Name],[Item Visit URL]", objTempAdoCon, "")
+                objTempDataTable2 = DatabaseHelper.GetDataTable("Select [Item Name],[Item Visit URL], count([Item Visit URL]) as TitleHits from " & strFullRptName & " Group By [Item Name],[Item Visit URL]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -828,7 +828,7 @@ err1:
                                 If objTempDataRow("Item Name").ToString() <> "" Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Visit Count] = " & objTempDataRow("TitleHits") & " WHERE [Item Name] = " & StringFormat.Quotes(objTempDataRow("Item Name")) & " and [Item Visit URL] = " & StringFormat.Quotes(objTempDataRow("Item Visit URL"))
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item Title2)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item Title2)")
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
                                     End If
@@ -846,7 +846,7 @@ err1:
             Case Else
                 ' Any group entry not named above falls back to counting by [Item URL] and by
                 ' [Item URL] plus [Item Visit URL].
-                objTempDataTable3 = DatabaseHelper.GetDataTableFromSqlQry("Select [Item URL], count([Item URL]) as Hits from " & strFullRptName & " Group By [Item URL]", objTempAdoCon, "")
+                objTempDataTable3 = DatabaseHelper.GetDataTable("Select [Item URL], count([Item URL]) as Hits from " & strFullRptName & " Group By [Item URL]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -856,7 +856,7 @@ err1:
                                 If objTempDataRow("Item URL").ToString() <> "" Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Total Visit Count] = " & objTempDataRow("Hits") & " WHERE [Item URL] = " & StringFormat.Quotes(objTempDataRow("Item URL"))
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item URL1)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item URL1)")
                                     strSQLQuery = ""
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
@@ -870,7 +870,7 @@ err1:
                 If Not objTempDataTable3 Is Nothing Then
                     objTempDataTable3 = Nothing
                 End If
-                objTempDataTable3 = DatabaseHelper.GetDataTableFromSqlQry("Select [Item URL],[Item Visit URL], count([Item Visit URL]) as Hits from " & strFullRptName & " Group By [Item URL],[Item Visit URL]", objTempAdoCon, "")
+                objTempDataTable3 = DatabaseHelper.GetDataTable("Select [Item URL],[Item Visit URL], count([Item Visit URL]) as Hits from " & strFullRptName & " Group By [Item URL],[Item Visit URL]", objTempAdoCon, "")
                 If Err.Number <> 0 Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -880,7 +880,7 @@ err1:
                                 If objTempDataRow("Item URL").ToString() <> "" Then
                                     strSQLQuery = "UPDATE " & strFullRptName & " SET [Visit Count] = " & objTempDataRow("Hits") & " WHERE [Item Visit URL] = " & StringFormat.Quotes(objTempDataRow("Item Visit URL")) & " and [Item URL] = " & StringFormat.Quotes(objTempDataRow("Item URL"))
                                     Err.Clear()
-                                    DatabaseHelper.UpdateFromSQLQry(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item URL2)")
+                                    DatabaseHelper.ExecuteCommand(strSQLQuery, objTempAdoCon, "GetListItemsVisitsCount(Item URL2)")
                                     If Err.Number <> 0 Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Execute Query", Err.Number & vbTab & Err.Description & vbTab & strSQLQuery)
 

@@ -1013,7 +1013,7 @@ L0:
                 dPrReportsDataAccess = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionInfo().DatabaseName, False, "", "ExportButton_Click")
                 If Not dPrReportsDataAccess Is Nothing Then
                     If dPrReportsDataAccess.State = ConnectionState.Open Then
-                        dtExportData = AppPaths.DatabaseHelper.GetReportData(GridDisplayFunctions2.SourceName, dPrReportsDataAccess, "ExportButton_Click")
+                        dtExportData = AppPaths.DatabaseHelper.GetDataTable(GridDisplayFunctions2.SourceName, dPrReportsDataAccess, "ExportButton_Click")
 
                         If Not dtExportData Is Nothing Then
                             ' AppDataPath is shared state. Its trailing backslash is removed so
@@ -1094,7 +1094,7 @@ L0:
             DBConnection = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionInfo().DatabaseName, False, "", "ExportButton_Click")
             If Not DBConnection Is Nothing Then
                 If DBConnection.State = ConnectionState.Open Then
-                    SqlDataTableNameForReport = AppPaths.DatabaseHelper.GetReportData(GridDisplayFunctions2.SourceName, DBConnection, "QR Email Export")
+                    SqlDataTableNameForReport = AppPaths.DatabaseHelper.GetDataTable(GridDisplayFunctions2.SourceName, DBConnection, "QR Email Export")
                     If Not SqlDataTableNameForReport Is Nothing Then
                         AppPaths.AppPaths.ReadServerSettings("", "", "", "", "", ReportName, Scheduler)
                         DBExportEmailStatus = AppPaths.AppPaths.ExportAndEmailReport(False, ErrorLogPath, AppPaths.AppPaths.GetAppIdentity().IsEvaluation, AppPaths.AppPaths.GetAppIdentity().MaxEvaluationRows, _
@@ -1154,7 +1154,7 @@ L0:
             dPrReportsDataAccess = AppPaths.DatabaseHelper.OpenConnection(AppPaths.AppPaths.GetConnectionInfo().DatabaseName, False, "", "ReportViewerButton_Click")
             If Not dPrReportsDataAccess Is Nothing Then
                 If dPrReportsDataAccess.State = ConnectionState.Open Then
-                    dtReportPreviewData = AppPaths.DatabaseHelper.GetReportData(GridDisplayFunctions2.SourceName, dPrReportsDataAccess, "ReportViewerButton_Click")
+                    dtReportPreviewData = AppPaths.DatabaseHelper.GetDataTable(GridDisplayFunctions2.SourceName, dPrReportsDataAccess, "ReportViewerButton_Click")
                     If Not dtReportPreviewData Is Nothing Then
                         objReportViewer = New Main("Pelvera's " & AppPaths.AppPaths.GetAppIdentity().ProductName, AppPaths.AppPaths.GetAppIdentity().Version, AppPaths.AppPaths.GetAppIdentity().ShortName, AppPaths.AppPaths.AppDataPath, AppPaths.AppPaths.AppDataPath & "\log\arksperrorlog.txt", AppPaths.AppPaths.GetAppIdentity().IsEvaluation, AppPaths.AppPaths.GetAppIdentity().EvaluationNote, AppPaths.AppPaths.GetAppIdentity().MaxEvaluationRows, True, False, True, False)
                         Dim ReportName As String = _reportContext.GetReportName()

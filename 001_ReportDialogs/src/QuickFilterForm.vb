@@ -28,7 +28,7 @@ Public Class QuickFilterForm
         If GroupByOptionsProvider.IsMonthlyUsageReport("") Then
             LoadMonthlyUsageFields()
         Else
-            Dim reportValues As String = DataTableSchemas.GetReportFields(ReportCategory, ReportName, False)
+            Dim reportValues As String = DataTableSchemas.GetFieldName(ReportCategory, ReportName, False)
             Dim reportArray() As String = Split(reportValues, "|")
 
             For ic As Integer = 0 To UBound(reportArray)
@@ -206,11 +206,11 @@ err_Handler:
         If GroupByOptionsProvider.IsMonthlyUsageReport("") Then
             ' Monthly reports build the query from their computed column list; other reports use
             ' the grid's column text.
-            My.Forms.MainForm2.FilterQuery = GridDisplayFunctions2.MakeFilterQuery2(DataTableSchemas.GetTableName(ReportCategory, ReportName), DefaultColumns, FieldNameComboBox.Text, OperatorComboBox.Text, valueField, bContainTime)
+            My.Forms.MainForm2.FilterQuery = GridDisplayFunctions2.MakeFilterQuery2(DataTableSchemas.Filters(ReportCategory, ReportName), DefaultColumns, FieldNameComboBox.Text, OperatorComboBox.Text, valueField, bContainTime)
         Else
-            My.Forms.MainForm2.FilterQuery = GridDisplayFunctions2.MakeFilterQuery2(DataTableSchemas.GetTableName(ReportCategory, ReportName), GridDisplayFunctions2.FilterText, FieldNameComboBox.Text, OperatorComboBox.Text, valueField, bContainTime)
+            My.Forms.MainForm2.FilterQuery = GridDisplayFunctions2.MakeFilterQuery2(DataTableSchemas.Filters(ReportCategory, ReportName), GridDisplayFunctions2.FilterText, FieldNameComboBox.Text, OperatorComboBox.Text, valueField, bContainTime)
         End If
-        GridDisplayFunctions2.SelectedFilter = DataTableSchemas.GetTableName(ReportCategory, ReportName)
+        GridDisplayFunctions2.SelectedFilter = DataTableSchemas.Filters(ReportCategory, ReportName)
         GridDisplayFunctions2.ColumnLabel = FieldNameComboBox.Text
         GridDisplayFunctions2.RowLabel = OperatorComboBox.Text
         GridDisplayFunctions2.ReportLabel = valueField
@@ -241,7 +241,7 @@ err_Handler:
         If GroupByOptionsProvider.IsMonthlyUsageReport("") Then
             oFieldType = GroupByOptionsProvider.GetFieldType(sValueFields)
         Else
-            oFieldType = DataTableSchemas.GetColumnDataType(ReportCategory, DataTableSchemas.GetTableName(ReportCategory, ReportName), sValueFields)
+            oFieldType = DataTableSchemas.GetColumnDataType(ReportCategory, DataTableSchemas.Filters(ReportCategory, ReportName), sValueFields)
         End If
         ' Some date columns report System.Object as their type. They are treated as DateTime so
         ' that the date operators and date checks apply.
@@ -410,7 +410,7 @@ err_Handler:
                         ' The monthly Total Hits update runs on this connection before the filter
                         ' row is saved. It is then reset so the next save does not run it again.
                         If Not String.IsNullOrEmpty(My.Forms.MainForm2.TotalHitsUpdateQuery) Then
-                            DatabaseHelper.ExecuteNonQuery(My.Forms.MainForm2.TotalHitsUpdateQuery, Sqlconx_Filter, "AddORDeleteFilterValuesfromDB()-STS filter")
+                            DatabaseHelper.ExecuteCommand(My.Forms.MainForm2.TotalHitsUpdateQuery, Sqlconx_Filter, "AddORDeleteFilterValuesfromDB()-STS filter")
                         End If
                         My.Forms.MainForm2.TotalHitsUpdateQuery = ""
                         Dim Adpx_Filter As New SqlClient.SqlDataAdapter(("SELECT * FROM FilterTable WHERE [Report Category]='" & SqlText(ReportCategory) & "' AND [Report Name]='" & SqlText(ReportName) & "'"), Sqlconx_Filter)
@@ -424,7 +424,7 @@ err_Handler:
                                 ' The rows filled above stay Unchanged, so Update below sends only
                                 ' the new row as an insert. The result is one saved filter per
                                 ' report category and report name.
-                                DatabaseHelper.ExecuteNonQuery(("DELETE FROM FilterTable WHERE [Report Category]='" & SqlText(ReportCategory) & "' AND [Report Name]='" & SqlText(ReportName) & "'"), Sqlconx_Filter, _
+                                DatabaseHelper.ExecuteCommand(("DELETE FROM FilterTable WHERE [Report Category]='" & SqlText(ReportCategory) & "' AND [Report Name]='" & SqlText(ReportName) & "'"), Sqlconx_Filter, _
                                              "AddORDeleteFilterValuesfromDB")
                                 newRow = FilterTable.NewRow
                                 newRow("Report Category") = ReportCategory
@@ -458,7 +458,7 @@ err_Handler:
                     Case "ClearFilterValues"
                         ' Only the saved row is removed. The caller decides what to do with the
                         ' grid on a Yes result.
-                        DatabaseHelper.ExecuteNonQuery(("DELETE FROM FilterTable WHERE [Report Category]='" & SqlText(ReportCategory) & "' AND [Report Name]='" & SqlText(ReportName) & "'"), Sqlconx_Filter, "AddORDeleteFilterValuesfromDB")
+                        DatabaseHelper.ExecuteCommand(("DELETE FROM FilterTable WHERE [Report Category]='" & SqlText(ReportCategory) & "' AND [Report Name]='" & SqlText(ReportName) & "'"), Sqlconx_Filter, "AddORDeleteFilterValuesfromDB")
                 End Select
             End If
         End If

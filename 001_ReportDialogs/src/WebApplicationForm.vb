@@ -113,12 +113,12 @@ Public Class WebApplicationForm
         Dim dt As DataTable = Nothing
         Try
             Dim strGroupByFields As String = Nothing
-            SqlConn = DatabaseHelper.GetSQLConnection(AppPaths.objRepComboObjects().DatabaseFolder, False, "", "")
+            SqlConn = DatabaseHelper.OpenConnection(AppPaths.objRepComboObjects().DatabaseFolder, False, "", "")
             If Not SqlConn Is Nothing Then
                 If SqlConn.State = ConnectionState.Open Then
                     ' Single quotes are doubled so that a name holding an apostrophe stays
                     ' inside its string literal.
-                    dt = DatabaseHelper.ExecuteDataTable("SELECT * FROM FilterTable WHERE [Report Category]='" & Replace(Context.Category, "'", "''") & "' AND [Report Name]='" & Replace(Context.NameOfReport, "'", "''") & "'", SqlConn, "")
+                    dt = DatabaseHelper.GetDataTable("SELECT * FROM FilterTable WHERE [Report Category]='" & Replace(Context.Category, "'", "''") & "' AND [Report Name]='" & Replace(Context.NameOfReport, "'", "''") & "'", SqlConn, "")
                     If Not dt Is Nothing Then
                         If dt.Rows.Count > 0 Then
                             strGroupByFields = WebApplicationGroupbyFields()

@@ -18,9 +18,6 @@ Namespace Global.AppPaths
             Return New ReportDatabase
         End Function
 
-        Public Function GetPath() As ConnectionInfo
-            Return GetConnectionInfo()
-        End Function
 
         ''' <summary>The site window's connection details.</summary>
         Public Class SiteConnection
@@ -49,42 +46,14 @@ Namespace Global.AppPaths
             connection.Open()
             Return connection
         End Function
-        Public Shared Function GetSQLConnection(ByVal name As String, Optional ByVal adminTask As Boolean = False, Optional ByVal processId As String = "", Optional ByVal caller As String = "") As SqlConnection
-            Return OpenConnection(name, adminTask, processId, caller)
-        End Function
-        Public Shared Function GetSPConnection(ByVal name As String, Optional ByVal adminTask As Boolean = False, Optional ByVal processId As String = "", Optional ByVal caller As String = "") As SqlConnection
-            Return OpenConnection(name, adminTask, processId, caller)
-        End Function
         Public Shared Function __nb9b1a7da17cc43d7221b6a2c(ByVal name As String, Optional ByVal adminTask As Boolean = False, Optional ByVal processId As String = "", Optional ByVal caller As String = "") As SqlConnection
             Return OpenConnection(name, adminTask, processId, caller)
-        End Function
-        Public Shared Function GetTable(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
         End Function
         Public Shared Function GetDataTable(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As DataTable
             Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
         End Function
-        Public Shared Function GetDataTableFromSqlQry(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
         Public Shared Function __n4332a333bbef901110670a36(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As DataTable
             Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
-        ''' <summary>The rows of the report as the window last queried them.</summary>
-        Public Shared Function GetReportData(ByVal query As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As DataTable
-            Return DatabaseUtilities.QueryDataTable(query, connection, caller)
-        End Function
-        Public Shared Function CheckTableExist(ByRef connection As SqlConnection, ByVal tableName As String, Optional ByVal caller As String = "") As Boolean
-            Return DatabaseUtilities.TableExists(connection, tableName, caller)
-        End Function
-        Public Shared Function CommandExecute(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As Boolean
-            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
-        End Function
-        Public Shared Function ExecuteNonQuery(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As Boolean
-            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
-        End Function
-        Public Shared Function UpdateFromSQLQry(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As Boolean
-            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
         End Function
         Public Shared Function __naeea3326130e4a14fc221e52(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As Boolean
             Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
@@ -96,9 +65,6 @@ Namespace Global.AppPaths
         Public Shared Function Filters(ByVal category As String, ByVal reportName As String) As String
             Return CStr(ReportTableManager.GetTableName(category, reportName))
         End Function
-        Public Shared Function GetArkspStsName(ByVal category As String, ByVal reportName As String) As String
-            Return Filters(category, reportName)
-        End Function
         Public Shared Function __n8af4396c748cbceb94310773(ByVal category As String, ByVal reportName As String) As String
             Return Filters(category, reportName)
         End Function
@@ -106,21 +72,9 @@ Namespace Global.AppPaths
         Public Shared Sub CreatePopulationTable(ByRef connection As SqlConnection, ByVal reportName As String, ByVal category As String, ByVal tableName As String)
             ReportTableManager.CreateRequestedDatabaseTable3(connection, reportName, category, tableName)
         End Sub
-        Public Shared Function GetTableName(ByVal category As String, ByVal reportName As String) As String
-            Return Filters(category, reportName)
-        End Function
         ''' <summary>The .NET type name of a field of the report's table.</summary>
         Public Shared Function GetColumnDataType(ByVal category As String, ByVal tableName As String, ByVal fieldName As String) As String
             Return ReportTableManager.GetFieldDataType2(category, tableName, fieldName)
-        End Function
-        Public Shared Function GetFieldDataType(ByVal category As String, ByVal tableName As String, ByVal fieldName As String) As String
-            Return GetColumnDataType(category, tableName, fieldName)
-        End Function
-        Public Shared Function ConfiguredFields(ByVal category As String, ByVal reportName As String, ByVal showVersionInfo As Boolean) As String
-            Return GetFieldName(category, reportName, showVersionInfo)
-        End Function
-        Public Shared Function GetReportFields(ByVal category As String, ByVal reportName As String, ByVal showVersionInfo As Boolean) As String
-            Return GetFieldName(category, reportName, showVersionInfo)
         End Function
         ''' <summary>The report's fields, "|"-separated.</summary>
         Public Shared Function GetFieldName(ByVal category As String, ByVal reportName As String, ByVal showVersionInfo As Boolean) As String

@@ -380,15 +380,6 @@ Namespace Global.AppPaths
             info.ARKSPTablesPath = DatabaseName
             Return info
         End Function
-        Public Function GetConnectionString() As ConnectionInfo
-            Return GetConnectionInfo()
-        End Function
-        Public Function GetGlobalConnectionComponents() As ConnectionInfo
-            Return GetConnectionInfo()
-        End Function
-        Public Function GetServerConnectionDetail() As ConnectionInfo
-            Return GetConnectionInfo()
-        End Function
 
         ''' <summary>Reads ServerSettings.xml (007 AppCommon.ReadServerSettingsFromXml); "" is the data folder's file.</summary>
         Public Function ReadServerSettings(ByVal path As String, Optional ByRef server As String = "", Optional ByRef authMode As String = "", Optional ByRef user As String = "", Optional ByRef password As String = "", Optional ByRef smtp As String = "", Optional ByRef sender As String = "", Optional ByRef dirServer As String = "", Optional ByRef dirOption As String = "", Optional ByRef dirUser As String = "", Optional ByRef dirPassword As String = "", Optional ByRef truncDays As Integer = 2, Optional ByRef lastTruncDate As Date = #1/1/1111#, Optional ByRef truncDisabled As Boolean = False) As Boolean
@@ -511,9 +502,6 @@ Namespace Global.AppPaths
             DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(url, lastRun, neverRun, useExpirationTime, expirationTime)
         End Sub
 #Region "Members no screen of the main window's start-up uses yet"
-        Public Shared Function ExecuteDataTable(ByVal sql As String, ByRef connection As System.Data.SqlClient.SqlConnection, Optional ByVal caller As String = "") As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
         Public Function RemoveTaskFromHistoryByID(ByVal startTime As Object, ByVal endTime As Object, ByVal taskName As Object, ByVal flag As Boolean) As Boolean
             Return False
         End Function
