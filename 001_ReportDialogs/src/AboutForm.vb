@@ -12,7 +12,7 @@ Public Class AboutForm
         Dim objLicWin As LicenseForm
         ' The agreement opens only when License.txt exists in the license folder. Otherwise the
         ' click does nothing, and ShowLicenseInfo also disables the button.
-        If Not System.IO.File.Exists(AppPaths.AppPaths.GetLicenseFileDirectory.FolderPath & "\" & "License.txt") Then
+        If Not System.IO.File.Exists(AppPaths.AppPaths.GetAppIdentity().FolderPath & "\" & "License.txt") Then
             Exit Sub
         End If
         objLicWin = New LicenseForm
@@ -30,13 +30,13 @@ Public Class AboutForm
     Dim showStartButton As Boolean
 
     Private Sub ShowLicenseInfo()
-        Me.CopyRightLabel.Text = AppPaths.AppPaths.LoadLicenseType.CopyrightText & vbCrLf & "Email: support@pelvera.example   Web: www.pelvera.example"
+        Me.CopyRightLabel.Text = AppPaths.AppPaths.GetAppIdentity().CopyrightText & vbCrLf & "Email: support@pelvera.example   Web: www.pelvera.example"
         ' This runs on Load and again after activation, so the box is emptied first to avoid
         ' appending twice.
         Me.LicenseTextBox.Clear()
-        If AppPaths.AppPaths.LoadLicenseType.IsExpired = True Then
+        If AppPaths.AppPaths.GetAppIdentity().IsExpired = True Then
             Me.LicenseTextBox.SelectionColor = Color.Red
-            AppendBoldText(Me.LicenseTextBox, "Your " & AppPaths.AppPaths.LoadLicenseType.LicenseTypeName & " has expired." & vbCrLf & vbCrLf)
+            AppendBoldText(Me.LicenseTextBox, "Your " & AppPaths.AppPaths.GetAppIdentity().LicenseTypeName & " has expired." & vbCrLf & vbCrLf)
             LicenseTextBox.AppendText("Please purchase the product to continue using the software by clicking the 'Purchase' button." & vbCrLf + vbCrLf + "Click 'Activate' button to activate the product if you have the valid license.")
             Me.UpgradeButton.Text = "&Purchase..."
             ' Once expired only Close is offered, and FormClosing turns the result into Cancel.
@@ -44,42 +44,42 @@ Public Class AboutForm
             CloseButton.Visible = True
             Me.Refresh()
         Else
-            Select Case AppPaths.AppPaths.LoadLicenseType.LicenseTypeCode
+            Select Case AppPaths.AppPaths.GetAppIdentity().LicenseTypeCode
                 Case "1"
                     ' ShowEvaluationDays assigns Text and replaces the whole box, so it must run
                     ' before any AppendText.
                     Call ShowEvaluationDays()
                     LicenseTextBox.AppendText(vbCrLf + vbCrLf)
-                    LicenseTextBox.AppendText("License Type: " & AppPaths.AppPaths.LoadLicenseType.LicenseTypeName & vbCrLf + vbCrLf)
-                    LicenseTextBox.AppendText(AppPaths.AppPaths.LoadLicenseType.LicenseMessage & "This evaluation version exports and prints only the first 100 records.")
+                    LicenseTextBox.AppendText("License Type: " & AppPaths.AppPaths.GetAppIdentity().LicenseTypeName & vbCrLf + vbCrLf)
+                    LicenseTextBox.AppendText(AppPaths.AppPaths.GetAppIdentity().LicenseMessage & "This evaluation version exports and prints only the first 100 records.")
                     Me.UpgradeButton.Text = "&Purchase..."
                     Me.UpgradeButton.Tag = "http://www.pelvera.example"
                 Case "2", "3", "4"
-                    If AppPaths.AppPaths.LoadLicenseType.LicenseTypeCode = "3" Then
+                    If AppPaths.AppPaths.GetAppIdentity().LicenseTypeCode = "3" Then
                         Me.UpgradeButton.Text = "&Purchase..."
                         Me.UpgradeButton.Tag = "http://www.pelvera.example"
                         Call ShowEvaluationDays()
                         LicenseTextBox.AppendText(vbCrLf + vbCrLf)
                         ' This also changes the caption of MainForm2, not only this dialog.
-                        My.Forms.MainForm2.Text = AppPaths.AppPaths.LoadLicenseType.ProductName & " (" & AppPaths.AppPaths.LoadLicenseType.ProductShortName & ") " + "v" + AppPaths.AppPaths.LoadLicenseType.Version & " " & AppPaths.AppPaths.LoadLicenseType.Edition & " (Evaluation Version)"
+                        My.Forms.MainForm2.Text = AppPaths.AppPaths.GetAppIdentity().ProductName & " (" & AppPaths.AppPaths.GetAppIdentity().ProductShortName & ") " + "v" + AppPaths.AppPaths.GetAppIdentity().Version & " " & AppPaths.AppPaths.GetAppIdentity().Edition & " (Evaluation Version)"
                     Else
                         Me.UpgradeButton.Text = "&Upgrade..."
                         Me.UpgradeButton.Tag = "http://www.pelvera.example"
-                        My.Forms.MainForm2.Text = AppPaths.AppPaths.LoadLicenseType.ProductName & " (" & AppPaths.AppPaths.LoadLicenseType.ProductShortName & ") " + "v" + AppPaths.AppPaths.LoadLicenseType.Version & " " & AppPaths.AppPaths.LoadLicenseType.Edition
+                        My.Forms.MainForm2.Text = AppPaths.AppPaths.GetAppIdentity().ProductName & " (" & AppPaths.AppPaths.GetAppIdentity().ProductShortName & ") " + "v" + AppPaths.AppPaths.GetAppIdentity().Version & " " & AppPaths.AppPaths.GetAppIdentity().Edition
                         AppGlobals.AppInfo.CheckLicenseFile(True)
                     End If
-                    Me.LicenseTextBox.AppendText("License Type: " & AppPaths.AppPaths.LoadLicenseType.LicenseTypeName & vbCrLf + vbCrLf + "This product is licensed to: " & vbCrLf + AppPaths.AppPaths.LoadLicenseType.LicensedTo & vbCrLf + vbCrLf + AppPaths.AppPaths.LoadLicenseType.LicenseMessage)
+                    Me.LicenseTextBox.AppendText("License Type: " & AppPaths.AppPaths.GetAppIdentity().LicenseTypeName & vbCrLf + vbCrLf + "This product is licensed to: " & vbCrLf + AppPaths.AppPaths.GetAppIdentity().LicensedTo & vbCrLf + vbCrLf + AppPaths.AppPaths.GetAppIdentity().LicenseMessage)
                 Case Else
                     ' Other codes with a nonempty name leave the box empty. An empty name blocks
                     ' Start.
-                    If AppPaths.AppPaths.LoadLicenseType.LicenseTypeName = "" Then
+                    If AppPaths.AppPaths.GetAppIdentity().LicenseTypeName = "" Then
                         LicenseTextBox.AppendText("Unable to retrieve license type." & vbCrLf + vbCrLf & "Please uninstall and reinstall the application in the same machine or contact technical support at support@pelvera.example with the product name and version to obtain the correct license file.")
                         Me.StartButton.Visible = False
                         CloseButton.Visible = True
                     End If
             End Select
         End If
-        LicenseButton.Enabled = System.IO.File.Exists(AppPaths.AppPaths.GetLicenseFileDirectory.FolderPath & "\" & "License.txt")
+        LicenseButton.Enabled = System.IO.File.Exists(AppPaths.AppPaths.GetAppIdentity().FolderPath & "\" & "License.txt")
     End Sub
 
     ''' <summary>
@@ -96,7 +96,7 @@ Public Class AboutForm
     Private Sub AboutForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The result follows the license state, not the button pressed: Cancel for expired, code
         ' "0" or an empty name, even after Start.
-        If AppPaths.AppPaths.LoadLicenseType.IsExpired = True Or AppPaths.AppPaths.LoadLicenseType.LicenseTypeCode = "0" Or AppPaths.AppPaths.LoadLicenseType.LicenseTypeName = "" Then
+        If AppPaths.AppPaths.GetAppIdentity().IsExpired = True Or AppPaths.AppPaths.GetAppIdentity().LicenseTypeCode = "0" Or AppPaths.AppPaths.GetAppIdentity().LicenseTypeName = "" Then
             Me.DialogResult = DialogResult.Cancel
         Else
             Me.DialogResult = DialogResult.OK
@@ -115,7 +115,7 @@ Public Class AboutForm
         End If
         ProgramFilesTextBox.Text = AppPaths.AppPaths.ProgramFilesFolder
         ProgramDataTextBox.Text = AppPaths.AppPaths.ApplicationDataFolder
-        ProductLabel.Text = AppPaths.AppPaths.LoadLicenseType.ProductName & " (" & AppPaths.AppPaths.LoadLicenseType.ProductShortName & ") " & AppPaths.AppPaths.LoadLicenseType.Edition & vbCrLf & "Version: " & AppPaths.AppPaths.LoadLicenseType.Version
+        ProductLabel.Text = AppPaths.AppPaths.GetAppIdentity().ProductName & " (" & AppPaths.AppPaths.GetAppIdentity().ProductShortName & ") " & AppPaths.AppPaths.GetAppIdentity().Edition & vbCrLf & "Version: " & AppPaths.AppPaths.GetAppIdentity().Version
         ' The caption is "About ARKSP" from the designer. Changing it before Load skips the
         ' license section.
         If Me.Text.StartsWith("About") Then
@@ -149,23 +149,23 @@ Public Class AboutForm
         LicenseTextBox.SelectAll()
         LicenseTextBox.SelectionFont = New Font(Me.LicenseTextBox.Font, FontStyle.Bold)
         LicenseTextBox.SelectionColor = Color.Black
-        LicenseTextBox.AppendText(AppPaths.AppPaths.LoadLicenseType.EvaluationDay)
+        LicenseTextBox.AppendText(AppPaths.AppPaths.GetAppIdentity().EvaluationDay)
         LicenseTextBox.Select(Len("You are on day "), Len(LicenseTextBox.Text))
         LicenseTextBox.SelectionFont = New Font(Me.LicenseTextBox.Font, FontStyle.Bold)
         LicenseTextBox.SelectionColor = Color.Red
 
         LicenseTextBox.AppendText(" of your ")
-        LicenseTextBox.Select(Len("You are on day " & AppPaths.AppPaths.LoadLicenseType.EvaluationDay), Len(LicenseTextBox.Text))
+        LicenseTextBox.Select(Len("You are on day " & AppPaths.AppPaths.GetAppIdentity().EvaluationDay), Len(LicenseTextBox.Text))
         LicenseTextBox.SelectionFont = New Font(Me.LicenseTextBox.Font, FontStyle.Bold)
         LicenseTextBox.SelectionColor = Color.Black
 
-        LicenseTextBox.AppendText(AppPaths.AppPaths.LoadLicenseType.EvaluationPeriodDays)
-        LicenseTextBox.Select(Len("You are on day " & AppPaths.AppPaths.LoadLicenseType.EvaluationDay & " of your "), Len(LicenseTextBox.Text))
+        LicenseTextBox.AppendText(AppPaths.AppPaths.GetAppIdentity().EvaluationPeriodDays)
+        LicenseTextBox.Select(Len("You are on day " & AppPaths.AppPaths.GetAppIdentity().EvaluationDay & " of your "), Len(LicenseTextBox.Text))
         LicenseTextBox.SelectionFont = New Font(Me.LicenseTextBox.Font, FontStyle.Bold)
         LicenseTextBox.SelectionColor = Color.Red
 
         LicenseTextBox.AppendText(" day evaluation period.")
-        LicenseTextBox.Select(Len("You are on day " & AppPaths.AppPaths.LoadLicenseType.EvaluationDay & " of your " & AppPaths.AppPaths.LoadLicenseType.EvaluationPeriodDays), Len(LicenseTextBox.Text))
+        LicenseTextBox.Select(Len("You are on day " & AppPaths.AppPaths.GetAppIdentity().EvaluationDay & " of your " & AppPaths.AppPaths.GetAppIdentity().EvaluationPeriodDays), Len(LicenseTextBox.Text))
         LicenseTextBox.SelectionFont = New Font(Me.LicenseTextBox.Font, FontStyle.Bold)
         LicenseTextBox.SelectionColor = Color.Black
     End Sub

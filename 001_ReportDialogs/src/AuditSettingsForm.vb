@@ -78,14 +78,14 @@ Public Class AuditSettingsForm
             ' Apply acts on every entry of the visible tab's list, not only the selected one.
             If UrlsTabControl.SelectedIndex = 0 Then
                 If UrlListBox.Items.Count = 0 Then
-                    MsgBox("Please select or enter a valid top level site collection URL.", MsgBoxStyle.Exclamation, AppPaths.Instance().msgTitle)
+                    MsgBox("Please select or enter a valid top level site collection URL.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().msgTitle)
                     Exit Sub
                 ElseIf UrlListBox.Items.Count > 0 Then
                     processStatusUpdater.StartProcess(Me, "Update Audit Events", Nothing)
                 End If
             ElseIf UrlsTabControl.SelectedIndex = 1 Then
                 If ConfiguredUrlList.Items.Count = 0 Then
-                    MsgBox("Please select or enter a valid top level site collection URL.", MsgBoxStyle.Exclamation, AppPaths.Instance().msgTitle)
+                    MsgBox("Please select or enter a valid top level site collection URL.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().msgTitle)
                 Else
                     If ConfiguredUrlList.Items.Count > 0 Then
                         processStatusUpdater.StartProcess(Me, "Update Audit Events", Nothing)
@@ -151,13 +151,13 @@ Public Class AuditSettingsForm
             If UrlListBox.SelectedItem IsNot Nothing Then
                 processStatusUpdater.StartProcess(Me, "Get Audit Events", Nothing)
             Else
-                MsgBox("Please select the site collection URL to retrieve the audit settings details.", MsgBoxStyle.Exclamation, AppPaths.Instance().msgTitle)
+                MsgBox("Please select the site collection URL to retrieve the audit settings details.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().msgTitle)
             End If
         ElseIf UrlsTabControl.SelectedIndex = 1 Then
             If ConfiguredUrlList.SelectedItem IsNot Nothing Then
                 processStatusUpdater.StartProcess(Me, "Get Audit Events", Nothing)
             Else
-                MsgBox("Please select the site collection URL to retrieve the audit settings details.", MsgBoxStyle.Exclamation, AppPaths.Instance().msgTitle)
+                MsgBox("Please select the site collection URL to retrieve the audit settings details.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().msgTitle)
             End If
         End If
     End Sub
@@ -188,7 +188,7 @@ Public Class AuditSettingsForm
         processStatusUpdater.MarqueeStyle = False
         processStatusUpdater.OnProcessStatusUpdate("Process completed successfully.", 100)
 
-        MsgBox("Audit settings for selected site collections configured successfully.", MsgBoxStyle.Information, AppPaths.Instance().msgTitle)
+        MsgBox("Audit settings for selected site collections configured successfully.", MsgBoxStyle.Information, AppPaths.AppPaths.GetAppIdentity().msgTitle)
 
     End Sub
 
@@ -506,7 +506,7 @@ Public Class AuditSettingsForm
         End If
         If ReturnValue Then
             processStatusUpdater.MarqueeStyle = False
-            MsgBox("The URL '" & URL & "' is already exists.", MsgBoxStyle.Exclamation, AppPaths.Instance().msgTitle)
+            MsgBox("The URL '" & URL & "' is already exists.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().msgTitle)
         End If
         Return ReturnValue
     End Function

@@ -85,7 +85,7 @@ Public Class CheckNamesDialog
                 Else
                     ' Execution continues after this message. The dialog still closes with OK,
                     ' with UseChange True and ResolvedName left empty.
-                    MessageBox.Show("You must select a name if you want to choose from the list below.", AppPaths.AppPaths.GetSettings().ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show("You must select a name if you want to choose from the list below.", AppPaths.AppPaths.GetAppIdentity().ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             ElseIf DeleteOption.Checked = True Then
                 'sets flag to false which indicates change to option is not selected

@@ -437,7 +437,7 @@ err_Renamed:
             Else
                 Dim strSiteNotAccessible As String = "Unable to connect to '" & url & "'. Please ensure the following:" & suggMsg
                 Dim _smgIcon As MsgBoxStyle = MsgBoxStyle.Exclamation
-                MsgBox(strSiteNotAccessible, _smgIcon, AppPaths.AppPaths.GetMatchingMsg.ProductName)
+                MsgBox(strSiteNotAccessible, _smgIcon, AppPaths.AppPaths.GetAppIdentity().ProductName)
                 Return checkPerm
             End If
 
@@ -448,7 +448,7 @@ err_Renamed:
 err_Renamed:
         Dim errMsg As String = Err.Description & vbCrLf & vbCrLf & "Please ensure currently logged on user is able to access the target web application."
         Dim smgIcon As MsgBoxStyle = MsgBoxStyle.Exclamation
-        MsgBox(errMsg, smgIcon, AppPaths.AppPaths.GetMatchingMsg.ProductName)
+        MsgBox(errMsg, smgIcon, AppPaths.AppPaths.GetAppIdentity().ProductName)
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "CheckPermission()", Err.Number & Chr(9) & Err.Description)
     End Function
 
@@ -618,7 +618,7 @@ err_Renamed:
                 If errorMSG <> "" Then
                     Dim mesBoxStyle As MsgBoxStyle
                     mesBoxStyle = MsgBoxStyle.Exclamation
-                    MsgBox(errorMSG, mesBoxStyle, AppPaths.AppPaths.GetMatchingMsg.ProductName)
+                    MsgBox(errorMSG, mesBoxStyle, AppPaths.AppPaths.GetAppIdentity().ProductName)
 
                 End If
                 LoadWebApplications2(nodSite)

@@ -30,7 +30,7 @@ Public Class CreateScheduleTaskForm : Inherits Form
                 ' dialog stays open.
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             Else
-                System.Windows.Forms.MessageBox.Show("Password should not be empty", AppNamespace.AppInfo.GetGeneralMessages().PowerReportingMessagefromResource, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                System.Windows.Forms.MessageBox.Show("Password should not be empty", AppPaths.AppPaths.GetAppIdentity().PowerReportingMessagefromResource, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 If Me.PasswordTextBox.CanFocus Then
                     Me.PasswordTextBox.Focus()
                 End If

@@ -69,13 +69,13 @@ Public Class EmailServerSettingsForm
 
                             If newtoken(0).ToString() = "" Or newtoken(1).ToString() = "" Then
                                 IsValidMailID = False
-                                MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.Current().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Else
                                 IsValidMailID = True
                             End If
                         Else
                             IsValidMailID = False
-                            MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.Current().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                         Return IsValidMailID
 
@@ -84,12 +84,12 @@ Public Class EmailServerSettingsForm
                 Next
             Else
                 IsValidMailID = False
-                MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.Current().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             End If
         Else
             IsValidMailID = False
-            MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.Current().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
     End Function
@@ -138,11 +138,11 @@ Public Class EmailServerSettingsForm
 
                 End If
             Else
-                MessageBox.Show("Enter a valid From (Sender) e-mail address.", AppPaths.AppPaths.Current().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Enter a valid From (Sender) e-mail address.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
         Else
-            MessageBox.Show("Enter a valid SMTP Server name.", AppPaths.AppPaths.Current().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Enter a valid SMTP Server name.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         End If
 

@@ -88,7 +88,7 @@ Partial Public Class EmailSettingsView
             End If
             ' Once either field has text, the server name is required.
             If String.IsNullOrEmpty(strSmtpServer) = True Then
-                MessageBox.Show("Enter a valid SMTP Server name.", AppNamespace.AppInfo.RegisterClass().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Enter a valid SMTP Server name.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return (False)
             End If
             If String.IsNullOrEmpty(strFromAddress) = False Then
@@ -99,7 +99,7 @@ Partial Public Class EmailSettingsView
                     Return False
                 End If
             Else
-                MessageBox.Show("Enter a valid From (Sender) e-mail address.", AppNamespace.AppInfo.RegisterClass().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Enter a valid From (Sender) e-mail address.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return (False)
             End If
         Catch exp As Exception

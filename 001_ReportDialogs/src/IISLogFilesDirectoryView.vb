@@ -170,17 +170,17 @@ Public Class IisLogFilesDirectoryView
             If Path.IsPathRooted(IISLogFilesPath) Then
                 If IISLogFilesPath = "\\" Or IISLogFilesPath = "//" Or IISLogFilesPath = "\" Or IISLogFilesPath = "/" Then
                     Dim errorMessage As String = "Enter a valid IIS log directory."
-                    MessageBox.Show(errorMessage, AppInfo.GetMessageInfo().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(errorMessage, AppPaths.AppPaths.GetAppIdentity().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     validPath = False
                 End If
             Else
                 Dim errorMessage As String = "Enter a valid IIS log directory."
-                MessageBox.Show(errorMessage, AppInfo.GetMessageInfo().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(errorMessage, AppPaths.AppPaths.GetAppIdentity().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 validPath = False
             End If
         Catch ex As UriFormatException
             Dim errorMessage As String = "Enter a valid IIS log directory."
-            MessageBox.Show(errorMessage, AppInfo.GetMessageInfo().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(errorMessage, AppPaths.AppPaths.GetAppIdentity().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
             validPath = False
             ErrorLog.ActiveErrorLogWriter.WriteToLog(nameView, "IsValidPath()", ex.Message, IISLogFilesPath)
         Catch ex As Exception
@@ -324,11 +324,11 @@ Public Class IisLogFilesDirectoryView
                     End If
                 Else
                     Dim errorMessage As String = "Enter a valid IIS log directory."
-                    MessageBox.Show(errorMessage, AppInfo.GetMessageInfo().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(errorMessage, AppPaths.AppPaths.GetAppIdentity().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             Else
                 Dim errorMessage As String = "Specify SharePoint Front-end Web Server name."
-                MessageBox.Show(errorMessage, AppInfo.GetMessageInfo().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(errorMessage, AppPaths.AppPaths.GetAppIdentity().Heading, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(nameView, "cmdAdd_Click()", ex.Message)

@@ -386,7 +386,7 @@ err1:
                     If SessionState.MonthColumns IsNot Nothing AndAlso SessionState.MonthColumns.Count > 0 Then
                         GetSelectedMonthsForSTSReports()
                     Else
-                        MsgBox("Ensure '" & Environment.UserDomainName & "\" & Environment.UserName & "' has the following rights at Site level and List level: " & vbNewLine & "- Manage Lists" & vbNewLine & "- View Items" & vbNewLine & "- Browse Directories" & vbNewLine & "- View Pages" & vbNewLine & "- View Usage Data", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetCustomCaptionString().ApplicationName)
+                        MsgBox("Ensure '" & Environment.UserDomainName & "\" & Environment.UserName & "' has the following rights at Site level and List level: " & vbNewLine & "- Manage Lists" & vbNewLine & "- View Items" & vbNewLine & "- Browse Directories" & vbNewLine & "- View Pages" & vbNewLine & "- View Usage Data", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().ApplicationName)
                         Exit Sub
                     End If
                 End If
@@ -993,7 +993,7 @@ err1:
             If Not SessionState.MonthColumns Is Nothing AndAlso SessionState.MonthColumns.Count > 0 Then
                 ModifySTSMonthRange()
             Else
-                MsgBox("Ensure '" & Environment.UserDomainName & "\" & Environment.UserName & "' has the following rights at Site level and List level: " & vbNewLine & "- Manage Lists" & vbNewLine & "- View Items" & vbNewLine & "- Browse Directories" & vbNewLine & "- View Pages" & vbNewLine & "- View Usage Data", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetCustomCaptionString().ApplicationName)
+                MsgBox("Ensure '" & Environment.UserDomainName & "\" & Environment.UserName & "' has the following rights at Site level and List level: " & vbNewLine & "- Manage Lists" & vbNewLine & "- View Items" & vbNewLine & "- Browse Directories" & vbNewLine & "- View Pages" & vbNewLine & "- View Usage Data", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().ApplicationName)
                 Exit Sub
             End If
         End If

@@ -96,10 +96,10 @@ Public Class LogFilePathSettingsForm
                         Me.IisLogFilesPathBox.Text = ""
                     End If
                 Else
-                    MessageBox.Show("Enter a valid IIS log directory.", AppNamespace.AppInfo.GetMessageInfo().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show("Enter a valid IIS log directory.", AppPaths.AppPaths.GetAppIdentity().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             Else
-                MessageBox.Show("Specify SharePoint Front-end Web Server name.", AppNamespace.AppInfo.GetMessageInfo().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Specify SharePoint Front-end Web Server name.", AppPaths.AppPaths.GetAppIdentity().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(log_class_name, System.Reflection.MethodBase.GetCurrentMethod.Name, ex.Message)
@@ -280,15 +280,15 @@ Public Class LogFilePathSettingsForm
                 ' IsPathRooted accepts a bare slash or double slash, so these are rejected
                 ' explicitly. A drive root such as C:\ still passes.
                 If strIISLogPath = "\\" Or strIISLogPath = "//" Or strIISLogPath = "\" Or strIISLogPath = "/" Then
-                    MessageBox.Show("Enter a valid IIS log directory.", AppNamespace.AppInfo.GetMessageInfo().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show("Enter a valid IIS log directory.", AppPaths.AppPaths.GetAppIdentity().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     blnValid = False
                 End If
             Else
-                MessageBox.Show("Enter a valid IIS log directory.", AppNamespace.AppInfo.GetMessageInfo().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Enter a valid IIS log directory.", AppPaths.AppPaths.GetAppIdentity().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 blnValid = False
             End If
         Catch UriEx As System.UriFormatException
-            MessageBox.Show("Enter a valid IIS log directory.", AppNamespace.AppInfo.GetMessageInfo().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Enter a valid IIS log directory.", AppPaths.AppPaths.GetAppIdentity().MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             blnValid = False
             ErrorLog.ActiveErrorLogWriter.WriteToLog(log_class_name, System.Reflection.MethodBase.GetCurrentMethod.Name, UriEx.Message, strIISLogPath)
         Catch objException

@@ -139,7 +139,7 @@ err_Handler:
                Not OperatorComboBox.Text = "Is Null" And _
                Not OperatorComboBox.Text = "Is Not Null" Then
                 If FilterTextBox.Text = "" Then
-                    MsgBox("Please enter the value to filter the report data.", MsgBoxStyle.Exclamation, GetMessageStrings().ErrorCaption)
+                    MsgBox("Please enter the value to filter the report data.", MsgBoxStyle.Exclamation, GetAppIdentity().ErrorCaption)
                     Exit Sub
                 End If
             End If
@@ -152,7 +152,7 @@ err_Handler:
                 valueField = FilterTextBox.Text
             Else
                 If IsNumeric(FilterTextBox.Text) = False Then
-                    MsgBox("Invalid Number.", MsgBoxStyle.Exclamation, GetMessageStrings().ErrorCaption)
+                    MsgBox("Invalid Number.", MsgBoxStyle.Exclamation, GetAppIdentity().ErrorCaption)
                     Exit Sub
                 Else
                     valueField = FilterTextBox.Text
@@ -198,7 +198,7 @@ err_Handler:
                         valueField = FilterTextBox.Text
                     End If
                 Else
-                    MsgBox("Invalid Date and Time.", MsgBoxStyle.Exclamation, GetMessageStrings().ErrorCaption)
+                    MsgBox("Invalid Date and Time.", MsgBoxStyle.Exclamation, GetAppIdentity().ErrorCaption)
                     Exit Sub
                 End If
             End If

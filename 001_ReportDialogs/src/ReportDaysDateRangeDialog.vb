@@ -45,7 +45,7 @@ Partial Public Class ReportDaysDateRangeDialog
                     stractivityname <> "Site Activity" Then
 
                         txtMessage = "Please enter a value less than or equal to " + reportdaysmax.ToString() + "."
-                        locString = RM()
+                        locString = GetAppIdentity()
                         MessageBox.Show(txtMessage, locString.MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
                     ElseIf stractivityname = "Newly Added Items" Or _
@@ -57,7 +57,7 @@ Partial Public Class ReportDaysDateRangeDialog
                         txtMessage = "As per the Change Log configuration, " + _
                         stractivityname + " report can be generated for " + _
                         reportdaysmax.ToString() + " days only. Refer Change Log Reports help section for more information."
-                        locString = RM()
+                        locString = GetAppIdentity()
                         MessageBox.Show(txtMessage, locString.MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
 
@@ -84,7 +84,7 @@ Partial Public Class ReportDaysDateRangeDialog
 
                         txtMessage = "StartDate should be greater than " + _
                         CStr(DateAdd(DateInterval.Day, -reportdaysmax, Date.Today))
-                        locString = RM()
+                        locString = GetAppIdentity()
                         MessageBox.Show(txtMessage, locString.MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
 
@@ -93,26 +93,26 @@ Partial Public Class ReportDaysDateRangeDialog
                         txtMessage = "As per the Change Log configuration, " + _
                          stractivityname + " report can be generated from " + _
                          CStr(Now.AddDays(-reportdaysmax).Date) + " only. Refer Change Log Reports help section for more information."
-                        locString = RM()
+                        locString = GetAppIdentity()
                         MessageBox.Show(txtMessage, locString.MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
                     End If
 
                 ElseIf startdate > Date.Today Then
                     txtMessage = "StartDate should not exeed Today's date."
-                    locString = RM()
+                    locString = GetAppIdentity()
                     MessageBox.Show(txtMessage, locString.MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
                 If enddate < DateAdd(DateInterval.Day, -reportdaysmax, Date.Today) Then
                     txtMessage = "EndDate should be greater than " + _
                      CStr(DateAdd(DateInterval.Day, -reportdaysmax, Date.Today))
-                    locString = RM()
+                    locString = GetAppIdentity()
                     MessageBox.Show(txtMessage, locString.MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 ElseIf enddate > Date.Today Then
                     txtMessage = "EndDate should not exceed Today's date."
-                    locString = RM()
+                    locString = GetAppIdentity()
                     MessageBox.Show(txtMessage, locString.MessageTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If

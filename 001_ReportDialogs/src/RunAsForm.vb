@@ -286,7 +286,7 @@ Public Class RunAsForm
             GridDisplayFunctions2.StatusUpdater.MarqueeStyle = False
             ' This message names the product from GetProductInfo, not the application title used
             ' by the other prompts.
-            MessageBox.Show(ex.Message & vbCrLf & vbCrLf & "Ensure the password specified for the SQL user is correct / SQL user has sufficient privileges to manage databases in SQL.", AppPaths.AppPaths.GetProductInfo().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ex.Message & vbCrLf & vbCrLf & "Ensure the password specified for the SQL user is correct / SQL user has sufficient privileges to manage databases in SQL.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
         Return blnValid
     End Function

@@ -107,7 +107,7 @@ Public Class ScheduleTaskManager
                     ' The names are compared case-insensitively. On a mismatch the user is
                     ' told, and the requested name replaces the stored one in memory only.
                     If (String.Compare(taskSettings.ScheduleTaskName, taskName, True, System.Globalization.CultureInfo.InvariantCulture) <> 0) Then
-                        System.Windows.Forms.MessageBox.Show("The selected ARKSP Task Name " & taskName & " and Windows Schedule Task Name available in the schedule settings do not match. Click OK to continue.", AppNamespace.AppInfo.GetApplicationInfo().ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        System.Windows.Forms.MessageBox.Show("The selected ARKSP Task Name " & taskName & " and Windows Schedule Task Name available in the schedule settings do not match. Click OK to continue.", AppPaths.AppPaths.GetAppIdentity().ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         taskSettings.ScheduleTaskName = taskName
                     End If
                     taskSettings.EnableDefaultScheduleParameter = False
@@ -136,7 +136,7 @@ Public Class ScheduleTaskManager
                 End If
             End If
         Catch ex As Exception
-            System.Windows.Forms.MessageBox.Show("Could not load schedule task settings from '" & settingsFilePath & "'" & vbCrLf & vbCrLf & ex.Message, AppNamespace.AppInfo.GetApplicationInfo().ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            System.Windows.Forms.MessageBox.Show("Could not load schedule task settings from '" & settingsFilePath & "'" & vbCrLf & vbCrLf & ex.Message, AppPaths.AppPaths.GetAppIdentity().ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             ErrorLog.ActiveErrorLogWriter.WriteToLog("PRTaskSerializationManager", "DeSerializeTaskScheduleSettings()", "Could not load schedule task settings from '" & settingsFilePath & "'", ex.Message, "Task Name: " + taskName)
         End Try
     End Sub

@@ -24,7 +24,7 @@ Public Class ServerSettingsForm
             strSQLServerName = Trim(ServerNameTextBox.Text)
             ' Trim makes a name of only whitespace count as empty.
             If (strSQLServerName = "") Then
-                MessageBox.Show("Enter a valid SQL Server name.", AppInfo.WindowTitle.MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Enter a valid SQL Server name.", AppPaths.AppPaths.GetAppIdentity().MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 If ServerNameTextBox.CanFocus Then
                     ServerNameTextBox.Focus()
                 End If
@@ -36,13 +36,13 @@ Public Class ServerSettingsForm
                     ' spaces are dropped, and a password of only spaces is rejected.
                     strSQLPassword = Trim(PasswordTextBox.Text)
                     If strSQLUserName = "" Then
-                        MessageBox.Show("Enter a valid user name to connect to SQL Server.", AppInfo.WindowTitle.MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show("Enter a valid user name to connect to SQL Server.", AppPaths.AppPaths.GetAppIdentity().MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         If UserNameTextBox.CanFocus Then
                             UserNameTextBox.Focus()
                         End If
                         Return
                     ElseIf strSQLPassword = "" Then
-                        MessageBox.Show("Enter a valid password for the specified SQL user.", AppInfo.WindowTitle.MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show("Enter a valid password for the specified SQL user.", AppPaths.AppPaths.GetAppIdentity().MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         If PasswordTextBox.CanFocus Then
                             PasswordTextBox.Focus()
                         End If
@@ -116,7 +116,7 @@ Public Class ServerSettingsForm
             ' The marquee is stopped before the modal warning is shown.
             processStatusUpdater.MarqueeStyle = False
             strErrorMessage = "Unable to connect to '" + serverName + "'." + vbCrLf + ex.Message + vbCrLf + vbCrLf + "- Ensure the SQL server is accessible by the specified SQL user from the computer running ARKSP." + vbCrLf + "- Ensure the password specified for the SQL user is correct / SQL user has sufficient privileges to manage databases in SQL."
-            MessageBox.Show(strErrorMessage, AppInfo.WindowTitle.MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(strErrorMessage, AppPaths.AppPaths.GetAppIdentity().MessageBoxDefault, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         IsValidSQLSettings = isConnectionSuccessful
     End Function

@@ -217,7 +217,7 @@ ErrHandler:
                     ' page being left.
                     selectSTRNode = SettingsTree.SelectedNode.Text
                     If selectSTRNode = "Audit Settings" Then
-                        If MessageBox.Show("Do you want to save settings?", AppPaths.AppPaths.GetApplicationInfo().Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                        If MessageBox.Show("Do you want to save settings?", AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Navigator.Navigate("finish")
                         End If
                         ' Audit changes are dropped when the user answers No; the dirty flag is
@@ -225,7 +225,7 @@ ErrHandler:
                         Navigator.IsDirty = False
                     ElseIf Navigator.Navigate("finish") Then
                         If SettingsTree.SelectedNode IsNot Nothing Then
-                            If MessageBox.Show("Do you want to save settings?", AppPaths.AppPaths.GetApplicationInfo().Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                            If MessageBox.Show("Do you want to save settings?", AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                                 SaveSettings()
                             End If
                             Navigator.IsDirty = False
@@ -252,7 +252,7 @@ ErrHandler:
         Try
             If Navigator IsNot Nothing Then
                 If Navigator.IsDirty Then
-                    If MessageBox.Show("Do you want to save changes?", AppPaths.AppPaths.GetApplicationInfo().Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                    If MessageBox.Show("Do you want to save changes?", AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                         selectSTRNode = SettingsTree.SelectedNode.Text
                         If selectSTRNode = "Audit Settings" Then
                             ' For Audit Settings the result of finish does not block closing.

@@ -87,7 +87,7 @@ Public Class SqlServerSettingsPage
             ' attempt.
             strSQLServerName = Trim(ServerNameTextBox.Text)
             If strSQLServerName = "" Then
-                MessageBox.Show("Enter a valid SQL Server name.", AppPaths.AppPaths.GetInstance().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Enter a valid SQL Server name.", AppPaths.AppPaths.GetAppIdentity().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 If ServerNameTextBox.CanFocus Then ServerNameTextBox.Focus()
                 Return False
             End If
@@ -98,11 +98,11 @@ Public Class SqlServerSettingsPage
                 strUserName = Trim(ProfilesComboBox.Text)
                 strPassword = Trim(PasswordTextBox.Text)
                 If strUserName = "" Then
-                    MessageBox.Show("Enter a valid user name to connect to SQL Server.", AppPaths.AppPaths.GetInstance().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show("Enter a valid user name to connect to SQL Server.", AppPaths.AppPaths.GetAppIdentity().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     If ProfilesComboBox.CanFocus Then ProfilesComboBox.Focus()
                     Return False
                 ElseIf strPassword = "" Then
-                    MessageBox.Show("Enter a valid password for the specified SQL user.", AppPaths.AppPaths.GetInstance().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show("Enter a valid password for the specified SQL user.", AppPaths.AppPaths.GetAppIdentity().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     If PasswordTextBox.CanFocus Then PasswordTextBox.Focus()
                     Return False
                 End If
@@ -229,7 +229,7 @@ Public Class SqlServerSettingsPage
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SQLServerSettingsView", "IsValidSQLSettings()", ex.Message)
             processStatusUpdater.MarqueeStyle = False
             Dim strErrorMessage As String = "Unable to connect to '" & strSQLServerName & "'." & vbCrLf & ex.Message & vbCrLf & vbCrLf & "- Ensure the SQL server is accessible by the specified SQL user from the computer running ARKSP." & vbCrLf & "- Ensure the password specified for the SQL user is correct / SQL user has sufficient privileges to manage databases in SQL."
-            MessageBox.Show(strErrorMessage, AppPaths.AppPaths.GetInstance().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(strErrorMessage, AppPaths.AppPaths.GetAppIdentity().ProductTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function

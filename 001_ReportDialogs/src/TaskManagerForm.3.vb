@@ -380,7 +380,7 @@ Partial Public Class TaskManagerForm
                         ExportButton.Enabled = False
                         SearchButton.Enabled = False
                         PrintButton.Enabled = False
-                        MessageBox.Show("There is no Power Report Task found. Click New to create New Task.", AppPaths.AppPaths.GetResources().InfoMessageText, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show("There is no Power Report Task found. Click New to create New Task.", AppPaths.AppPaths.GetAppIdentity().InfoMessageText, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
 
                     End If

@@ -279,7 +279,7 @@ Partial Public Class TaskManagerForm
             End If
             Result = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message, AppPaths.AppPaths.GetAssemblyInfo().Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(ex.Message, AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
             ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "RunTaskNow()", ex.Message, taskName)
 
 

@@ -35,11 +35,11 @@ Partial Public Class TaskScheduleForm
             AppGlobals.AppInfo.TaskName = Trim(TaskNameTextBox.Text)
             ' The 64-character limit applies to the trimmed name.
             If AppGlobals.AppInfo.TaskName.Length > 64 Then
-                MessageBox.Show("Task name should not exceed 64 characters.", AppNamespace.AppInfo.GetProductInfo().Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Task name should not exceed 64 characters.", AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
             If (AppNamespace.AppInfo.SpecialCharCheck(AppGlobals.AppInfo.TaskName)) Then
-                MessageBox.Show("Task name should not contain special characters" & vbNewLine & "eg. / \ : * ? "" > < |. etc,", AppNamespace.AppInfo.GetProductInfo().Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Task name should not contain special characters" & vbNewLine & "eg. / \ : * ? "" > < |. etc,", AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
             If (userAccount.Contains("\") = True) Then

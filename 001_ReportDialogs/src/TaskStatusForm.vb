@@ -752,7 +752,7 @@ Public Class TaskStatusForm
         Try
             ' When settings come from the server, the per-user setting is not read and rtn stays
             ' 0. The dialog then opens only for an automatic command.
-            If Not AppPaths.AppPaths.GetAppSetting().LoadingSettingsFromServer = "1" Then
+            If Not AppPaths.AppPaths.GetAppIdentity().LoadingSettingsFromServer = "1" Then
                 rtn = AppGlobals.AppInfo.GetToShowReportAtLaunchCurrentUserSetting()
             End If
 

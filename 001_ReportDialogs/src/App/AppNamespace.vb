@@ -2,29 +2,6 @@
 Namespace AppNamespace
     ''' <summary>The settings screens' names for the application layer (AppPaths.AppPaths).</summary>
     Public Class AppInfo
-        Public Shared ReadOnly Property WindowTitle() As AppPaths.AppPaths.AppIdentity
-            Get
-                Return AppPaths.AppPaths.GetAppIdentity()
-            End Get
-        End Property
-        Public Shared Function RegisterClass() As AppPaths.AppPaths.AppIdentity
-            Return AppPaths.AppPaths.GetAppIdentity()
-        End Function
-        Public Shared Function GetMessageInfo() As AppPaths.AppPaths.AppIdentity
-            Return AppPaths.AppPaths.GetAppIdentity()
-        End Function
-        Public Shared Function getInstance() As AppPaths.AppPaths.AppIdentity
-            Return AppPaths.AppPaths.GetAppIdentity()
-        End Function
-        Public Shared Function GetApplicationInfo() As AppPaths.AppPaths.AppIdentity
-            Return AppPaths.AppPaths.GetAppIdentity()
-        End Function
-        Public Shared Function GetProductInfo() As AppPaths.AppPaths.AppIdentity
-            Return AppPaths.AppPaths.GetAppIdentity()
-        End Function
-        Public Shared Function GetGeneralMessages() As AppPaths.AppPaths.AppIdentity
-            Return AppPaths.AppPaths.GetAppIdentity()
-        End Function
         Public Shared ReadOnly Property ApplicationDataFolderPath() As String
             Get
                 Return AppPaths.AppPaths.AppDataPath

@@ -211,52 +211,7 @@ Namespace Global.AppPaths
             _identity = Nothing
         End Sub
 
-        Public Function GetIdentity() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function LoadLicenseType() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetInstance() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetApplicationInfo() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetMatchingMsg() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function Current() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetProductInfo() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetAssemblyInfo() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetResources() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetSettings() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetAppSetting() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetCustomCaptionString() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetMessageStrings() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function Instance() As AppIdentity
-            Return GetAppIdentity()
-        End Function
         Public Function __n616c1ae922792acb1c50e239() As AppIdentity
-            Return GetAppIdentity()
-        End Function
-        Public Function GetLicenseFileDirectory() As AppIdentity
             Return GetAppIdentity()
         End Function
 
@@ -402,9 +357,6 @@ Namespace Global.AppPaths
         ''' <summary>Whether the IIS log folders are configured (007 AppCommon).</summary>
         Public Function IsAnalyticsDirConfigured() As Boolean
             Return AppCommon.CheckIisLogUsageSettings()
-        End Function
-        Public Function RM() As AppIdentity
-            Return GetAppIdentity()
         End Function
 
 #Region "The report windows' day or date-range choice (ReportDaysDateRangeDialog)"
