@@ -24,11 +24,6 @@ Namespace Global.AppCore
                 Return AppCommon.AppDataPath
             End Get
         End Property
-        Public Shared ReadOnly Property DataFolderPath() As String
-            Get
-                Return AppCommon.AppDataPath
-            End Get
-        End Property
 
         ' The program's own folder.
         Public Shared ReadOnly Property ApplicationPath() As String
@@ -36,20 +31,9 @@ Namespace Global.AppCore
                 Return IO.Path.GetDirectoryName(GetType(AppEnvironment).Assembly.Location)
             End Get
         End Property
-        Public Shared ReadOnly Property ReportPath() As String
-            Get
-                Return IO.Path.GetDirectoryName(GetType(AppEnvironment).Assembly.Location)
-            End Get
-        End Property
 
         ' "" when the farm can be read, else the message to show.
         Public Shared Function CheckPermission() As String
-            Return AppCommon.CheckContentServicePermission()
-        End Function
-        Public Shared Function GetPermission() As String
-            Return AppCommon.CheckContentServicePermission()
-        End Function
-        Public Shared Function ValidateCurrentPage() As String
             Return AppCommon.CheckContentServicePermission()
         End Function
 
@@ -65,14 +49,6 @@ Namespace Global.AppCore
         Public Shared ListUrl As String = ""
         Public Shared Scope As String = ""
 
-        Public Shared Property objReportList() As String
-            Get
-                Return ReportType
-            End Get
-            Set(ByVal value As String)
-                ReportType = value
-            End Set
-        End Property
         Public Shared Property JQdrQZ() As String
             Get
                 Return ReportType
@@ -81,28 +57,12 @@ Namespace Global.AppCore
                 ReportType = value
             End Set
         End Property
-        Public Shared Property SiteURL() As String
-            Get
-                Return ListUrl
-            End Get
-            Set(ByVal value As String)
-                ListUrl = value
-            End Set
-        End Property
         Public Shared Property __n44e50735949f44cf15161f1c() As String
             Get
                 Return ListUrl
             End Get
             Set(ByVal value As String)
                 ListUrl = value
-            End Set
-        End Property
-        Public Shared Property ScopeNew() As String
-            Get
-                Return Scope
-            End Get
-            Set(ByVal value As String)
-                Scope = value
             End Set
         End Property
         Public Shared Property __n10c63c5851a26f5fdee69a81() As String
@@ -117,9 +77,6 @@ Namespace Global.AppCore
         ' The e-mail settings (smtp server, sender) from the server settings file.
         Public Shared Sub Emailsettings(ByRef path As String, ByRef server As String, ByRef auth As String, ByRef user As String, ByRef pwd As String, ByRef smtp As String, ByRef sender As String, ByRef dirServer As String, ByRef dirOption As String, ByRef dirUser As String, ByRef dirPwd As String, ByRef truncDays As Integer, ByRef lastTruncDate As Date, ByRef truncDisabled As Boolean)
             AppCommon.ReadServerSettingsFromXml(path, server, auth, user, pwd, smtp, sender, dirServer, dirOption, dirUser, dirPwd, truncDays, lastTruncDate, truncDisabled)
-        End Sub
-        Public Shared Sub FillMailDetails(ByRef path As String, ByRef server As String, ByRef auth As String, ByRef user As String, ByRef pwd As String, ByRef smtp As String, ByRef sender As String, ByRef dirServer As String, ByRef dirOption As String, ByRef dirUser As String, ByRef dirPwd As String, ByRef truncDays As Integer, ByRef lastTruncDate As Date, ByRef truncDisabled As Boolean)
-            Emailsettings(path, server, auth, user, pwd, smtp, sender, dirServer, dirOption, dirUser, dirPwd, truncDays, lastTruncDate, truncDisabled)
         End Sub
 
         ' Names resolved to e-mail addresses.
@@ -139,17 +96,8 @@ Namespace Global.AppCore
         Public Shared Function GetReportNames(ByVal category As String) As String
             Return ReportTableManager.GetReportNames(category)
         End Function
-        Public Shared Function GetSPReports(ByVal category As String) As String
-            Return ReportTableManager.GetReportNames(category)
-        End Function
 
         Public Shared Function GetCategoryDescription(ByVal category As String) As String
-            Return ReportTableManager.GetScopeDescription(category)
-        End Function
-        Public Shared Function GetReportCategoryDescription(ByVal category As String) As String
-            Return ReportTableManager.GetScopeDescription(category)
-        End Function
-        Public Shared Function GetReportDescriptionByName(ByVal category As String) As String
             Return ReportTableManager.GetScopeDescription(category)
         End Function
         Public Shared Function GetReportDescription(ByVal scope As String, ByVal reportName As String) As String
@@ -158,9 +106,6 @@ Namespace Global.AppCore
 
         ' "|"-separated field names.
         Public Shared Function GetReportFields(ByVal scope As String, ByVal reportName As String, ByVal showVersionInfo As Boolean) As String
-            Return ReportTableManager.GetReportColumnList(scope, reportName, showVersionInfo)
-        End Function
-        Public Shared Function LoadReportFields(ByVal scope As String, ByVal reportName As String, ByVal showVersionInfo As Boolean) As String
             Return ReportTableManager.GetReportColumnList(scope, reportName, showVersionInfo)
         End Function
         Public Shared Function getFields(ByVal reportName As String, ByVal template As String, ByVal showVersionInfo As Boolean) As String
@@ -181,9 +126,6 @@ Namespace Global.AppCore
 
         ' The columns of the settings files.
         Public Shared Sub GetReportCustomReportSettingsStructure(ByVal table As DataTable)
-            ReportTableManager.AddCustomReportColumns(table)
-        End Sub
-        Public Shared Sub BuildCustomReportSettingsTable(ByVal table As DataTable)
             ReportTableManager.AddCustomReportColumns(table)
         End Sub
         Public Shared Sub GetTaskPropertiesTableStructure(ByVal table As DataTable)
@@ -211,9 +153,6 @@ Namespace Global.AppCore
         ' Reports whose data carries dates take a "last N days" filter.
         Public Shared Function HasDaysFilter(ByVal reportName As String) As Boolean
             Return ReportHelpers.IsAuditStyleReport(reportName) OrElse ReportHelpers.IsActivityReport(reportName)
-        End Function
-        Public Shared Function SupportsDaysField(ByVal reportName As String) As Boolean
-            Return HasDaysFilter(reportName)
         End Function
         Public Shared Function HasSubSitesSummary(ByVal reportName As String) As Boolean
             Return ReportHelpers.IsMonthlyUsageReport(reportName)

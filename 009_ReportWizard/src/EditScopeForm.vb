@@ -97,13 +97,13 @@ Public Class EditScopeForm
                             ' Grid column 1 holds the URL matched against the node text, and
                             ' column 0 receives the scope.
                             If node.Text = ReportManager.SummaryGrid.Item(1, iCounter).Value Then
-                                If LocalizedText.ListValidator.CheckIsUnSelected(Trim(CStr(ReportManager.SummaryGrid.Item(1, iCounter).Value)), True) Then
+                                If LocalizedText.ListValidator.IsValidWebUrl(Trim(CStr(ReportManager.SummaryGrid.Item(1, iCounter).Value)), True) Then
                                     ReportManager.SummaryGrid.Item(0, iCounter).Value = Me.ScopeComboBox.Text
                                 End If
                             End If
                         ElseIf LCase(Me.ScopeComboBox.Text) = "all lists in the connected site" Or LCase(Me.ScopeComboBox.Text) = "all lists in the connected site and its sub-sites" Then
                             If node.Text = ReportManager.SummaryGrid.Item(1, iCounter).Value Then
-                                If LocalizedText.ListValidator.CheckParentNodeSelected(CStr(ReportManager.SummaryGrid.Item(1, iCounter).Value), True, False) Then
+                                If LocalizedText.ListValidator.CheckForSiteUrl(CStr(ReportManager.SummaryGrid.Item(1, iCounter).Value), True, False) Then
                                     ReportManager.SummaryGrid.Item(0, iCounter).Value = Me.ScopeComboBox.Text
                                 End If
                             End If

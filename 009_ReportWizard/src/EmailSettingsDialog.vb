@@ -66,7 +66,7 @@ Public Class EmailSettingsDialog
             ToAddressBox.Text = ReportManager.CurrentReport.ToMailAddress
 
             ' EfromAddress is read back after this call and stays empty unless the call fills it.
-            AppEnvironment.FillMailDetails("", "", "", "", "", ESubject, EfromAddress, "", "", "", "", 2, #1/1/1111#, False)
+            AppEnvironment.Emailsettings("", "", "", "", "", ESubject, EfromAddress, "", "", "", "", 2, #1/1/1111#, False)
             FromAddressLabel.Text = EfromAddress
 
             If ReportManager.CurrentReport.SubjectMail <> "" Then
@@ -294,7 +294,7 @@ Public Class EmailSettingsDialog
     Private Sub CheckNamesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckNamesButton.Click
         Dim objADMethods As ActiveDirectory = Nothing
         Try
-            objADMethods = New ActiveDirectory("Admin Report Kit for SharePoint 2007", "ARKSP", AppEnvironment.ReportPath + "\log\arksperrorlog.txt")
+            objADMethods = New ActiveDirectory("Admin Report Kit for SharePoint 2007", "ARKSP", AppEnvironment.ApplicationPath + "\log\arksperrorlog.txt")
             objADMethods.GetDisplayNames(ToAddressBox)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("CustomizeEmailSettings", "ToCheckNamesButton_Click()", ex.Message)

@@ -157,7 +157,7 @@ Public Class FieldSelectionPage
                         End If
                     Next
                 Else
-                    strTemp = AppCore.ReportCatalog.LoadReportFields(strReportCode, strEntityDisplayName, True)
+                    strTemp = AppCore.ReportCatalog.GetReportFields(strReportCode, strEntityDisplayName, True)
                 End If
                 If strTemp <> "" Then
                     strTemp1 = Split(strTemp, "|")

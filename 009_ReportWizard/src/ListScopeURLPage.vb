@@ -64,7 +64,7 @@ Partial Public Class ListScopeUrlPage
                         ' list view. Other reports only need it to resolve as a web.
                         Case "Checked Out Documents (Library only)", "Version History (Library only)", "Checked Out Documents", "Version History"
 
-                            If LocalizedText.ListValidator.checkListView(strURL) Then
+                            If LocalizedText.ListValidator.IsValidLibraryUrl(strURL) Then
                                 isValid = True
                             Else
                                 MsgBox("Unable to connect to '" & Trim(strURL) & "'. " & strmark1, 48, AppCore.AppEnvironment.AppInfo.Title)
@@ -73,14 +73,14 @@ Partial Public Class ListScopeUrlPage
                             End If
 
                         Case "List Visits"
-                            If LocalizedText.ListValidator.isWebURL(strURL, False) Then
+                            If LocalizedText.ListValidator.IsValidListUrl(strURL, False) Then
                                 isValid = True
                             Else
                                 isValid = False
                             End If
 
                         Case Else
-                            If LocalizedText.ListValidator.isWebURL(strURL, False) Then
+                            If LocalizedText.ListValidator.IsValidListUrl(strURL, False) Then
                                 isValid = True
                             Else
                                 isValid = False
@@ -90,7 +90,7 @@ Partial Public Class ListScopeUrlPage
                 Case Else
                     strURL = IIf(Trim(ListUrlBox.Text).EndsWith("/") = True, _
                     Mid(Trim(ListUrlBox.Text), 1, Trim(ListUrlBox.Text).Length - 1), Trim(ListUrlBox.Text))
-                    If LocalizedText.ListValidator.isValidListURL(Trim(strURL), False, True) = True Then
+                    If LocalizedText.ListValidator.CheckForSiteUrl(Trim(strURL), False, True) = True Then
                         isValid = True
                     Else
                         isValid = False
@@ -107,7 +107,7 @@ Partial Public Class ListScopeUrlPage
 
             Select Case Me.ReportMaster.Label
                 Case "List Hits"
-                    If LocalizedText.ListValidator.getSearchWebPartExists = True Then
+                    If LocalizedText.ListValidator.IsUsageAnalysisEnabled() = True Then
                         isValid = True
                     Else
                         isValid = False
@@ -115,7 +115,7 @@ Partial Public Class ListScopeUrlPage
 
                 Case "Audit – Visited Items", "Audit – Updated Items", "Audit – Copied Items", "Audit – Renamed Items", "Audit – Checked-In Items", "Audit – Checked-Out Items", "Audit – Deleted Items", "Audit – Restored Items", "Audit – Profile Changed"
                     ' This passes the untrimmed box text, not the normalised strURL.
-                    If LocalizedText.ListValidator.getAuditHistoryExists(ListUrlBox.Text, Me.ReportMaster.Label) = True Then
+                    If LocalizedText.ListValidator.IsAuditConfigured(ListUrlBox.Text, Me.ReportMaster.Label) = True Then
                         isValid = True
                     Else
                         MsgBox("Audit settings are not configured for the selected report.", 48, _
@@ -133,7 +133,7 @@ Partial Public Class ListScopeUrlPage
         ' For the connected-list scope, this result replaces any earlier isValid value.
         If isValid = True Then
             If Me.ConnectedListOnlyOption.Checked = True Then
-                isValid = LocalizedText.ListValidator.isWebURL(Me.ListUrlBox.Text, False)
+                isValid = LocalizedText.ListValidator.IsValidListUrl(Me.ListUrlBox.Text, False)
             End If
         End If
 

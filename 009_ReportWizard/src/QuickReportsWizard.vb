@@ -108,7 +108,7 @@ L0:
         End If
         If ShowError = True Then
             Dim Message As String
-            Message = AppEnvironment.ValidateCurrentPage()
+            Message = AppEnvironment.CheckPermission()
             If Message <> "" Then
                 MsgBox(Message, MsgBoxStyle.Exclamation, AppEnvironment.AppInfo().ProductName)
                 ValidatePage1 = False

@@ -57,7 +57,7 @@ Public Class ReportManager
 					Rowtable(5) = IIf(Grid(5, i).Value = "", " ", Grid(5, i).Value)
 					' For reports without a days field, Days is stored as 0 whatever the grid
 					' holds.
-					If AppCore.DateFieldHelper.SupportsDaysField(ReportDetails.ReportPath) Then
+					If AppCore.DateFieldHelper.HasDaysFilter(ReportDetails.ReportPath) Then
 						Rowtable(4) = Grid(4, i).Value
 					Else
 						Rowtable(4) = 0

@@ -30,7 +30,7 @@ Partial Public Class ReportSelectionPage
         If e.Node.Tag.ToString() = "Web Application Reports" Or _
                 e.Node.Tag.ToString() = "Site Reports" Or _
                 e.Node.Tag.ToString() = "List Reports" Then
-            DescriptionBox.Text = AppCore.ReportCatalog.GetReportDescriptionByName(e.Node.Text)
+            DescriptionBox.Text = AppCore.ReportCatalog.GetCategoryDescription(e.Node.Text)
             FieldsPanel.Visible = False
             DescriptionPanel.Dock = DockStyle.Fill
             SeparatorPanel.Visible = False
@@ -78,7 +78,7 @@ Partial Public Class ReportSelectionPage
             nodeWebApp.ImageIndex = 2
             nodeWebApp.SelectedImageIndex = 2
 
-            tempstring = AppCore.ReportCatalog.GetSPReports("Web Application")
+            tempstring = AppCore.ReportCatalog.GetReportNames("Web Application")
 
             ' An empty catalog string is skipped because Split("") gives one empty element, which
             ' would add a blank report node.
@@ -115,7 +115,7 @@ Partial Public Class ReportSelectionPage
             SiteReportNode.ImageIndex = 3
             SiteReportNode.SelectedImageIndex = 3
 
-            tempstring = AppCore.ReportCatalog.GetSPReports("Site")
+            tempstring = AppCore.ReportCatalog.GetReportNames("Site")
 
             If tempstring <> "" Then
                 WebApps = Split(tempstring, ";")
@@ -146,7 +146,7 @@ Partial Public Class ReportSelectionPage
             ListReportNode.ImageIndex = 4
             ListReportNode.SelectedImageIndex = 4
 
-            tempstring = AppCore.ReportCatalog.GetSPReports("List")
+            tempstring = AppCore.ReportCatalog.GetReportNames("List")
 
             If tempstring <> "" Then
                 WebApps = Split(tempstring, ";")

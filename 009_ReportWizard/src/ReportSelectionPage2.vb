@@ -61,7 +61,7 @@ Public Class ReportSelectionPage2
         ' Category nodes carry a Tag ending in " Reports", while their report children carry the
         ' bare scope as Tag. That difference is how categories are told apart from reports here.
         If e.Node.Tag.ToString = "Web Application Reports" Or e.Node.Tag.ToString = "Site Reports" Or e.Node.Tag.ToString = "List Reports" Then
-            DescriptionTextBox.Text = AppCore.ReportCatalog.GetReportCategoryDescription(e.Node.Text)
+            DescriptionTextBox.Text = AppCore.ReportCatalog.GetCategoryDescription(e.Node.Text)
             FieldsPanel.Visible = False
             DescriptionPanel.Dock = DockStyle.Fill
             SeparatorPanel.Visible = False
@@ -250,10 +250,10 @@ Public Class ReportSelectionPage2
             ' built by BuildCustomReportSettingsTable.
             settingsSet.Tables.Add(settingsTable)
 
-            AppCore.ReportCatalog.BuildCustomReportSettingsTable(settingsTable)
+            AppCore.ReportCatalog.GetReportCustomReportSettingsStructure(settingsTable)
 
-            If File.Exists(AppCore.AppEnvironment.DataFolderPath & "\ARKSPSettings\CustomReportSettings.xml") Then
-                settingsSet.ReadXml(AppCore.AppEnvironment.DataFolderPath & "\ARKSPSettings\CustomReportSettings.xml")
+            If File.Exists(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\CustomReportSettings.xml") Then
+                settingsSet.ReadXml(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\CustomReportSettings.xml")
                 settingsTable = settingsSet.Tables("CustomReportSettings")
 
                 If Not settingsTable Is Nothing Then

@@ -62,7 +62,7 @@ Public Overrides Function DoesPageContainValidData4() As Boolean
         ' result False and skips the farm check.
         Select Case pnlWebAppScope.Order
             Case 1 'Referring the Portal DB
-                If (LocalizedText.ListValidator.CheckSiteIsOnline(Trim(SiteUrlBox.Text), False) = True) Then
+                If (LocalizedText.ListValidator.IsValidWebUrl(Trim(SiteUrlBox.Text), False) = True) Then
                     DoesPageContainValidData4 = True
                 Else
                     DoesPageContainValidData4 = False
@@ -71,14 +71,14 @@ Public Overrides Function DoesPageContainValidData4() As Boolean
                 DoesPageContainValidData4 = True
         End Select
         If DoesPageContainValidData4 = True Then
-            If (LocalizedText.ListValidator.CheckEnteredSiteURLisFarmURL(Trim(SiteUrlBox.Text), False, True) = True) Then
+            If (LocalizedText.ListValidator.CheckForSiteUrl(Trim(SiteUrlBox.Text), False, True) = True) Then
                 DoesPageContainValidData4 = True
             Else
                 DoesPageContainValidData4 = False
             End If
         End If
     ElseIf pnlWebAppScope.Order = 1 Then
-        If (LocalizedText.ListValidator.CheckEnteredSiteURLisFarmURL(Trim(SiteUrlBox.Text), False, True) = True) Then
+        If (LocalizedText.ListValidator.CheckForSiteUrl(Trim(SiteUrlBox.Text), False, True) = True) Then
             DoesPageContainValidData4 = True
         Else
             DoesPageContainValidData4 = False
@@ -93,14 +93,14 @@ Public Overrides Function DoesPageContainValidData4() As Boolean
         Select Case pnlWebAppScope.Label
 
             Case "Page Hits", "Site Hits Summary", "Site Visitors", "Page Hits - Monthly Usage", "Site Visitors - Monthly Usage", "Site Hits Summary - Monthly Usage"
-                If LocalizedText.ListValidator.GetEnabledStatus() = True Then
+                If LocalizedText.ListValidator.IsUsageAnalysisEnabled() = True Then
                     DoesPageContainValidData4 = True
                 Else
                     DoesPageContainValidData4 = False
                 End If
             Case "Audit - Page Visits", "Audit - Deleted Sites", "Audit - Deleted Lists", "Audit - Search", "Audit - Group Created", "Audit - Group Deleted", "Audit - Group Member Added", "Audit - Group Member Deleted", "Audit - Permissions Changed", "Audit - Permission Inheritance Changed", "Audit - Permission Level Added", "Audit - Permission Level Modified", "Audit - Permission Level Deleted"
-                If LocalizedText.ListValidator.IsValidFullURL(Trim(SiteUrlBox.Text)) = True Then
-                    If LocalizedText.ListValidator.CheckAuditingConifiguredStatusOFSiteCollection(SiteUrlBox.Text, pnlWebAppScope.Label) = True Then
+                If LocalizedText.ListValidator.IsAuditEnabled(Trim(SiteUrlBox.Text)) = True Then
+                    If LocalizedText.ListValidator.IsAuditConfigured(SiteUrlBox.Text, pnlWebAppScope.Label) = True Then
                         DoesPageContainValidData4 = True
                     Else
                         ' This method raises no message of its own for the other failures.
@@ -211,16 +211,16 @@ Private Sub AddControlValue(ByVal sender As WizardPageBase) Handles MyBase.PageL
                 pnlWebAppScope.Order = 3
         End Select
 
-        If UCase(AppEnvironment.objReportList) = "SITE" Then
+        If UCase(AppEnvironment.ReportType) = "SITE" Then
             ' "All" means no single site URL, so the box is left unchanged.
-            If AppEnvironment.SiteURL <> "All" Then
-                SiteUrlBox.Text = AppEnvironment.SiteURL
+            If AppEnvironment.ListUrl <> "All" Then
+                SiteUrlBox.Text = AppEnvironment.ListUrl
             End If
             ' A saved scope is applied only if its option is enabled for this report.
             ' Otherwise the URL is cleared so that one matching the forced scope is entered.
             ' Matching ignores case.
-            If AppEnvironment.ScopeNew <> "" Then
-                Select Case UCase(AppEnvironment.ScopeNew)
+            If AppEnvironment.Scope <> "" Then
+                Select Case UCase(AppEnvironment.Scope)
                     Case "CONNECTED SITE ONLY"
                         If ConnectedSiteOnlyOption.Enabled = True Then
                             ConnectedSiteOnlyOption.Checked = True

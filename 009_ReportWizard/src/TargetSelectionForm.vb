@@ -544,7 +544,7 @@ Err_Renamed:
                 processStatusUpdater.OnProcessStatusUpdate("Checking user permission...")
                 Dim strresult As String
                 Me.Cursor = Cursors.WaitCursor
-                strresult = AppCore.AppEnvironment.GetPermission()
+                strresult = AppCore.AppEnvironment.CheckPermission()
                 Me.Cursor = Cursors.Default
                 ' An empty string from GetPermission means no warning. Loading goes on even after
                 ' a warning is shown.
