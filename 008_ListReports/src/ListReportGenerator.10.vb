@@ -35,7 +35,7 @@ Partial Public Class ListReportGenerator
                 ' count() on a column skips nulls, so a group whose key is null gets 0. Its rows
                 ' also cannot match the equality test in the UPDATE, so they stay null from the
                 ' reset.
-                rst = ReportSettings.DatabaseHelper.OpenRecordset("Select [Visited Date], count([Visited Date]) as DatewiseHits from " & _tableName & " Group By [Visited Date]", _connection, "")
+                rst = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Visited Date], count([Visited Date]) as DatewiseHits from " & _tableName & " Group By [Visited Date]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -65,7 +65,7 @@ Partial Public Class ListReportGenerator
                 If rst IsNot Nothing Then rst = Nothing
                 ' Grouping by date and Item URL makes Visit Count the visits to one address on one
                 ' date.
-                rst = ReportSettings.DatabaseHelper.OpenRecordset("Select [Item URL],[Visited Date], count([Visited Date]) as DatewiseHits from " & _tableName & " Group By [Visited Date],[Item URL]", _connection, "")
+                rst = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Item URL],[Visited Date], count([Visited Date]) as DatewiseHits from " & _tableName & " Group By [Visited Date],[Item URL]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -89,7 +89,7 @@ Partial Public Class ListReportGenerator
             Case "Visited By"
                 ' Same two-pass scheme keyed on the visitor. The first pass gives each visitor's
                 ' total across all items.
-                rstVisitCount = ReportSettings.DatabaseHelper.OpenRecordset("Select [Visited By], count([Visited By]) as UserwiseHits from " & _tableName & " Group By [Visited By]", _connection, "")
+                rstVisitCount = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Visited By], count([Visited By]) as UserwiseHits from " & _tableName & " Group By [Visited By]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -112,7 +112,7 @@ Partial Public Class ListReportGenerator
                 If rstVisitCount IsNot Nothing Then rstVisitCount = Nothing
                 ' Per visitor and Item URL, so Visit Count is how often that visitor opened that
                 ' address.
-                rstVisitCount = ReportSettings.DatabaseHelper.OpenRecordset("Select [Item URL], [Visited By], count([Visited By]) as UserwiseHits from " & _tableName & " Group By [Visited By], [Item URL]", _connection, "")
+                rstVisitCount = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Item URL], [Visited By], count([Visited By]) as UserwiseHits from " & _tableName & " Group By [Visited By], [Item URL]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -136,7 +136,7 @@ Partial Public Class ListReportGenerator
             Case "Item Name"
                 ' The total here is per name and Item URL, not per name alone. Two items with the
                 ' same name at different addresses keep separate totals.
-                rst = ReportSettings.DatabaseHelper.OpenRecordset("Select [Item URL],[Item Name], count([Item Name]) as TitleHits from " & _tableName & " Group By [Item Name],[Item URL]", _connection, "")
+                rst = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Item URL],[Item Name], count([Item Name]) as TitleHits from " & _tableName & " Group By [Item Name],[Item URL]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -161,7 +161,7 @@ Partial Public Class ListReportGenerator
                 If rst IsNot Nothing Then rst = Nothing
                 ' This pass groups on Item Visit URL instead of Item URL. Its Visit Count is per
                 ' visited address under a name.
-                rst = ReportSettings.DatabaseHelper.OpenRecordset("Select [Item Name],[Item Visit URL], count([Item Visit URL]) as TitleHits from " & _tableName & " Group By [Item Name],[Item Visit URL]", _connection, "")
+                rst = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Item Name],[Item Visit URL], count([Item Visit URL]) as TitleHits from " & _tableName & " Group By [Item Name],[Item Visit URL]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -186,7 +186,7 @@ Partial Public Class ListReportGenerator
             ' empty one.
             Case Else
                 ' Total Visit Count here is every recorded visit under one Item URL.
-                rstSiteCollection = ReportSettings.DatabaseHelper.OpenRecordset("Select [Item URL], count([Item URL]) as Hits from " & _tableName & " Group By [Item URL]", _connection, "")
+                rstSiteCollection = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Item URL], count([Item URL]) as Hits from " & _tableName & " Group By [Item URL]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else
@@ -207,7 +207,7 @@ Partial Public Class ListReportGenerator
                 End If
                 If rstSiteCollection IsNot Nothing Then rstSiteCollection = Nothing
                 ' Visit Count splits that total by Item Visit URL within each Item URL.
-                rstSiteCollection = ReportSettings.DatabaseHelper.OpenRecordset("Select [Item URL],[Item Visit URL], count([Item Visit URL]) as Hits from " & _tableName & " Group By [Item URL],[Item Visit URL]", _connection, "")
+                rstSiteCollection = ReportSettings.DatabaseHelper.ExecuteDataTable("Select [Item URL],[Item Visit URL], count([Item Visit URL]) as Hits from " & _tableName & " Group By [Item URL],[Item Visit URL]", _connection, "")
                 If Err.Number <> 0 Then
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetListItemsVisitsCount() - Open Recordset", Err.Number & vbTab & Err.Description)
                 Else

@@ -145,7 +145,7 @@ Partial Public Class ListReportGenerator
             ' This method only ever sets the flag to True, never back to False.
             ReportSettings.ReportGlobals.gInsufficientPermission = True
 
-            UsarPermTable = ReportSettings.DatabaseHelper.UsarDbConnect("SELECT * FROM UserPermErrorTable", _connection, "")
+            UsarPermTable = ReportSettings.DatabaseHelper.ExecuteDataTable("SELECT * FROM UserPermErrorTable", _connection, "")
             UsarErrorDa = New SqlDataAdapter("SELECT * FROM UserPermErrorTable", _connection)
             ' The command builder derives the INSERT from the SELECT, so the column names
             ' assigned below must exist in UserPermErrorTable.

@@ -106,7 +106,7 @@ Partial Public Class ListReportGenerator
 
                 ' Pages under 'lists/' would all share the name 'lists', so these rows take the
                 ' second path segment instead.
-                dtSiteChanges = ReportSettings.DatabaseHelper.GetDataTableFromSelectQuery("SELECT * from SiteMonthlyHitsTable where [List Name]='lists'", _connection, "ConstructQueryToCreateListNameField()")
+                dtSiteChanges = ReportSettings.DatabaseHelper.ExecuteDataTable("SELECT * from SiteMonthlyHitsTable where [List Name]='lists'", _connection, "ConstructQueryToCreateListNameField()")
 
                 If Not (dtSiteChanges Is Nothing) Then
                     If dtSiteChanges.Rows.Count > 0 Then
@@ -211,7 +211,7 @@ Partial Public Class ListReportGenerator
         Dim sqlCopy As SqlBulkCopy = Nothing
         Try
             sqlCopy = New SqlBulkCopy(_connection)
-            dt = ReportSettings.DatabaseHelper.GetDataTableFromSelectQuery("Select * from " & sourceTbl, _connection, "")
+            dt = ReportSettings.DatabaseHelper.ExecuteDataTable("Select * from " & sourceTbl, _connection, "")
             sqlCopy.DestinationTableName = "SiteMonthlyHitsTable"
             If dt IsNot Nothing Then
                 If dt.Rows.Count > 0 Then
@@ -343,7 +343,7 @@ TryNext:
                 ' Columns appear in table order, so the result lines up with the destination when
                 ' bulk copied back by ordinal.
                 selectQuery = " SELECT " & columns & " FROM SiteMonthlyHitsTable" & " WHERE [List Name]<>''" & " and [List Name]<>'_vti_bin' " & whereQuery
-                siteHitsSummary = ReportSettings.DatabaseHelper.GetDataTableFromSelectQuery(selectQuery, _connection, "CalculateHitsSummary()")
+                siteHitsSummary = ReportSettings.DatabaseHelper.ExecuteDataTable(selectQuery, _connection, "CalculateHitsSummary()")
 
                 ' The table is emptied before the summary is written back. If the summary query
                 ' returned Nothing, the table stays empty.

@@ -122,7 +122,7 @@ ErrorHandler:
     Public Sub SetReportName(ByVal value As String)
 
         _reportName = value
-        _tableName = CStr(ReportSettings.DataUtilities.CleanReportName(_sourceName, _reportName))
+        _tableName = CStr(ReportSettings.DataUtilities.GetTableName(_sourceName, _reportName))
 
     End Sub
 
@@ -243,10 +243,10 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         ReportSettings.ReportGlobals.Bracket = False
-        _connection = ReportSettings.DatabaseHelper.GetDBConnection(_serverName, _isActive, LicenseKey, "")
+        _connection = ReportSettings.DatabaseHelper.OpenConnection(_serverName, _isActive, LicenseKey, "")
         ' Permission errors left over from a previous run are removed before
         ' CheckListPermission2 records new ones.
-        ReportSettings.DatabaseHelper.CommitCommand("Delete from UserPermErrorTable", _connection, "CollectListReportData()-Delete UserPermErrorTable records")
+        ReportSettings.DatabaseHelper.ExecuteNonQuery("Delete from UserPermErrorTable", _connection, "CollectListReportData()-Delete UserPermErrorTable records")
 
         If _reportScope = 3 Then
             ' For a single list, permissions are checked on the list's parent web. This
@@ -264,7 +264,7 @@ ErrorHandler:
             ' remembered column names are cleared before the report is rebuilt.
             If _reportName = "List Hits - Monthly Usage" Then
 
-                ReportSettings.DatabaseHelper.DeleteTableIfExists(_connection, "SiteMonthlyHitsTable%", "CollectListReportData()")
+                ReportSettings.DatabaseHelper.DropTables(_connection, "SiteMonthlyHitsTable%", "CollectListReportData()")
                 ReportSettings.DataUtilities.DropTable(_connection, "SiteMonthlyHitsTable")
                 ReportSettings.DataUtilities.DropTable(_connection, "SiteDailyHitsTable")
                 SharePointHelper.KnownColumnNames = Nothing

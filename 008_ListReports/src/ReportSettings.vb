@@ -83,36 +83,12 @@ Namespace ReportSettings
         Public Shared Function OpenConnection(ByVal databaseName As String, ByVal adminTask As Boolean, ByVal taskName As String, ByVal caller As String) As SqlConnection
             Return DatabaseUtilities.OpenConnection2(databaseName, adminTask, taskName, caller)
         End Function
-        Public Shared Function GetDBConnection(ByVal databaseName As String, ByVal adminTask As Boolean, ByVal taskName As String, ByVal caller As String) As SqlConnection
-            Return DatabaseUtilities.OpenConnection2(databaseName, adminTask, taskName, caller)
-        End Function
 
         Public Shared Function ExecuteNonQuery(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Boolean
             Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
         End Function
-        Public Shared Function ExecuteNonQuerySQL(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Boolean
-            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
-        End Function
-        Public Shared Function CommitCommand(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Boolean
-            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
-        End Function
 
         Public Shared Function ExecuteDataTable(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
-        Public Shared Function ExecuteSelectQuerySQL(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
-        Public Shared Function GetDataTableFromSelectQuery(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
-        Public Shared Function OpenRecordset(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
-        Public Shared Function GetRecordSet(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
-        End Function
-        Public Shared Function UsarDbConnect(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
             Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
         End Function
 
@@ -131,9 +107,6 @@ Namespace ReportSettings
         Public Shared Sub DropTables(ByVal connection As SqlConnection, ByVal pattern As String, ByVal caller As String)
             DatabaseUtilities.DeleteSqlTablesByPattern(connection, pattern, caller)
         End Sub
-        Public Shared Sub DeleteTableIfExists(ByVal connection As SqlConnection, ByVal pattern As String, ByVal caller As String)
-            DatabaseUtilities.DeleteSqlTablesByPattern(connection, pattern, caller)
-        End Sub
 
         Public Shared Sub GetSiteCreationDate(ByVal webApplicationUrl As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
             DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(webApplicationUrl, lastRun, neverRun, useExpirationTime, expirationTime)
@@ -147,12 +120,6 @@ Namespace ReportSettings
     Public Class DataUtilities
 
         Public Shared Function GetTableName(ByVal scope As String, ByVal reportName As String) As Object
-            Return ReportTableManager.GetTableName(scope, reportName)
-        End Function
-        Public Shared Function CleanReportName(ByVal scope As String, ByVal reportName As String) As Object
-            Return ReportTableManager.GetTableName(scope, reportName)
-        End Function
-        Public Shared Function ResolveTableName(ByVal scope As String, ByVal reportName As String) As Object
             Return ReportTableManager.GetTableName(scope, reportName)
         End Function
 

@@ -108,7 +108,7 @@ Err_WritePageHitsInfoIntoDB:
                 If ReportSettings.DatabaseHelper.CheckTableExistence(Connection, "SiteMonthlyHitsTable", "PopulateAllMonthlyHitsTableEntries()") Then
                     ' Web Title is added after ProcessSiteHits, so only rows already in the table
                     ' can receive the title.
-                    ReportSettings.DatabaseHelper.ExecuteNonQuerySQL("alter table SiteMonthlyHitsTable add [Web Title] nVarchar(500)", Connection, "PopulateAllMonthlyHitsTableEntries()-create Web Title column")
+                    ReportSettings.DatabaseHelper.ExecuteNonQuery("alter table SiteMonthlyHitsTable add [Web Title] nVarchar(500)", Connection, "PopulateAllMonthlyHitsTableEntries()-create Web Title column")
                     UpdateMonthlyHitsWebTitle(siteCurrent.Title, siteCurrent.Url, "PopulateAllMonthlyHitsTableEntries()")
                 End If
                 _totalCount = 4
@@ -150,7 +150,7 @@ Err_WritePageHitsInfoIntoDB:
                     If loopCounter = 0 Then
                         If Not String.IsNullOrEmpty(strTableName) Then
                             If ReportSettings.DatabaseHelper.CheckTableExistence(Connection, strTableName, "PopulateAllMonthlyHitsTableEntries()") Then
-                                ReportSettings.DatabaseHelper.ExecuteNonQuerySQL("Select * into SiteMonthlyHitsTable from " & strTableName, Connection, "PopulateAllMonthlyHitsTableEntries()")
+                                ReportSettings.DatabaseHelper.ExecuteNonQuery("Select * into SiteMonthlyHitsTable from " & strTableName, Connection, "PopulateAllMonthlyHitsTableEntries()")
                             End If
                         End If
                     Else
@@ -172,7 +172,7 @@ Err_WritePageHitsInfoIntoDB:
 
                     ' Web Title is added only after all rows are merged, so the source tables and
                     ' the destination keep the same columns during the ordinal bulk copies.
-                    ReportSettings.DatabaseHelper.ExecuteNonQuerySQL("alter table SiteMonthlyHitsTable add [Web Title] nVarchar(500)", Connection, "PopulateAllMonthlyHitsTableEntries()-create Web Title column")
+                    ReportSettings.DatabaseHelper.ExecuteNonQuery("alter table SiteMonthlyHitsTable add [Web Title] nVarchar(500)", Connection, "PopulateAllMonthlyHitsTableEntries()-create Web Title column")
                     Try
                         For Each siteKey As String In _siteCache.Keys
                             Try
@@ -227,7 +227,7 @@ Err_WritePageHitsInfoIntoDB:
 
         Try
             target = New SqlBulkCopy(Connection)
-            monthlyTable = ReportSettings.DatabaseHelper.ExecuteSelectQuerySQL("Select * from " & tableName, Connection, "")
+            monthlyTable = ReportSettings.DatabaseHelper.ExecuteDataTable("Select * from " & tableName, Connection, "")
             ' No column mappings are set, so the source table's columns must be in the same order
             ' as SiteMonthlyHitsTable's.
             target.DestinationTableName = "SiteMonthlyHitsTable"
@@ -273,8 +273,8 @@ Err_WritePageHitsInfoIntoDB:
 
 
                 '' Drop the Page URL column and Last accessed column
-                ReportSettings.DatabaseHelper.ExecuteNonQuerySQL("ALTER TABLE SiteMonthlyHitsTable DROP COLUMN [Page URL]", Connection, "")
-                ReportSettings.DatabaseHelper.ExecuteNonQuerySQL("ALTER TABLE SiteMonthlyHitsTable DROP COLUMN [Last Accessed Date]", Connection, "")
+                ReportSettings.DatabaseHelper.ExecuteNonQuery("ALTER TABLE SiteMonthlyHitsTable DROP COLUMN [Page URL]", Connection, "")
+                ReportSettings.DatabaseHelper.ExecuteNonQuery("ALTER TABLE SiteMonthlyHitsTable DROP COLUMN [Last Accessed Date]", Connection, "")
 
                 '' Get the Column List for Selecting and summing
                 daHitsSummary = New SqlClient.SqlDataAdapter("SELECT * FROM SiteMonthlyHitsTable WHERE 1=2", Connection)
@@ -330,10 +330,10 @@ Err_WritePageHitsInfoIntoDB:
                 ' [A],sum([B]) as [B] FROM SiteMonthlyHitsTable GROUP BY [A]", so two rows for the
                 ' same A with B of 5 and 7 become one row with 12.
                 strColumns = " SELECT " & SelectColumns & " FROM SiteMonthlyHitsTable" & groupBy
-                dtSummary = ReportSettings.DatabaseHelper.ExecuteSelectQuerySQL(strColumns, Connection, "CalculateHitsSummary()")
+                dtSummary = ReportSettings.DatabaseHelper.ExecuteDataTable(strColumns, Connection, "CalculateHitsSummary()")
                 ' The table is emptied only after the summary query has run, and is refilled from
                 ' that result. If the query returns Nothing, the table stays empty.
-                ReportSettings.DatabaseHelper.ExecuteNonQuerySQL("Delete from SiteMonthlyHitsTable", Connection, "")
+                ReportSettings.DatabaseHelper.ExecuteNonQuery("Delete from SiteMonthlyHitsTable", Connection, "")
                 If dtSummary IsNot Nothing Then
                     If dtSummary.Rows.Count > 0 Then
                         ' The summary's select list follows the table's own column order, and

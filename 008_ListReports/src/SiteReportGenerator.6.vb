@@ -259,7 +259,7 @@ L0:
         ' since each group has a single day, so it is the join on [Recent Day] that keeps only the
         ' latest day. Example: temp rows (day 1, 5 hits), (day 2, 3 hits) and (day 2, 4 hits) for
         ' one web give one report row with Recent Day 2 and Recent Day Hits 7.
-        Dim tblSiteHitsSummaryInfo As DataTable = ReportSettings.DatabaseHelper.GetRecordSet("SELECT  A.[Web URL], A.[Web Title], A.[Total Hits], A.[Recent Month Hits],   A.[Recent Day], B.[Recent Day Hits] " & _
+        Dim tblSiteHitsSummaryInfo As DataTable = ReportSettings.DatabaseHelper.ExecuteDataTable("SELECT  A.[Web URL], A.[Web Title], A.[Total Hits], A.[Recent Month Hits],   A.[Recent Day], B.[Recent Day Hits] " & _
                                  " FROM " & _
                                      "( " & _
                                          " SELECT  " & _

@@ -122,7 +122,7 @@ Partial Public Class SiteReportGenerator
     ''' </summary>
     Public Sub SetReportName(ByVal name As String)
         ReportName = name
-        _tableName = CStr(ReportSettings.DataUtilities.ResolveTableName(_reportTemplate, ReportName))
+        _tableName = CStr(ReportSettings.DataUtilities.GetTableName(_reportTemplate, ReportName))
     End Sub
 
     Public Function GetResults() As ArrayList
