@@ -143,6 +143,26 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
+    Public Sub WithShowAtLaunchTheStartUpLeavesTheTaskStatusViewToShownSoItOpensOnce()
+        AppCommon.WriteServerSettingsToXml("", Nothing, 1, ServerName(), "SQL Authentication", SqlStandIn.Login, "secret")
+        AppGlobals.AppInfo.SetShowTaskHistoryAtLaunch(True)
+        Dim views As Integer = 0
+        handlers(GetType(TaskStatusForm)) = Function(f As Form)
+                                                views += 1
+                                                f.Close()
+                                                Return True
+                                            End Function
+        Using main As New MainForm2()
+            RunMainWindowProcess(main, "Starting Events")
+            Assert.Equal(0, views)
+            Assert.True(Find(Of Boolean)(main, "_showTaskStatusPending"))
+            ' What Shown does after the licence gate.
+            main.GetType().GetMethod("ShowRecentTaskStatus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
+        End Using
+        Assert.Equal(1, views)
+    End Sub
+
+    <Fact>
     Public Sub ClosingWithTruncationChosenDropsTheReportTablesAndRecordsTheTruncation()
         AppCommon.WriteServerSettingsToXml("", Nothing, 1, ServerName(), "SQL Authentication", SqlStandIn.Login, "secret")
         Dim database As String = AppPaths.AppPaths.DatabaseName

@@ -160,7 +160,6 @@ Public Class MainForm2
                 Dim objPrReportsDataAccess As New AppPaths.DataTableSchemas
                 objPrReportsDataAccess.EnsureDatabaseSchema(AppPaths.AppPaths.DatabaseName, False, "")
                 objPrReportsDataAccess = Nothing
-                Call ShowRecentTaskStatus()
                 _processStatusUpdater.OnProcessStatusUpdate("Launching Quick Reports wizard...")
                 _showTaskStatusPending = True
             End If
