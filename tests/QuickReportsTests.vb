@@ -34,6 +34,7 @@ Public Class QuickReportsTests
             f.Dispose()
         Next
         Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", _farmBefore)
+        AppPaths.AppPaths.useDays = True
     End Sub
 
     ' Answers each message box (keeping its text) and runs the registered step once for each dialog.
@@ -265,6 +266,17 @@ Public Class QuickReportsTests
             Activate(window, "ListForm_Activated")
             Click(main, "ReportViewerButton_Click")
             Assert.Contains("Date range: Last 7 days", headers)
+            ' A date range from 25 to 15 days ago holds only the older change.
+            handlers(GetType(ReportDaysDateRangeDialog)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                                 Find(Of RadioButton)(f, "OptDateRange").Checked = True
+                                                                                                                 Find(Of DateTimePicker)(f, "StartDatePicker").Value = DateTime.Today.AddDays(-25)
+                                                                                                                 Find(Of DateTimePicker)(f, "EndDatePicker").Value = DateTime.Today.AddDays(-15)
+                                                                                                                 Find(Of Button)(f, "CmdOk").PerformClick()
+                                                                                                             End Sub))
+            Find(Of Button)(window, "CmdModify").PerformClick()
+            Find(Of Button)(window, "CmdGo").PerformClick()
+            Assert.Equal("Between " & DateTime.Today.AddDays(-15) & " and " & DateTime.Today.AddDays(-25), Find(Of Label)(window, "LblLast").Text)
+            Assert.Equal(DateTime.Today.AddDays(-20), CDate(grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells("List Name").Value) = "Announcements").Cells("Last Activity Date").Value).Date)
         End Using
     End Sub
 

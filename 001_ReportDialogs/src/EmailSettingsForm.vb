@@ -442,7 +442,7 @@ Public Class EmailSettingsForm
                         If (AppPaths.AppPaths.IsLastDateCheckBox) Then
                             reportviewer.AddReportHeader("Date range", "Last " & AppPaths.AppPaths.dateIntervalValue & " days")
                         Else
-                            reportviewer.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.StartDate.Date & " and " & AppPaths.AppPaths.EndDate.Date)
+                            reportviewer.AddReportHeader("Date range", "Between " & AppPaths.AppPaths.reportStartDate.Date & " and " & AppPaths.AppPaths.reportEndDate.Date)
                         End If
 
                         If (AppPaths.GroupByOptionsProvider.IsDataSinceReport(AppPaths.AppPaths.strQueryName)) Then

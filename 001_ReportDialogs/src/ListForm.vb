@@ -160,7 +160,7 @@ Public Class ListForm
         ' DoEvents lets the form repaint after the unlock, before the data load blocks the UI
         ' thread.
         Application.DoEvents()
-        AppPaths.AppPaths.DisplayGroupByFields = True
+        AppPaths.AppPaths.useDays = True
         LoadReportData()
         Exit Sub
 err1:
@@ -961,10 +961,9 @@ err1:
 
             If frmDateRange.DialogResult = DialogResult.OK Then
                 frmDateRange.Close()
-                ' DisplayGroupByFields is set True in ListForm_Shown, and in that mode the panel
-                ' shows a day count. Otherwise it shows explicit start and end dates in a wider
-                ' panel.
-                If AppPaths.AppPaths.DisplayGroupByFields Then
+                ' In days mode, the dialog's choice and ListForm_Shown's start, the panel shows a
+                ' day count. Otherwise it shows explicit start and end dates in a wider panel.
+                If AppPaths.AppPaths.useDays Then
                     DaysPanel.Width = 212
                     LblLast.Text = "Last " & frmDateRange.Days & " days"
                     ' CmdGo_Click passes AppPaths.reportdays, which the dialog has set; _days
@@ -978,9 +977,9 @@ err1:
 
                 Else
                     DaysPanel.Width = 320
-                    AppPaths.AppPaths.StartDate = frmDateRange.StartDate
-                    AppPaths.AppPaths.EndDate = frmDateRange.EndDate
-                    LblLast.Text = "Between " & AppPaths.AppPaths.EndDate & " and " & AppPaths.AppPaths.StartDate
+                    AppPaths.AppPaths.reportStartDate = frmDateRange.StartDate
+                    AppPaths.AppPaths.reportEndDate = frmDateRange.EndDate
+                    LblLast.Text = "Between " & AppPaths.AppPaths.reportEndDate & " and " & AppPaths.AppPaths.reportStartDate
 
                 End If
 

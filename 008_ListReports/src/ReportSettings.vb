@@ -160,7 +160,6 @@ Namespace ReportSettings
 
         Public Shared MINDATE As Date = #1/1/1900#
         Public Shared MAXDATE As Date = #12/31/9998#
-        Public Shared DefaultStartDate As Date = MINDATE, DefaultEndDate As Date = MAXDATE
         Public Shared StartDate As Date = MINDATE, EndDate As Date = MAXDATE.AddDays(-1)
         Public Shared FromDate As Date = MINDATE, ToDate As Date = MAXDATE
         Public Shared LogStartDate As Date = MINDATE, LogEndDate As Date = MAXDATE
@@ -171,8 +170,35 @@ Namespace ReportSettings
 
         Public Shared DaysBack, NumberOfDays, LastDaysCount, LogDays, LogonDays, SelectedDays, RetentionDays, NoOfDaysProcess, DaysToSubtract, DEFAULTRECENTMONTH As Integer
 
-        Public Shared UseDaysBack, UseDaysFilter, IsDaysFilterSet, IsDaysBackSpecified, UseLogDays, OverrideLogDays, UseDefaultLogonDays, UseNoOfDaysProcess, UseRecentDays, UseRetentionDays, UseSelectedDays As Boolean
-        Public Shared LastDaysOptionSelected, AdvancedOptionSpecified, IsDefaultEnd, IsSelectedDate, IsIISLogFile, ISRECENTMONTHS, ISDEFAULTRECENTMONTHS, AdjustDate, LogFromDateTime, CancelRequested As Boolean
+        ''' <summary>The report's days (True) or its date range, StartDate to EndDate, as the report windows chose them.</summary>
+        Public Shared UseDaysBack As Boolean = True
+        ''' <summary>The change-log reports read the same choice and range under these names.</summary>
+        Public Shared Property IsSelectedDate() As Boolean
+            Get
+                Return UseDaysBack
+            End Get
+            Set(ByVal value As Boolean)
+                UseDaysBack = value
+            End Set
+        End Property
+        Public Shared ReadOnly Property IsDefaultEnd() As Boolean
+            Get
+                Return Not UseDaysBack
+            End Get
+        End Property
+        Public Shared ReadOnly Property DefaultStartDate() As Date
+            Get
+                Return StartDate
+            End Get
+        End Property
+        Public Shared ReadOnly Property DefaultEndDate() As Date
+            Get
+                Return EndDate
+            End Get
+        End Property
+
+        Public Shared UseDaysFilter, IsDaysFilterSet, IsDaysBackSpecified, UseLogDays, OverrideLogDays, UseDefaultLogonDays, UseNoOfDaysProcess, UseRecentDays, UseRetentionDays, UseSelectedDays As Boolean
+        Public Shared LastDaysOptionSelected, AdvancedOptionSpecified, IsIISLogFile, ISRECENTMONTHS, ISDEFAULTRECENTMONTHS, AdjustDate, LogFromDateTime, CancelRequested As Boolean
 
         Public Shared PermissionErrorFound, PermissionErrorsFound, HasErrorOccurred, gInsufficientPermission, Bracket As Boolean
         Public Shared StatusMessage As String = ""

@@ -360,11 +360,33 @@ Namespace Global.AppPaths
         End Function
 
 #Region "The report windows' day or date-range choice (ReportDaysDateRangeDialog)"
-        Public useDays As Boolean = True
         Public rddok As Boolean
         Public reportdays As Integer = 7
-        Public reportStartDate As Date
-        Public reportEndDate As Date
+        ''' <summary>Days (True) or a date range: the collectors of 008 read the choice and the range.</summary>
+        Public Property useDays() As Boolean
+            Get
+                Return ListReports.ReportSettings.ReportGlobals.UseDaysBack
+            End Get
+            Set(ByVal value As Boolean)
+                ListReports.ReportSettings.ReportGlobals.UseDaysBack = value
+            End Set
+        End Property
+        Public Property reportStartDate() As Date
+            Get
+                Return ListReports.ReportSettings.ReportGlobals.StartDate
+            End Get
+            Set(ByVal value As Date)
+                ListReports.ReportSettings.ReportGlobals.StartDate = value
+            End Set
+        End Property
+        Public Property reportEndDate() As Date
+            Get
+                Return ListReports.ReportSettings.ReportGlobals.EndDate
+            End Get
+            Set(ByVal value As Date)
+                ListReports.ReportSettings.ReportGlobals.EndDate = value
+            End Set
+        End Property
 #End Region
 
 #Region "Members no screen of the main window's start-up uses yet"
@@ -375,10 +397,8 @@ Namespace Global.AppPaths
         End Function
         Public CurrentReportName As Object
         Public DataAvailableSince As Object
-        Public DisplayGroupByFields As Object
         Public EmailByName As Object
         Public EmailSendStatus As Object
-        Public EndDate As Object
         Public Function ExtractRTLUserListFromTextBox(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
             Return Nothing
         End Function
@@ -407,7 +427,6 @@ Namespace Global.AppPaths
         Public Function SendMail(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing, Optional ByVal a5 As Object = Nothing, Optional ByVal a6 As Object = Nothing, Optional ByVal a7 As Object = Nothing, Optional ByVal a8 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public StartDate As Object
         Public ToStopConfigTable As Object
         Public URLTextFromPlanner As Object
         Public ZFl8jZ As Object
