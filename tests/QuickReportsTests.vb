@@ -315,36 +315,40 @@ Public Class QuickReportsTests
         End Try
     End Sub
 
-    ' The error report: after a list report collected by a user who may not manage the list, the
-    ' error alert's View shows the permission errors; its check box turns the alert off.
+    ' The error report: a list report collected by a user who may not manage the list shows the
+    ' status bar's error button and the error alert, whose View shows the permission errors; its
+    ' check box turns the alert off, and the next report shows only the button.
     <Fact>
     Public Sub ErrorAlertViewShowsThePermissionErrorsOfTheReport()
         _farm.Root.SetAttributeValue("CurrentUser", "CONTOSO\sales")
         _farm.Save(Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE"))
         Dim main As MainForm2 = DefaultMain()
-        Using window As New ListForm()
-            window.ReportContext = ChooseReport(main, "LIST", "List Summary", 3, "http://localhost/Shared Documents")
-            window.Show()
-            Pump(40)
-        End Using
+        main.ShowErrorAlertMenuItem.Checked = True
         Dim category As String = Nothing
         Dim resolutions As String() = Nothing
+        Dim alerts As Integer = 0
         handlers(GetType(ErrorReportForm)) = Sub(f As Form)
                                                  category = Find(Of Label)(f, "CategoryLabel").Text
                                                  resolutions = GridValues(Find(Of DataGridView)(f, "ReportGrid"), "Resolution")
                                                  f.Close()
                                              End Sub
         handlers(GetType(ErrorMessageForm)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                    alerts += 1
                                                                                                     Find(Of CheckBox)(f, "OptionCheckBox").Checked = True
                                                                                                     Find(Of Button)(f, "ViewButton").PerformClick()
                                                                                                 End Sub))
-        main.ShowErrorAlertMenuItem.Checked = True
-        Using alert As New ErrorMessageForm()
-            alert.ShowDialog()
-        End Using
-        Assert.Equal("List Summary (List)", category)
-        Assert.Contains("Manage Lists", resolutions.Single())
-        Assert.False(main.ShowErrorAlertMenuItem.Checked)
+        For Each expectedAlerts As Integer In {1, 1}
+            Using window As New ListForm()
+                window.ReportContext = ChooseReport(main, "LIST", "List Summary", 3, "http://localhost/Shared Documents")
+                window.Show()
+                Pump(40)
+            End Using
+            Assert.True(main.ErrorButton.Available)
+            Assert.Equal(expectedAlerts, alerts)
+            Assert.Equal("List Summary (List)", category)
+            Assert.Contains("Manage Lists", resolutions.Single())
+            Assert.False(main.ShowErrorAlertMenuItem.Checked)
+        Next
     End Sub
 
     ' A toolbar button's handler of the main window, run as its click runs it.

@@ -15,8 +15,20 @@ Partial Public Class MainForm2
             Return ImageListIcons
         End Get
     End Property
-    Friend Addbtn, CancelRunMenuItem, ClearFilter, ClearFilterToolStripButton, CopyMenuItem, DateRange, DeleteTaskMenuItem, EventViewer, ExportAll, ExportToBtn, FindNext, NextStepBtn, POLeftNavigator, PreviousStepBtn, PrintAll, PrintExcel, PrintGrid, PrintHTML, PrintMenuItem, PropertiesMenuItem, ReportTaskSummaryButton, ReportWithDate, RunNowMenuItem, SaveMenuItem, SendMailBtn, StopLoadingMenuItem, UseInScope, ViewHistoryMenuItem, btnCompilePR, btnDeleteHistory, btnNewPR, btnShowActivity, btnTMHelp, btnTMLogOff, btnTMLogOn, btnTMNew, btnTMOptions, cmdGo, editbtn, fieldCustomise, lblFilter, qtbTaskMgr, staticLaunchTaskManager, tbStatusLabel As New ToolStripButton
+    Friend Addbtn, CancelRunMenuItem, ClearFilter, ClearFilterToolStripButton, CopyMenuItem, DeleteTaskMenuItem, EventViewer, ExportAll, ExportToBtn, FindNext, NextStepBtn, POLeftNavigator, PreviousStepBtn, PrintAll, PrintExcel, PrintGrid, PrintHTML, PrintMenuItem, PropertiesMenuItem, ReportTaskSummaryButton, RunNowMenuItem, SaveMenuItem, SendMailBtn, StopLoadingMenuItem, UseInScope, ViewHistoryMenuItem, btnCompilePR, btnDeleteHistory, btnNewPR, btnShowActivity, btnTMHelp, btnTMLogOff, btnTMLogOn, btnTMNew, btnTMOptions, cmdGo, editbtn, fieldCustomise, lblFilter, qtbTaskMgr, staticLaunchTaskManager, tbStatusLabel As New ToolStripButton
     Friend l4ruu As New ToolStripButton
+    ' The report windows show the status bar's error button and ask whether the error alert is on
+    ' under these names.
+    Friend ReadOnly Property DateRange() As ToolStripButton
+        Get
+            Return ErrorButton
+        End Get
+    End Property
+    Friend ReadOnly Property ReportWithDate() As MenuItem
+        Get
+            Return ShowErrorAlertMenuItem
+        End Get
+    End Property
     ' SiteForm enables the report tools under these names, in the order WebApplicationForm enables them by
     ' its readable names.
     Friend ReadOnly Property qoNLZ() As ToolStripButton

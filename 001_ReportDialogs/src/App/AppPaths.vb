@@ -359,6 +359,22 @@ Namespace Global.AppPaths
             Return AppCommon.CheckIisLogUsageSettings()
         End Function
 
+        ''' <summary>
+        ''' True when the report just collected met permission errors: each collector empties
+        ''' UserPermErrorTable first and writes a row for each error, which the error report shows.
+        ''' </summary>
+        Public ReadOnly Property ReportWithDateRange() As Boolean
+            Get
+                Dim connection As System.Data.SqlClient.SqlConnection = DatabaseHelper.OpenConnection(GetConnectionInfo().DatabasePath, False, "", "ReportWithDateRange")
+                If connection Is Nothing Then Return False
+                Try
+                    Return DatabaseHelper.GetDataTable("Select * from UserPermErrorTable", connection, "ReportWithDateRange").Rows.Count > 0
+                Finally
+                    connection.Close()
+                End Try
+            End Get
+        End Property
+
 #Region "The report windows' day or date-range choice (ReportDaysDateRangeDialog)"
         Public rddok As Boolean
         Public reportdays As Integer = 7
@@ -416,7 +432,6 @@ Namespace Global.AppPaths
         Public ReportScope As Object
         Public ReportTitle As Object
         Public ReportUrl As Object
-        Public ReportWithDateRange As Object
         Public ScopeName As Object
         Public ScopeOfReport As Object
         Public ScopeTextFromPlanner As Object
