@@ -297,6 +297,16 @@ Public Class QuickReportsTests
                 Dim grid = Find(Of DataGridView)(window, "ListGrid")
                 Dim months = AuditHelpers.SessionState.MonthColumns.Cast(Of String)().ToArray()
                 Dim lastTwo As Integer = CInt(grid.Rows(0).Cells(months(0)).Value) + CInt(grid.Rows(0).Cells(months(1)).Value)
+                ' The Quick Filter offers the month columns as fields.
+                Dim fields As String() = Nothing
+                handlers(GetType(QuickFilterForm)) = Sub(f As Form)
+                                                         fields = Find(Of ComboBox)(f, "FieldNameComboBox").Items.Cast(Of String)().ToArray()
+                                                         f.Close()
+                                                     End Sub
+                Using filter As New QuickFilterForm()
+                    filter.ShowDialog()
+                End Using
+                Assert.Subset(New HashSet(Of String)(fields), New HashSet(Of String)(months))
                 handlers(GetType(MonthRangeDialog)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                                                            For Each range In {New String() {months(0), months(1)}, New String() {months(1), months(0)}}
                                                                                                                Find(Of ComboBox)(f, "StartMonthCombo").SelectedItem = range(0)

@@ -317,7 +317,7 @@ Err_Handler:
 
     ''' <summary>
     ''' Field order is Web URL, Web Title, the report-specific columns, Total Hits, then the
-    ''' SessionState.oValues entries. Restore matches these texts exactly against saved names.
+    ''' SessionState.MonthColumns entries. Restore matches these texts exactly against saved names.
     ''' </summary>
     Private Sub DefaultFields()
         Try
@@ -335,7 +335,7 @@ Err_Handler:
                 FieldsTreeView.Nodes.Add("List Name")
             End If
             FieldsTreeView.Nodes.Add("Total Hits")
-            For Each str As String In SessionState.oValues
+            For Each str As String In SessionState.MonthColumns
                 FieldsTreeView.Nodes.Add(str)
             Next
             FieldsTreeView.EndUpdate()

@@ -70,7 +70,7 @@ err_Handler:
             FieldNameComboBox.Items.Add("Total Hits")
             Dim sMonths As String = ""
             ' Each month is both a selectable field and a column that is summed into Total Hits.
-            For Each itm As String In AuditHelpers.SessionState.MonthsInReport
+            For Each itm As String In AuditHelpers.SessionState.MonthColumns
                 FieldNameComboBox.Items.Add(itm)
                 ' With months Jan and Feb, DefaultColumns becomes "[Jan],[Feb]" and sMonths
                 ' becomes "[Jan]+[Feb]" once the trailing separators are trimmed.

@@ -21,7 +21,6 @@ Namespace Global.AuditHelpers
                 Return ListReports.SharePointHelper.KnownColumnNames
             End Get
         End Property
-        Public Shared MonthsInReport As Object
         Public Shared Function ReplaceString(Optional ByVal a0 As Object = Nothing) As Object
             Return Nothing
         End Function
@@ -58,7 +57,6 @@ Namespace Global.AuditHelpers
                 EndMonth = value
             End Set
         End Property
-        Public Shared oValues As Object
         Public Shared Function rEIeWZ(ByVal flags As Double) As String
             Return GetAuditFlagsText(flags)
         End Function
