@@ -378,6 +378,15 @@ Namespace Global.AppPaths
 #Region "The report windows' day or date-range choice (ReportDaysDateRangeDialog)"
         Public rddok As Boolean
         Public reportdays As Integer = 7
+        ''' <summary>The site window's name for the day count.</summary>
+        Public Property ZFl8jZ() As Object
+            Get
+                Return reportdays
+            End Get
+            Set(ByVal value As Object)
+                reportdays = value
+            End Set
+        End Property
         ''' <summary>Days (True) or a date range: the collectors of 008 read the choice and the range.</summary>
         Public Property useDays() As Boolean
             Get
@@ -444,7 +453,6 @@ Namespace Global.AppPaths
         End Function
         Public ToStopConfigTable As Object
         Public URLTextFromPlanner As Object
-        Public ZFl8jZ As Object
         Public __n04e7996b538f9a1922ed7a8b As Object
         Public __n10c63c5851a26f5fdee69a81 As Object
         Public __n15855cf8f6847e122f40851d As Object
