@@ -274,13 +274,13 @@ Friend Module GridDisplayFunctions2
                                     If LCase(Gridview.Rows(iOuterCount)(0).ToString) <> LCase(Gridview.Rows(iOuterCount - 1)(0).ToString) Then
                                         DestRow(sColName) = InnerRow([iS])
                                     Else
-                                        If (AppPaths.DatabaseHelper.SortName) = "Visited By" Or (AppPaths.DatabaseHelper.SortName) = "Visited Date" Then
+                                        If (AppPaths.DatabaseHelper.SelectedPageName) = "Visited By" Or (AppPaths.DatabaseHelper.SelectedPageName) = "Visited Date" Then
                                             If sColName = "Visit Count" Or sColName = "Action" Then
                                                 If Gridview.Rows(iOuterCount)("Item URL").ToString <> Gridview.Rows(iOuterCount - 1)("Item URL").ToString Then
                                                     DestRow(sColName) = InnerRow([iS])
                                                 End If
                                             End If
-                                        ElseIf (AppPaths.DatabaseHelper.SortName) = "Item URL" Or (AppPaths.DatabaseHelper.SortName) = "Item Title" Then
+                                        ElseIf (AppPaths.DatabaseHelper.SelectedPageName) = "Item URL" Or (AppPaths.DatabaseHelper.SelectedPageName) = "Item Title" Then
                                             If sColName = "Total Visit Count" Then
                                                 If Gridview.Rows(iOuterCount)("Item URL").ToString <> Gridview.Rows(iOuterCount - 1)("Item URL").ToString Then
                                                     DestRow(sColName) = InnerRow([iS])

@@ -492,7 +492,7 @@ err1:
         ' blalldata chooses between the STS month-column field list and the plain report field
         ' list.
         blalldata = GroupByOptionsProvider.IsMonthlyUsageReport("")
-        If AppPaths.AppPaths.CurrentReportName = "List Visits" And Not AppPaths.AppPaths.IsReportCustomized Then
+        If AppPaths.AppPaths.ReportName = "List Visits" And Not AppPaths.AppPaths.IsReportCustomized Then
             strTemp = MakeListGroupByFieldsForListVisitsReport(strGroupbyName)
         Else
             If blalldata Then
@@ -909,7 +909,7 @@ err1:
     ''' column is passed to PaintGridCell on each cell paint event.
     ''' </summary>
     Private Sub ListGrid_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles ListGrid.CellPainting
-        If Not (AppPaths.AppPaths.CurrentReportName = "List Visits" Or GroupByOptionsProvider.IsMonthlyUsageReport("")) Then
+        If Not (AppPaths.AppPaths.ReportName = "List Visits" Or GroupByOptionsProvider.IsMonthlyUsageReport("")) Then
             For index As Integer = 0 To ListGrid.Columns.Count - 1
                 GridDisplayFunctions2.PaintGridCell(sender, index, e)
             Next

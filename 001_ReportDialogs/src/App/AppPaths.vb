@@ -359,6 +359,12 @@ Namespace Global.AppPaths
             Return AppCommon.CheckIisLogUsageSettings()
         End Function
 
+        ''' <summary>The site window's name for the date the site collector's change log starts (008).</summary>
+        Public ReadOnly Property rsAjUZ() As Object
+            Get
+                Return ListReports.ReportSettings.ReportGlobals.FirstLogDate
+            End Get
+        End Property
         ''' <summary>
         ''' True when the report just collected met permission errors: each collector empties
         ''' UserPermErrorTable first and writes a row for each error, which the error report shows.
@@ -420,7 +426,6 @@ Namespace Global.AppPaths
         Public Function CreateUserProfile(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public CurrentReportName As Object
         Public DataAvailableSince As Object
         Public EmailByName As Object
         Public EmailSendStatus As Object
@@ -467,7 +472,6 @@ Namespace Global.AppPaths
         Public gstrDisplayName As Object
         Public gstrReportListName As Object
         Public ow4oUZ As Object
-        Public rsAjUZ As Object
         Public sDaysChange As Object
         Public strQueryName As Object
         Public strReportCategory As Object
@@ -503,7 +507,6 @@ Namespace Global.AppPaths
             Return False
         End Function
         Public Shared SelectedPageName As Object
-        Public Shared SortName As Object
 #End Region
     End Class
 
