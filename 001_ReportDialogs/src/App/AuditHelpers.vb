@@ -21,8 +21,9 @@ Namespace Global.AuditHelpers
                 Return ListReports.SharePointHelper.KnownColumnNames
             End Get
         End Property
-        Public Shared Function ReplaceString(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>The name the library chooser shows for Central Administration's URL (008 SharePointHelper).</summary>
+        Public Shared Function ReplaceString(ByVal url As String) As String
+            Return ListReports.SharePointHelper.GetCentralAdminName2(url)
         End Function
         Public Shared ReadOnly Property ReportMonths() As ArrayList
             Get
