@@ -16,6 +16,7 @@ Public Class CollectorTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", _farmBefore)
+        Environment.SetEnvironmentVariable("STS_USAGE_LOG_DIR", Nothing)
     End Sub
 
     ''' <summary>Points the SharePoint stand-in at a fresh copy of the sample farm, run as the given user.</summary>
@@ -60,6 +61,25 @@ Public Class CollectorTests
         Return _farm.Descendants("Web").First(Function(w) CStr(w.Attribute("Url")) = "http://localhost")
     End Function
 
+    ''' <summary>Points the usage-log reader at a log of these hits (time, web URL, page), in this order.</summary>
+    Private Shared Sub UsageLog(ByVal ParamArray hits As Tuple(Of Date, String, String)())
+        Dim logs As String = Path.Combine(Path.GetTempPath(), "usage-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(logs)
+        File.WriteAllLines(Path.Combine(logs, "usage.log"), hits.Select(Function(h) h.Item1.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & h.Item2 & vbTab & h.Item3 & vbTab & "CONTOSO\jane"))
+        Environment.SetEnvironmentVariable("STS_USAGE_LOG_DIR", logs)
+    End Sub
+
+    ''' <summary>The months in which a web of the monthly hits table has hits, as "Mon-yyyy=hits", newest first.</summary>
+    Private Shared Function MonthHits(ByVal table As DataTable, ByVal web As String) As String()
+        Dim row As DataRow = table.Rows.Cast(Of DataRow)().Single(Function(r) CStr(r("Web URL")) = web)
+        Return table.Columns.Cast(Of DataColumn)().Where(Function(c) c.ColumnName Like "???-####" AndAlso CInt(row(c)) > 0).Select(Function(c) c.ColumnName & "=" & CInt(row(c))).ToArray()
+    End Function
+
+    ''' <summary>The hits counted by month, in the form of MonthHits.</summary>
+    Private Shared Function Months(ByVal ParamArray hits As Date()) As String()
+        Return hits.GroupBy(Function(d) New Date(d.Year, d.Month, 1)).OrderByDescending(Function(g) g.Key).Select(Function(g) g.Key.ToString("MMM-yyyy", Globalization.CultureInfo.InvariantCulture) & "=" & g.Count()).ToArray()
+    End Function
+
     <Fact>
     Public Sub ListCollectorWritesTheViewsOfEveryListInTheSite()
         UseFarm()
@@ -86,6 +106,47 @@ Public Class CollectorTests
         Dim table As DataTable = Rows(database, "SITE", "Site Permissions")
         Assert.Equal(expected, Pairs(table, "Permission Levels", "Members"))
         Assert.Contains(statuses, Function(s) s.StartsWith("Retrieving"))
+    End Sub
+
+    <Fact>
+    Public Sub SitePermissionsListTheMembersOfADirectoryGroupFromTheDirectory()
+        UseFarm()
+        ' The directory holds the group Sales Team (Ann Lee, Bob Stone); the farm gives it two levels.
+        Dim start As New Diagnostics.ProcessStartInfo("ldapadd", "-c -x -H ldap://127.0.0.1:389/ -D cn=admin,dc=arksp,dc=test -w admin -f """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "directory.ldif") & """")
+        start.UseShellExecute = False
+        start.RedirectStandardError = True
+        start.RedirectStandardOutput = True
+        Diagnostics.Process.Start(start).WaitForExit()
+        Dim site As XElement = RootWeb().Parent
+        site.Add(New XElement("User", New XAttribute("ID", "10"), New XAttribute("LoginName", "CONTOSO\sales team"), New XAttribute("Name", "CONTOSO\sales team"), New XAttribute("IsDomainGroup", "true"), New XAttribute("Sid", "S-1-5-21-1004336348-1177238915-682003330-2001")))
+        RootWeb().Add(New XElement("RoleAssignment", New XAttribute("Member", "CONTOSO\sales team"), New XAttribute("Roles", "Contribute;Read")))
+        _farm.Save(Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE"))
+        Dim database As String = NewDatabase("SITE", "Site Permissions")
+        Dim settings As String = Path.Combine(AppCommon.AppDataPath, "ARKSPSettings", "ServerSettings.xml")
+        Dim before As String = If(File.Exists(settings), File.ReadAllText(settings), Nothing)
+        AppCommon.WriteServerSettingsToXml("", Nothing, 3, "", "", "", "", "", "", "127.0.0.1", "Use currently logged on user")
+        Try
+            Collect(New SiteReport(database, "SITE", 3, "http://localhost", 30, True, False, "Task"), "Site Permissions")
+
+            Dim table As DataTable = Query(database, "SELECT * FROM " & CStr(ReportTableManager.GetTableName("SITE", "Site Permissions")) & " WHERE [Account Type] = 'AD group'")
+            Assert.Equal({"Contribute/Ann Lee", "Contribute/Bob Stone", "Read/Ann Lee", "Read/Bob Stone"}, Pairs(table, "Permission Levels", "Members"))
+            Assert.All(table.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal("CONTOSO\sales team", r("Groups/Users")))
+        Finally
+            If before Is Nothing Then File.Delete(settings) Else File.WriteAllText(settings, before)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MonthlyUsageOfOneSiteCountsOnlyTheHitsOfThatWeb()
+        UseFarm()
+        Dim old As Date = Date.Today.AddDays(-31)
+        UsageLog(Tuple.Create(old, "http://localhost", "default.aspx"), Tuple.Create(old, "http://localhost/hr", "default.aspx"), Tuple.Create(Date.Today, "http://localhost/hr", "default.aspx"))
+        Dim database As String = NewDatabase("SITE", "Site Hits Summary - Monthly Usage")
+        Collect(New SiteReport(database, "SITE", 3, "http://localhost", 30, True, False, "Task"), "Site Hits Summary - Monthly Usage")
+
+        Dim table As DataTable = Query(database, "SELECT * FROM SiteMonthlyHitsTable")
+        Assert.Equal(1, table.Rows.Count)
+        Assert.Equal(Months(old), MonthHits(table, "http://localhost"))
     End Sub
 
     <Fact>

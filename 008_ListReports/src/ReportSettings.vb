@@ -224,14 +224,14 @@ Namespace ReportSettings
             AppCommon.GetAdUserProperties(domain, user, password, name, sid, fullName, userName, title, company, failed)
         End Sub
 
-        ''' <summary>Obfuscated in the first commit; what it does is not decoded here.</summary>
-        Public Shared Sub TOXUzZ(ByVal a1 As String, ByRef a2 As String, ByRef a3 As String, ByRef a4 As String, ByRef a5 As String, ByRef a6 As String, ByRef a7 As String, ByRef a8 As String, ByRef a9 As String, ByRef a10 As String, ByRef a11 As String, ByRef a12 As Integer, ByRef a13 As Date, ByRef a14 As Boolean)
-            Throw New NotSupportedException("TOXUzZ")
+        ''' <summary>The server settings with the directory server, its connect option, user and password, as GetDomainSettings reads them.</summary>
+        Public Shared Sub TOXUzZ(ByVal path As String, ByRef server As String, ByRef authentication As String, ByRef sqlUser As String, ByRef sqlPassword As String, ByRef smtpServer As String, ByRef email As String, ByRef directoryServer As String, ByRef directoryOption As String, ByRef directoryUser As String, ByRef directoryPassword As String, ByRef truncationDays As Integer, ByRef lastTruncation As Date, ByRef truncationDisabled As Boolean)
+            GetDomainSettings(path, server, authentication, sqlUser, sqlPassword, smtpServer, email, directoryServer, directoryOption, directoryUser, directoryPassword, truncationDays, lastTruncation, truncationDisabled)
         End Sub
 
-        ''' <summary>Obfuscated in the first commit; what it does is not decoded here.</summary>
-        Public Shared Sub c2BWL(ByVal a1 As String, ByVal a2 As String, ByVal a3 As String, ByVal a4 As String, ByVal a5 As String, ByRef a6 As List(Of String))
-            Throw New NotSupportedException("c2BWL")
+        ''' <summary>Adds the display names of the members of the directory group with that SID to members.</summary>
+        Public Shared Sub c2BWL(ByVal directoryServer As String, ByVal user As String, ByVal password As String, ByVal groupName As String, ByVal sid As String, ByRef members As List(Of String))
+            AppCommon.GetAdGroupMembers(directoryServer, user, password, groupName, sid, members)
         End Sub
     End Class
 

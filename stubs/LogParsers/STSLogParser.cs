@@ -1,9 +1,10 @@
 // Stand-in for the SharePoint (STS) usage-log parser, which is not to be had here. It reads the
 // usage log files (*.log) in the folder that the environment variable STS_USAGE_LOG_DIR names:
-// one hit a line, tab-separated "yyyy-MM-dd HH:mm:ss", web URL, page URL, user. Category 0 counts
-// hits by page, 1 by user. "Current" covers the last 31 days: one row a web and page or user, with
-// dayN the hits N-1 days before its last access; "Old" covers the hits before, one row a web and
-// page or user, with Month1 the hits of the latest month found and MonthN those N-1 months before.
+// one hit a line, tab-separated "yyyy-MM-dd HH:mm:ss", web URL, page URL, user. A web's hits are
+// the lines that name its URL exactly. Category 0 counts hits by page, 1 by user. "Current" covers
+// the last 31 days: one row a web and page or user, with dayN the hits N-1 days before its last
+// access; "Old" covers the hits before, one row a web and page or user, with Month1 the hits of
+// the latest month found and MonthN those N-1 months before.
 using System;
 using System.Data;
 using System.Globalization;
@@ -21,7 +22,7 @@ namespace STSLogParser
             var hits = (string.IsNullOrEmpty(dir) || !Directory.Exists(dir) ? new string[0] : Directory.GetFiles(dir, "*.log"))
                 .SelectMany(File.ReadAllLines).Select(l => l.Split('\t')).Where(f => f.Length >= 4)
                 .Select(f => new { Time = DateTime.ParseExact(f[0], "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture), Web = f[1], Key = category == 1 ? f[3] : f[2] })
-                .Where(h => h.Web.StartsWith(siteUrl ?? "", StringComparison.OrdinalIgnoreCase))
+                .Where(h => string.Equals(h.Web, siteUrl, StringComparison.OrdinalIgnoreCase))
                 .Where(h => period == "Old" ? h.Time < monthStart : h.Time >= monthStart).ToList();
             var table = new DataTable();
             table.Columns.Add("Web URL");
