@@ -150,6 +150,26 @@ Public Class CollectorTests
     End Sub
 
     <Fact>
+    Public Sub MonthlyUsageOfASiteAndItsSubsitesAddsEachWebsHitsInTheirMonths()
+        UseFarm()
+        ' Hits a month before the daily window, at its start and today; /hr's first page in the
+        ' log was last visited before its other page.
+        Dim today As Date = Date.Today
+        Dim old As Date = today.AddDays(-31)
+        Dim root As Date() = {old.AddMonths(-1), old, old.AddHours(1), today, today.AddSeconds(1)}
+        Dim hr As Date() = {old.AddMonths(-1), old, today}
+        UsageLog(Tuple.Create(hr(0), "http://localhost/hr", "old.aspx"), Tuple.Create(hr(1), "http://localhost/hr", "default.aspx"), Tuple.Create(hr(2), "http://localhost/hr", "default.aspx"),
+                 Tuple.Create(root(0), "http://localhost", "old.aspx"), Tuple.Create(root(1), "http://localhost", "default.aspx"), Tuple.Create(root(2), "http://localhost", "default.aspx"),
+                 Tuple.Create(root(3), "http://localhost", "default.aspx"), Tuple.Create(root(4), "http://localhost", "default.aspx"))
+        Dim database As String = NewDatabase("SITE", "Site Hits Summary - Monthly Usage")
+        Collect(New SiteReport(database, "SITE", 2, "http://localhost", 30, True, False, "Task"), "Site Hits Summary - Monthly Usage")
+
+        Dim table As DataTable = Query(database, "SELECT * FROM SiteMonthlyHitsTable")
+        Assert.Equal(Months(root), MonthHits(table, "http://localhost"))
+        Assert.Equal(Months(hr), MonthHits(table, "http://localhost/hr"))
+    End Sub
+
+    <Fact>
     Public Sub WebApplicationCollectorWritesTheBlockedFileTypesOfEveryWebApplication()
         UseFarm()
         Dim database As String = NewDatabase("WEBAPPLICATION", "Blocked File Types")

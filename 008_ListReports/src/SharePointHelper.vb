@@ -2546,9 +2546,9 @@ ErrHandler:
                                     Dim colHeader As String = ""
                                     colHeader = newDic(key)
                                     ' With subwebs included, every header is kept and recorded in
-                                    ' the Shared KnownColumnNames. Without subwebs, a source month
-                                    ' column is kept only if an earlier run already recorded its
-                                    ' header; otherwise it is left out of the result.
+                                    ' the Shared KnownColumnNames. Without subwebs, Total Hits is
+                                    ' kept, and a source month column only if an earlier run already
+                                    ' recorded its header; otherwise it is left out of the result.
                                     If isIncludeSubWebs Then
                                         dtFinal.Columns.Add(col)
                                         dt.Columns(key).ColumnName = colHeader
@@ -2559,7 +2559,7 @@ ErrHandler:
                                             End If
                                         End If
                                     Else
-                                        If SharePointHelper.KnownColumnNames.Contains(colHeader) Then
+                                        If SharePointHelper.KnownColumnNames.Contains(colHeader) OrElse colHeader = "Total Hits" Then
                                             dtFinal.Columns.Add(col)
                                             dt.Columns(key).ColumnName = colHeader
                                         End If

@@ -4,7 +4,7 @@
 // the lines that name its URL exactly. Category 0 counts hits by page, 1 by user. "Current" covers
 // the last 31 days: one row a web and page or user, with dayN the hits N-1 days before its last
 // access; "Old" covers the hits before, one row a web and page or user, with Month1 the hits of
-// the latest month found and MonthN those N-1 months before.
+// the latest month found and MonthN those N-1 months before. Rows come newest last access first.
 using System;
 using System.Data;
 using System.Globalization;
@@ -23,7 +23,7 @@ namespace STSLogParser
                 .SelectMany(File.ReadAllLines).Select(l => l.Split('\t')).Where(f => f.Length >= 4)
                 .Select(f => new { Time = DateTime.ParseExact(f[0], "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture), Web = f[1], Key = category == 1 ? f[3] : f[2] })
                 .Where(h => string.Equals(h.Web, siteUrl, StringComparison.OrdinalIgnoreCase))
-                .Where(h => period == "Old" ? h.Time < monthStart : h.Time >= monthStart).ToList();
+                .Where(h => period == "Old" ? h.Time < monthStart : h.Time >= monthStart).OrderByDescending(h => h.Time).ToList();
             var table = new DataTable();
             table.Columns.Add("Web URL");
             table.Columns.Add(category == 1 ? "User" : "Page URL");
