@@ -12,7 +12,9 @@ Namespace AppConfiguration
         Public Title As String
 
         Public Shared Function GetMessageOwner() As ReportSettings
-            Return New ReportSettings With {.Title = AppCommon.ProductTitleWithAcronym}
+            Dim owner As New ReportSettings
+            owner.Title = AppCommon.ProductTitleWithAcronym
+            Return owner
         End Function
 
         Public Shared ReadOnly Property ARKSharepointDLLFolderPath() As String
@@ -22,19 +24,19 @@ Namespace AppConfiguration
         End Property
     End Class
 
-    ''' <summary>SharePointHelper's database helpers, handed on to DatabaseUtilities.</summary>
+    ''' <summary>SharePointHelper's database helpers, handed on to the collectors' ReportSettings.DatabaseHelper.</summary>
     Public Class DatabaseHelper
 
         Public Shared Function ExecuteSQLQuery(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As Boolean
-            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
+            Return Global.ListReports.ReportSettings.DatabaseHelper.ExecuteNonQuery(sql, connection, caller)
         End Function
 
         Public Shared Function SQLQueryForDataTable(ByVal sql As String, ByVal connection As SqlConnection, ByVal caller As String) As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+            Return Global.ListReports.ReportSettings.DatabaseHelper.ExecuteDataTable(sql, connection, caller)
         End Function
 
         Public Shared Function SQLTableMatch(ByVal connection As SqlConnection, ByVal tableName As String, ByVal caller As String) As Boolean
-            Return DatabaseUtilities.TableExists(connection, tableName, caller)
+            Return Global.ListReports.ReportSettings.DatabaseHelper.CheckTableExistence(connection, tableName, caller)
         End Function
     End Class
 

@@ -58,12 +58,8 @@ namespace IISLog
         public string ClientIP => Field("c-ip");
         public string UserName => Field("cs-username");
         public string ServerName => Field("s-computername");
-        public string ServerIP => Field("s-ip");
-        public string Method => Field("cs-method");
         public string URIStem => Field("cs-uri-stem");
         public string URIQuery => Field("cs-uri-query");
         public string ProtocolStatus => Field("sc-status");
-        public string UserAgent => Field("cs(User-Agent)");
-        public string Referer => Field("cs(Referer)");
     }
 }
