@@ -5,8 +5,6 @@ Public Class ReportContext
     Public Category As String = ""
     Public ScopeOfReport As Integer
     Public GetVariable As String = ""
-    Public ScopeType As String = ""
-    Public ListType As String = ""
 
     Public Sub New()
     End Sub
@@ -14,10 +12,8 @@ Public Class ReportContext
     Public Sub New(ByVal state As ReportWizard.RecordState)
         NameOfReport = state.Label
         Category = state.Tooltip
-        ScopeType = state.Caption
         ScopeOfReport = state.Order
         GetVariable = state.Format
-        ListType = state.Pattern
     End Sub
 
     Public ReadOnly Property GetConnectionString() As String

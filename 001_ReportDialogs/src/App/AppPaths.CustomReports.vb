@@ -8,14 +8,14 @@ Namespace Global.AppPaths
             ReportTableManager.AddCustomReportColumns(table)
         End Sub
         Public Shared Sub AddDefaultCustomRptSettingTableColumns(ByVal table As DataTable)
-            ReportTableManager.AddCustomReportColumns(table)
+            InitializeCustomReportTable(table)
         End Sub
         ''' <summary>Columns of ReportSettings.xml, the reports of the Power Reports tasks.</summary>
         Public Shared Sub InitializeTable(ByVal table As DataTable)
             ReportTableManager.AddReportTaskColumns(table)
         End Sub
         Public Shared Sub CreateTableColumns(ByVal table As DataTable)
-            ReportTableManager.AddReportTaskColumns(table)
+            InitializeTable(table)
         End Sub
     End Class
 

@@ -53,10 +53,10 @@ Namespace Global.AppPaths
             Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
         End Function
         Public Shared Function __n4332a333bbef901110670a36(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As DataTable
-            Return DatabaseUtilities.QueryDataTable(sql, connection, caller)
+            Return GetDataTable(sql, connection, caller)
         End Function
         Public Shared Function __naeea3326130e4a14fc221e52(ByVal sql As String, ByRef connection As SqlConnection, Optional ByVal caller As String = "") As Boolean
-            Return DatabaseUtilities.ExecuteQuery2(sql, connection, caller)
+            Return ExecuteCommand(sql, connection, caller)
         End Function
     End Class
 

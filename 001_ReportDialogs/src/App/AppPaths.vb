@@ -514,14 +514,15 @@ Namespace Global.AppPaths
     Partial Public Class DataTableSchemas
         ''' <summary>Creates the application database when missing, with the tables all reports share.</summary>
         Public Sub EnsureDatabaseSchema(ByVal databaseName As String, Optional ByVal useWindowsAuth As Boolean = False, Optional ByVal sqlPassword As String = "")
-            Call New ReportTableManager().CreateDatabaseAndCommonTables(databaseName, useWindowsAuth, sqlPassword)
+            Dim tableManager As New ReportTableManager
+            tableManager.CreateDatabaseAndCommonTables(databaseName, useWindowsAuth, sqlPassword)
         End Sub
         Public Shared Function DropTable(ByRef connection As System.Data.SqlClient.SqlConnection, ByVal tableName As String) As Boolean
             Return ReportTableManager.DropRequestedTable2(connection, tableName)
         End Function
         ''' <summary>The population table of one quick report.</summary>
         Public Shared Function GetPopulationTableName(ByVal category As String, ByVal reportName As String) As String
-            Return CStr(ReportTableManager.GetTableName(category, reportName))
+            Return Filters(category, reportName)
         End Function
         ''' <summary>Drops the quick reports' population tables left in the database.</summary>
         Public Shared Sub DropTemporaryTables(ByRef connection As System.Data.SqlClient.SqlConnection)
