@@ -281,28 +281,38 @@ Public Class TaskManagerTests
             AppCommon.AppDataPath = savedDataPath
         End Try
     End Sub
-    ' A run finished an hour ago, with one report, as the task runner writes its history.
-    <Fact>
-    Public Sub HistoryOfAFinishedRunShowsInTheGridTaskStatusAndActivityViewAndItsExportAndIsCleanedUp()
-        NewTask("Audited", "Site Summary").Dispose()
-        Dim started As Date = Date.Today.AddHours(10)
+    ' A run of one report that finished five minutes after its start, as the task runner writes its history; gives the run's folder.
+    Private Function WriteRun(task As String, started As Date, database As String, logFile As String) As String
         Dim history As New DataTable("TaskHistory")
         ReportTableManager.AddTaskLogColumns(history)
         Dim run As DataRow = history.NewRow()
-        run("Task Name") = "Audited"
+        run("Task Name") = task
         run("Start Time") = started
         run("End Time") = started.AddMinutes(5)
         run("Task Status") = "Completed"
         run("Report Name") = "Site Summary"
         run("URL") = "http://localhost"
         run("Report Status") = TaskActivityViewerForm.CompletedStatus
-        run("Log File Path") = ""
+        run("Log File Path") = logFile
+        run("Database Name") = database
         history.Rows.Add(run)
-        Dim folder As String = Path.Combine(root, "ARKSPSettings", "TaskHistory", "Audited", started.ToString("yyyyMMddhhmmss"))
+        Dim folder As String = Path.Combine(root, "ARKSPSettings", "TaskHistory", task, started.ToString("yyyyMMddhhmmss"))
         Directory.CreateDirectory(folder)
         Dim data As New DataSet()
         data.Tables.Add(history)
         data.WriteXml(Path.Combine(folder, "TaskHistory.xml"))
+        If logFile <> "" Then
+            Directory.CreateDirectory(Path.GetDirectoryName(logFile))
+            File.WriteAllText(logFile, "run log")
+        End If
+        If database <> "" Then DatabaseUtilities.CreateDatabase2(database)
+        Return folder
+    End Function
+
+    <Fact>
+    Public Sub HistoryOfAFinishedRunShowsInTheGridTaskStatusAndActivityViewAndItsExportAndIsCleanedUp()
+        NewTask("Audited", "Site Summary").Dispose()
+        Dim folder As String = WriteRun("Audited", Date.Today.AddHours(10), "", "")
         Dim shown As New List(Of String)
         Dim html As String = Path.Combine(root, "activity.html")
         handlers(GetType(TaskActivityViewerForm)) = Function(f As Form)
@@ -340,6 +350,41 @@ Public Class TaskManagerTests
         End Using
         Assert.False(Directory.Exists(Path.GetDirectoryName(folder)))
         Assert.Contains("History details has been cleaned up completely.", messages)
+    End Sub
+
+    ' Removing a run from the history (task manager, Task Status, Remove All) deletes its history folder, database and log folder, and no other run's.
+    <Fact>
+    Public Sub RemovingARunDeletesItsHistoryDatabaseAndLogAndLeavesTheOthers()
+        SqlStandIn.EnsureStarted()
+        AppCommon.AppDataPath = root
+        AppCommon.WriteServerSettingsToXml("", Nothing, 1, "127.0.0.1," & SqlStandIn.Port, "SQL Authentication", SqlStandIn.Login, "secret")
+        NewTask("Pruned", "Site Summary").Dispose()
+        Dim folders As New List(Of String)
+        For i As Integer = 0 To 2
+            folders.Add(WriteRun("Pruned", Date.Today.AddHours(9 + i), "PrunedRun" & i, Path.Combine(root, "PowerReports", "Pruned", CStr(i), "log.txt")))
+        Next
+        Dim gone = Function(i As Integer) Not Directory.Exists(folders(i)) AndAlso Not DatabaseUtilities.DoesDatabaseExist("PrunedRun" & i) AndAlso Not Directory.Exists(Path.Combine(root, "PowerReports", "Pruned", CStr(i)))
+        Using manager As TaskManagerForm = OpenManager("Pruned")
+            manager.HistoryGrid.ClearSelection()
+            manager.HistoryGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells("StartTimeColumn").Value).Hour = 9).Selected = True
+            ' The button that shows "Delete" in the history.
+            manager.PrintButton.PerformClick()
+            Assert.Equal(2, manager.HistoryGrid.RowCount)
+        End Using
+        Assert.True(gone(0))
+        Using status As New TaskStatusForm()
+            status.Show()
+            Pump()
+            status.TaskStatusGrid.ClearSelection()
+            status.TaskStatusGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells("StartTimeColumn").Value).Hour = 10).Selected = True
+            status.RemoveButton.PerformClick()
+            Assert.Equal(1, status.TaskStatusGrid.RowCount)
+            Assert.True(gone(1))
+            Assert.True(Directory.Exists(folders(2)) AndAlso DatabaseUtilities.DoesDatabaseExist("PrunedRun2") AndAlso File.Exists(Path.Combine(root, "PowerReports", "Pruned", "2", "log.txt")))
+            status.RemoveAllButton.PerformClick()
+            Assert.Equal(0, status.TaskStatusGrid.RowCount)
+        End Using
+        Assert.True(gone(2))
     End Sub
 
     ' The actions pane that the task manager hides is shown again from the main window.

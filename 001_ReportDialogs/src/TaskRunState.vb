@@ -21,6 +21,10 @@ Partial Public Class TaskManagerForm
     Public Sub UpdateTaskStatusConditionally(ByVal status As String, ByVal startTime As Date, ByVal endTime As String)
         UpdateTaskStatus2(status, startTime, endTime)
     End Sub
-    Public Sub DeleteXMLFile(Optional ByVal a As Object = Nothing)
+    ''' <summary>Deletes the folder of a run's log file; the shared application error log stays.</summary>
+    Public Sub DeleteXMLFile(ByVal logFilePath As Object)
+        If System.IO.Path.Combine(System.IO.Path.Combine(AppPaths.AppPaths.AppDataPath, "Log"), "ARKSPErrorLog.txt") <> CStr(logFilePath) Then
+            DeleteLogDirectory(CStr(logFilePath))
+        End If
     End Sub
 End Class

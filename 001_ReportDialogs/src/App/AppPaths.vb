@@ -454,11 +454,12 @@ Namespace Global.AppPaths
             DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(url, lastRun, neverRun, useExpirationTime, expirationTime)
         End Sub
 #Region "Members no screen of the main window's start-up uses yet"
+        ''' <summary>Removes one run of a task: its history folder and its database (007 DatabaseUtilities.Zap).</summary>
         Public Function RemoveTaskFromHistoryByID(ByVal startTime As Object, ByVal endTime As Object, ByVal taskName As Object, ByVal flag As Boolean) As Boolean
-            Return False
+            Return New DatabaseUtilities().Zap(CStr(startTime), "", CStr(taskName))
         End Function
         Public Function DateChecker(ByVal startTime As Object, ByVal endTime As Object, ByVal taskName As Object, ByVal flag As Boolean) As Boolean
-            Return False
+            Return RemoveTaskFromHistoryByID(startTime, endTime, taskName, flag)
         End Function
         Public Shared SelectedPageName As Object
         Public Shared SortName As Object
