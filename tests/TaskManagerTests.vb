@@ -352,12 +352,82 @@ Public Class TaskManagerTests
         Assert.Contains("History details has been cleaned up completely.", messages)
     End Sub
 
-    ' Removing a run from the history (task manager, Task Status, Remove All) deletes its history folder, database and log folder, and no other run's.
-    <Fact>
-    Public Sub RemovingARunDeletesItsHistoryDatabaseAndLogAndLeavesTheOthers()
+    ' The SQL Server stand-in, with the server settings in this test's data folder.
+    Private Sub UseSqlServer()
         SqlStandIn.EnsureStarted()
         AppCommon.AppDataPath = root
         AppCommon.WriteServerSettingsToXml("", Nothing, 1, "127.0.0.1," & SqlStandIn.Port, "SQL Authentication", SqlStandIn.Login, "secret")
+    End Sub
+
+    ' Cancel (answered Yes) closes the task editor, New and Edit; Edit then shows the task's own reports.
+    <Fact>
+    Public Sub CancelClosesTheEditorAndEditAfterACancelledNewShowsTheTasksReports()
+        NewTask("Kept", "Site Summary", "List Summary").Dispose()
+        Dim cancelled As New HashSet(Of Form)
+        Dim stayedOpen As Integer = 0
+        Dim reports As New List(Of String)
+        ' Cancel on the first call; an editor still open once the question is answered stayed open, and is hidden.
+        handlers(GetType(TaskScheduleForm)) = Function(f As Form)
+                                                  Dim editor As TaskScheduleForm = CType(f, TaskScheduleForm)
+                                                  If cancelled.Add(f) Then
+                                                      If editor.TaskNameTextBox.Text = "" Then editor.TaskNameTextBox.Text = "Dropped"
+                                                      reports.Add(String.Join(", ", editor.TaskGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ReportName").Value))))
+                                                      Later(editor, Sub() editor.AddButton.PerformClick())
+                                                      Return False
+                                                  End If
+                                                  If Application.OpenForms.Cast(Of Form).Any(Function(o) o.GetType().Name = "MessageBoxForm") Then Return False
+                                                  stayedOpen += 1
+                                                  editor.Hide()
+                                                  Return True
+                                              End Function
+        Using manager As TaskManagerForm = OpenManager("Kept")
+            manager.NewTaskButton.PerformClick()
+            manager.EditTaskButton.PerformClick()
+        End Using
+        Assert.Equal(0, stayedOpen)
+        Assert.Equal({"", "Site Summary, List Summary"}, reports.ToArray())
+        Assert.Equal(2, messages.FindAll(Function(m) m = "Are you sure you want to cancel from task dialog?").Count)
+    End Sub
+
+    ' Run Now after an Edit and a Copy starts the copy's own run-now job.
+    <Fact>
+    Public Sub RunNowAfterEditAndCopyStartsTheCopysRunNowJob()
+        UseSqlServer()
+        NewTask("Origin", "Site Summary").Dispose()
+        handlers(GetType(TaskScheduleForm)) = Function(f As Form)
+                                                  Later(f, Sub() CType(f, TaskScheduleForm).AddButton.PerformClick())
+                                                  Return True
+                                              End Function
+        handlers(GetType(CopyTaskForm)) = Function(f As Form)
+                                              Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
+                                              copy.TxtSaveAs.Text = "Origin copy"
+                                              copy.TxtPassword.Text = "secret"
+                                              Later(copy, Sub() copy.CmdOk.PerformClick())
+                                              Return True
+                                          End Function
+        handlers(GetType(RunAsForm)) = Function(f As Form)
+                                           Dim runAs As RunAsForm = CType(f, RunAsForm)
+                                           runAs.SharePointUserNameBox.Text = "CONTOSO\svc"
+                                           runAs.SharePointPasswordBox.Text = "pw"
+                                           runAs.SqlPasswordBox.Text = "secret"
+                                           Later(runAs, Sub() runAs.OkButton.PerformClick())
+                                           Return True
+                                       End Function
+        Using manager As TaskManagerForm = OpenManager("Origin")
+            manager.EditTaskButton.PerformClick()
+            manager.DeleteTaskButton.PerformClick()
+            manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Origin copy")
+            Pump()
+            manager.ExportButton.PerformClick()
+        End Using
+        Assert.DoesNotContain(messages, Function(m) m.Contains("does not exist"))
+        Assert.NotEqual("Never", CStr(Job("Origin copy-ARKSP-RUNNOW").LastRunTime))
+    End Sub
+
+    ' Removing a run from the history (task manager, Task Status, Remove All) deletes its history folder, database and log folder, and no other run's.
+    <Fact>
+    Public Sub RemovingARunDeletesItsHistoryDatabaseAndLogAndLeavesTheOthers()
+        UseSqlServer()
         NewTask("Pruned", "Site Summary").Dispose()
         Dim folders As New List(Of String)
         For i As Integer = 0 To 2

@@ -26,6 +26,7 @@ Partial Public Class TaskManagerForm
                 AppGlobals.AppState.CallFromHistoryTab = ""
                 AppGlobals.AppState.CallFromPublicFolderView = ""
                 AppGlobals.AppState.CallFromReportHistoryView = ""
+                AppGlobals.AppState.boolIsNotCreateTaskDialog = False
             End Using
 
         Catch ex As Exception

@@ -153,7 +153,9 @@ Namespace Global.AppGlobals
             System.IO.Directory.CreateDirectory(System.IO.Path.Combine(AppPaths.AppPaths.AppDataPath, "ARKSPSettings"))
             AdminReport.AppCommon.InitializeErrorLog(Nothing)
         End Sub
-        Public Shared Sub UpdateSessionState(ByVal a0 As Boolean, ByVal a1 As Integer, ByVal a2 As Boolean, ByVal starting As Boolean)
+        ''' <summary>Keeps the task properties file and its owner (009 DatabaseManager).</summary>
+        Public Shared Sub UpdateSessionState(ByVal isRefresh As Boolean, ByVal recordIndex As Integer, ByVal isCopy As Boolean, ByVal isCopiedProperties As Boolean)
+            SplashScreen(isRefresh, recordIndex, isCopy, isCopiedProperties)
         End Sub
         Public Shared Sub CheckLicenseFile(ByVal refresh As Boolean)
             If refresh Then AppPaths.AppPaths.RefreshAppIdentity()
@@ -185,34 +187,80 @@ Namespace Global.AppGlobals
         Public Shared Function AddExportPropValue(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
             Return Nothing
         End Function
-        Public Shared AppName As Object
-        Public Shared Function ClearFilterCollection(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared ReadOnly Property AppName() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        ''' <summary>Leaves the selected task's reports in the task editor's shared grid.</summary>
+        Public Shared Function ClearFilterCollection(ByVal grid As DataGridView) As Boolean
+            Return LoadExistingReportSettings(grid)
         End Function
-        Public Shared CriteriaData As Object
+        ''' <summary>The task editor's report rows.</summary>
+        Public Shared ReadOnly Property CriteriaData() As DataGridViewRowCollection
+            Get
+                Return AppState.CriteriaGrid.Rows
+            End Get
+        End Property
         Public Shared FlagEditExport As Object
-        Public Shared Function InitializeTaskGrid(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared Function InitializeTaskGrid(ByVal grid As DataGridView) As Boolean
+            Return LoadExistingReportSettings(grid)
         End Function
         Public Shared IsTreeViewClicked As Object
-        Public Shared MessageBoxTitle As Object
-        Public Shared MessageCaption As Object
-        Public Shared MsgTitle As Object
-        Public Shared Msg_Com As Object
-        Public Shared Function OpenLicense() As Object
-            Return Nothing
-        End Function
+        Public Shared ReadOnly Property MessageBoxTitle() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        Public Shared ReadOnly Property MessageCaption() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        Public Shared ReadOnly Property MsgTitle() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        Public Shared ReadOnly Property Msg_Com() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        Public Shared Sub OpenLicense()
+            CheckLicenseFile(True)
+        End Sub
         Public Shared ParentApplicationView As Object
-        Public Shared ProductTitle As Object
-        Public Shared ProjectName As Object
+        Public Shared ReadOnly Property ProductTitle() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        Public Shared ReadOnly Property ProjectName() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
         Public Shared ReportToGridStr As Object
         Public Shared ReportToGridValStr As Object
-        Public Shared SelectedTaskName As Object
-        Public Shared Function SplashScreen(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
-            Return Nothing
+        Public Shared ReadOnly Property SelectedTaskName() As Object
+            Get
+                Return TaskName
+            End Get
+        End Property
+        Public Shared Function SplashScreen(ByVal isRefresh As Boolean, ByVal recordIndex As Integer, ByVal isCopy As Boolean, ByVal isCopiedProperties As Boolean) As Boolean
+            Return ReportWizard.DatabaseManager.SetTaskPropertiesIntoDB2(isRefresh, recordIndex, isCopy, isCopiedProperties)
         End Function
-        Public Shared Title As Object
-        Public Shared UIMessageTitle As Object
+        Public Shared ReadOnly Property Title() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
+        Public Shared ReadOnly Property UIMessageTitle() As String
+            Get
+                Return ApplicationTitle
+            End Get
+        End Property
 #End Region
     End Class
     Partial Public Class AppState
@@ -232,9 +280,10 @@ Namespace Global.AppGlobals
         Public Shared ReportSettingsGrid As Object
         Public Shared ReportToFlag As Object
         Public Shared Result As Object
-        Public Shared Function SetActiveWindowHandle(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
+        ''' <summary>Locks the window's drawing while its grids fill; 0 releases it.</summary>
+        Public Shared Sub SetActiveWindowHandle(ByVal handle As Integer)
+            Global.ReportDialogs.GridDisplayFunctions2.LockWindowUpdate(handle)
+        End Sub
         Public Shared SiteCollectionSelectedStr As Object
         Public Shared TaskName As Object
         Public Shared WebApplicationSelectedStr As Object

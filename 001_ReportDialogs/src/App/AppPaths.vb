@@ -379,8 +379,9 @@ Namespace Global.AppPaths
         Public EmailByName As Object
         Public EmailSendStatus As Object
         Public EndDate As Object
-        Public Function ExtractRTLUserListFromTextBox(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>Resolves the ";"-separated names against the directory (007 AppCommon).</summary>
+        Public Function ExtractRTLUserListFromTextBox(ByVal names As String, Optional ByVal showFrame As Boolean = True) As String
+            Return AppCommon.RetrieveActiveDirectoryUsers2(names, showFrame)
         End Function
         Public FlagCustomized As Object
         Public HasReportCustomizeTable As Object
@@ -404,8 +405,9 @@ Namespace Global.AppPaths
         Public SelectAll As Object
         Public SelectedItemName As Object
         Public SelectedScopeItem As Object
-        Public Function SendMail(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing, Optional ByVal a5 As Object = Nothing, Optional ByVal a6 As Object = Nothing, Optional ByVal a7 As Object = Nothing, Optional ByVal a8 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>Sends the mail through the SMTP server (007 AppCommon); True when the server took it.</summary>
+        Public Function SendMail(ByVal fromAddress As String, ByVal toAddresses As String, ByVal subject As String, ByVal body As String, ByVal ccAddress As String, ByVal smtpServerName As String, ByVal attachFileName As String, Optional ByVal zipFileName As String = "", Optional ByRef errorList As String = "") As Boolean
+            Return AppCommon.SendEmail2(fromAddress, toAddresses, subject, body, ccAddress, smtpServerName, attachFileName, zipFileName, errorList)
         End Function
         Public StartDate As Object
         Public ToStopConfigTable As Object
@@ -503,9 +505,9 @@ Namespace Global.AppPaths
         Public Shared Sub AddUrlListColumns(ByVal table As DataTable)
             __n1ab95aef8c9569b8b7229327(table)
         End Sub
-        Public Shared Function AddSchema(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
+        Public Shared Sub AddSchema(ByVal table As DataTable)
+            CreateDataTableSchema(table)
+        End Sub
 #End Region
     End Class
 
