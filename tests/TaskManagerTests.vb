@@ -2,6 +2,7 @@ Imports System.Data
 Imports System.Reflection
 Imports AdminReport
 Imports Pelvera.Office.Application.Schedule
+Imports Pelvera.Office.Application.WindowsManagement
 Imports ReportDialogs
 Imports ReportWizard
 
@@ -389,9 +390,9 @@ Public Class TaskManagerTests
         Assert.Equal(2, messages.FindAll(Function(m) m = "Are you sure you want to cancel from task dialog?").Count)
     End Sub
 
-    ' Run Now after an Edit and a Copy starts the copy's own run-now job.
+    ' Run Now after an Edit and a Copy starts the copy's own run-now job; Run As for the current user stores the new login's profile.
     <Fact>
-    Public Sub RunNowAfterEditAndCopyStartsTheCopysRunNowJob()
+    Public Sub RunNowAfterEditAndCopyStartsTheCopysRunNowJobAndStoresTheLoginsProfile()
         UseSqlServer()
         NewTask("Origin", "Site Summary").Dispose()
         handlers(GetType(TaskScheduleForm)) = Function(f As Form)
@@ -407,9 +408,10 @@ Public Class TaskManagerTests
                                           End Function
         handlers(GetType(RunAsForm)) = Function(f As Form)
                                            Dim runAs As RunAsForm = CType(f, RunAsForm)
-                                           runAs.SharePointUserNameBox.Text = "CONTOSO\svc"
+                                           runAs.SharePointUserNameBox.Text = Environment.UserName
                                            runAs.SharePointPasswordBox.Text = "pw"
-                                           runAs.SqlPasswordBox.Text = "secret"
+                                           runAs.SqlUserNameBox.Text = "runas-login"
+                                           runAs.SqlPasswordBox.Text = "runas-secret"
                                            Later(runAs, Sub() runAs.OkButton.PerformClick())
                                            Return True
                                        End Function
@@ -422,6 +424,8 @@ Public Class TaskManagerTests
         End Using
         Assert.DoesNotContain(messages, Function(m) m.Contains("does not exist"))
         Assert.NotEqual("Never", CStr(Job("Origin copy-ARKSP-RUNNOW").LastRunTime))
+        Assert.Equal("runas-secret", CredentialStore.GetCredentials("runas-login").Password)
+        StoredCredential.Delete("runas-login", StoredCredentialType.Generic)
     End Sub
 
     ' Removing a run from the history (task manager, Task Status, Remove All) deletes its history folder, database and log folder, and no other run's.

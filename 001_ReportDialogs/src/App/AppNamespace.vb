@@ -25,8 +25,9 @@ Namespace AppNamespace
             Return AdminReport.AppCommon.ValidateFileNameCharacters(name, False)
         End Function
 #Region "Members no screen of the main window's start-up uses yet"
-        Public Shared Function InsertProfileRecord(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>Stores the login's profile for the task's account, with the same arguments as AppPaths.CreateUserProfile.</summary>
+        Public Shared Function InsertProfileRecord(ByVal domain As String, ByVal userName As String, ByVal connectionType As Object, ByVal login As String, ByVal loginPassword As String) As Boolean
+            Return AppPaths.AppPaths.CreateUserProfile(domain, userName, CStr(connectionType), login, loginPassword)
         End Function
 #End Region
     End Class

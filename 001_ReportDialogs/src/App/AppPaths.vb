@@ -370,8 +370,21 @@ Namespace Global.AppPaths
 #Region "Members no screen of the main window's start-up uses yet"
         Public ABORT_OPERATION As Object
         Public ArkyURL As Object
-        Public Function CreateUserProfile(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>
+        ''' Stores the login's profile for the account that runs the task: for the current user in
+        ''' the profile catalog, for another account through the profile tool started as that
+        ''' account (007 AppCommon). True when the profile is stored.
+        ''' </summary>
+        Public Function CreateUserProfile(ByVal domain As String, ByVal userName As String, ByVal password As String, ByVal login As String, ByVal loginPassword As String) As Boolean
+            If (domain = "" OrElse domain.ToLower() = Environment.UserDomainName.ToLower()) AndAlso userName.ToLower() = Environment.UserName.ToLower() Then
+                If ProfileCatalog.ProfileExists(login) Then
+                    ProfileCatalog.UpdateProfile(login, loginPassword)
+                Else
+                    ProfileCatalog.AddProfile(login, loginPassword)
+                End If
+                Return True
+            End If
+            Return AppCommon.RunProfileManagerProcess(domain, userName, password, login, loginPassword)
         End Function
         Public CurrentReportName As Object
         Public DataAvailableSince As Object
