@@ -88,6 +88,30 @@ Public Class TaskManagerTests
                End Function
     End Function
 
+    ' Copy Task: the copy's name and the run-as password, then OK.
+    Private Shared Function CopyAs(name As String) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
+                   copy.TxtSaveAs.Text = name
+                   copy.TxtPassword.Text = "secret"
+                   Later(copy, Sub() copy.CmdOk.PerformClick())
+                   Return True
+               End Function
+    End Function
+
+    ' Run Now's account dialog: the SharePoint account, its password, the SQL login and password, then OK.
+    Private Shared Function RunAs(account As String, login As String, loginPassword As String) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   Dim dialog As RunAsForm = CType(f, RunAsForm)
+                   dialog.SharePointUserNameBox.Text = account
+                   dialog.SharePointPasswordBox.Text = "pw"
+                   dialog.SqlUserNameBox.Text = login
+                   dialog.SqlPasswordBox.Text = loginPassword
+                   Later(dialog, Sub() dialog.OkButton.PerformClick())
+                   Return True
+               End Function
+    End Function
+
     ' The report that 009's Reports Wizard leaves when the user finishes it.
     Private Shared Function Report(name As String, url As String) As ReportSettings
         Dim settings As New ReportSettings() With {.ReportPath = name, .FieldNames = New String() {}, .Header = "Separate File", .Watermark = "<ReportName>", .ReportData = New DataTable("Report")}
@@ -196,13 +220,7 @@ Public Class TaskManagerTests
     Public Sub CopyMakesASecondTaskWithTheSameReportsAndDeleteRemovesTaskSettingsAndJob()
         NewTask("Source", "Site Summary", "List Summary").Dispose()
         Using manager As TaskManagerForm = OpenManager("Source")
-            handlers(GetType(CopyTaskForm)) = Function(f As Form)
-                                                  Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
-                                                  copy.TxtSaveAs.Text = "Source copy"
-                                                  copy.TxtPassword.Text = "secret"
-                                                  Later(copy, Sub() copy.CmdOk.PerformClick())
-                                                  Return True
-                                              End Function
+            handlers(GetType(CopyTaskForm)) = CopyAs("Source copy")
             ' The button that shows "Copy".
             manager.DeleteTaskButton.PerformClick()
             Assert.Contains(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source copy")
@@ -252,14 +270,7 @@ Public Class TaskManagerTests
         Try
             NewTask("Nightly", "Site Summary").Dispose()
             Using manager As TaskManagerForm = OpenManager("Nightly")
-                handlers(GetType(RunAsForm)) = Function(f As Form)
-                                                   Dim runAs As RunAsForm = CType(f, RunAsForm)
-                                                   runAs.SharePointUserNameBox.Text = "CONTOSO\svc"
-                                                   runAs.SharePointPasswordBox.Text = "pw"
-                                                   runAs.SqlPasswordBox.Text = "secret"
-                                                   Later(runAs, Sub() runAs.OkButton.PerformClick())
-                                                   Return True
-                                               End Function
+                handlers(GetType(RunAsForm)) = RunAs("CONTOSO\svc", SqlStandIn.Login, "secret")
                 manager.ExportButton.PerformClick()
             End Using
             Dim runNow As Object = Job("Nightly-ARKSP-RUNNOW")
@@ -399,22 +410,8 @@ Public Class TaskManagerTests
                                                   Later(f, Sub() CType(f, TaskScheduleForm).AddButton.PerformClick())
                                                   Return True
                                               End Function
-        handlers(GetType(CopyTaskForm)) = Function(f As Form)
-                                              Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
-                                              copy.TxtSaveAs.Text = "Origin copy"
-                                              copy.TxtPassword.Text = "secret"
-                                              Later(copy, Sub() copy.CmdOk.PerformClick())
-                                              Return True
-                                          End Function
-        handlers(GetType(RunAsForm)) = Function(f As Form)
-                                           Dim runAs As RunAsForm = CType(f, RunAsForm)
-                                           runAs.SharePointUserNameBox.Text = Environment.UserName
-                                           runAs.SharePointPasswordBox.Text = "pw"
-                                           runAs.SqlUserNameBox.Text = "runas-login"
-                                           runAs.SqlPasswordBox.Text = "runas-secret"
-                                           Later(runAs, Sub() runAs.OkButton.PerformClick())
-                                           Return True
-                                       End Function
+        handlers(GetType(CopyTaskForm)) = CopyAs("Origin copy")
+        handlers(GetType(RunAsForm)) = RunAs(Environment.UserName, "runas-login", "runas-secret")
         Using manager As TaskManagerForm = OpenManager("Origin")
             manager.EditTaskButton.PerformClick()
             manager.DeleteTaskButton.PerformClick()

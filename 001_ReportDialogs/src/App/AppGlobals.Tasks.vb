@@ -66,7 +66,7 @@ Namespace Global.AppGlobals
 
     Partial Public Class AppState
         ''' <summary>The task editor's report rows while a report dialog is open.</summary>
-        Public Shared CriteriaGrid As New DataGridView With {.AllowUserToAddRows = False}
+        Public Shared CriteriaGrid As DataGridView = NewReportGrid()
         Public Shared FriendlyFilterCriteriaDetails As Global.ReportDialogs.ReportSelection
 
         ''' <summary>True while the task editor edits an existing task (set by the task manager's Edit, cleared by New and Delete).</summary>
@@ -119,9 +119,16 @@ Namespace Global.AppGlobals
         End Sub
         Public Shared Sub CopyGridView(ByVal source As DataGridView, ByRef target As Object)
             If target Is source Then Return
-            If target Is Nothing Then target = New DataGridView With {.AllowUserToAddRows = False}
+            If target Is Nothing Then target = NewReportGrid()
             CopyGridRows(source, CType(target, DataGridView))
         End Sub
+
+        ''' <summary>A grid of report rows, with no row for the user to add.</summary>
+        Private Shared Function NewReportGrid() As DataGridView
+            Dim grid As New DataGridView
+            grid.AllowUserToAddRows = False
+            Return grid
+        End Function
 
         Public Shared Sub CopyGridRows(ByVal source As DataGridView, ByVal target As DataGridView)
             target.Rows.Clear()
@@ -131,7 +138,11 @@ Namespace Global.AppGlobals
                 Next
             End If
             For Each row As DataGridViewRow In source.Rows
-                target.Rows.Add(row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value).ToArray())
+                Dim values(row.Cells.Count - 1) As Object
+                For Each cell As DataGridViewCell In row.Cells
+                    values(cell.ColumnIndex) = cell.Value
+                Next
+                target.Rows.Add(values)
             Next
         End Sub
     End Class

@@ -3,7 +3,7 @@ Namespace Global.AppPaths
     Partial Public Class DataTableSchemas
         ''' <summary>The task history columns that the task runner writes (007 ReportTableManager).</summary>
         Public Shared Sub GetLogColumns(ByVal table As DataTable)
-            AdminReport.ReportTableManager.AddTaskLogColumns(table)
+            GetTaskHistoryStructure(table)
         End Sub
         ''' <summary>The columns of a run's TaskHistory.xml and of ReportExportSettings.xml, before they are read.</summary>
         Public Shared Sub CreateTaskHistorySchema(ByVal table As DataTable)
@@ -17,7 +17,7 @@ Namespace Global.AppPaths
     Partial Public Class GroupByOptionsProvider
         ''' <summary>A time as the scheduler keeps it, e.g. "2:05 PM" gives "14:05".</summary>
         Public Shared Function ConvertTo24Time(ByVal time As String) As String
-            Return CDate(time).ToString("HH:mm")
+            Return AppCore.DateFieldHelper.ConvertTimeStamp(time)
         End Function
     End Class
 End Namespace

@@ -8,11 +8,11 @@ Namespace AdminReport
     Public Class AddProfileDialog
         Inherits System.Windows.Forms.Form
 
-        Friend WithEvents UserNameTextBox As New TextBox() With {.Name = "UserNameTextBox"}
-        Friend WithEvents PasswordTextBox As New TextBox() With {.Name = "PasswordTextBox"}
-        Friend WithEvents ConfirmTextBox As New TextBox() With {.Name = "ConfirmTextBox"}
-        Friend WithEvents OkButton As New Button() With {.Name = "OkButton"}
-        Friend WithEvents CmdCancelButton As New Button() With {.Name = "CmdCancelButton"}
+        Friend WithEvents UserNameTextBox As New TextBox()
+        Friend WithEvents PasswordTextBox As New TextBox()
+        Friend WithEvents ConfirmTextBox As New TextBox()
+        Friend WithEvents OkButton As New Button()
+        Friend WithEvents CmdCancelButton As New Button()
         Private _profileName As String = ""
 
         Public Sub New()
@@ -24,15 +24,23 @@ Namespace AdminReport
             ClientSize = New Size(330, 150)
             Dim captions() As String = {"User name (DOMAIN\user):", "Password:", "Confirm password:"}
             Dim boxes() As TextBox = {UserNameTextBox, PasswordTextBox, ConfirmTextBox}
+            Dim names() As String = {"UserNameTextBox", "PasswordTextBox", "ConfirmTextBox"}
             For index As Integer = 0 To 2
-                Controls.Add(New Label() With {.Text = captions(index), .Location = New Point(10, 15 + index * 30), .AutoSize = True})
+                Dim caption As New Label()
+                caption.Text = captions(index)
+                caption.Location = New Point(10, 15 + index * 30)
+                caption.AutoSize = True
+                Controls.Add(caption)
+                boxes(index).Name = names(index)
                 boxes(index).SetBounds(140, 12 + index * 30, 175, 20)
                 Controls.Add(boxes(index))
             Next
             PasswordTextBox.UseSystemPasswordChar = True
             ConfirmTextBox.UseSystemPasswordChar = True
+            OkButton.Name = "OkButton"
             OkButton.Text = "OK"
             OkButton.SetBounds(160, 110, 75, 25)
+            CmdCancelButton.Name = "CmdCancelButton"
             CmdCancelButton.Text = "Cancel"
             CmdCancelButton.SetBounds(240, 110, 75, 25)
             CmdCancelButton.DialogResult = DialogResult.Cancel
