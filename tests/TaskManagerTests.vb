@@ -2,6 +2,7 @@ Imports System.Data
 Imports System.Reflection
 Imports AdminReport
 Imports Pelvera.Office.Application.Schedule
+Imports Pelvera.Office.Application.WindowsManagement
 Imports ReportDialogs
 Imports ReportWizard
 
@@ -83,6 +84,30 @@ Public Class TaskManagerTests
                                      dialog.OkButton.PerformClick()
                                      If dialog.DialogResult <> DialogResult.OK Then dialog.DialogResult = DialogResult.Cancel
                                  End Sub)
+                   Return True
+               End Function
+    End Function
+
+    ' Copy Task: the copy's name and the run-as password, then OK.
+    Private Shared Function CopyAs(name As String) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
+                   copy.TxtSaveAs.Text = name
+                   copy.TxtPassword.Text = "secret"
+                   Later(copy, Sub() copy.CmdOk.PerformClick())
+                   Return True
+               End Function
+    End Function
+
+    ' Run Now's account dialog: the SharePoint account, its password, the SQL login and password, then OK.
+    Private Shared Function RunAs(account As String, login As String, loginPassword As String) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   Dim dialog As RunAsForm = CType(f, RunAsForm)
+                   dialog.SharePointUserNameBox.Text = account
+                   dialog.SharePointPasswordBox.Text = "pw"
+                   dialog.SqlUserNameBox.Text = login
+                   dialog.SqlPasswordBox.Text = loginPassword
+                   Later(dialog, Sub() dialog.OkButton.PerformClick())
                    Return True
                End Function
     End Function
@@ -195,13 +220,7 @@ Public Class TaskManagerTests
     Public Sub CopyMakesASecondTaskWithTheSameReportsAndDeleteRemovesTaskSettingsAndJob()
         NewTask("Source", "Site Summary", "List Summary").Dispose()
         Using manager As TaskManagerForm = OpenManager("Source")
-            handlers(GetType(CopyTaskForm)) = Function(f As Form)
-                                                  Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
-                                                  copy.TxtSaveAs.Text = "Source copy"
-                                                  copy.TxtPassword.Text = "secret"
-                                                  Later(copy, Sub() copy.CmdOk.PerformClick())
-                                                  Return True
-                                              End Function
+            handlers(GetType(CopyTaskForm)) = CopyAs("Source copy")
             ' The button that shows "Copy".
             manager.DeleteTaskButton.PerformClick()
             Assert.Contains(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source copy")
@@ -251,14 +270,7 @@ Public Class TaskManagerTests
         Try
             NewTask("Nightly", "Site Summary").Dispose()
             Using manager As TaskManagerForm = OpenManager("Nightly")
-                handlers(GetType(RunAsForm)) = Function(f As Form)
-                                                   Dim runAs As RunAsForm = CType(f, RunAsForm)
-                                                   runAs.SharePointUserNameBox.Text = "CONTOSO\svc"
-                                                   runAs.SharePointPasswordBox.Text = "pw"
-                                                   runAs.SqlPasswordBox.Text = "secret"
-                                                   Later(runAs, Sub() runAs.OkButton.PerformClick())
-                                                   Return True
-                                               End Function
+                handlers(GetType(RunAsForm)) = RunAs("CONTOSO\svc", SqlStandIn.Login, "secret")
                 manager.ExportButton.PerformClick()
             End Using
             Dim runNow As Object = Job("Nightly-ARKSP-RUNNOW")
@@ -281,28 +293,38 @@ Public Class TaskManagerTests
             AppCommon.AppDataPath = savedDataPath
         End Try
     End Sub
-    ' A run finished an hour ago, with one report, as the task runner writes its history.
-    <Fact>
-    Public Sub HistoryOfAFinishedRunShowsInTheGridTaskStatusAndActivityViewAndItsExportAndIsCleanedUp()
-        NewTask("Audited", "Site Summary").Dispose()
-        Dim started As Date = Date.Today.AddHours(10)
+    ' A run of one report that finished five minutes after its start, as the task runner writes its history; gives the run's folder.
+    Private Function WriteRun(task As String, started As Date, database As String, logFile As String) As String
         Dim history As New DataTable("TaskHistory")
         ReportTableManager.AddTaskLogColumns(history)
         Dim run As DataRow = history.NewRow()
-        run("Task Name") = "Audited"
+        run("Task Name") = task
         run("Start Time") = started
         run("End Time") = started.AddMinutes(5)
         run("Task Status") = "Completed"
         run("Report Name") = "Site Summary"
         run("URL") = "http://localhost"
         run("Report Status") = TaskActivityViewerForm.CompletedStatus
-        run("Log File Path") = ""
+        run("Log File Path") = logFile
+        run("Database Name") = database
         history.Rows.Add(run)
-        Dim folder As String = Path.Combine(root, "ARKSPSettings", "TaskHistory", "Audited", started.ToString("yyyyMMddhhmmss"))
+        Dim folder As String = Path.Combine(root, "ARKSPSettings", "TaskHistory", task, started.ToString("yyyyMMddhhmmss"))
         Directory.CreateDirectory(folder)
         Dim data As New DataSet()
         data.Tables.Add(history)
         data.WriteXml(Path.Combine(folder, "TaskHistory.xml"))
+        If logFile <> "" Then
+            Directory.CreateDirectory(Path.GetDirectoryName(logFile))
+            File.WriteAllText(logFile, "run log")
+        End If
+        If database <> "" Then DatabaseUtilities.CreateDatabase2(database)
+        Return folder
+    End Function
+
+    <Fact>
+    Public Sub HistoryOfAFinishedRunShowsInTheGridTaskStatusAndActivityViewAndItsExportAndIsCleanedUp()
+        NewTask("Audited", "Site Summary").Dispose()
+        Dim folder As String = WriteRun("Audited", Date.Today.AddHours(10), "", "")
         Dim shown As New List(Of String)
         Dim html As String = Path.Combine(root, "activity.html")
         handlers(GetType(TaskActivityViewerForm)) = Function(f As Form)
@@ -340,6 +362,100 @@ Public Class TaskManagerTests
         End Using
         Assert.False(Directory.Exists(Path.GetDirectoryName(folder)))
         Assert.Contains("History details has been cleaned up completely.", messages)
+    End Sub
+
+    ' The SQL Server stand-in, with the server settings in this test's data folder.
+    Private Sub UseSqlServer()
+        SqlStandIn.EnsureStarted()
+        AppCommon.AppDataPath = root
+        AppCommon.WriteServerSettingsToXml("", Nothing, 1, "127.0.0.1," & SqlStandIn.Port, "SQL Authentication", SqlStandIn.Login, "secret")
+    End Sub
+
+    ' Cancel (answered Yes) closes the task editor, New and Edit; Edit then shows the task's own reports.
+    <Fact>
+    Public Sub CancelClosesTheEditorAndEditAfterACancelledNewShowsTheTasksReports()
+        NewTask("Kept", "Site Summary", "List Summary").Dispose()
+        Dim cancelled As New HashSet(Of Form)
+        Dim stayedOpen As Integer = 0
+        Dim reports As New List(Of String)
+        ' Cancel on the first call; an editor still open once the question is answered stayed open, and is hidden.
+        handlers(GetType(TaskScheduleForm)) = Function(f As Form)
+                                                  Dim editor As TaskScheduleForm = CType(f, TaskScheduleForm)
+                                                  If cancelled.Add(f) Then
+                                                      If editor.TaskNameTextBox.Text = "" Then editor.TaskNameTextBox.Text = "Dropped"
+                                                      reports.Add(String.Join(", ", editor.TaskGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ReportName").Value))))
+                                                      Later(editor, Sub() editor.AddButton.PerformClick())
+                                                      Return False
+                                                  End If
+                                                  If Application.OpenForms.Cast(Of Form).Any(Function(o) o.GetType().Name = "MessageBoxForm") Then Return False
+                                                  stayedOpen += 1
+                                                  editor.Hide()
+                                                  Return True
+                                              End Function
+        Using manager As TaskManagerForm = OpenManager("Kept")
+            manager.NewTaskButton.PerformClick()
+            manager.EditTaskButton.PerformClick()
+        End Using
+        Assert.Equal(0, stayedOpen)
+        Assert.Equal({"", "Site Summary, List Summary"}, reports.ToArray())
+        Assert.Equal(2, messages.FindAll(Function(m) m = "Are you sure you want to cancel from task dialog?").Count)
+    End Sub
+
+    ' Run Now after an Edit and a Copy starts the copy's own run-now job; Run As for the current user stores the new login's profile.
+    <Fact>
+    Public Sub RunNowAfterEditAndCopyStartsTheCopysRunNowJobAndStoresTheLoginsProfile()
+        UseSqlServer()
+        NewTask("Origin", "Site Summary").Dispose()
+        handlers(GetType(TaskScheduleForm)) = Function(f As Form)
+                                                  Later(f, Sub() CType(f, TaskScheduleForm).AddButton.PerformClick())
+                                                  Return True
+                                              End Function
+        handlers(GetType(CopyTaskForm)) = CopyAs("Origin copy")
+        handlers(GetType(RunAsForm)) = RunAs(Environment.UserName, "runas-login", "runas-secret")
+        Using manager As TaskManagerForm = OpenManager("Origin")
+            manager.EditTaskButton.PerformClick()
+            manager.DeleteTaskButton.PerformClick()
+            manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Origin copy")
+            Pump()
+            manager.ExportButton.PerformClick()
+        End Using
+        Assert.DoesNotContain(messages, Function(m) m.Contains("does not exist"))
+        Assert.NotEqual("Never", CStr(Job("Origin copy-ARKSP-RUNNOW").LastRunTime))
+        Assert.Equal("runas-secret", CredentialStore.GetCredentials("runas-login").Password)
+        StoredCredential.Delete("runas-login", StoredCredentialType.Generic)
+    End Sub
+
+    ' Removing a run from the history (task manager, Task Status, Remove All) deletes its history folder, database and log folder, and no other run's.
+    <Fact>
+    Public Sub RemovingARunDeletesItsHistoryDatabaseAndLogAndLeavesTheOthers()
+        UseSqlServer()
+        NewTask("Pruned", "Site Summary").Dispose()
+        Dim folders As New List(Of String)
+        For i As Integer = 0 To 2
+            folders.Add(WriteRun("Pruned", Date.Today.AddHours(9 + i), "PrunedRun" & i, Path.Combine(root, "PowerReports", "Pruned", CStr(i), "log.txt")))
+        Next
+        Dim gone = Function(i As Integer) Not Directory.Exists(folders(i)) AndAlso Not DatabaseUtilities.DoesDatabaseExist("PrunedRun" & i) AndAlso Not Directory.Exists(Path.Combine(root, "PowerReports", "Pruned", CStr(i)))
+        Using manager As TaskManagerForm = OpenManager("Pruned")
+            manager.HistoryGrid.ClearSelection()
+            manager.HistoryGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells("StartTimeColumn").Value).Hour = 9).Selected = True
+            ' The button that shows "Delete" in the history.
+            manager.PrintButton.PerformClick()
+            Assert.Equal(2, manager.HistoryGrid.RowCount)
+        End Using
+        Assert.True(gone(0))
+        Using status As New TaskStatusForm()
+            status.Show()
+            Pump()
+            status.TaskStatusGrid.ClearSelection()
+            status.TaskStatusGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells("StartTimeColumn").Value).Hour = 10).Selected = True
+            status.RemoveButton.PerformClick()
+            Assert.Equal(1, status.TaskStatusGrid.RowCount)
+            Assert.True(gone(1))
+            Assert.True(Directory.Exists(folders(2)) AndAlso DatabaseUtilities.DoesDatabaseExist("PrunedRun2") AndAlso File.Exists(Path.Combine(root, "PowerReports", "Pruned", "2", "log.txt")))
+            status.RemoveAllButton.PerformClick()
+            Assert.Equal(0, status.TaskStatusGrid.RowCount)
+        End Using
+        Assert.True(gone(2))
     End Sub
 
     ' The actions pane that the task manager hides is shown again from the main window.

@@ -423,14 +423,28 @@ Namespace Global.AppPaths
 #Region "Members no screen of the main window's start-up uses yet"
         Public ABORT_OPERATION As Object
         Public ArkyURL As Object
-        Public Function CreateUserProfile(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>
+        ''' Stores the login's profile for the account that runs the task: for the current user in
+        ''' the profile catalog, for another account through the profile tool started as that
+        ''' account (007 AppCommon). True when the profile is stored.
+        ''' </summary>
+        Public Function CreateUserProfile(ByVal domain As String, ByVal userName As String, ByVal password As String, ByVal login As String, ByVal loginPassword As String) As Boolean
+            If (domain = "" OrElse domain.ToLower() = Environment.UserDomainName.ToLower()) AndAlso userName.ToLower() = Environment.UserName.ToLower() Then
+                If ProfileCatalog.ProfileExists(login) Then
+                    ProfileCatalog.UpdateProfile(login, loginPassword)
+                Else
+                    ProfileCatalog.AddProfile(login, loginPassword)
+                End If
+                Return True
+            End If
+            Return AppCommon.RunProfileManagerProcess(domain, userName, password, login, loginPassword)
         End Function
         Public DataAvailableSince As Object
         Public EmailByName As Object
         Public EmailSendStatus As Object
-        Public Function ExtractRTLUserListFromTextBox(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>Resolves the ";"-separated names against the directory (007 AppCommon).</summary>
+        Public Function ExtractRTLUserListFromTextBox(ByVal names As String, Optional ByVal showFrame As Boolean = True) As String
+            Return AppCommon.RetrieveActiveDirectoryUsers2(names, showFrame)
         End Function
         Public FlagCustomized As Object
         Public HasReportCustomizeTable As Object
@@ -453,8 +467,9 @@ Namespace Global.AppPaths
         Public SelectAll As Object
         Public SelectedItemName As Object
         Public SelectedScopeItem As Object
-        Public Function SendMail(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing, Optional ByVal a4 As Object = Nothing, Optional ByVal a5 As Object = Nothing, Optional ByVal a6 As Object = Nothing, Optional ByVal a7 As Object = Nothing, Optional ByVal a8 As Object = Nothing) As Object
-            Return Nothing
+        ''' <summary>Sends the mail through the SMTP server (007 AppCommon); True when the server took it.</summary>
+        Public Function SendMail(ByVal fromAddress As String, ByVal toAddresses As String, ByVal subject As String, ByVal body As String, ByVal ccAddress As String, ByVal smtpServerName As String, ByVal attachFileName As String, Optional ByVal zipFileName As String = "", Optional ByRef errorList As String = "") As Boolean
+            Return AppCommon.SendEmail2(fromAddress, toAddresses, subject, body, ccAddress, smtpServerName, attachFileName, zipFileName, errorList)
         End Function
         Public ToStopConfigTable As Object
         Public URLTextFromPlanner As Object
@@ -500,11 +515,12 @@ Namespace Global.AppPaths
             DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(url, lastRun, neverRun, useExpirationTime, expirationTime)
         End Sub
 #Region "Members no screen of the main window's start-up uses yet"
+        ''' <summary>Removes one run of a task: its history folder and its database (007 DatabaseUtilities.Zap).</summary>
         Public Function RemoveTaskFromHistoryByID(ByVal startTime As Object, ByVal endTime As Object, ByVal taskName As Object, ByVal flag As Boolean) As Boolean
-            Return False
+            Return New DatabaseUtilities().Zap(CStr(startTime), "", CStr(taskName))
         End Function
         Public Function DateChecker(ByVal startTime As Object, ByVal endTime As Object, ByVal taskName As Object, ByVal flag As Boolean) As Boolean
-            Return False
+            Return RemoveTaskFromHistoryByID(startTime, endTime, taskName, flag)
         End Function
         Public Shared SelectedPageName As Object
 #End Region
@@ -548,9 +564,9 @@ Namespace Global.AppPaths
         Public Shared Sub AddUrlListColumns(ByVal table As DataTable)
             __n1ab95aef8c9569b8b7229327(table)
         End Sub
-        Public Shared Function AddSchema(Optional ByVal a0 As Object = Nothing) As Object
-            Return Nothing
-        End Function
+        Public Shared Sub AddSchema(ByVal table As DataTable)
+            CreateDataTableSchema(table)
+        End Sub
 #End Region
     End Class
 
