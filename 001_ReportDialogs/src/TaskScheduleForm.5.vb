@@ -106,7 +106,7 @@ Partial Public Class TaskScheduleForm
                             End If
                         Case "Once"
                             OnceDatePicker.Value = rsData.StartDate
-                            StartDatePicker.Text = rsData.StartTime
+                            StartDatePicker.Value = Today.Add(CDate(rsData.StartTime).TimeOfDay)
                         Case "At System startup"
                         Case "At Logon"
                         Case "When idle"
@@ -130,11 +130,11 @@ Partial Public Class TaskScheduleForm
                             Else
                                 ScheduleSettings.HasEndDate = False
                             End If
-                            StartDatePicker.Text = rsData.StartTime
-                            rsData.GetRepeatTask(ScheduleSettings.RepeatInterval, ScheduleSettings.RepeatUnit, intDuration)
-                            ' Repeat counts as on only when both the unit and the interval are
-                            ' non-zero.
-                            ScheduleSettings.RepeatTask = (ScheduleSettings.RepeatUnit <> 0 And ScheduleSettings.RepeatInterval <> 0)
+                            StartDatePicker.Value = Today.Add(CDate(rsData.StartTime).TimeOfDay)
+                            rsData.GetRepeatTask(ScheduleSettings.RepeatInterval, intDuration, ScheduleSettings.RepeatMode)
+                            ' Repeat counts as on only when both the duration and the interval
+                            ' are non-zero.
+                            ScheduleSettings.RepeatTask = (intDuration <> 0 And ScheduleSettings.RepeatInterval <> 0)
                             ' The duration is kept only when the scheduler returned one. Otherwise
                             ' the existing RepeatDuration stays.
                             If Not intDuration Is Nothing Then ScheduleSettings.RepeatDuration = intDuration

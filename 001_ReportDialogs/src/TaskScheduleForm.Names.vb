@@ -6,6 +6,11 @@ Partial Public Class TaskScheduleForm
             Return _repeatSettings
         End Get
     End Property
+    Private ReadOnly Property ScheduleSettings() As AppGlobals.RepeatSettings
+        Get
+            Return _repeatSettings
+        End Get
+    End Property
     Private ReadOnly Property _connectionSettings() As AppGlobals.RepeatSettings
         Get
             Return _repeatSettings

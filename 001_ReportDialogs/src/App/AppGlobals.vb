@@ -96,18 +96,96 @@ Namespace Global.AppGlobals
         End Sub
     End Class
 
+    ''' <summary>The task editor's schedule options: its names give and take the members of 009's ScheduleSettings that the Advanced dialog writes and reads.</summary>
     Public Class RepeatSettings
         Inherits ReportWizard.ScheduleSettings
-        Public RunAs As String
-        Public ScheduleType As Integer
-        Public StartDate As Object
-        Public EndDate As Object
-        Public HasEndDate As Boolean
-        Public IsRepeat As Boolean
-        Public RepeatInterval As Object
-        Public RepeatDuration As Object
-        Public RepeatMode As Object
         Public ConnectionType As Object
+        Public Property RunAs() As String
+            Get
+                Return UserName
+            End Get
+            Set(ByVal value As String)
+                UserName = value
+            End Set
+        End Property
+        ''' <summary>The editor's frequency index (3 is "Once", for which the dialog leaves the dates alone).</summary>
+        Public Property ScheduleType() As Integer
+            Get
+                Return StartTicks
+            End Get
+            Set(ByVal value As Integer)
+                StartTicks = value
+            End Set
+        End Property
+        ''' <summary>The start date, kept as month/day/year text; none chosen is today.</summary>
+        Public Property StartDate() As Date
+            Get
+                If Arguments = "" Then Return Today
+                Return CDate(Arguments)
+            End Get
+            Set(ByVal value As Date)
+                Arguments = CStr(value.Month) & "/" & CStr(value.Day) & "/" & CStr(value.Year)
+            End Set
+        End Property
+        Public Property EndDate() As String
+            Get
+                Return Description
+            End Get
+            Set(ByVal value As String)
+                Description = value
+            End Set
+        End Property
+        Public Property HasEndDate() As Boolean
+            Get
+                Return IsPrompted
+            End Get
+            Set(ByVal value As Boolean)
+                IsPrompted = value
+            End Set
+        End Property
+        Public Property IsRepeat() As Boolean
+            Get
+                Return IsHidden
+            End Get
+            Set(ByVal value As Boolean)
+                IsHidden = value
+            End Set
+        End Property
+        Public Property RepeatTask() As Boolean
+            Get
+                Return IsRepeat
+            End Get
+            Set(ByVal value As Boolean)
+                IsRepeat = value
+            End Set
+        End Property
+        ''' <summary>The repeat interval in minutes.</summary>
+        Public Property RepeatInterval() As Object
+            Get
+                Return Tag
+            End Get
+            Set(ByVal value As Object)
+                Tag = value
+            End Set
+        End Property
+        ''' <summary>The repeat duration in minutes.</summary>
+        Public Property RepeatDuration() As Object
+            Get
+                Return Owner
+            End Get
+            Set(ByVal value As Object)
+                Owner = value
+            End Set
+        End Property
+        ''' <summary>1 stops the task at the end of the duration.</summary>
+        Public Property RepeatMode() As Integer
+            Get
+                Return RetryCount
+            End Get
+            Set(ByVal value As Integer)
+                RetryCount = value
+            End Set
+        End Property
     End Class
 
     Public Class MonthSelectionForm
@@ -122,10 +200,6 @@ Namespace Global.AppGlobals
         Public Sub New(ByVal settings As RepeatSettings)
             MyBase.New(settings)
         End Sub
-    End Class
-
-    Public Class ScheduleSettings
-        Public Shared StartDate, EndDate, HasEndDate, RepeatInterval, RepeatUnit, RepeatTask, RepeatDuration As Object
     End Class
 End Namespace
 

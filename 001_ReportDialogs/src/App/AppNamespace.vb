@@ -14,7 +14,7 @@ Namespace AppNamespace
         End Property
         Public Shared ReadOnly Property ApplicationPath() As String
             Get
-                Return AppPaths.AppPaths.StartupPath
+                Return AppPaths.AppPaths.AppDataPath
             End Get
         End Property
         Public Shared Function IsValidEmailAddress(ByVal addresses As String, Optional ByVal showMessage As Boolean = False) As Boolean

@@ -292,7 +292,7 @@ Namespace Global.AppPaths
         End Property
         Public ReadOnly Property ApplicationPath() As String
             Get
-                Return StartupPath
+                Return AppDataPath
             End Get
         End Property
         Public ReadOnly Property AppPath() As String
