@@ -1,7 +1,7 @@
 Imports ReportDialogs
 
 ' The task editor's schedule options (start and end date, repeat, start time) as the scheduler
-' stand-in's job keeps them, and the task manager's Schedule Properties panel.
+' stand-in's job keeps them, and the task manager's Schedule Properties panel and Copy account.
 Partial Public Class TaskManagerTests
 
     ' Edit on the task, Advanced first where asked, then OK.
@@ -74,5 +74,23 @@ Partial Public Class TaskManagerTests
             Assert.Equal(Date.Today, CDate(lines(Array.IndexOf(lines, "Created Date:") + 1)).Date)
             Assert.Equal(Date.Today, CDate(lines(Array.IndexOf(lines, "Last Modified date:") + 1)).Date)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopiedJobRunsAsTheAccountTypedInCopy()
+        NewTask("Owned", "Site Summary").Dispose()
+        Using manager As TaskManagerForm = OpenManager("Owned")
+            handlers(GetType(CopyTaskForm)) = Function(f As Form)
+                                                  Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
+                                                  copy.TxtSaveAs.Text = "Owned copy"
+                                                  copy.TxtRunAs.Text = "CONTOSO\copier"
+                                                  copy.TxtPassword.Text = "secret"
+                                                  Later(copy, Sub() copy.CmdOk.PerformClick())
+                                                  Return True
+                                              End Function
+            ' The button that shows "Copy".
+            manager.DeleteTaskButton.PerformClick()
+        End Using
+        Assert.Equal("CONTOSO\copier", CStr(Job("Owned copy").Account))
     End Sub
 End Class
