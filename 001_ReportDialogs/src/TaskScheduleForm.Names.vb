@@ -57,7 +57,9 @@ Public Class TaskReportForm
     Public Sub New()
         Text = "View Report Settings"
         Size = New Size(640, 480)
-        Controls.Add(New ReportWizard.PRReportSummaryPage(True) With {.Dock = DockStyle.Fill})
+        Dim summaryPage As New ReportWizard.PRReportSummaryPage(True)
+        summaryPage.Dock = DockStyle.Fill
+        Controls.Add(summaryPage)
     End Sub
 End Class
 
