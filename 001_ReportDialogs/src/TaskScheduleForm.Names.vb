@@ -6,6 +6,11 @@ Partial Public Class TaskScheduleForm
             Return _repeatSettings
         End Get
     End Property
+    Private ReadOnly Property ScheduleSettings() As AppGlobals.RepeatSettings
+        Get
+            Return _repeatSettings
+        End Get
+    End Property
     Private ReadOnly Property _connectionSettings() As AppGlobals.RepeatSettings
         Get
             Return _repeatSettings
@@ -52,7 +57,9 @@ Public Class TaskReportForm
     Public Sub New()
         Text = "View Report Settings"
         Size = New Size(640, 480)
-        Controls.Add(New ReportWizard.PRReportSummaryPage(True) With {.Dock = DockStyle.Fill})
+        Dim summaryPage As New ReportWizard.PRReportSummaryPage(True)
+        summaryPage.Dock = DockStyle.Fill
+        Controls.Add(summaryPage)
     End Sub
 End Class
 
