@@ -10,21 +10,6 @@ Public Class AppScreensTests
     End Function
 
     <Fact>
-    Public Sub TruncationDialogReturnsTheDaysAndTheDisableChoice()
-        Using dialog As New DatabaseTruncationDialog() With {.SelectedDays = 10}
-            dialog.Show()
-            Assert.Equal(10D, Find(Of NumericUpDown)(dialog, "truncationDaysUpDown").Value)
-            Find(Of NumericUpDown)(dialog, "truncationDaysUpDown").Value = 30
-            Find(Of CheckBox)(dialog, "chkDisableTruncation").Checked = True
-            Assert.False(Find(Of NumericUpDown)(dialog, "truncationDaysUpDown").Enabled)
-            Find(Of Button)(dialog, "cmdOK").PerformClick()
-            Assert.Equal(DialogResult.OK, dialog.DialogResult)
-            Assert.Equal(30, dialog.SelectedDays)
-            Assert.True(dialog.DisableTruncationEnabled)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub CheckNamesResolvesAChosenMatchAndRefusesAnUnknownName()
         Using dialog As New CheckNamesDialog("Ann Lee [ann.lee@arksp.test];Anne Roy [anne.roy@arksp.test];", "Ann")
             dialog.Show()

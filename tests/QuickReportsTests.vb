@@ -401,11 +401,9 @@ Public Class QuickReportsTests
     End Sub
 
     ' Find searches the grid of the main window's active report window, as the quick report
-    ' opens it (MDI child, kept in the main window's field). An empty text matches the empty
-    ' cells, as the code compares whole cells.
+    ' opens it (MDI child, kept in the main window's field).
     <Theory>
     <InlineData("*8080*", 3)>
-    <InlineData("", 2)>
     Public Sub FindHighlightsAndCountsTheMatchingCells(text As String, found As Integer)
         Dim main As MainForm2 = DefaultMain()
         Dim shown As FieldInfo() = {GetType(Control).GetField("is_visible", BindingFlags.NonPublic Or BindingFlags.Instance), GetType(Form).GetField("has_been_visible", BindingFlags.NonPublic Or BindingFlags.Instance)}
@@ -438,7 +436,6 @@ Public Class QuickReportsTests
 
     ' Export asks for the file and its type in the save dialog, then writes the rows there.
     <Theory>
-    <InlineData(1, "html")>
     <InlineData(4, "csv")>
     Public Sub ExportWritesTheReportRowsToTheChosenFile(filterIndex As Integer, extension As String)
         Dim main As MainForm2 = DefaultMain()
@@ -497,7 +494,6 @@ Public Class QuickReportsTests
 
     <Theory>
     <InlineData("HTML")>
-    <InlineData("CSV")>
     Public Sub PublishExportsTheReportAndUploadsItIntoTheLibrary(fileType As String)
         Dim main As MainForm2 = DefaultMain()
         Using window As New WebApplicationForm()

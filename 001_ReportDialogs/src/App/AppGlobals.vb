@@ -257,7 +257,7 @@ Namespace Global.AppGlobals
                 System.IO.File.SetAttributes(file, System.IO.FileAttributes.Normal)
             Next
         End Sub
-#Region "Members no screen of the main window's start-up uses yet"
+#Region "The task manager's and task editor's shared state, titles and task helpers"
         Public Shared Function AddExportPropValue(Optional ByVal a0 As Object = Nothing, Optional ByVal a1 As Object = Nothing, Optional ByVal a2 As Object = Nothing, Optional ByVal a3 As Object = Nothing) As Object
             Return Nothing
         End Function

@@ -24,11 +24,9 @@ Namespace AppNamespace
         Public Shared Function SpecialCharCheck(ByVal name As String) As Boolean
             Return AdminReport.AppCommon.ValidateFileNameCharacters(name, False)
         End Function
-#Region "Members no screen of the main window's start-up uses yet"
         ''' <summary>Stores the login's profile for the task's account, with the same arguments as AppPaths.CreateUserProfile.</summary>
         Public Shared Function InsertProfileRecord(ByVal domain As String, ByVal userName As String, ByVal connectionType As Object, ByVal login As String, ByVal loginPassword As String) As Boolean
             Return AppPaths.AppPaths.CreateUserProfile(domain, userName, CStr(connectionType), login, loginPassword)
         End Function
-#End Region
     End Class
 End Namespace

@@ -420,7 +420,7 @@ Namespace Global.AppPaths
         End Property
 #End Region
 
-#Region "Members no screen of the main window's start-up uses yet"
+#Region "The screens' shared state, and the profile, directory and mail helpers they call"
         Public ABORT_OPERATION As Object
         Public ArkyURL As Object
         ''' <summary>
@@ -514,7 +514,6 @@ Namespace Global.AppPaths
         Public Shared Sub GetChangeLogLimitationDate(ByVal url As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
             DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(url, lastRun, neverRun, useExpirationTime, expirationTime)
         End Sub
-#Region "Members no screen of the main window's start-up uses yet"
         ''' <summary>Removes one run of a task: its history folder and its database (007 DatabaseUtilities.Zap).</summary>
         Public Function RemoveTaskFromHistoryByID(ByVal startTime As Object, ByVal endTime As Object, ByVal taskName As Object, ByVal flag As Boolean) As Boolean
             Return New DatabaseUtilities().Zap(CStr(startTime), "", CStr(taskName))
@@ -523,7 +522,6 @@ Namespace Global.AppPaths
             Return RemoveTaskFromHistoryByID(startTime, endTime, taskName, flag)
         End Function
         Public Shared SelectedPageName As Object
-#End Region
     End Class
 
     ''' <summary>Schemas of the application database and of the settings files (007 ReportTableManager, 009 AppCore.ReportCatalog).</summary>
@@ -560,14 +558,12 @@ Namespace Global.AppPaths
         Public Shared Sub __n1ab95aef8c9569b8b7229327(ByVal table As DataTable)
             table.Columns.Add("Url")
         End Sub
-#Region "Members no screen of the main window's start-up uses yet"
         Public Shared Sub AddUrlListColumns(ByVal table As DataTable)
             __n1ab95aef8c9569b8b7229327(table)
         End Sub
         Public Shared Sub AddSchema(ByVal table As DataTable)
             CreateDataTableSchema(table)
         End Sub
-#End Region
     End Class
 
     Partial Public Class GroupByOptionsProvider
