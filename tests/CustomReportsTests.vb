@@ -89,8 +89,10 @@ Public Class CustomReportsTests
         Dim table As New DataTable("ReportSettings")
         ds.Tables.Add(table)
         AppPaths.DataTableSchemas.InitializeTable(table)
+        Dim file As String = Path.Combine(root, "ARKSPSettings", "ReportSettings.xml")
+        If IO.File.Exists(file) Then ds.ReadXml(file)
         table.Rows.Add(task, report, "http://localhost/sites/a", "Site", "", criteria, "", "")
-        ds.WriteXml(Path.Combine(root, "ARKSPSettings", "ReportSettings.xml"))
+        ds.WriteXml(file)
     End Sub
 
     Private Shared Function Node(tree As TreeView, text As String) As TreeNode
@@ -180,9 +182,52 @@ Public Class CustomReportsTests
     End Sub
 
     <Fact>
-    Public Sub EditAppliesTheNewCriteriaToTheTasksThatUseTheReport()
-        WriteReport("Weekly", "Title", "AND [Title] Contains 'a'")
-        WriteTask("Monday", "Weekly", "AND [Title] Contains 'a'")
+    Public Sub AMonthlyUsageReportOffersItsFieldsAndTheMonthsAndTakesANumericCriterion()
+        Dim fields As New List(Of String) From {"Web URL", "Web Title", "List Name", "Total Hits", "Month1 (Current Month)"}
+        For i As Integer = 2 To 31
+            fields.Add("Month" & i)
+        Next
+        handlers(GetType(ReportWizard.CriteriaForm)) = Function(f As Form)
+                                                           Dim c As ReportWizard.CriteriaForm = CType(f, ReportWizard.CriteriaForm)
+                                                           c.FieldCombo.SelectedItem = "Total Hits"
+                                                           Assert.Contains(">", c.OperatorCombo.Items.Cast(Of String)())
+                                                           c.OperatorCombo.SelectedItem = ">"
+                                                           c.FilterValueTextBox.Text = "5"
+                                                           c.AndButton.PerformClick()
+                                                           c.OkButton.PerformClick()
+                                                           Return True
+                                                       End Function
+        handlers(GetType(CustomReportWizard)) = Function(f As Form)
+                                                    Dim host As AppGlobals.WizardPageHost = Find(Of AppGlobals.WizardPageHost)(f, "currentPage")
+                                                    Dim tree As TreeView = Find(Of TreeView)(host.CurrentPage, "ReportTree")
+                                                    If tree.Nodes.Count = 0 Then Return False
+                                                    Dim list As TreeNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "List")
+                                                    tree.SelectedNode = list.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "List Hits - Monthly Usage")
+                                                    Find(Of Button)(f, "NextButton").PerformClick()
+                                                    Dim available As ListBox = Find(Of ListBox)(host.CurrentPage, "AvailableFieldsList")
+                                                    Assert.Equal(fields, available.Items.Cast(Of String)())
+                                                    available.SelectedItem = "Total Hits"
+                                                    Find(Of Button)(host.CurrentPage, "AddFieldButton").PerformClick()
+                                                    Find(Of Button)(f, "NextButton").PerformClick()
+                                                    Find(Of Button)(host.CurrentPage, "EditButton").PerformClick()
+                                                    Find(Of Button)(f, "NextButton").PerformClick()
+                                                    Find(Of TextBox)(host.CurrentPage, "TemplateNameTextBox").Text = "Busy lists"
+                                                    Find(Of TextBox)(host.CurrentPage, "DescriptionTextBox").Text = "Lists by hits"
+                                                    Find(Of Button)(f, "FinishButton").PerformClick()
+                                                    Return True
+                                                End Function
+        ShowManager(Sub(m) Find(Of ToolStripButton)(m, "CreateButton").PerformClick())
+
+        Dim row As DataRow = Rows("CustomReportSettings.xml", "CustomReportSettings").Single()
+        Assert.Equal({"Busy lists", "List Hits - Monthly Usage", "Total Hits", "[Total Hits] >5"}, {row("Custom Report Name"), row("Report Name"), row("Selected Fields"), row("Criteria")})
+    End Sub
+
+    <Fact>
+    Public Sub EditAppliesTheNewCriteriaToTheTickedTaskOnly()
+        WriteReport("List Watch", "Title", "AND [Title] Contains 'a'")
+        WriteTask("Nightly", "Site Summary", "")
+        WriteTask("Weekly", "List Watch", "AND [Title] Contains 'a'")
+        WriteTask("Monthly", "List Watch", "AND [Title] Contains 'a'")
         handlers(GetType(ReportWizard.CriteriaForm)) = Function(f As Form)
                                                            Dim c As ReportWizard.CriteriaForm = CType(f, ReportWizard.CriteriaForm)
                                                            c.ClearAllButton.PerformClick()
@@ -201,18 +246,20 @@ Public Class CustomReportsTests
                                                     Return True
                                                 End Function
         handlers(GetType(ApplyToTasksForm)) = Function(f As Form)
-                                                  Find(Of TreeView)(f, "TaskTree").Nodes(0).Checked = True
+                                                  Dim tasks As TreeView = Find(Of TreeView)(f, "TaskTree")
+                                                  Assert.Equal({"Weekly", "Monthly"}, tasks.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                                                  Node(tasks, "Monthly").Checked = True
                                                   Find(Of Button)(f, "OkButton").PerformClick()
                                                   Return True
                                               End Function
         ShowManager(Sub(m)
                         Dim tree As TreeView = Find(Of TreeView)(m, "CustomReportsTree")
-                        tree.SelectedNode = Node(tree, "Weekly")
+                        tree.SelectedNode = Node(tree, "List Watch")
                         Find(Of ToolStripButton)(m, "EditButton").PerformClick()
                     End Sub)
         Dim saved As String = CStr(Rows("CustomReportSettings.xml", "CustomReportSettings").Single()("Criteria"))
         Assert.Contains("'b'", saved)
-        Assert.Equal(saved, Rows("ReportSettings.xml", "ReportSettings").Single()("Criteria"))
+        Assert.Equal({"", "AND [Title] Contains 'a'", saved}, Rows("ReportSettings.xml", "ReportSettings").Select(Function(r) CStr(r("Criteria"))))
     End Sub
 
     <Fact>

@@ -126,10 +126,10 @@ Public Class ApplyToTasksForm
                         For Each drReportSettings As DataRow In dtReportSettings.Rows
                             ' A row's Criteria changes only when the report name, task name and
                             ' stored URL all match.
-                            If dtReportSettings.Rows(varColIndex)("Report Name") = ReportName Then
-                                If dtReportSettings.Rows(varColIndex)("Task Name") = tvwTask.Text Then
-                                    If dtReportSettings.Rows(varColIndex)("URL") = urls(varColIndex) Then
-                                        dtReportSettings.Rows(varColIndex)("Criteria") = ReportCriteria
+                            If drReportSettings("Report Name") = ReportName Then
+                                If drReportSettings("Task Name") = tvwTask.Text Then
+                                    If drReportSettings("URL") = urls(varColIndex) Then
+                                        drReportSettings("Criteria") = ReportCriteria
 
                                     End If
                                 End If

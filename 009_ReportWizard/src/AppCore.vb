@@ -169,18 +169,18 @@ Namespace Global.AppCore
             Return ReportHelpers.GetReportUrlScope(reportName)
         End Function
 
-        ' No report of this product is a daily-log entity or a metrics template.
+        ' The monthly usage reports and their fields.
         Public Shared Function IsDailyLogEntity(ByVal entity As String) As Boolean
-            Return False
+            Return ReportHelpers.IsMonthlyUsageReport(entity)
         End Function
         Public Shared Function GetDailyLogFields(ByVal entity As String) As String
-            Return ""
+            Return ReportHelpers.GetUsageReportHeaders(entity)
         End Function
         Public Shared Function IsCRMATemplate(ByVal template As String) As Boolean
-            Return False
+            Return ReportHelpers.IsMonthlyUsageReport(template)
         End Function
         Public Shared Function getCRMAField(ByVal template As String) As String
-            Return ""
+            Return ReportHelpers.GetUsageReportHeaders(template)
         End Function
 
         ' A scheduler start time as "HH:mm".
