@@ -1,178 +1,522 @@
 Namespace Licensing
-    ' The engine's packed string table. Its texts are hidden in the first commit and are not
-    ' reconstructed: each member the engine calls exists and holds an empty string.
+    ' The engine's texts: captions, control names, markers, messages and the letters and digits of
+    ' the confirmation code, each under the name the engine reads it by. Each is empty.
     Friend NotInheritable Class PackedStringTable
-        Shared ReadOnly Property ActivationFailedMessage As String = ""
-        Shared ReadOnly Property ActivationFailedTitle As String = ""
-        Shared ReadOnly Property AppSection As String = ""
-        Shared ReadOnly Property BlockedCode As String = ""
-        Shared ReadOnly Property BlockedCodeLower As String = ""
-        Shared ReadOnly Property ClearAction As String = ""
-        Shared ReadOnly Property CodeFiveMessage As String = ""
-        Shared ReadOnly Property CodeFourMessage As String = ""
-        Shared ReadOnly Property CodeSixMessage As String = ""
-        Shared ReadOnly Property CodeThreeMessage As String = ""
-        Shared ReadOnly Property ConversionErrorMessage As String = ""
-        Shared ReadOnly Property DateSeparator As String = ""
-        Shared ReadOnly Property DayInterval As String = ""
-        Shared ReadOnly Property DefaultProductCode As String = ""
-        Shared ReadOnly Property DefaultRegistrationText As String = ""
-        Shared ReadOnly Property DefaultReportFileName As String = ""
-        Shared ReadOnly Property DefaultSettingsFileName As String = ""
-        Shared ReadOnly Property DefaultUserName As String = ""
-        Shared ReadOnly Property DefaultWebsiteText As String = ""
-        Shared ReadOnly Property DefaultWorkFileName As String = ""
-        Shared ReadOnly Property DigitLetter0 As String = ""
-        Shared ReadOnly Property DigitLetter1 As String = ""
-        Shared ReadOnly Property DigitLetter2 As String = ""
-        Shared ReadOnly Property DigitLetter3 As String = ""
-        Shared ReadOnly Property DigitLetter4 As String = ""
-        Shared ReadOnly Property DigitLetter5 As String = ""
-        Shared ReadOnly Property DigitLetter6 As String = ""
-        Shared ReadOnly Property DigitLetter7 As String = ""
-        Shared ReadOnly Property DigitLetter8 As String = ""
-        Shared ReadOnly Property DigitLetter9 As String = ""
-        Shared ReadOnly Property EntryInterval As String = ""
-        Shared ReadOnly Property EntryMarker As String = ""
-        Shared ReadOnly Property EntrySection As String = ""
-        Shared ReadOnly Property EntrySuffix As String = ""
-        Shared ReadOnly Property EnvironmentVariableName As String = ""
-        Shared ReadOnly Property ErrorPrefix As String = ""
-        Shared ReadOnly Property FieldValueA As String = ""
-        Shared ReadOnly Property FieldValueB As String = ""
-        Shared ReadOnly Property FieldValueC As String = ""
-        Shared ReadOnly Property FormatMarkA As String = ""
-        Shared ReadOnly Property FormatMarkB As String = ""
-        Shared ReadOnly Property Group10Digit As String = ""
-        Shared ReadOnly Property Group10Letter1 As String = ""
-        Shared ReadOnly Property Group10Letter2 As String = ""
-        Shared ReadOnly Property Group1Digit As String = ""
-        Shared ReadOnly Property Group1Letter2 As String = ""
-        Shared ReadOnly Property Group1Letter3 As String = ""
-        Shared ReadOnly Property Group2Digit As String = ""
-        Shared ReadOnly Property Group2Letter2 As String = ""
-        Shared ReadOnly Property Group3Digit As String = ""
-        Shared ReadOnly Property Group3Letter3 As String = ""
-        Shared ReadOnly Property Group4Digit As String = ""
-        Shared ReadOnly Property Group4Letter2 As String = ""
-        Shared ReadOnly Property Group4Letter3 As String = ""
-        Shared ReadOnly Property Group5Digit As String = ""
-        Shared ReadOnly Property Group5Letter2 As String = ""
-        Shared ReadOnly Property Group6Digit As String = ""
-        Shared ReadOnly Property Group6Letter2 As String = ""
-        Shared ReadOnly Property Group6Letter3 As String = ""
-        Shared ReadOnly Property Group7Digit As String = ""
-        Shared ReadOnly Property Group7Letter2 As String = ""
-        Shared ReadOnly Property Group8Digit As String = ""
-        Shared ReadOnly Property Group8Letter1 As String = ""
-        Shared ReadOnly Property Group8Letter2 As String = ""
-        Shared ReadOnly Property Group9Digit As String = ""
-        Shared ReadOnly Property Group9Letter1 As String = ""
-        Shared ReadOnly Property Group9Letter2 As String = ""
-        Shared ReadOnly Property HeaderMarker As String = ""
-        Shared ReadOnly Property KeySeparator As String = ""
-        Shared ReadOnly Property LicenseType0 As String = ""
-        Shared ReadOnly Property LicenseType1 As String = ""
-        Shared ReadOnly Property LicenseType2 As String = ""
-        Shared ReadOnly Property LimitMarker As String = ""
-        Shared ReadOnly Property LineMarker As String = ""
-        Shared ReadOnly Property LoadActivationIdLabelName As String = ""
-        Shared ReadOnly Property LoadActivationIdText As String = ""
-        Shared ReadOnly Property LoadBackupPrefix As String = ""
-        Shared ReadOnly Property LoadBackupSuffix As String = ""
-        Shared ReadOnly Property LoadConfigAction As String = ""
-        Shared ReadOnly Property LoadConfigSection As String = ""
-        Shared ReadOnly Property LoadContentsLabelName As String = ""
-        Shared ReadOnly Property LoadContentsText As String = ""
-        Shared ReadOnly Property LoadCopyrightLabelName As String = ""
-        Shared ReadOnly Property LoadCopyrightText As String = ""
-        Shared ReadOnly Property LoadLicenseTypeText As String = ""
-        Shared ReadOnly Property LoadOfflineMode As String = ""
-        Shared ReadOnly Property LoadOkButtonName As String = ""
-        Shared ReadOnly Property LoadShapeLabelName As String = ""
-        Shared ReadOnly Property LoadString10024Len10 As String = ""
-        Shared ReadOnly Property LoadString10244Len52 As String = ""
-        Shared ReadOnly Property LoadString10530Len38 As String = ""
-        Shared ReadOnly Property LoadString10568Len30 As String = ""
-        Shared ReadOnly Property LoadString10598Len30 As String = ""
-        Shared ReadOnly Property LoadString10628Len24 As String = ""
-        Shared ReadOnly Property LoadString1064Len18 As String = ""
-        Shared ReadOnly Property LoadString11598Len18 As String = ""
-        Shared ReadOnly Property LoadString1198Len24 As String = ""
-        Shared ReadOnly Property LoadString1198Len36 As String = ""
-        Shared ReadOnly Property LoadString1252Len16 As String = ""
-        Shared ReadOnly Property LoadString1268Len48 As String = ""
-        Shared ReadOnly Property LoadString1388Len12 As String = ""
-        Shared ReadOnly Property LoadString1458Len14 As String = ""
-        Shared ReadOnly Property LoadString1524Len12 As String = ""
-        Shared ReadOnly Property LoadString1524Len24 As String = ""
-        Shared ReadOnly Property LoadString1564Len110 As String = ""
-        Shared ReadOnly Property LoadString1744Len138 As String = ""
-        Shared ReadOnly Property LoadString1956Len38 As String = ""
-        Shared ReadOnly Property LoadString2572Len38 As String = ""
-        Shared ReadOnly Property LoadString2612Len22 As String = ""
-        Shared ReadOnly Property LoadString2618Len16 As String = ""
-        Shared ReadOnly Property LoadString284Len4 As String = ""
-        Shared ReadOnly Property LoadString3024Len44 As String = ""
-        Shared ReadOnly Property LoadString3242Len18 As String = ""
-        Shared ReadOnly Property LoadString3242Len24 As String = ""
-        Shared ReadOnly Property LoadString350Len8 As String = ""
-        Shared ReadOnly Property LoadString3572Len28 As String = ""
-        Shared ReadOnly Property LoadString3678Len20 As String = ""
-        Shared ReadOnly Property LoadString3924Len12 As String = ""
-        Shared ReadOnly Property LoadString3982Len38 As String = ""
-        Shared ReadOnly Property LoadString4132Len30 As String = ""
-        Shared ReadOnly Property LoadString4326Len20 As String = ""
-        Shared ReadOnly Property LoadString4650Len26 As String = ""
-        Shared ReadOnly Property LoadString4700Len10 As String = ""
-        Shared ReadOnly Property LoadString530Len22 As String = ""
-        Shared ReadOnly Property LoadString5358Len24 As String = ""
-        Shared ReadOnly Property LoadString5382Len42 As String = ""
-        Shared ReadOnly Property LoadString5502Len156 As String = ""
-        Shared ReadOnly Property LoadString5868Len18 As String = ""
-        Shared ReadOnly Property LoadString5946Len28 As String = ""
-        Shared ReadOnly Property LoadString6252Len172 As String = ""
-        Shared ReadOnly Property LoadString642Len28 As String = ""
-        Shared ReadOnly Property LoadString718Len4 As String = ""
-        Shared ReadOnly Property LoadString7228Len12 As String = ""
-        Shared ReadOnly Property LoadString7260Len22 As String = ""
-        Shared ReadOnly Property LoadString7546Len26 As String = ""
-        Shared ReadOnly Property LoadString76Len14 As String = ""
-        Shared ReadOnly Property LoadString7714Len22 As String = ""
-        Shared ReadOnly Property LoadString78Len12 As String = ""
-        Shared ReadOnly Property LoadString8092Len120 As String = ""
-        Shared ReadOnly Property LoadString8308Len42 As String = ""
-        Shared ReadOnly Property LoadString834Len22 As String = ""
-        Shared ReadOnly Property LoadString8414Len16 As String = ""
-        Shared ReadOnly Property LoadString8638Len242 As String = ""
-        Shared ReadOnly Property LoadString8880Len20 As String = ""
-        Shared ReadOnly Property LoadString90Len18 As String = ""
-        Shared ReadOnly Property LoadString90Len42 As String = ""
-        Shared ReadOnly Property LoadString9738Len34 As String = ""
-        Shared ReadOnly Property LoadTitleFontName As String = ""
-        Shared ReadOnly Property LoadTitleOneLabelName As String = ""
-        Shared ReadOnly Property LoadTitleText As String = ""
-        Shared ReadOnly Property LoadTitleThreeLabelName As String = ""
-        Shared ReadOnly Property LoadTitleTwoLabelName As String = ""
-        Shared ReadOnly Property LoadTrialLicenseType As String = ""
-        Shared ReadOnly Property MismatchMessage As String = ""
-        Shared ReadOnly Property MismatchTitle As String = ""
-        Shared ReadOnly Property NoLimitMarker As String = ""
-        Shared ReadOnly Property PathSeparator As String = ""
-        Shared ReadOnly Property ProductSection As String = ""
-        Shared ReadOnly Property ReadAction As String = ""
-        Shared ReadOnly Property ReadCommand As String = ""
-        Shared ReadOnly Property ReadErrorCaption As String = ""
-        Shared ReadOnly Property SourceFolderName As String = ""
-        Shared ReadOnly Property SourceFolderSuffix As String = ""
-        Shared ReadOnly Property SpaceText As String = ""
-        Shared ReadOnly Property TimeSeparator As String = ""
-        Shared ReadOnly Property TitleSeparator As String = ""
-        Shared ReadOnly Property UnlimitedValue As String = ""
-        Shared ReadOnly Property UnlockMarker As String = ""
-        Shared ReadOnly Property WriteAction As String = ""
-        Shared ReadOnly Property WriteCommand As String = ""
-        Shared ReadOnly Property WriteErrorCaption As String = ""
-        Shared ReadOnly Property ZeroText As String = ""
+        Shared Function ActivationFailedMessage() As String
+            Return ""
+        End Function
+        Shared Function ActivationFailedTitle() As String
+            Return ""
+        End Function
+        Shared Function AppSection() As String
+            Return ""
+        End Function
+        Shared Function BlockedCode() As String
+            Return ""
+        End Function
+        Shared Function BlockedCodeLower() As String
+            Return ""
+        End Function
+        Shared Function ClearAction() As String
+            Return ""
+        End Function
+        Shared Function CodeFiveMessage() As String
+            Return ""
+        End Function
+        Shared Function CodeFourMessage() As String
+            Return ""
+        End Function
+        Shared Function CodeSixMessage() As String
+            Return ""
+        End Function
+        Shared Function CodeThreeMessage() As String
+            Return ""
+        End Function
+        Shared Function ConversionErrorMessage() As String
+            Return ""
+        End Function
+        Shared Function DateSeparator() As String
+            Return ""
+        End Function
+        Shared Function DayInterval() As String
+            Return ""
+        End Function
+        Shared Function DefaultProductCode() As String
+            Return ""
+        End Function
+        Shared Function DefaultRegistrationText() As String
+            Return ""
+        End Function
+        Shared Function DefaultReportFileName() As String
+            Return ""
+        End Function
+        Shared Function DefaultSettingsFileName() As String
+            Return ""
+        End Function
+        Shared Function DefaultUserName() As String
+            Return ""
+        End Function
+        Shared Function DefaultWebsiteText() As String
+            Return ""
+        End Function
+        Shared Function DefaultWorkFileName() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter0() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter1() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter2() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter3() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter4() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter5() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter6() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter7() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter8() As String
+            Return ""
+        End Function
+        Shared Function DigitLetter9() As String
+            Return ""
+        End Function
+        Shared Function EntryInterval() As String
+            Return ""
+        End Function
+        Shared Function EntryMarker() As String
+            Return ""
+        End Function
+        Shared Function EntrySection() As String
+            Return ""
+        End Function
+        Shared Function EntrySuffix() As String
+            Return ""
+        End Function
+        Shared Function EnvironmentVariableName() As String
+            Return ""
+        End Function
+        Shared Function ErrorPrefix() As String
+            Return ""
+        End Function
+        Shared Function FieldValueA() As String
+            Return ""
+        End Function
+        Shared Function FieldValueB() As String
+            Return ""
+        End Function
+        Shared Function FieldValueC() As String
+            Return ""
+        End Function
+        Shared Function FormatMarkA() As String
+            Return ""
+        End Function
+        Shared Function FormatMarkB() As String
+            Return ""
+        End Function
+        Shared Function Group10Digit() As String
+            Return ""
+        End Function
+        Shared Function Group10Letter1() As String
+            Return ""
+        End Function
+        Shared Function Group10Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group1Digit() As String
+            Return ""
+        End Function
+        Shared Function Group1Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group1Letter3() As String
+            Return ""
+        End Function
+        Shared Function Group2Digit() As String
+            Return ""
+        End Function
+        Shared Function Group2Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group3Digit() As String
+            Return ""
+        End Function
+        Shared Function Group3Letter3() As String
+            Return ""
+        End Function
+        Shared Function Group4Digit() As String
+            Return ""
+        End Function
+        Shared Function Group4Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group4Letter3() As String
+            Return ""
+        End Function
+        Shared Function Group5Digit() As String
+            Return ""
+        End Function
+        Shared Function Group5Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group6Digit() As String
+            Return ""
+        End Function
+        Shared Function Group6Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group6Letter3() As String
+            Return ""
+        End Function
+        Shared Function Group7Digit() As String
+            Return ""
+        End Function
+        Shared Function Group7Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group8Digit() As String
+            Return ""
+        End Function
+        Shared Function Group8Letter1() As String
+            Return ""
+        End Function
+        Shared Function Group8Letter2() As String
+            Return ""
+        End Function
+        Shared Function Group9Digit() As String
+            Return ""
+        End Function
+        Shared Function Group9Letter1() As String
+            Return ""
+        End Function
+        Shared Function Group9Letter2() As String
+            Return ""
+        End Function
+        Shared Function HeaderMarker() As String
+            Return ""
+        End Function
+        Shared Function KeySeparator() As String
+            Return ""
+        End Function
+        Shared Function LicenseType0() As String
+            Return ""
+        End Function
+        Shared Function LicenseType1() As String
+            Return ""
+        End Function
+        Shared Function LicenseType2() As String
+            Return ""
+        End Function
+        Shared Function LimitMarker() As String
+            Return ""
+        End Function
+        Shared Function LineMarker() As String
+            Return ""
+        End Function
+        Shared Function LoadActivationIdLabelName() As String
+            Return ""
+        End Function
+        Shared Function LoadActivationIdText() As String
+            Return ""
+        End Function
+        Shared Function LoadBackupPrefix() As String
+            Return ""
+        End Function
+        Shared Function LoadBackupSuffix() As String
+            Return ""
+        End Function
+        Shared Function LoadConfigAction() As String
+            Return ""
+        End Function
+        Shared Function LoadConfigSection() As String
+            Return ""
+        End Function
+        Shared Function LoadContentsLabelName() As String
+            Return ""
+        End Function
+        Shared Function LoadContentsText() As String
+            Return ""
+        End Function
+        Shared Function LoadCopyrightLabelName() As String
+            Return ""
+        End Function
+        Shared Function LoadCopyrightText() As String
+            Return ""
+        End Function
+        Shared Function LoadLicenseTypeText() As String
+            Return ""
+        End Function
+        Shared Function LoadOfflineMode() As String
+            Return ""
+        End Function
+        Shared Function LoadOkButtonName() As String
+            Return ""
+        End Function
+        Shared Function LoadShapeLabelName() As String
+            Return ""
+        End Function
+        Shared Function LoadString10024Len10() As String
+            Return ""
+        End Function
+        Shared Function LoadString10244Len52() As String
+            Return ""
+        End Function
+        Shared Function LoadString10530Len38() As String
+            Return ""
+        End Function
+        Shared Function LoadString10568Len30() As String
+            Return ""
+        End Function
+        Shared Function LoadString10598Len30() As String
+            Return ""
+        End Function
+        Shared Function LoadString10628Len24() As String
+            Return ""
+        End Function
+        Shared Function LoadString1064Len18() As String
+            Return ""
+        End Function
+        Shared Function LoadString11598Len18() As String
+            Return ""
+        End Function
+        Shared Function LoadString1198Len24() As String
+            Return ""
+        End Function
+        Shared Function LoadString1198Len36() As String
+            Return ""
+        End Function
+        Shared Function LoadString1252Len16() As String
+            Return ""
+        End Function
+        Shared Function LoadString1268Len48() As String
+            Return ""
+        End Function
+        Shared Function LoadString1388Len12() As String
+            Return ""
+        End Function
+        Shared Function LoadString1458Len14() As String
+            Return ""
+        End Function
+        Shared Function LoadString1524Len12() As String
+            Return ""
+        End Function
+        Shared Function LoadString1524Len24() As String
+            Return ""
+        End Function
+        Shared Function LoadString1564Len110() As String
+            Return ""
+        End Function
+        Shared Function LoadString1744Len138() As String
+            Return ""
+        End Function
+        Shared Function LoadString1956Len38() As String
+            Return ""
+        End Function
+        Shared Function LoadString2572Len38() As String
+            Return ""
+        End Function
+        Shared Function LoadString2612Len22() As String
+            Return ""
+        End Function
+        Shared Function LoadString2618Len16() As String
+            Return ""
+        End Function
+        Shared Function LoadString284Len4() As String
+            Return ""
+        End Function
+        Shared Function LoadString3024Len44() As String
+            Return ""
+        End Function
+        Shared Function LoadString3242Len18() As String
+            Return ""
+        End Function
+        Shared Function LoadString3242Len24() As String
+            Return ""
+        End Function
+        Shared Function LoadString350Len8() As String
+            Return ""
+        End Function
+        Shared Function LoadString3572Len28() As String
+            Return ""
+        End Function
+        Shared Function LoadString3678Len20() As String
+            Return ""
+        End Function
+        Shared Function LoadString3924Len12() As String
+            Return ""
+        End Function
+        Shared Function LoadString3982Len38() As String
+            Return ""
+        End Function
+        Shared Function LoadString4132Len30() As String
+            Return ""
+        End Function
+        Shared Function LoadString4326Len20() As String
+            Return ""
+        End Function
+        Shared Function LoadString4650Len26() As String
+            Return ""
+        End Function
+        Shared Function LoadString4700Len10() As String
+            Return ""
+        End Function
+        Shared Function LoadString530Len22() As String
+            Return ""
+        End Function
+        Shared Function LoadString5358Len24() As String
+            Return ""
+        End Function
+        Shared Function LoadString5382Len42() As String
+            Return ""
+        End Function
+        Shared Function LoadString5502Len156() As String
+            Return ""
+        End Function
+        Shared Function LoadString5868Len18() As String
+            Return ""
+        End Function
+        Shared Function LoadString5946Len28() As String
+            Return ""
+        End Function
+        Shared Function LoadString6252Len172() As String
+            Return ""
+        End Function
+        Shared Function LoadString642Len28() As String
+            Return ""
+        End Function
+        Shared Function LoadString718Len4() As String
+            Return ""
+        End Function
+        Shared Function LoadString7228Len12() As String
+            Return ""
+        End Function
+        Shared Function LoadString7260Len22() As String
+            Return ""
+        End Function
+        Shared Function LoadString7546Len26() As String
+            Return ""
+        End Function
+        Shared Function LoadString76Len14() As String
+            Return ""
+        End Function
+        Shared Function LoadString7714Len22() As String
+            Return ""
+        End Function
+        Shared Function LoadString78Len12() As String
+            Return ""
+        End Function
+        Shared Function LoadString8092Len120() As String
+            Return ""
+        End Function
+        Shared Function LoadString8308Len42() As String
+            Return ""
+        End Function
+        Shared Function LoadString834Len22() As String
+            Return ""
+        End Function
+        Shared Function LoadString8414Len16() As String
+            Return ""
+        End Function
+        Shared Function LoadString8638Len242() As String
+            Return ""
+        End Function
+        Shared Function LoadString8880Len20() As String
+            Return ""
+        End Function
+        Shared Function LoadString90Len18() As String
+            Return ""
+        End Function
+        Shared Function LoadString90Len42() As String
+            Return ""
+        End Function
+        Shared Function LoadString9738Len34() As String
+            Return ""
+        End Function
+        Shared Function LoadTitleFontName() As String
+            Return ""
+        End Function
+        Shared Function LoadTitleOneLabelName() As String
+            Return ""
+        End Function
+        Shared Function LoadTitleText() As String
+            Return ""
+        End Function
+        Shared Function LoadTitleThreeLabelName() As String
+            Return ""
+        End Function
+        Shared Function LoadTitleTwoLabelName() As String
+            Return ""
+        End Function
+        Shared Function LoadTrialLicenseType() As String
+            Return ""
+        End Function
+        Shared Function MismatchMessage() As String
+            Return ""
+        End Function
+        Shared Function MismatchTitle() As String
+            Return ""
+        End Function
+        Shared Function NoLimitMarker() As String
+            Return ""
+        End Function
+        Shared Function PathSeparator() As String
+            Return ""
+        End Function
+        Shared Function ProductSection() As String
+            Return ""
+        End Function
+        Shared Function ReadAction() As String
+            Return ""
+        End Function
+        Shared Function ReadCommand() As String
+            Return ""
+        End Function
+        Shared Function ReadErrorCaption() As String
+            Return ""
+        End Function
+        Shared Function SourceFolderName() As String
+            Return ""
+        End Function
+        Shared Function SourceFolderSuffix() As String
+            Return ""
+        End Function
+        Shared Function SpaceText() As String
+            Return ""
+        End Function
+        Shared Function TimeSeparator() As String
+            Return ""
+        End Function
+        Shared Function TitleSeparator() As String
+            Return ""
+        End Function
+        Shared Function UnlimitedValue() As String
+            Return ""
+        End Function
+        Shared Function UnlockMarker() As String
+            Return ""
+        End Function
+        Shared Function WriteAction() As String
+            Return ""
+        End Function
+        Shared Function WriteCommand() As String
+            Return ""
+        End Function
+        Shared Function WriteErrorCaption() As String
+            Return ""
+        End Function
+        Shared Function ZeroText() As String
+            Return ""
+        End Function
     End Class
 End Namespace

@@ -82,27 +82,39 @@ Namespace Licensing
             If reads.Contains(command) OrElse Not actions.Contains(command) Then
                 For i As Integer = 0 To 22
                     Dim prefix As String = tag & i & "="
-                    Dim hit As String = lines.Find(Function(l) l.StartsWith(prefix))
-                    f(i) = If(hit Is Nothing, "", hit.Substring(prefix.Length))
+                    f(i) = ""
+                    For Each line As String In lines
+                        If line.StartsWith(prefix) Then
+                            f(i) = line.Substring(prefix.Length)
+                            Exit For
+                        End If
+                    Next
                 Next
                 s1 = f(0) : s2 = f(1) : s3 = f(2) : s4 = f(3) : s5 = f(4) : s6 = f(5) : s7 = f(6) : s8 = f(7) : s9 = f(8) : n = CShort(Val(f(9)))
                 t1 = f(10) : t2 = f(11) : t3 = f(12) : t4 = f(13) : t5 = f(14) : t6 = f(15) : t7 = f(16) : t8 = f(17) : t9 = f(18) : t10 = f(19) : t11 = f(20) : t12 = f(21) : t13 = f(22)
                 Return
             End If
 
-            If Not writes.Contains(command) Then lines.RemoveAll(Function(l) l.StartsWith(tag))
+            If Not writes.Contains(command) Then RemoveLines(lines, tag)
             For i As Integer = 0 To 22
                 Dim prefix As String = tag & i & "="
                 If f(i) = "" Then Continue For
                 If name = "" AndAlso key = "" Then
                     lines.Add(f(i))
                 Else
-                    lines.RemoveAll(Function(l) l.StartsWith(prefix))
+                    RemoveLines(lines, prefix)
                     lines.Add(prefix & f(i))
                 End If
             Next
             Directory.CreateDirectory(Path.GetDirectoryName(file))
-            IO.File.WriteAllText(file, EncryptOrDecrypt(0, Join(lines.Where(Function(l) l <> "").ToArray(), FieldSeparator)))
+            lines.RemoveAll(AddressOf String.IsNullOrEmpty)
+            IO.File.WriteAllText(file, EncryptOrDecrypt(0, Join(lines.ToArray(), FieldSeparator)))
+        End Sub
+
+        Private Sub RemoveLines(ByVal lines As List(Of String), ByVal prefix As String)
+            For i As Integer = lines.Count - 1 To 0 Step -1
+                If lines(i).StartsWith(prefix) Then lines.RemoveAt(i)
+            Next
         End Sub
 
         Private Function ParseDate(ByVal dateText As String) As Date
@@ -154,7 +166,8 @@ Namespace Licensing
         End Sub
 
         Public Sub SetBaseFolder(ByVal folder As String)
-            Call New Validator().SetTargetPath(folder)
+            Dim checker As New Validator
+            checker.SetTargetPath(folder)
         End Sub
 
         ''' <summary>The product (activation) id kept in the work file.</summary>

@@ -5,7 +5,11 @@ Namespace Licensing
 
         Public Sub ConfigureView()
             LicenseFilePath = LicenseAgreementFile
-            AddHandler Shown, Sub() LoadLicenseFile(IO.Path.Combine(Application.StartupPath, LicenseAgreementFile))
+            AddHandler Shown, AddressOf ShowAgreement
+        End Sub
+
+        Private Sub ShowAgreement(ByVal sender As Object, ByVal e As EventArgs)
+            LoadLicenseFile(IO.Path.Combine(Application.StartupPath, LicenseAgreementFile))
         End Sub
     End Class
 End Namespace

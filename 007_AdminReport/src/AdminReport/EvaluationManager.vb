@@ -25,6 +25,7 @@ Namespace Pelvera.ARKSP.ProductConfiguration
         Private Const EvaluationRowLimit As Integer = 100
 
         Private ReadOnly _engine As New LicenseManager()
+        Private _activatedHandler As LicenseActivatedHandler
 
         Public Sub InitializeEvaluation(ByVal productName As String)
             _engine.ErrorMessage = productName
@@ -94,8 +95,16 @@ Namespace Pelvera.ARKSP.ProductConfiguration
             Dim moved As LicenseManager.AppDataMovedHandler = Nothing
             Dim activation As LicenseManager.ActivationCallback = Nothing
             If folderChanged IsNot Nothing Then moved = AddressOf folderChanged.Invoke
-            If activated IsNot Nothing Then activation = Sub(result) activated(GetAppLicenseStatus("", "", 1S))
+            If activated IsNot Nothing Then
+                _activatedHandler = activated
+                activation = AddressOf OnActivated
+            End If
             _engine.ShowAboutDialog(owner, showDetails, logo, programFolder, commonDataFolder, dataFolder, productId, concealDeactivation, moved, activation)
+        End Sub
+
+        ' The engine's activation is handed on as the licence status that follows it.
+        Private Sub OnActivated(ByVal result As LicenseManager.ActivationResult)
+            _activatedHandler(GetAppLicenseStatus("", "", 1S))
         End Sub
 
     End Class
