@@ -396,10 +396,10 @@ Public Class ReportSettings
     End Property
     Public Property ToMailAddress() As String
         Get
-            Return Format
+            Return EmailReportTo
         End Get
         Set(ByVal value As String)
-            Format = value
+            EmailReportTo = value
         End Set
     End Property
     Public Property EmailSubject() As String
@@ -412,10 +412,10 @@ Public Class ReportSettings
     End Property
     Public Property SubjectMail() As String
         Get
-            Return Filter
+            Return EmailSubject
         End Get
         Set(ByVal value As String)
-            Filter = value
+            EmailSubject = value
         End Set
     End Property
     Public Property EmailBody() As String
@@ -428,10 +428,10 @@ Public Class ReportSettings
     End Property
     Public Property BodyText() As String
         Get
-            Return GroupBy
+            Return EmailBody
         End Get
         Set(ByVal value As String)
-            GroupBy = value
+            EmailBody = value
         End Set
     End Property
     Public Property EmailReport() As String
