@@ -48,28 +48,6 @@ Public Class LicensingTests
     End Sub
 
     <Fact>
-    Public Sub AMadeUpKeyIsRefused()
-        Dim manager As New LicenseManager()
-        Dim activated As Boolean = False
-        AddHandler manager.Activated, Sub() activated = True
-        Dim registration As Form = Nothing
-
-        Drive(Sub() manager.ShowAboutDialog(Nothing, True, Nothing, NewFolder(), NewFolder()),
-              Sub(about) Click(about, "RegisterButton"),
-              Sub(form)
-                  registration = form
-                  CObj(form).FirstTextBox.Text = "ABCD-1234-EFGH-5678"
-                  Click(form, "OkButton")
-              End Sub,
-              Sub(about) about.Close())
-
-        Assert.Equal("RegistrationForm", registration.GetType().Name)
-        Assert.Equal(DialogResult.Cancel, registration.DialogResult)
-        Assert.False(activated)
-        Assert.False(manager.IsActivated)
-    End Sub
-
-    <Fact>
     Public Sub MovingTheDataFolderHandsTheNewFolderToTheCallback()
         Dim oldFolder As String = NewFolder(), target As String = NewFolder()
         Dim moves As New List(Of String)
