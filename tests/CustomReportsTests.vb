@@ -6,62 +6,18 @@ Imports ReportDialogs
 ' Part 001: the Custom Reports manager and its wizard over 009's custom-report pages, copy,
 ' delete and apply-to-tasks; the database clean-up dialog; the screens nothing else opens.
 Public Class CustomReportsTests
-    Implements IDisposable
-
-    Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "CustomReports-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly messages As New List(Of String)
-    Private ReadOnly handlers As New Dictionary(Of Type, Func(Of Form, Boolean))
-    Private ReadOnly handled As New HashSet(Of Form)
-    Private ReadOnly failures As New List(Of Exception)
-    Private WithEvents driver As New Timer With {.Interval = 50}
-    Private ReadOnly savedDataPath As String
+    Inherits FormTests
 
     Public Sub New()
-        Dim sqlFolder As String = SqlStandIn.EnsureStarted()
-        savedDataPath = AppCommon.AppDataPath
-        Directory.CreateDirectory(Path.Combine(root, "ARKSPSettings"))
-        File.Copy(Path.Combine(sqlFolder, "ARKSPSettings", "ServerSettings.xml"), Path.Combine(root, "ARKSPSettings", "ServerSettings.xml"))
-        AppCommon.AppDataPath = root
-        driver.Start()
+        MyBase.New("CustomReports", True)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        driver.Stop()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
-        Next
-        AppCommon.AppDataPath = savedDataPath
-        Directory.Delete(root, True)
-    End Sub
-
-    ' Answers each message box (Yes where it asks) and runs the step registered for each dialog;
-    ' a step may open a further dialog, which the nested ticks drive.
-    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.GetType().Name = "MessageBoxForm" Then
-                If handled.Add(f) Then
-                    messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                    f.DialogResult = If(f.Controls.OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = "Yes"), DialogResult.Yes, DialogResult.OK)
-                End If
-            ElseIf f.Visible AndAlso handlers.ContainsKey(f.GetType()) AndAlso handled.Add(f) Then
-                ' The step runs from the message loop, so the ticks go on while a dialog it opens is up.
-                f.BeginInvoke(New MethodInvoker(Sub()
-                                                    Try
-                                                        If Not handlers(f.GetType())(f) Then handled.Remove(f)
-                                                    Catch ex As Exception
-                                                        failures.Add(ex)
-                                                        f.Close()
-                                                    End Try
-                                                End Sub))
-            End If
-        Next
-    End Sub
-
-    Private Shared Function Find(Of T)(owner As Object, name As String) As T
-        Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-        Dim prop = owner.GetType().GetProperty(name, flags)
-        Return CType(If(prop IsNot Nothing, prop.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner)), T)
-    End Function
+    ' A step may open a further dialog, which the ticks drive while it is up.
+    Protected Overrides ReadOnly Property StepsFromTheMessageLoop() As Boolean
+        Get
+            Return True
+        End Get
+    End Property
 
     Private Shared Sub Run(owner As Object, handler As String, ParamArray args As Object())
         owner.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, args)

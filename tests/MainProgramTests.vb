@@ -7,72 +7,20 @@ Imports ReportDialogs
 ' Part 001, the main program: the licence gate at start-up, the start-up and close jobs of the
 ' main window against the SQL Server stand-in, and the settings screens of the Tools menu.
 Public Class MainProgramTests
-    Implements IDisposable
+    Inherits FormTests
 
-    Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "MainProgram-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly messages As New List(Of String)
-    Private ReadOnly handlers As New Dictionary(Of Type, Func(Of Form, Boolean))
-    Private ReadOnly handled As New HashSet(Of Form)
-    Private ReadOnly opened As New List(Of Type)
-    Private WithEvents driver As New Timer With {.Interval = 50}
-    Private busy As Boolean
-    Private ReadOnly savedDataPath As String
     Private ReadOnly savedDatabase As String = AppCommon.DataFolderName
 
     Public Sub New()
-        SqlStandIn.EnsureStarted()
-        savedDataPath = AppCommon.AppDataPath
-        Directory.CreateDirectory(Path.Combine(root, "ARKSPSettings"))
-        AppCommon.AppDataPath = root
+        MyBase.New("MainProgram", False)
         AppCommon.DataFolderName = "ARKSPData-" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        driver.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        driver.Stop()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
-        Next
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         If DatabaseUtilities.DoesDatabaseExist(AppCommon.DataFolderName) Then DatabaseUtilities.DeleteDatabase(AppCommon.DataFolderName)
-        AppCommon.AppDataPath = savedDataPath
         AppCommon.DataFolderName = savedDatabase
-        Directory.Delete(root, True)
     End Sub
-
-    ' Answers each message box (keeping its text) and runs the registered step for each dialog.
-    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
-        If busy Then Return
-        busy = True
-        Try
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If f.GetType().Name = "MessageBoxForm" Then
-                    If handled.Add(f) Then
-                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                        f.DialogResult = If(f.Controls.OfType(Of Button).Any(Function(b) b.DialogResult = DialogResult.Yes), DialogResult.Yes, DialogResult.OK)
-                    End If
-                ElseIf f.Visible AndAlso Not handled.Contains(f) AndAlso handlers.ContainsKey(f.GetType()) Then
-                    If Not opened.Contains(f.GetType()) Then opened.Add(f.GetType())
-                    If handlers(f.GetType())(f) Then handled.Add(f)
-                End If
-            Next
-        Finally
-            busy = False
-        End Try
-    End Sub
-
-    Private Shared Sub Pump(Optional times As Integer = 20)
-        For i As Integer = 1 To times
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Next
-    End Sub
-
-    ' A control or field of a form or page by its name in the code (WithEvents fields are properties).
-    Private Shared Function Find(Of T)(owner As Object, name As String) As T
-        Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-        Dim prop = owner.GetType().GetProperty(name, flags)
-        Return CType(If(prop IsNot Nothing, prop.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner)), T)
-    End Function
 
     Private Shared Function ServerName() As String
         Return "127.0.0.1," & SqlStandIn.Port

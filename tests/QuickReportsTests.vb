@@ -8,55 +8,24 @@ Imports ReportDialogs
 ' sample farm into the SQL Server stand-in and shows the rows; the main window's tools then work
 ' on the window.
 Public Class QuickReportsTests
-    Implements IDisposable
+    Inherits FormTests
 
     Private ReadOnly _farmBefore As String = Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE")
-    Private ReadOnly messages As New List(Of String)
-    Private ReadOnly handlers As New Dictionary(Of Type, Action(Of Form))
-    Private ReadOnly handled As New HashSet(Of Form)
-    Private WithEvents driver As New Timer With {.Interval = 50}
     Private _farm As XDocument
 
     Public Sub New()
-        SqlStandIn.EnsureStarted()
-        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", ".."))
-        Dim copy As String = Path.Combine(Path.GetTempPath(), "farm-" & Guid.NewGuid().ToString("N") & ".xml")
-        _farm = XDocument.Load(Path.Combine(root, "stubs", "SharePoint", "SampleFarm.xml"))
-        _farm.Save(copy)
-        Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", copy)
+        MyBase.New("QuickReports", True)
+        Dim repo As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", ".."))
+        _farm = XDocument.Load(Path.Combine(repo, "stubs", "SharePoint", "SampleFarm.xml"))
+        _farm.Save(Path.Combine(root, "farm.xml"))
+        Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", Path.Combine(root, "farm.xml"))
         Call New AppPaths.DataTableSchemas().EnsureDatabaseSchema(AppPaths.AppPaths.DatabaseName)
-        driver.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        driver.Stop()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
-        Next
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", _farmBefore)
         AppPaths.AppPaths.useDays = True
-    End Sub
-
-    ' Answers each message box (keeping its text) and runs the registered step once for each dialog.
-    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Visible OrElse Not handled.Add(f) Then Continue For
-            If f.GetType().Name = "MessageBoxForm" Then
-                messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = DialogResult.OK
-            ElseIf handlers.ContainsKey(f.GetType()) Then
-                handlers(f.GetType())(f)
-            Else
-                handled.Remove(f)
-            End If
-        Next
-    End Sub
-
-    Private Shared Sub Pump(Optional times As Integer = 20)
-        For i As Integer = 1 To times
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Next
     End Sub
 
     ' The chosen report handed to the main window as the Quick Reports wizard hands it, with its
@@ -73,13 +42,6 @@ Public Class QuickReportsTests
             AppPaths.DataTableSchemas.CreatePopulationTable(connection, report, category, table)
         End Using
         Return context
-    End Function
-
-    ' A control or field of a form by its name in the code (WithEvents fields are properties).
-    Private Shared Function Find(Of T)(owner As Object, name As String) As T
-        Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-        Dim prop = owner.GetType().GetProperty(name, flags)
-        Return CType(If(prop IsNot Nothing, prop.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner)), T)
     End Function
 
     ' The main window as the program runs it: the default instance that the report windows and
@@ -114,12 +76,12 @@ Public Class QuickReportsTests
 
     ' Sets the quick filter's field, operator and value, then presses OK.
     Private Sub FilterWith(field As String, op As String, value As String)
-        handlers(GetType(QuickFilterForm)) = Sub(f As Form)
+        OnOpen(GetType(QuickFilterForm), Sub(f As Form)
                                                  Find(Of ComboBox)(f, "FieldNameComboBox").SelectedItem = field
                                                  Find(Of ComboBox)(f, "OperatorComboBox").SelectedItem = op
                                                  Find(Of TextBox)(f, "FilterTextBox").Text = value
                                                  Find(Of Button)(f, "OkButton").PerformClick()
-                                             End Sub
+                                             End Sub)
     End Sub
 
     <Fact>
@@ -150,13 +112,13 @@ Public Class QuickReportsTests
         Using filter As New QuickFilterForm()
             Dim result As DialogResult = DialogResult.None
             ' The press runs outside the driver's tick, so the driver can answer the message box.
-            handlers(GetType(QuickFilterForm)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+            OnOpen(GetType(QuickFilterForm), Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                                                       Find(Of ComboBox)(f, "FieldNameComboBox").SelectedItem = "Port Number"
                                                                                                       Find(Of TextBox)(f, "FilterTextBox").Text = "eighty"
                                                                                                       Find(Of Button)(f, "OkButton").PerformClick()
                                                                                                       result = f.DialogResult
                                                                                                       f.DialogResult = DialogResult.Cancel
-                                                                                                  End Sub))
+                                                                                                  End Sub)))
             filter.ShowDialog()
             Assert.Equal(DialogResult.None, result)
         End Using
@@ -208,10 +170,10 @@ Public Class QuickReportsTests
             Pump(40)
             Dim grid = Find(Of DataGridView)(window, "GridVirtualServer")
             Assert.True(grid.Columns.Contains("Version"))
-            handlers(GetType(CustomizeForm)) = Sub(f As Form)
+            OnOpen(GetType(CustomizeForm), Sub(f As Form)
                                                    Find(Of TreeView)(f, "FieldsTreeView").Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Version").Checked = False
                                                    Find(Of Button)(f, "OkButton").PerformClick()
-                                               End Sub
+                                               End Sub)
             ' As the Custom View button does: OK rebuilds the report window's query.
             Using customize As New CustomizeForm()
                 Assert.Equal(DialogResult.OK, customize.ShowDialog())
@@ -241,12 +203,12 @@ Public Class QuickReportsTests
             Pump(40)
             Dim grid = Find(Of DataGridView)(window, "ListGrid")
             Dim modify = Sub(days As Integer())
-                             handlers(GetType(ReportDaysDateRangeDialog)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                             OnOpen(GetType(ReportDaysDateRangeDialog), Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                                                                                  For Each count In days
                                                                                                                                      Find(Of NumericUpDown)(f, "DaysUpDown").Value = count
                                                                                                                                      Find(Of Button)(f, "CmdOk").PerformClick()
                                                                                                                                  Next
-                                                                                                                             End Sub))
+                                                                                                                             End Sub)))
                              Find(Of Button)(window, "CmdModify").PerformClick()
                              Find(Of Button)(window, "CmdGo").PerformClick()
                          End Sub
@@ -259,20 +221,20 @@ Public Class QuickReportsTests
             Assert.Equal(DateTime.Today.AddDays(-3), firstActivity().Date)
             ' The report's printout names the range.
             Dim headers As String = Nothing
-            handlers(GetType(Pelvera.ReportViewer.Manager.Main).Assembly.GetType("Pelvera.ReportViewer.Manager.ViewerForm")) = Sub(f As Form)
+            OnOpen(GetType(Pelvera.ReportViewer.Manager.Main).Assembly.GetType("Pelvera.ReportViewer.Manager.ViewerForm"), Sub(f As Form)
                                                                                                                             headers = f.Controls.OfType(Of Label)().Single().Text
                                                                                                                             f.DialogResult = DialogResult.Cancel
-                                                                                                                        End Sub
+                                                                                                                        End Sub)
             Activate(window, "ListForm_Activated")
             Click(main, "ReportViewerButton_Click")
             Assert.Contains("Date range: Last 7 days", headers)
             ' A date range from 25 to 15 days ago holds only the older change.
-            handlers(GetType(ReportDaysDateRangeDialog)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+            OnOpen(GetType(ReportDaysDateRangeDialog), Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                                                                  Find(Of RadioButton)(f, "OptDateRange").Checked = True
                                                                                                                  Find(Of DateTimePicker)(f, "StartDatePicker").Value = DateTime.Today.AddDays(-25)
                                                                                                                  Find(Of DateTimePicker)(f, "EndDatePicker").Value = DateTime.Today.AddDays(-15)
                                                                                                                  Find(Of Button)(f, "CmdOk").PerformClick()
-                                                                                                             End Sub))
+                                                                                                             End Sub)))
             Find(Of Button)(window, "CmdModify").PerformClick()
             Find(Of Button)(window, "CmdGo").PerformClick()
             Assert.Equal("Between " & DateTime.Today.AddDays(-15) & " and " & DateTime.Today.AddDays(-25), Find(Of Label)(window, "LblLast").Text)
@@ -299,21 +261,21 @@ Public Class QuickReportsTests
                 Dim lastTwo As Integer = CInt(grid.Rows(0).Cells(months(0)).Value) + CInt(grid.Rows(0).Cells(months(1)).Value)
                 ' The Quick Filter offers the month columns as fields.
                 Dim fields As String() = Nothing
-                handlers(GetType(QuickFilterForm)) = Sub(f As Form)
+                OnOpen(GetType(QuickFilterForm), Sub(f As Form)
                                                          fields = Find(Of ComboBox)(f, "FieldNameComboBox").Items.Cast(Of String)().ToArray()
                                                          f.Close()
-                                                     End Sub
+                                                     End Sub)
                 Using filter As New QuickFilterForm()
                     filter.ShowDialog()
                 End Using
                 Assert.Subset(New HashSet(Of String)(fields), New HashSet(Of String)(months))
-                handlers(GetType(MonthRangeDialog)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                OnOpen(GetType(MonthRangeDialog), Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                                                            For Each range In {New String() {months(0), months(1)}, New String() {months(1), months(0)}}
                                                                                                                Find(Of ComboBox)(f, "StartMonthCombo").SelectedItem = range(0)
                                                                                                                Find(Of ComboBox)(f, "EndMonthCombo").SelectedItem = range(1)
                                                                                                                Find(Of Button)(f, "OkButton").PerformClick()
                                                                                                            Next
-                                                                                                       End Sub))
+                                                                                                       End Sub)))
                 Find(Of Button)(window, "CmdModify").PerformClick()
                 Find(Of Button)(window, "CmdGo").PerformClick()
                 Assert.Contains("Start month should be less than End month.", messages)
@@ -337,16 +299,16 @@ Public Class QuickReportsTests
         Dim category As String = Nothing
         Dim resolutions As String() = Nothing
         Dim alerts As Integer = 0
-        handlers(GetType(ErrorReportForm)) = Sub(f As Form)
+        OnOpen(GetType(ErrorReportForm), Sub(f As Form)
                                                  category = Find(Of Label)(f, "CategoryLabel").Text
                                                  resolutions = GridValues(Find(Of DataGridView)(f, "ReportGrid"), "Resolution")
                                                  f.Close()
-                                             End Sub
-        handlers(GetType(ErrorMessageForm)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                             End Sub)
+        OnOpen(GetType(ErrorMessageForm), Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                                                     alerts += 1
                                                                                                     Find(Of CheckBox)(f, "OptionCheckBox").Checked = True
                                                                                                     Find(Of Button)(f, "ViewButton").PerformClick()
-                                                                                                End Sub))
+                                                                                                End Sub)))
         For Each expectedAlerts As Integer In {1, 1}
             Using window As New ListForm()
                 window.ReportContext = ChooseReport(main, "LIST", "List Summary", 3, "http://localhost/Shared Documents")
@@ -381,14 +343,14 @@ Public Class QuickReportsTests
             Pump(40)
             Dim fields As New Dictionary(Of String, String)
             Dim recipient As String = Guid.NewGuid().ToString("N") & "@arksp.test"
-            handlers(GetType(Form)) = Sub(f As Form)
+            OnOpen(GetType(Form), Sub(f As Form)
                                           For Each box In f.Controls.OfType(Of TextBox)()
                                               Dim caption As String = f.Controls.OfType(Of Label)().Single(Function(l) l.Top = box.Top + 3).Text
                                               fields(caption) = box.Text
                                               If caption = "To:" Then box.Text = recipient
                                           Next
                                           f.DialogResult = DialogResult.OK
-                                      End Sub
+                                      End Sub)
             Click(main, "EmailButton_Click")
             Assert.Equal("Web Application Summary", fields("Subject:"))
             Assert.Equal("", fields("Message:"))
@@ -419,10 +381,10 @@ Public Class QuickReportsTests
                 Pump(40)
                 GetType(MainForm2).GetField("_webApplicationForm", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, window)
                 Activate(window, "WebApplicationForm_Activated")
-                handlers(GetType(FindForm)) = Sub(f As Form)
+                OnOpen(GetType(FindForm), Sub(f As Form)
                                                   Find(Of TextBox)(f, "KeyTextBox").Text = text
                                                   Find(Of Button)(f, "FindAllButton").PerformClick()
-                                              End Sub
+                                              End Sub)
                 Click(main, "FindButton_Click")
                 Dim highlighted As Integer = window.GridVirtualServer.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)()).Count(Function(c) c.Style.BackColor = Drawing.Color.LightYellow)
                 Assert.Equal(found, highlighted)
@@ -446,7 +408,7 @@ Public Class QuickReportsTests
             window.Show()
             Pump(40)
             Activate(window, "WebApplicationForm_Activated")
-            handlers(GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)) =
+            OnOpen(GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic),
                 Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                    Dim all As New List(Of Control)
                                                                    Dim walk As Action(Of Control) = Sub(c As Control)
@@ -460,7 +422,7 @@ Public Class QuickReportsTests
                                                                    boxes.Single(Function(b) b.DropDownStyle = ComboBoxStyle.DropDownList AndAlso b.Items.Count = 6).SelectedIndex = filterIndex - 1
                                                                    boxes.Single(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown AndAlso b.Visible).Text = Path.Combine(target, "Farm." & extension)
                                                                    all.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
-                                                               End Sub))
+                                                               End Sub)))
             Click(main, "ExportButton_Click")
         End Using
         Dim written As String = File.ReadAllText(Path.Combine(target, "Farm." & extension))
@@ -480,11 +442,11 @@ Public Class QuickReportsTests
             window.Show()
             Pump(40)
             Dim headers As String = Nothing, rows As Integer = -1
-            handlers(GetType(Pelvera.ReportViewer.Manager.Main).Assembly.GetType("Pelvera.ReportViewer.Manager.ViewerForm")) = Sub(f As Form)
+            OnOpen(GetType(Pelvera.ReportViewer.Manager.Main).Assembly.GetType("Pelvera.ReportViewer.Manager.ViewerForm"), Sub(f As Form)
                                                                                                                             headers = f.Controls.OfType(Of Label)().Single().Text
                                                                                                                             rows = f.Controls.OfType(Of DataGridView)().Single().Rows.Count
                                                                                                                             f.DialogResult = DialogResult.Cancel
-                                                                                                                        End Sub
+                                                                                                                        End Sub)
             Activate(window, "WebApplicationForm_Activated")
             Click(main, "ReportViewerButton_Click")
             Assert.Contains("Report Name: Web Application Summary", headers)
@@ -501,13 +463,13 @@ Public Class QuickReportsTests
             window.Show()
             Pump(40)
             Activate(window, "WebApplicationForm_Activated")
-            handlers(GetType(PublishReportForm)) = Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+            OnOpen(GetType(PublishReportForm), Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
                                                                                                           Find(Of ComboBox)(f, "FileTypeComboBox").SelectedItem = fileType
                                                                                                           Find(Of TextBox)(f, "ExportFileNameTextBox").Text = "Farm" & fileType
                                                                                                           Find(Of ComboBox)(f, "PublishToComboBox").Text = "http://localhost/Shared Documents"
                                                                                                           Find(Of Button)(f, "PublishButton").PerformClick()
                                                                                                           f.DialogResult = DialogResult.OK
-                                                                                                      End Sub))
+                                                                                                      End Sub)))
             Click(main, "PublishButton_Click")
         End Using
         Assert.Contains("Published successfully.", messages)

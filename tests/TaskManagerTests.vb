@@ -9,65 +9,21 @@ Imports ReportWizard
 ' Part 001's Power Reports task manager and task editor, driven through their buttons against the
 ' scheduler stand-in (jobs in ARKSP_SCHEDULER_DIR) and 009's task settings files.
 Public Class TaskManagerTests
-    Implements IDisposable
+    Inherits FormTests
 
-    Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "TaskManager-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly messages As New List(Of String)
-    Private ReadOnly handlers As New Dictionary(Of Type, Func(Of Form, Boolean))
-    Private ReadOnly handled As New HashSet(Of Form)
-    Private WithEvents driver As New Timer With {.Interval = 50}
-    Private busy As Boolean
-    Private ReadOnly savedDataPath As String = AppCommon.AppDataPath
     Private ReadOnly savedJobs As String = Environment.GetEnvironmentVariable("ARKSP_SCHEDULER_DIR")
 
     Public Sub New()
-        Directory.CreateDirectory(Path.Combine(root, "ARKSPSettings"))
+        MyBase.New("TaskManager", False)
         Environment.SetEnvironmentVariable("ARKSP_SCHEDULER_DIR", Path.Combine(root, "jobs"))
-        AppCommon.AppDataPath = root
         DatabaseManager.IsExistingReport = False
         AppGlobals.AppState.boolIsNotCreateTaskDialog = False
         handlers(GetType(PasswordDialog)) = Password("secret", "secret")
-        driver.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        driver.Stop()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
-        Next
-        AppCommon.AppDataPath = savedDataPath
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         Environment.SetEnvironmentVariable("ARKSP_SCHEDULER_DIR", savedJobs)
-        Try
-            Directory.Delete(root, True)
-        Catch ex As IOException
-        End Try
-    End Sub
-
-    ' Answers each message box (Yes where offered) and runs the step registered for each dialog.
-    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
-        If busy Then Return
-        busy = True
-        Try
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If f.GetType().Name = "MessageBoxForm" Then
-                    If handled.Add(f) Then
-                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                        f.DialogResult = If(f.Controls.OfType(Of Button).Any(Function(b) b.DialogResult = DialogResult.Yes OrElse b.Text.Replace("&", "") = "Yes"), DialogResult.Yes, DialogResult.OK)
-                    End If
-                ElseIf handlers.ContainsKey(f.GetType()) AndAlso Not handled.Contains(f) AndAlso f.Visible Then
-                    If handlers(f.GetType())(f) Then handled.Add(f)
-                End If
-            Next
-        Finally
-            busy = False
-        End Try
-    End Sub
-
-    Private Shared Sub Pump(Optional times As Integer = 20)
-        For i As Integer = 1 To times
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Next
     End Sub
 
     ' Runs a dialog's button after the driver's tick, so that the boxes it opens are answered.
@@ -290,7 +246,7 @@ Public Class TaskManagerTests
         Finally
             If File.Exists(Path.Combine(root, "ServerSettings.xml")) Then File.Move(Path.Combine(root, "ServerSettings.xml"), Path.Combine(data, "ARKSPSettings", "ServerSettings.xml"))
             DatabaseManager.DeleteTaskSettings("Nightly")
-            AppCommon.AppDataPath = savedDataPath
+            AppCommon.AppDataPath = root
         End Try
     End Sub
     ' A run of one report that finished five minutes after its start, as the task runner writes its history; gives the run's folder.

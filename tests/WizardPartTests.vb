@@ -6,69 +6,27 @@ Imports ReportWizard
 ' Part 009: the quick-reports wizard, the reports wizard and the task settings files, driven
 ' through the forms against the SharePoint stand-in's sample farm.
 Public Class WizardPartTests
-    Implements IDisposable
+    Inherits FormTests
 
-    Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "WizardPart-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly messages As New List(Of String)
-    Private ReadOnly handlers As New Dictionary(Of Type, Func(Of Form, Boolean))
-    Private ReadOnly handled As New HashSet(Of Form)
-    Private WithEvents driver As New Timer With {.Interval = 50}
-    Private busy As Boolean
-    Private ReadOnly savedDataPath As String = AppCommon.AppDataPath
     Private ReadOnly savedFarm As String = Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE")
 
     Public Sub New()
-        Directory.CreateDirectory(root)
+        MyBase.New("WizardPart", False)
         Dim repo As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", ".."))
         File.Copy(Path.Combine(repo, "stubs", "SharePoint", "SampleFarm.xml"), Path.Combine(root, "farm.xml"))
         Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", Path.Combine(root, "farm.xml"))
         Environment.SetEnvironmentVariable("ARKSP_SCHEDULER_DIR", Path.Combine(root, "jobs"))
-        AppCommon.AppDataPath = root
         AppCore.AppEnvironment.SelectedReportNode = Nothing
         DatabaseManager.IsReportLoaded = False
         DatabaseManager.IsExistingReport = False
         ReportManager.CurrentReport = New ReportSettings()
         ReportManager.ReportTitle = ""
         ReportManager.TaskDetailsWritten = False
-        driver.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        driver.Stop()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
-        Next
-        AppCommon.AppDataPath = savedDataPath
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", savedFarm)
-        Directory.Delete(root, True)
-    End Sub
-
-    ' Answers each message box (recording its text) and runs the registered step for each
-    ' dialog that opens, tick after tick, until the step reports it is done.
-    Private Sub Drive(sender As Object, e As EventArgs) Handles driver.Tick
-        If busy Then Return
-        busy = True
-        Try
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If f.GetType().Name = "MessageBoxForm" Then
-                    If handled.Add(f) Then
-                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                        f.DialogResult = If(f.Controls.OfType(Of Button).Any(Function(b) b.DialogResult = DialogResult.Yes), DialogResult.Yes, DialogResult.OK)
-                    End If
-                ElseIf handlers.ContainsKey(f.GetType()) AndAlso Not handled.Contains(f) AndAlso f.Visible Then
-                    If handlers(f.GetType())(f) Then handled.Add(f)
-                End If
-            Next
-        Finally
-            busy = False
-        End Try
-    End Sub
-
-    Private Shared Sub Pump(Optional times As Integer = 20)
-        For i As Integer = 1 To times
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Next
     End Sub
 
     Private Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
