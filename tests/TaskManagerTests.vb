@@ -44,11 +44,12 @@ Public Class TaskManagerTests
                End Function
     End Function
 
-    ' Copy Task: the copy's name and the run-as password, then OK.
-    Private Shared Function CopyAs(name As String) As Func(Of Form, Boolean)
+    ' Copy Task: the copy's name, the account if given and the run-as password, then OK.
+    Private Shared Function CopyAs(name As String, Optional account As String = Nothing) As Func(Of Form, Boolean)
         Return Function(f As Form)
                    Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
                    copy.TxtSaveAs.Text = name
+                   If account IsNot Nothing Then copy.TxtRunAs.Text = account
                    copy.TxtPassword.Text = "secret"
                    Later(copy, Sub() copy.CmdOk.PerformClick())
                    Return True
@@ -176,12 +177,13 @@ Public Class TaskManagerTests
     Public Sub CopyMakesASecondTaskWithTheSameReportsAndDeleteRemovesTaskSettingsAndJob()
         NewTask("Source", "Site Summary", "List Summary").Dispose()
         Using manager As TaskManagerForm = OpenManager("Source")
-            handlers(GetType(CopyTaskForm)) = CopyAs("Source copy")
+            handlers(GetType(CopyTaskForm)) = CopyAs("Source copy", "CONTOSO\copier")
             ' The button that shows "Copy".
             manager.DeleteTaskButton.PerformClick()
             Assert.Contains(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source copy")
             Assert.Equal(2, Rows("Source copy"))
             Assert.Contains("Source copy.job", Jobs())
+            Assert.Equal("CONTOSO\copier", CStr(Job("Source copy").Account))
 
             ' The button that shows "Delete", on the selected task.
             manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Source")

@@ -75,22 +75,4 @@ Partial Public Class TaskManagerTests
             Assert.Equal(Date.Today, CDate(lines(Array.IndexOf(lines, "Last Modified date:") + 1)).Date)
         End Using
     End Sub
-
-    <Fact>
-    Public Sub CopiedJobRunsAsTheAccountTypedInCopy()
-        NewTask("Owned", "Site Summary").Dispose()
-        Using manager As TaskManagerForm = OpenManager("Owned")
-            handlers(GetType(CopyTaskForm)) = Function(f As Form)
-                                                  Dim copy As CopyTaskForm = CType(f, CopyTaskForm)
-                                                  copy.TxtSaveAs.Text = "Owned copy"
-                                                  copy.TxtRunAs.Text = "CONTOSO\copier"
-                                                  copy.TxtPassword.Text = "secret"
-                                                  Later(copy, Sub() copy.CmdOk.PerformClick())
-                                                  Return True
-                                              End Function
-            ' The button that shows "Copy".
-            manager.DeleteTaskButton.PerformClick()
-        End Using
-        Assert.Equal("CONTOSO\copier", CStr(Job("Owned copy").Account))
-    End Sub
 End Class
