@@ -370,6 +370,7 @@ Public Class QuickReportsTests
             Dim folder As String = If(Environment.GetEnvironmentVariable("SMTP_SINK_DIR"), "/tmp/arksp-mail")
             Dim message As String = Directory.GetFiles(folder, "*.eml").Select(Function(f) File.ReadAllText(f)).Single(Function(m) m.Contains(recipient))
             Assert.Contains("Subject: Web Application Summary", message)
+            Assert.Contains("filename=""Web Application Summary.csv""", message)
             Assert.Contains("Report e-mailed successfully.", messages)
         End Using
     End Sub

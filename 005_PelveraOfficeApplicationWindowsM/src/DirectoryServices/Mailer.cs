@@ -27,21 +27,20 @@ namespace Pelvera.DirectoryServices
 
         private readonly string productTitle;
         private readonly string reportTitle;
-        private readonly string attachmentName;
         private readonly bool rowsAsAttachment;
         private readonly int maxRows;
         private readonly string subject;
         private readonly string body;
         private readonly List<KeyValuePair<string, string>> headers = new List<KeyValuePair<string, string>>();
 
+        /// <param name="exportFolder">The folder the report is exported to; the attachment is named after the report title.</param>
         /// <param name="rowsAsAttachment">The rows also go as a CSV attachment, and the mail shows the first 100.</param>
         /// <param name="maxRows">The most rows sent; 0 or less sends all.</param>
-        public Mailer(string productTitle, string productShortName, string version, string reportTitle, string attachmentName,
+        public Mailer(string productTitle, string productShortName, string version, string reportTitle, string exportFolder,
             string errorLogFile, bool rowsAsAttachment, int maxRows, string subject, string body)
         {
             this.productTitle = productTitle;
             this.reportTitle = reportTitle;
-            this.attachmentName = attachmentName;
             this.rowsAsAttachment = rowsAsAttachment;
             this.maxRows = maxRows;
             this.subject = subject;
@@ -110,9 +109,8 @@ namespace Pelvera.DirectoryServices
                     message.Body = Html(data, rowsAsAttachment ? Math.Min(rows, 100) : rows, text);
                     if (rowsAsAttachment)
                     {
-                        string name = string.IsNullOrEmpty(attachmentName) ? reportTitle : attachmentName;
                         message.Attachments.Add(new Attachment(new MemoryStream(Encoding.UTF8.GetBytes(Csv(data, rows))),
-                            Path.HasExtension(name) ? name : name + ".csv"));
+                            Path.HasExtension(reportTitle) ? reportTitle : reportTitle + ".csv"));
                     }
                     if (!string.IsNullOrEmpty(zipFile))
                         message.Attachments.Add(new Attachment(zipFile));
