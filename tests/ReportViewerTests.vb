@@ -1,6 +1,7 @@
 Imports System.Data
 Imports System.Drawing
 Imports System.Drawing.Imaging
+Imports System.Text.RegularExpressions
 Imports NPOI.HSSF.UserModel
 Imports Pelvera.ReportViewer.Manager
 
@@ -74,6 +75,14 @@ Public Class ReportViewerTests
             Assert.Contains("Site150", pages(2))
             Assert.Contains("Page 3 of 3", pages(2))
         End Using
+        ' A compressed stream must inflate through its zlib checksum, which Ghostscript checks.
+        Dim bytes As Byte() = File.ReadAllBytes(Path.Combine(folder, "report.PDF"))
+        For Each match As Match In Regex.Matches(System.Text.Encoding.GetEncoding(28591).GetString(bytes), "<<([^>]*/FlateDecode[^>]*)>>\r?\nstream\r?\n")
+            Dim length As Integer = CInt(Regex.Match(match.Groups(1).Value, "/Length (\d+)").Groups(1).Value)
+            Using inflater As New ICSharpCode.SharpZipLib.Zip.Compression.Streams.InflaterInputStream(New MemoryStream(bytes, match.Index + match.Length, length))
+                inflater.CopyTo(Stream.Null)
+            End Using
+        Next
     End Sub
 
     <Fact>
