@@ -161,6 +161,8 @@ Public Class TaskRunnerTests
         Assert.Equal("jane@contoso.test", history.Rows(0)("Email Outbound Address"))
         Dim mail As String = Directory.GetFiles(MailFolder, "*.eml").Select(Function(f) File.ReadAllText(f)).Single(Function(m) m.Contains(subject))
         Assert.Contains("jane@contoso.test", mail)
+        ' The rows go along as an attachment named after the exported report.
+        Assert.Contains("filename=""Site Summary.csv""", mail)
     End Sub
 
     <Fact>
@@ -172,14 +174,17 @@ Public Class TaskRunnerTests
         Assert.DoesNotContain("Shared Documents", csv)
     End Sub
 
+    ' A good report first: its run must not carry over to the report after it.
     <Fact>
     Public Sub AnExportFolderThatIsMissingLeavesTheReportUncollectedAndTheTaskIncomplete()
-        SaveTask("Missing", ListSummary("", "Gone"))
-        Dim report As DataRow = Run("Missing").Rows.Cast(Of DataRow).Single()
+        SaveTask("Missing", ListSummary("", "Out"), ListSummary("", "Gone"))
+        Dim history As DataTable = Run("Missing")
+        Assert.Equal("Completed Successfully.", history.Rows(0)("Report Status"))
+        Dim report As DataRow = history.Rows(1)
         Assert.Contains("Unable to create file on export path", CStr(report("Report Status")))
         Assert.Contains("Invalid input", CStr(report("Report Status")))
         Assert.Equal("Incomplete.", report("Task Status"))
-        Assert.Empty(Directory.GetFiles(root, "*.csv", SearchOption.AllDirectories))
+        Assert.False(Directory.Exists(Path.Combine(root, "Gone")))
     End Sub
 
     <Fact>

@@ -1059,6 +1059,8 @@ Public Class TaskRunnerForm
                 For iCntReport = 0 To ScheduleJobs.ScheduledTasks.Count - 1
                     ' Assign the status as empty
                     ScheduleJobs.RunWarnings = ""
+                    sReportName = False
+                    flgLogPath = False
 
                     ' IsInitialized True is the cancel request set by the cancel button, CanCancel
                     ' and the dialog's cancel event.

@@ -200,8 +200,9 @@ namespace Microsoft.SharePoint
         public SPListTemplateType BaseTemplate => Get<SPListTemplateType>();
         public SPBaseType BaseType => Get<SPBaseType>();
         public DateTime Created => Get<DateTime>();
-        public DateTime LastItemModifiedDate => Get<DateTime>();
-        public DateTime LastItemDeletedDate => Get<DateTime>();
+        /// <summary>A list that no item changed or left since it was made reads its creation date, as SharePoint does.</summary>
+        public DateTime LastItemModifiedDate => A("LastItemModifiedDate") == null ? Created : Get<DateTime>();
+        public DateTime LastItemDeletedDate => A("LastItemDeletedDate") == null ? Created : Get<DateTime>();
         public string DefaultViewUrl => S();
         public bool AllowEveryoneViewItems => Get<bool>();
         public bool ContentTypesEnabled => Get<bool>();
