@@ -5,7 +5,8 @@ Imports AdminReport
 ''' <summary>The run's SQL database: created with its common tables, queried, tidied at the end.</summary>
 Public Class SqlDatabase
     Public Shared Function CheckAndCreateSQLDBTables(ByVal database As String, ByVal isRunNow As Boolean, ByVal taskName As String) As Boolean
-        Call New ReportTableManager().CreateDatabaseAndCommonTables(database, isRunNow, taskName)
+        Dim tables As New ReportTableManager()
+        tables.CreateDatabaseAndCommonTables(database, isRunNow, taskName)
         Return DatabaseUtilities.DoesDatabaseExist(database, isRunNow, taskName)
     End Function
 

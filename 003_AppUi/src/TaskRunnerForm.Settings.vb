@@ -21,7 +21,12 @@ Partial Public Class TaskRunnerForm
             If index < rows.Length AndAlso Field(rows(index), "Report Name") = reportName Then
                 row = rows(index)
             Else
-                row = rows.FirstOrDefault(Function(r) Field(r, "Report Name") = reportName)
+                For Each candidate As DataRow In rows
+                    If Field(candidate, "Report Name") = reportName Then
+                        row = candidate
+                        Exit For
+                    End If
+                Next
             End If
         End If
         If row Is Nothing Then row = table.NewRow()
