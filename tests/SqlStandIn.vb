@@ -34,6 +34,8 @@ Public Module SqlStandIn
         start.UseShellExecute = False
         start.RedirectStandardOutput = True
         _server = Process.Start(start)
+        ' .ci/run stops the stand-ins whose ids it finds in this file, should a test run end without stopping them.
+        If Environment.GetEnvironmentVariable("SQL_STANDIN_PIDS") IsNot Nothing Then File.AppendAllText(Environment.GetEnvironmentVariable("SQL_STANDIN_PIDS"), _server.Id & vbLf)
         _server.StandardOutput.ReadLine()
         AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopServer
         AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf StopServer

@@ -101,6 +101,10 @@ Public Class TaskRunnerTests
         ScheduleJobs.CurrentRunId = ScheduleJobs.RunStartTime.ToString("yyyyMMddhhmmss")
         ScheduleJobs.SiteUrl = RuntimeConfig.WorkFlowTaskPrefix & "-" & ScheduleJobs.TaskName & "-" & ScheduleJobs.CurrentRunId
         ScheduleJobs.IsBusy = True
+        ' The worker repaints the window from its own thread, and Mono's GDI+ now and then fails such
+        ' a paint; unhandled, Mono shows a modal error dialog on that thread, which no one closes.
+        RemoveHandler Application.ThreadException, AddressOf GoOnAfterAPaintError
+        AddHandler Application.ThreadException, AddressOf GoOnAfterAPaintError
         Using window As New TaskRunnerForm()
             If CBool(domain.GetData("cancel")) Then
                 Dim progress As New ProgressDialog()
@@ -117,6 +121,10 @@ Public Class TaskRunnerTests
                 Thread.Sleep(10)
             Loop
         End Using
+    End Sub
+
+    ' As the user would press Continue in that dialog.
+    Private Shared Sub GoOnAfterAPaintError(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
     End Sub
 
     Private Function Logs() As String
