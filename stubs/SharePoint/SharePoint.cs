@@ -491,6 +491,8 @@ namespace Microsoft.SharePoint
         public bool IsDomainGroup => Get<bool>();
         public bool IsSiteAdmin => Get<bool>();
         public string Xml => X.ToString();
+        /// <summary>A user is named by its login, as permissions name it.</summary>
+        public override string ToString() => LoginName;
     }
     public class SPUserCollection : FarmCollection<SPUser> { }
 
