@@ -104,4 +104,14 @@ Public MustInherit Class FormTests
         Return CType(If(prop IsNot Nothing, prop.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner)), T)
     End Function
 
+    ''' <summary>The node of a tree, at any depth, with the text.</summary>
+    Protected Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text = text Then Return n
+            Dim found As TreeNode = FindNode(n.Nodes, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
 End Class

@@ -309,18 +309,44 @@ Public Class QuickReportsTests
                                                                                                     Find(Of CheckBox)(f, "OptionCheckBox").Checked = True
                                                                                                     Find(Of Button)(f, "ViewButton").PerformClick()
                                                                                                 End Sub)))
+        ' The report chosen in the main window's Quick Reports: List Summary of the connected list.
+        OnOpen(GetType(AppGlobals.QuickReportsWizard), Sub(f As Form)
+                                                           Dim wizard = CType(f, ReportWizard.WizardForm)
+                                                           Dim pages = CType(wizard.WizardContainerPanel.Controls(0), ReportWizard.QuickReportsWizardContainer)
+                                                           Dim tree = CType(pages.CurrentPage, ReportWizard.ReportSelectionPage3).ReportsTree
+                                                           tree.SelectedNode = FindNode(tree.Nodes, "List Summary")
+                                                           wizard.NextButton.PerformClick()
+                                                           Dim scope = CType(pages.CurrentPage, ReportWizard.ListScopeURLPage)
+                                                           scope.ConnectedListOnlyOption.Checked = True
+                                                           scope.ListUrlBox.Text = "http://localhost/Shared Documents"
+                                                           wizard.FinishButton.PerformClick()
+                                                       End Sub)
         For Each expectedAlerts As Integer In {1, 1}
-            Using window As New ListForm()
-                window.ReportContext = ChooseReport(main, "LIST", "List Summary", 3, "http://localhost/Shared Documents")
-                window.Show()
-                Pump(40)
-            End Using
+            AsShown(main, Sub()
+                              main.QuickReportsMenu.PerformClick()
+                              Pump(40)
+                          End Sub)
             Assert.True(main.ErrorButton.Available)
             Assert.Equal(expectedAlerts, alerts)
             Assert.Equal("List Summary (List)", category)
             Assert.Contains("Manage Lists", resolutions.Single())
             Assert.False(main.ShowErrorAlertMenuItem.Checked)
         Next
+    End Sub
+
+    ' The main window counts as shown while the step runs, as the program runs it after its start-up;
+    ' its start-up, with the licence check, is not run.
+    Private Shared Sub AsShown(main As MainForm2, run As Action)
+        Dim shown As FieldInfo() = {GetType(Control).GetField("is_visible", BindingFlags.NonPublic Or BindingFlags.Instance), GetType(Form).GetField("has_been_visible", BindingFlags.NonPublic Or BindingFlags.Instance)}
+        Dim handle As IntPtr = main.Handle
+        Try
+            shown(0).SetValue(main, True)
+            shown(1).SetValue(main, True)
+            run()
+        Finally
+            shown(0).SetValue(main, False)
+            shown(1).SetValue(main, False)
+        End Try
     End Sub
 
     ' A toolbar button's handler of the main window, run as its click runs it.
@@ -369,32 +395,24 @@ Public Class QuickReportsTests
     <InlineData("*8080*", 3)>
     Public Sub FindHighlightsAndCountsTheMatchingCells(text As String, found As Integer)
         Dim main As MainForm2 = DefaultMain()
-        Dim shown As FieldInfo() = {GetType(Control).GetField("is_visible", BindingFlags.NonPublic Or BindingFlags.Instance), GetType(Form).GetField("has_been_visible", BindingFlags.NonPublic Or BindingFlags.Instance)}
-        Try
-            ' The main window counts as shown; its start-up, with the licence check, is not run.
-            Dim handle As IntPtr = main.Handle
-            shown(0).SetValue(main, True)
-            shown(1).SetValue(main, True)
-            Using window As New WebApplicationForm()
-                window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
-                window.MdiParent = main
-                window.Show()
-                Pump(40)
-                GetType(MainForm2).GetField("_webApplicationForm", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, window)
-                Activate(window, "WebApplicationForm_Activated")
-                OnOpen(GetType(FindForm), Sub(f As Form)
-                                                  Find(Of TextBox)(f, "KeyTextBox").Text = text
-                                                  Find(Of Button)(f, "FindAllButton").PerformClick()
-                                              End Sub)
-                Click(main, "FindButton_Click")
-                Dim highlighted As Integer = window.GridVirtualServer.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)()).Count(Function(c) c.Style.BackColor = Drawing.Color.LightYellow)
-                Assert.Equal(found, highlighted)
-                Assert.Contains(found & " occurrences of '" & text.Trim("*"c) & "' found.", messages)
-            End Using
-        Finally
-            shown(0).SetValue(main, False)
-            shown(1).SetValue(main, False)
-        End Try
+        AsShown(main, Sub()
+                          Using window As New WebApplicationForm()
+                              window.Context = ChooseReport(main, "WEBAPPLICATION", "Web Application Summary")
+                              window.MdiParent = main
+                              window.Show()
+                              Pump(40)
+                              GetType(MainForm2).GetField("_webApplicationForm", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, window)
+                              Activate(window, "WebApplicationForm_Activated")
+                              OnOpen(GetType(FindForm), Sub(f As Form)
+                                                                Find(Of TextBox)(f, "KeyTextBox").Text = text
+                                                                Find(Of Button)(f, "FindAllButton").PerformClick()
+                                                            End Sub)
+                              Click(main, "FindButton_Click")
+                              Dim highlighted As Integer = window.GridVirtualServer.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)()).Count(Function(c) c.Style.BackColor = Drawing.Color.LightYellow)
+                              Assert.Equal(found, highlighted)
+                              Assert.Contains(found & " occurrences of '" & text.Trim("*"c) & "' found.", messages)
+                          End Using
+                      End Sub)
     End Sub
 
     ' Export asks for the file and its type in the save dialog, then writes the rows there.

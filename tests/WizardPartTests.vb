@@ -29,15 +29,6 @@ Public Class WizardPartTests
         Environment.SetEnvironmentVariable("SHAREPOINT_FARM_FILE", savedFarm)
     End Sub
 
-    Private Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.Text = text Then Return n
-            Dim found As TreeNode = FindNode(n.Nodes, text)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     ' A farm browser: waits for each node of the path to load, opens it, then picks the last, OK.
     Private Shared Function Browse(ParamArray path As String()) As Func(Of Form, Boolean)
         Return Function(f As Form)

@@ -938,6 +938,7 @@ L0:
             _webApplicationForm = New WebApplicationForm
             _webApplicationForm.Context = _reportContext
             _webApplicationForm.MdiParent = Me
+            Call GridDisplayFunctions2.SetControlsEnabled(True)
             _webApplicationForm.Show()
         ElseIf _reportContext.GetReportScope() = "SITE" Or _reportContext.GetReportScope() = "Site" Then
             If Not ActiveMdiChild Is Nothing Then
@@ -948,6 +949,7 @@ L0:
             _siteForm = New SiteForm
             _siteForm.Context = _reportContext
             _siteForm.MdiParent = Me
+            Call GridDisplayFunctions2.SetControlsEnabled(True)
             _siteForm.Show()
         ElseIf _reportContext.GetReportScope() = "LIST" Or _reportContext.GetReportScope() = "List" Then
             If Not ActiveMdiChild Is Nothing Then
@@ -958,9 +960,9 @@ L0:
             _listForm = New ListForm
             _listForm.ReportContext = _reportContext
             _listForm.MdiParent = Me
+            Call GridDisplayFunctions2.SetControlsEnabled(True)
             _listForm.Show()
         End If
-        Call GridDisplayFunctions2.SetControlsEnabled(True)
         _quickReportsLoaded = True
         Exit Sub
 L0:
