@@ -12,6 +12,11 @@ Public Class AuditSettingsForm
     ''' call, and WriteAuditFlags and SyncUrlList read it for logging and for the saved list.
     ''' </summary>
     Private URL As String
+    ''' <summary>
+    ''' Set by ConfigureSiteAudit when a site's settings could not be applied, so UpdateAuditEvents
+    ''' does not report success.
+    ''' </summary>
+    Private ApplyFailed As Boolean
 #End Region
 
     Sub New()
@@ -167,12 +172,13 @@ Public Class AuditSettingsForm
     End Sub
 
     ''' <summary>
-    ''' Failures for one site are logged inside ConfigureSiteAudit and do not stop the loop or
-    ''' change the closing message.
+    ''' Failures for one site are logged inside ConfigureSiteAudit and do not stop the loop; the
+    ''' closing message then reports that not every site was configured.
     ''' </summary>
     Public Sub UpdateAuditEvents()
         processStatusUpdater.MarqueeStyle = True
         Dim I As Long
+        ApplyFailed = False
         If UrlsTabControl.SelectedIndex = 0 Then
             For I = 0 To UrlListBox.Items.Count - 1
                 URL = UrlListBox.Items(I).ToString
@@ -186,9 +192,13 @@ Public Class AuditSettingsForm
         End If
 
         processStatusUpdater.MarqueeStyle = False
-        processStatusUpdater.OnProcessStatusUpdate("Process completed successfully.", 100)
+        If ApplyFailed Then
+            MsgBox("Audit settings for one or more of the selected site collections could not be configured. See the error log for details.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().msgTitle)
+        Else
+            processStatusUpdater.OnProcessStatusUpdate("Process completed successfully.", 100)
 
-        MsgBox("Audit settings for selected site collections configured successfully.", MsgBoxStyle.Information, AppPaths.AppPaths.GetAppIdentity().msgTitle)
+            MsgBox("Audit settings for selected site collections configured successfully.", MsgBoxStyle.Information, AppPaths.AppPaths.GetAppIdentity().msgTitle)
+        End If
 
     End Sub
 
@@ -201,6 +211,7 @@ Public Class AuditSettingsForm
         On Error Resume Next
         Dim oSPSite As Microsoft.SharePoint.SPSite = Nothing
         Dim SPAudit As Microsoft.SharePoint.SPAudit = Nothing
+        Dim configured As Boolean = False
         processStatusUpdater.OnProcessStatusUpdate("Configuring audit settings for '" & URL & "'")
         Err.Clear()
         oSPSite = New Microsoft.SharePoint.SPSite(URL)
@@ -211,9 +222,11 @@ Public Class AuditSettingsForm
             If Err.Number <> 0 Then
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", Reflection.MethodBase.GetCurrentMethod().Name & " - Get Site Audit Info", Err.Number & vbTab & Err.Description & vbTab & URL)
             ElseIf WriteAuditFlags(SPAudit) Then
+                configured = True
                 SyncUrlList(False)
             End If
         End If
+        If Not configured Then ApplyFailed = True
         ' The site is closed and disposed on every path once it was created.
         If oSPSite IsNot Nothing Then
             oSPSite.Close()
@@ -268,6 +281,8 @@ Public Class AuditSettingsForm
 
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", Reflection.MethodBase.GetCurrentMethod.Name(), "Reading URLs", ex.Message)
+                    ' The file is not rewritten, so the URLs it holds are not lost.
+                    Exit Sub
                 End Try
             End If
             ' Writing depends on the added list having entries, whichever tab was used for Apply.

@@ -7,6 +7,7 @@ Public Class AuditSettingsView
     Dim mARKSPSettings As AuditSettings = New AuditSettings()
     Dim ExecuteAudit As Boolean = False
     Dim msSiteURL As String
+    Dim mbApplyFailed As Boolean = False
 
     ''' <summary>
     ''' The caller's settings object replaces the instance created at the field before the controls
@@ -191,6 +192,7 @@ Public Class AuditSettingsView
             Me.IsDirty = True
             Me.Navigator.IsDirty = True
             mARKSPSettings.s3WBlZ = True
+            Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
             Me.UrlTextBox.Focus()
         Catch ex As Exception
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ARKSPSettingsDialog", "cmdGetAuditInfo_Click()", ex.Message)
@@ -244,6 +246,7 @@ Public Class AuditSettingsView
 
     Public Sub ApplyAuditSettings()
         Try
+            mbApplyFailed = False
             Me.UpdateAuditInfoStatusUpdater.MarqueeStyle = True
             If UrlsTab.SelectedIndex() = 0 Then
                 If Me.UrlList.Items.Count > 0 Then
@@ -262,8 +265,12 @@ Public Class AuditSettingsView
                 End If
             End If
             Me.UpdateAuditInfoStatusUpdater.MarqueeStyle = False
-            Me.UpdateAuditInfoStatusUpdater.OnProcessStatusUpdate("Process completed successfully.", 100)
-            MsgBox("Audit settings for selected site collections configured successfully.", MsgBoxStyle.Information, AppPaths.AppPaths.__n616c1ae922792acb1c50e239().__n13e3f93db889483b6d6fe96f)
+            If mbApplyFailed Then
+                MsgBox("Audit settings for the selected site collection could not be configured. See the error log for details.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.__n616c1ae922792acb1c50e239().__n13e3f93db889483b6d6fe96f)
+            Else
+                Me.UpdateAuditInfoStatusUpdater.OnProcessStatusUpdate("Process completed successfully.", 100)
+                MsgBox("Audit settings for selected site collections configured successfully.", MsgBoxStyle.Information, AppPaths.AppPaths.__n616c1ae922792acb1c50e239().__n13e3f93db889483b6d6fe96f)
+            End If
         Catch ex As Exception
             Me.UpdateAuditInfoStatusUpdater.MarqueeStyle = False
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", "ConfigureAuditSettings()", "Adding URLs", ex.Message)
@@ -277,6 +284,7 @@ Public Class AuditSettingsView
         Dim spSiteAuditInfo As SPAudit = Nothing
 
         Me.UpdateAuditInfoStatusUpdater.OnProcessStatusUpdate("Configuring audit settings for '" & msSiteURL & "'")
+        mbApplyFailed = True
         ' A stale error from earlier code would otherwise be taken as a failure to open the site.
         Err.Clear()
         objSPSite = New SPSite(msSiteURL)
@@ -290,6 +298,7 @@ Public Class AuditSettingsView
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", "GetSiteAuditInfo() - Get Site Audit Info", CStr(Err.Number()) & vbTab & Err.Description & vbTab & msSiteURL)
                 Else
                     If UpdateAuditFlags(spSiteAuditInfo) Then
+                        mbApplyFailed = False
                         ' The URL is written to the XML file only after the new flags were
                         ' committed without error.
                         ReadWriteUrlList(False)
@@ -357,6 +366,7 @@ Public Class AuditSettingsView
                     DR = Nothing
                 Catch ex As Exception
                     Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", "1-ReadOrWriteAuditSettingsURL()", "Reading URLs", ex.Message)
+                    Exit Sub
                 End Try
             End If
             ' Writing requires UrlList to be non-empty, even when the URL came from the Configured
@@ -504,14 +514,14 @@ Public Class AuditSettingsView
             Me.UpdateAuditInfoStatusUpdater.OnProcessStatusUpdate("Retrieving audit settings for '" & siteURL & "'")
             Err.Clear()
             objSPSite = New SPSite(siteURL)
-            ' This logs msSiteURL rather than the siteURL being read.
+            ' This logs the siteURL being read.
             If Not Err.Number() = 0 Then
-                Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", "GetSiteAuditSettings() - Open Site", CStr(Err.Number()) & vbTab & Err.Description & vbTab & msSiteURL)
+                Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", "GetSiteAuditSettings() - Open Site", CStr(Err.Number()) & vbTab & Err.Description & vbTab & siteURL)
             Else
                 If Not objSPSite Is Nothing Then
                     spSiteAuditInfo = objSPSite.Audit
                     If Not Err.Number() = 0 Then
-                        Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", "GetSiteAuditSettings() - Get Site Audit Info", CStr(Err.Number()) & vbTab & Err.Description & vbTab & msSiteURL)
+                        Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("AuditSettings", "GetSiteAuditSettings() - Get Site Audit Info", CStr(Err.Number()) & vbTab & Err.Description & vbTab & siteURL)
                     Else
                         With spSiteAuditInfo
                             Dim dblValue As Double = (.AuditFlags)
