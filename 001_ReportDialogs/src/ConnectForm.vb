@@ -141,9 +141,13 @@ err_Renamed:
                 For Each objSPSiteCol In spSiteCol
                     If Me.statusUpdater.IsCancelRequested = True Then
                         Me.statusUpdater.CancelProcess()
+                        If objSPSiteCol IsNot Nothing Then objSPSiteCol.Dispose()
+                        TargetTree.EndUpdate()
+                        Me.Cursor = Cursors.Default
                         Exit Sub
                     End If
                     If Not objSPSiteCol Is Nothing Then
+                        titile = ""
                         graphSiteWeb = objSPSiteCol.OpenWeb()
                         If Not graphSiteWeb Is Nothing Then
                             titile = graphSiteWeb.Title
@@ -179,10 +183,12 @@ err_Renamed:
                         Me.statusUpdater.OnProcessStatusUpdate(objSPSiteCol.Url, totalCountTobeProcessed / spSiteCol.Count * 100)
                         TargetTree.Refresh()
                         If graphSiteWeb IsNot Nothing Then
+                            graphSiteWeb.Dispose()
                             graphSiteWeb = Nothing
                         End If
                     End If
                     If objSPSiteCol IsNot Nothing Then
+                        objSPSiteCol.Dispose()
                         objSPSiteCol = Nothing
                     End If
                 Next
@@ -212,8 +218,12 @@ err_Renamed:
         totalCountTobeProcessed = 0
         Dim newNode As TreeNode
         Dim webObj As SPWeb
+        Dim rootWeb As SPWeb
+        Dim siteObj As SPSite
         Dim graphSubWebSer As SPWebCollection
-        webObj = New SPSite(url).OpenWeb()
+        siteObj = New SPSite(url)
+        webObj = siteObj.OpenWeb()
+        rootWeb = webObj
         If Not webObj Is Nothing Then
             graphSubWebSer = webObj.Webs
             If Not graphSubWebSer Is Nothing Then
@@ -221,6 +231,9 @@ err_Renamed:
                 For Each webObj In graphSubWebSer
                     If Me.statusUpdater.IsCancelRequested = True Then
                         Me.statusUpdater.CancelProcess()
+                        webObj.Dispose()
+                        rootWeb.Dispose()
+                        siteObj.Dispose()
                         Exit Sub
                     End If
                     totalCountTobeProcessed += 1
@@ -240,6 +253,7 @@ err_Renamed:
                     TargetTree.BeginInvoke(getSubSites, New Object() {selectedNode, newNode, ""})
                     Me.statusUpdater.OnProcessStatusUpdate(webObj.Url, totalCountTobeProcessed / graphSubWebSer.Count * 100)
                     TargetTree.Refresh()
+                    webObj.Dispose()
                 Next
             End If
 
@@ -249,11 +263,13 @@ err_Renamed:
         If subNodeCol > 2 Then
             LoadLists2(url, selectedNode)
         End If
+        webObj = rootWeb
         If webObj IsNot Nothing Then
             webObj.Close()
             webObj.Dispose()
             webObj = Nothing
         End If
+        siteObj.Dispose()
         TargetTree.Refresh()
         Me.Cursor = Cursors.Default
         Exit Sub
@@ -274,11 +290,13 @@ err_Renamed:
         IsCancelRequested = False
         Dim objListVal As SPList
         Dim objListCol As SPListCollection
-        Dim objSubWebSer As SPWeb
+        Dim objSubWebSer As SPWeb = Nothing
+        Dim objSite As SPSite = Nothing
         Dim newNodel As TreeNode
         Dim getWebLists As AddNodeCallback = AddressOf AddNodeToTree
 
-        objSubWebSer = New SPSite(url).OpenWeb
+        objSite = New SPSite(url)
+        objSubWebSer = objSite.OpenWeb
 
         objListCol = objSubWebSer.Lists
 
@@ -286,6 +304,8 @@ err_Renamed:
         For Each objListVal In objListCol
             If Me.statusUpdater.IsCancelRequested = True Then
                 Me.statusUpdater.CancelProcess()
+                objSubWebSer.Dispose()
+                objSite.Dispose()
                 Exit Sub
             End If
             ' And binds before Or, and the inner test then rejects everything but 101, so only
@@ -324,12 +344,15 @@ err_Renamed:
             objSubWebSer.Dispose()
             objSubWebSer = Nothing
         End If
+        objSite.Dispose()
 
         TargetTree.Refresh()
         Me.Cursor = Cursors.Default
         Exit Sub
 err_Renamed:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "LoadLists()", Err.Number & Chr(9) & Err.Description)
+        If Not objSubWebSer Is Nothing Then objSubWebSer.Dispose()
+        If Not objSite Is Nothing Then objSite.Dispose()
     End Sub
 
     ''' <summary>
@@ -346,9 +369,11 @@ err_Renamed:
         Dim objSFolderV As SPFolder
         Dim objSFolder As SPFolderCollection
         Dim objSubFol As SPFolder
-        Dim objSubWebSer As SPWeb
+        Dim objSubWebSer As SPWeb = Nothing
+        Dim objSite As SPSite = Nothing
 
-        objSubWebSer = New SPSite(url).OpenWeb()
+        objSite = New SPSite(url)
+        objSubWebSer = objSite.OpenWeb()
         If Not objSubWebSer Is Nothing Then
             objSubFol = objSubWebSer.GetFolder(url)
             If Not objSubFol Is Nothing Then
@@ -384,10 +409,14 @@ err_Renamed:
 
             End If
         End If
+        If Not objSubWebSer Is Nothing Then objSubWebSer.Dispose()
+        objSite.Dispose()
         Me.Cursor = Cursors.Default
         Exit Sub
 err_Renamed:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "LoadSubFolders()", Err.Number & Chr(9) & Err.Description)
+        If Not objSubWebSer Is Nothing Then objSubWebSer.Dispose()
+        If Not objSite Is Nothing Then objSite.Dispose()
 
     End Sub
 
@@ -395,10 +424,13 @@ err_Renamed:
     ''' Sets the title of the dialog according to the kind of item to select.
     ''' </summary>
     Public Sub UpdateTitle()
-        ' Only depth 2 gets the site collection title. Every other depth, including 1 and 3,
-        ' keeps the library or folder text.
-        If subNodeCol = 2 Then
+        ' Depths 1 to 3 get their own title. Depths 4 and 5 keep the library or folder text.
+        If subNodeCol = 1 Then
+            Me.Text = "Select a SharePoint Web Application"
+        ElseIf subNodeCol = 2 Then
             Me.Text = "Select a SharePoint Site Collection"
+        ElseIf subNodeCol = 3 Then
+            Me.Text = "Select a SharePoint Site"
 
         Else
             Me.Text = "Select a SharePoint library or folder"
@@ -416,7 +448,8 @@ err_Renamed:
         Dim suggMsg As String
         Dim checkPerm As Boolean = True
         suggMsg = vbCrLf & vbCrLf & "- Basic rights (View Pages, Browse Directories, Manage Lists) are enabled for the corresponding web application" & vbCrLf & "- Currently logged on user account has basic rights (View Pages, Browse Directories, Manage Lists) in the respective site"
-        Dim objSubWebSer As SPWeb = New SPSite(url).OpenWeb()
+        Dim objSite As SPSite = New SPSite(url)
+        Dim objSubWebSer As SPWeb = objSite.OpenWeb()
         If Not objSubWebSer Is Nothing Then
             ' Both BrowseDirectories and ViewPages are required. Missing either one returns
             ' False after a message box.
@@ -432,6 +465,7 @@ err_Renamed:
                 objSubWebSer.Dispose()
                 objSubWebSer = Nothing
             End If
+            objSite.Dispose()
             If checkPerm = True Then
                 Return checkPerm
             Else

@@ -125,9 +125,13 @@ err_Renamed:
                 For Each site In siteColl
                     If processStatusUpdater.IsCancelRequested Then
                         processStatusUpdater.CancelProcess()
+                        If site IsNot Nothing Then site.Dispose()
+                        TargetTree.EndUpdate()
+                        Me.Cursor = Cursors.Default
                         Exit Sub
                     End If
                     If Not site Is Nothing Then
+                        strTitle = ""
                         web = site.OpenWeb()
                         If Not web Is Nothing Then
                             strTitle = web.Title
@@ -165,10 +169,12 @@ err_Renamed:
                         processStatusUpdater.OnProcessStatusUpdate(site.Url, (m_dblCounter / siteColl.Count) * 100)
                         TargetTree.Refresh()
                         If Not web Is Nothing Then
+                            web.Dispose()
                             web = Nothing
                         End If
                     End If
                     If Not site Is Nothing Then
+                        site.Dispose()
                         site = Nothing
                     End If
                 Next
@@ -194,8 +200,10 @@ err_Renamed:
         Dim WebColl As Microsoft.SharePoint.SPWebCollection
         Dim siteColl As Microsoft.SharePoint.SPSite
         Dim web As Microsoft.SharePoint.SPWeb
+        Dim rootWeb As Microsoft.SharePoint.SPWeb
         siteColl = New Microsoft.SharePoint.SPSite(strsite)
         web = siteColl.OpenWeb
+        rootWeb = web
         If Not web Is Nothing Then
             WebColl = web.Webs
             If Not WebColl Is Nothing Then
@@ -203,6 +211,9 @@ err_Renamed:
                 For Each web In WebColl
                     If processStatusUpdater.IsCancelRequested Then
                         processStatusUpdater.CancelProcess()
+                        web.Dispose()
+                        rootWeb.Dispose()
+                        siteColl.Dispose()
                         Exit Sub
                     End If
                     m_dblCounter += 1
@@ -223,6 +234,7 @@ err_Renamed:
                     TargetTree.BeginInvoke(Node_D, topnode, NewNode, "")
                     processStatusUpdater.OnProcessStatusUpdate(web.Url, (m_dblCounter / WebColl.Count) * 100)
                     TargetTree.Refresh()
+                    web.Dispose()
                 Next
             End If
         End If
@@ -231,11 +243,13 @@ err_Renamed:
         If mLevel > 2 Then
             LoadLists2(strsite, topnode)
         End If
+        web = rootWeb
         If Not web Is Nothing Then
             web.Close()
             web.Dispose()
             web = Nothing
         End If
+        siteColl.Dispose()
         TargetTree.Refresh()
         Me.Cursor = Cursors.Default
         Exit Sub
@@ -252,8 +266,8 @@ err_Renamed:
         mSearchStatus = False
         Dim SList As Microsoft.SharePoint.SPList
         Dim ListColl As Microsoft.SharePoint.SPListCollection
-        Dim siteColl As Microsoft.SharePoint.SPSite
-        Dim Web As Microsoft.SharePoint.SPWeb
+        Dim siteColl As Microsoft.SharePoint.SPSite = Nothing
+        Dim Web As Microsoft.SharePoint.SPWeb = Nothing
         Dim Node_D As New AddNodeCallback(AddressOf AddNode)
         Dim NewNode As TreeNode
         siteColl = New Microsoft.SharePoint.SPSite(strsite)
@@ -263,6 +277,8 @@ err_Renamed:
         For Each SList In ListColl
             If processStatusUpdater.IsCancelRequested Then
                 processStatusUpdater.CancelProcess()
+                Web.Dispose()
+                siteColl.Dispose()
                 Exit Sub
             End If
             'Document Library Template
@@ -294,11 +310,14 @@ err_Renamed:
             Web.Dispose()
             Web = Nothing
         End If
+        siteColl.Dispose()
         TargetTree.Refresh()
         Me.Cursor = Cursors.Default
         Exit Sub
 err_Renamed:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "LoadLists()", CStr(Err.Number) & vbTab & Err.Description)
+        If Not Web Is Nothing Then Web.Dispose()
+        If Not siteColl Is Nothing Then siteColl.Dispose()
     End Sub
 
     Sub LoadSubFolders2(ByVal strsite As String, ByVal topnode As TreeNode)
@@ -311,8 +330,10 @@ err_Renamed:
         Dim SubFolder As Microsoft.SharePoint.SPFolder
         Dim FolderColl As Microsoft.SharePoint.SPFolderCollection
         Dim RootFolder As Microsoft.SharePoint.SPFolder
-        Dim siteColl As New Microsoft.SharePoint.SPSite(strsite)
-        Dim Web As Microsoft.SharePoint.SPWeb = siteColl.OpenWeb
+        Dim siteColl As Microsoft.SharePoint.SPSite = Nothing
+        Dim Web As Microsoft.SharePoint.SPWeb = Nothing
+        siteColl = New Microsoft.SharePoint.SPSite(strsite)
+        Web = siteColl.OpenWeb
         If Not Web Is Nothing Then
             RootFolder = Web.GetFolder(strsite)
             If Not RootFolder Is Nothing Then
@@ -344,10 +365,14 @@ err_Renamed:
                 TargetTree.Refresh()
             End If
         End If
+        If Not Web Is Nothing Then Web.Dispose()
+        siteColl.Dispose()
         Me.Cursor = Cursors.Default
         Exit Sub
 err_Renamed:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "LoadSubFolders()", CStr(Err.Number) & vbTab & Err.Description)
+        If Not Web Is Nothing Then Web.Dispose()
+        If Not siteColl Is Nothing Then siteColl.Dispose()
     End Sub
 
     Public Sub UpdateFormTitle()
@@ -370,7 +395,8 @@ err_Renamed:
         Dim strError As String
         Dim returnStatus As Boolean = True
         strError = vbCrLf & vbCrLf & "- Basic rights (View Pages, Browse Directories, Manage Lists) are enabled for the corresponding web application" & vbCrLf & "- Currently logged on user account has basic rights (View Pages, Browse Directories, Manage Lists) in the respective site"
-        Dim oSPWeb As SPWeb = New SPSite(sPermURL).OpenWeb
+        Dim oSPSite As SPSite = New SPSite(sPermURL)
+        Dim oSPWeb As SPWeb = oSPSite.OpenWeb
         If Not oSPWeb Is Nothing Then
             If Not oSPWeb.DoesUserHavePermissions(SPBasePermissions.BrowseDirectories) Then
                 returnStatus = False
@@ -384,6 +410,7 @@ err_Renamed:
                 oSPWeb.Dispose()
                 oSPWeb = Nothing
             End If
+            oSPSite.Dispose()
             ' On the False path the function falls through to Exit Function, so the caller gets
             ' the default False.
             If Not returnStatus Then
