@@ -69,8 +69,9 @@ Public Class CopyReportForm
                 SaveAsTextBox.Focus()
             End If
         Catch ex As Exception
-            ' Any exception is only logged; DialogResult stays unset, so the dialog stays open.
+            ' Any exception is logged and shown; DialogResult stays unset, so the dialog stays open.
             ErrorLog.ActiveErrorLogWriter.WriteToLog("CRCopyReport", "UpdateTemplateData()", ex.Message)
+            MsgBox(ex.Message, MsgBoxStyle.Critical, AppGlobals.AppInfo.ApplicationName)
         End Try
     End Sub
 
