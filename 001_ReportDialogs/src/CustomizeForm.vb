@@ -4,6 +4,8 @@ Imports Pelvera.Office.Application.Logging
 
 Public Class CustomizeForm
 
+    Private mbFieldUpdateFailed As Boolean
+
     Private Sub Customize_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         LoadFields2()
     End Sub
@@ -44,6 +46,11 @@ Public Class CustomizeForm
                     strSelFields = Mid(strSelFields, 1, Len(strSelFields) - 1)
                 End If
                 UpdateFieldInDatabase(strSelFields, "Add")
+                If mbFieldUpdateFailed Then
+                    Me.Cursor = Cursors.Default
+                    MsgBox("The field selection could not be saved.", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, GetAppIdentity().ApplicationName)
+                    Exit Sub
+                End If
                 FlagCustomized = True
             Else
                 ' Every field is checked, so the saved row is removed. With no saved row,
@@ -93,6 +100,7 @@ err_Handler:
         On Error Resume Next
         Dim rsCustomizeFields As DataTable = Nothing
         Dim objSqlDA As SqlClient.SqlDataAdapter = Nothing
+        mbFieldUpdateFailed = True
         Err.Clear()
         Dim dbconnection As SqlClient.SqlConnection
         Dim commandBuilder As SqlClient.SqlCommandBuilder
@@ -118,6 +126,7 @@ err_Handler:
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("Customize", "AddorDeleteFieldsFromDB() - Open recordset object", Err.Number & vbTab & Err.Description)
 
                 ElseIf Not rsCustomizeFields Is Nothing Then
+                    mbFieldUpdateFailed = False
                     If rsCustomizeFields.Rows.Count > 0 Then
                         Err.Clear()
                         ' Any earlier row for this report is removed first, so this method leaves
@@ -126,6 +135,7 @@ err_Handler:
 
                         If Err.Number <> 0 Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("Customize", "AddorDeleteFieldsFromDB() - Delete Recordset", Err.Number & vbTab & Err.Description)
+                            mbFieldUpdateFailed = True
                         End If
                     End If
 
@@ -142,6 +152,7 @@ err_Handler:
 
                         If Err.Number <> 0 Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("Customize", "AddorDeleteFieldsFromDB() - Add New Recordset", Err.Number & vbTab & Err.Description)
+                            mbFieldUpdateFailed = True
                         End If
                     End If
                 End If
