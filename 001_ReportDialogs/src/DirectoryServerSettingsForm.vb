@@ -25,8 +25,8 @@ Public Class DirectoryServerSettingsForm
             End If
             If Me.SpecifyUserOption.Checked = True Then
                 Me.userName = Trim(Me.UserNameBox.Text)
-                ' Trim drops leading and trailing spaces from the saved password.
-                Me.userPassword = Trim(Me.PasswordBox.Text)
+                ' The password is saved exactly as typed, including leading and trailing spaces.
+                Me.userPassword = Me.PasswordBox.Text
                 If Me.userName <> "" Then
                     If Me.userPassword = "" Then
                         MessageBox.Show("Password should not be empty.", "DirectoryServerSettings", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -50,15 +50,20 @@ Public Class DirectoryServerSettingsForm
                 Me.connectOption = "Use currently logged on user"
             End If
 
-            AppPaths.AppPaths.SaveServerSettings("", Me.processStatusUpdater, parameterType, param1, param2, param3, "", param4, param5, Me.directoryServer, Me.connectOption, Me.userName, Me.userPassword, 2, #1/1/1111#, False)
+            ' SaveServerSettings logs its own errors and returns False instead of throwing.
+            If Not AppPaths.AppPaths.SaveServerSettings("", Me.processStatusUpdater, parameterType, param1, param2, param3, "", param4, param5, Me.directoryServer, Me.connectOption, Me.userName, Me.userPassword, 2, #1/1/1111#, False) Then
+                MessageBox.Show("Directory Server settings could not be saved.", "DirectoryServerSettings", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             Me.DialogResult = DialogResult.OK
             Me.Close()
             processStatusUpdater.MarqueeStyle = False
         Catch ex As Exception
-            ' Errors are only logged, so the dialog stays open and DialogResult is not set.
+            ' Errors are logged and reported, so the dialog stays open and DialogResult is not set.
             ErrorLog.ActiveErrorLogWriter.WriteToLog("DirectoryServerSettings", System.Reflection.MethodInfo.GetCurrentMethod.Name, ex.Message)
+            MessageBox.Show("Directory Server settings could not be saved." & Environment.NewLine & ex.Message, "DirectoryServerSettings", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStatusUpdater.MarqueeStyle = False
-            Me.processStatusUpdater = Nothing
+            Me.processStatusUpdater = New Pelvera.Office.Application.UI.ProcessStatusUpdater(False)
         End Try
     End Sub
 

@@ -107,7 +107,8 @@ Public Class DirectoryServerSettingsView
             If Me.SpecificUserOption.Checked Then
                 ' The account comes from the combo box, not UserNameTextBox, which stays hidden.
                 m_strUser = Trim(Me.ProfilesComboBox.Text)
-                m_strPass = Trim(Me.PasswordTextBox.Text)
+                ' The password is kept exactly as typed, including leading and trailing spaces.
+                m_strPass = Me.PasswordTextBox.Text
                 If m_strUser = "" Then
                     MessageBox.Show("User name should not be empty.", "DirectoryServerSettings", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     If Me.ProfilesComboBox.CanFocus Then
@@ -174,6 +175,7 @@ Public Class DirectoryServerSettingsView
                 Navigator.IsDirty = False
                 WizObj.Modified = False
             Catch ex As Exception
+                Call GridDisplayFunctions2.LockWindowUpdate(0)
                 Call ErrorLog.ActiveErrorLogWriter.WriteToLog("DirectoryServerSettingsView", "Load()", ex.Message)
             End Try
         Finally
