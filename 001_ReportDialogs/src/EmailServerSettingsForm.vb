@@ -63,11 +63,11 @@ Public Class EmailServerSettingsForm
                     If i = 1 Then
                         If (token.Contains(".")) Then
                             ' The token contains ".", so the split yields at least two parts and
-                            ' both indexes exist. Only the first two parts are checked: "b..c"
-                            ' fails because part 1 is empty.
+                            ' both indexes exist. The first two parts and the last part are checked:
+                            ' "b..c" fails because part 1 is empty. The local part must not be empty.
                             Dim newtoken() As String = token.Split("."c)
 
-                            If newtoken(0).ToString() = "" Or newtoken(1).ToString() = "" Then
+                            If tokens(0) = "" Or newtoken(0).ToString() = "" Or newtoken(1).ToString() = "" Or newtoken(newtoken.Length - 1) = "" Then
                                 IsValidMailID = False
                                 MessageBox.Show("Enter a valid e-mail address as given in the example.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Else
@@ -122,8 +122,12 @@ Public Class EmailServerSettingsForm
                     Try
 
                         ' Dialog result OK is set only after both saves, so any exception leaves
-                        ' the dialog open and is only logged.
-                        AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, intLastSelectedOption, "", "", "", "", strMailServer, strFromAddress, "", "", "", "", 2, #1/1/1111#, False)
+                        ' the dialog open; it is logged and reported to the user.
+                        ' SaveServerSettings logs its own errors and returns False instead of throwing.
+                        If Not AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, intLastSelectedOption, "", "", "", "", strMailServer, strFromAddress, "", "", "", "", 2, #1/1/1111#, False) Then
+                            MessageBox.Show("The e-mail server settings could not be saved.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            Exit Sub
+                        End If
                         ' Writes the two values into the existing settings file. Its own errors
                         ' are logged and not rethrown, so the dialog still closes with OK if it
                         ' fails.
@@ -133,6 +137,7 @@ Public Class EmailServerSettingsForm
 
                     Catch ex As Exception
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailServerSettings", MethodBase.GetCurrentMethod.Name, ex.Message)
+                        MessageBox.Show("The e-mail server settings could not be saved.", AppPaths.AppPaths.GetAppIdentity().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End Try
 
 
