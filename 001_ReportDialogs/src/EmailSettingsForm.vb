@@ -176,6 +176,7 @@ Public Class EmailSettingsForm
       strEmailSubject = SubjectTextBox.Text.Trim
       strEmailBodyText = BodyTextBox.Text.Trim
       strExportFormat = ExportFormatComboBox.Text
+      strFinalToAddress = ""
 
       If (Not String.IsNullOrEmpty(strSMTPServer)) Then
         If (Not String.IsNullOrEmpty(strFromAddress)) Then
@@ -307,8 +308,8 @@ Public Class EmailSettingsForm
                     Return
                   End If
                   strFinalToAddress1 = ""
-                  ' OK is set once SendReportsByEmail returns. The outcome of the send is left in
-                  ' EmailSendStatus and is not checked here.
+                  ' OK is set once SendReportsByEmail returns. A failed export or send makes it
+                  ' throw, so the dialog then stays open.
                   Me.DialogResult = Windows.Forms.DialogResult.OK
                   Me.Close()
                 End If
@@ -505,6 +506,8 @@ Public Class EmailSettingsForm
 
                         File.Delete(strAttachmentPath)
                     End If
+                    ' SendMail and Export log their errors and return False instead of throwing.
+                    If Not CBool(AppPaths.AppPaths.EmailSendStatus) Then Throw New ApplicationException("The report could not be exported or the e-mail could not be sent.")
                     Me.Cursor = Cursors.Default
                 End If
 
@@ -512,6 +515,9 @@ Public Class EmailSettingsForm
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "SendReportByEmail()", ex.Message)
+            Me.Cursor = Cursors.Default
+            MessageBox.Show("E-mail could not be sent.", AppPaths.AppPaths.GetAppIdentity().productName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Throw
         Finally
             ' strFinalToAddress is a field, so it is cleared after every send attempt and the next
             ' one starts empty.
@@ -576,10 +582,8 @@ Public Class EmailSettingsForm
                             Dim bChecked As Boolean = False
                             Dim mailid As String = ""
                             Dim checkedata As String = ""
-                            ' The directory is queried only when the list already holds entries
-                            ' and this one is not among them. With an empty list, every entry of a
-                            ' multi-entry box is shown red and recorded as checked without a
-                            ' lookup.
+                            ' The directory is queried for every entry that is not already in the
+                            ' list of entries checked without a match.
                             If (Not m_CheckNameEmailIDs Is Nothing AndAlso m_CheckNameEmailIDs.Count > 0) Then
 
                                 If Not m_CheckNameEmailIDs.Contains(str) Then
@@ -589,7 +593,7 @@ Public Class EmailSettingsForm
                                 End If
 
                             Else
-                                checkedata = str
+                                checkedata = ResolveDirectoryUser(str, bChecked, mailid)
 
                             End If
 
@@ -700,7 +704,7 @@ Public Class EmailSettingsForm
         Dim adapter As OleDb.OleDbDataAdapter
         Dim Result As String
         Dim connString As String
-        Dim connection As OleDb.OleDbConnection
+        Dim connection As OleDb.OleDbConnection = Nothing
         Dim delimiter As Char = ";"c
         Dim ResultSet As DataSet
         Dim resultTable As DataTable
@@ -820,8 +824,8 @@ Public Class EmailSettingsForm
 
                                         displayName = frmCustomize.ResolvedName
                                         RetrieveDirectoryUsers = RetrieveDirectoryUsers & displayName & ";"
-                                        ' Added with an empty address, so EmailByName maps this
-                                        ' name to an empty string.
+                                        ' CheckNamesDialog has already mapped the picked name to its
+                                        ' address in EmailByName, and AddItem keeps that mapping.
                                         AddItem(displayName, True, "", "")
                                     Else
                                         RetrieveDirectoryUsers = RetrieveDirectoryUsers
@@ -876,6 +880,8 @@ Public Class EmailSettingsForm
             RetrieveDirectoryUsers = ""
             ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "RetrieveActiveDirectoryUsers()", ex.Message)
 
+        Finally
+            If connection IsNot Nothing Then connection.Dispose()
         End Try
     End Function
 
@@ -885,7 +891,7 @@ Public Class EmailSettingsForm
         Dim adapter As OleDb.OleDbDataAdapter
         Dim Result As String
         Dim connString As String
-        Dim connection As OleDb.OleDbConnection
+        Dim connection As OleDb.OleDbConnection = Nothing
         Dim delimiter As Char = ";"c
         Dim ResultSet As DataSet
         Dim resultTable As DataTable
@@ -1037,6 +1043,8 @@ Public Class EmailSettingsForm
             ResolveDirectoryUser = ""
             ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "GetActiveDirectoryUsers()", ex.Message)
 
+        Finally
+            If connection IsNot Nothing Then connection.Dispose()
         End Try
     End Function
 
