@@ -148,6 +148,7 @@ Partial Public Class EmailSettingsView
                 'set the changed flag as false
                 Me.ajp.Modified = False
             Catch exp As Exception
+                GridDisplayFunctions2.LockWindowUpdate(0)
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettingsView", "Load()", exp.Message)
             End Try
         Finally

@@ -174,6 +174,7 @@ Public Class SqlServerSettingsPage
             End If
             GridDisplayFunctions2.LockWindowUpdate(0)
         Catch ex As Exception
+            GridDisplayFunctions2.LockWindowUpdate(0)
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SQLServerSettingsView", "Load()", ex.Message)
         Finally
             ' This runs even if loading failed. It turns on change tracking and then clears every
