@@ -211,6 +211,7 @@ Friend Module GridDisplayFunctions2
                             frmDate.Dispose()
                             frmDate = Nothing
                         End If
+                        If frmDate IsNot Nothing Then frmDate.Dispose()
                     End If
                 Else
                     MainForm2.DateRange.Visible = False
@@ -228,6 +229,7 @@ Friend Module GridDisplayFunctions2
             Catch ex As Exception
                 MainForm2.Cursor = Cursors.Default
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("GridDisplayFunctions", "FillGridUsingLoop()", "If No Record- " + ex.Message)
+                If Innercon IsNot Nothing Then Innercon.Close()
             End Try
         End If
     End Sub
@@ -340,7 +342,7 @@ Friend Module GridDisplayFunctions2
             Next
         Next
         cancelrequested = False
-        Dim iRowCount As Integer = (dgrid.RowCount - 1)
+        Dim iRowCount As Integer = dgrid.RowCount
         Dim ifindcount As Integer = 0
         If searchValue.StartsWith("*") And searchValue.EndsWith("*") Then
             searchValue = Mid(searchValue, 2, Len(searchValue) - 2)
@@ -435,7 +437,9 @@ ErrorHandler:
         Dim scolumntype As String
         Dim sFilterQuery As String = Nothing
 
-        lFilterText = lFilterText.Replace("[", "[[]")
+        If InStr(lCondition, "Contain") > 0 OrElse InStr(lCondition, "With") > 0 Then
+            lFilterText = lFilterText.Replace("[", "[[]")
+        End If
         If lFilterText.Contains("'") Then
             lFilterText = lFilterText.Replace("'", "''")
         End If
@@ -472,13 +476,13 @@ ErrorHandler:
                 End If
                 If scolumntype = "System.DateTime" Then
                     If bIsDate Then
-                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "]" & lCondition & "'" & CDate(lFilterText) & "'"
+                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "]" & lCondition & "'" & CDate(lFilterText).ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                     ElseIf lCondition = "=" Then
-                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "] > '" & CDate(lFilterText & " 12:00:00AM") & "' AND [" & lwhereFieldname & "] < '" & CDate(lFilterText & " 11:59:59PM") & "'"
+                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "] > '" & CDate(lFilterText & " 12:00:00AM").ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND [" & lwhereFieldname & "] < '" & CDate(lFilterText & " 11:59:59PM").ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                     ElseIf lCondition = "<>" Then
-                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "] < '" & CDate(lFilterText & " 12:00:00AM") & "' OR [" & lwhereFieldname & "] > '" & CDate(lFilterText & " 11:59:59PM") & "'"
+                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "] < '" & CDate(lFilterText & " 12:00:00AM").ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' OR [" & lwhereFieldname & "] > '" & CDate(lFilterText & " 11:59:59PM").ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                     Else
-                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "]" & lCondition & "'" & CDate(lFilterText) & "'"
+                        sFilterQuery = "SELECT " & lSelectFieldname & " FROM " & ltablename & " WHERE [" & lwhereFieldname & "]" & lCondition & "'" & CDate(lFilterText).ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                     End If
                 End If
             End If
@@ -773,6 +777,7 @@ ErrorHandler:
                 End If
                 Using gridBrush As Brush = New SolidBrush(dgv.GridColor), backColorBrush As Brush = New SolidBrush(cellBackColor)
                     Using gridLinePen As Pen = New Pen(gridBrush)
+                        e.Graphics.FillRectangle(backColorBrush, e.CellBounds)
                         Dim sPrevColOther As String = ""
                         Dim sPrevColCurrent As String = ""
                         Try
@@ -797,11 +802,13 @@ ErrorHandler:
                                             If sPrevColOther <> sPrevColCurrent Then
                                                 e.Graphics.DrawString(CStr(e.Value), e.CellStyle.Font, Brushes.Black, e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
                                             ElseIf Not (IsDBNull(dgv.Rows(e.RowIndex - 1).Cells(0).Value) And IsDBNull(dgv.Rows(e.RowIndex).Cells(0).Value)) AndAlso dgv.Rows(e.RowIndex - 1).Cells(0).Value.ToString() <> dgv.Rows(e.RowIndex).Cells(0).Value.ToString() Then
+                                                e.Graphics.DrawString(CStr(e.Value), e.CellStyle.Font, Brushes.Black, e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
                                                 dgv.CurrentCell.Selected = True
                                             End If
                                         End If
                                     End If
                                 ElseIf Not IsDBNull(sAboveValue) OrElse Not IsDBNull(sThisValue) Then
+                                    e.Graphics.DrawString(CStr(e.Value), e.CellStyle.Font, Brushes.Black, e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
                                     dgv.CurrentCell.Selected = True
                                 End If
                             End If
