@@ -125,6 +125,7 @@ Public Class IisLogFilesDirectoryView
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("IISLogFilesDirectoryView", "Load()", ex.Message)
         Finally
+            GridDisplayFunctions2.LockWindowUpdate(0)
             MyBase.Load()
         End Try
         ' From here on, row changes count as edits.
