@@ -153,13 +153,15 @@ Public Class LogFilePathSettingsForm
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(log_class_name, System.Reflection.MethodBase.GetCurrentMethod.Name, ex.Message)
         Finally
-            ' Runs whether or not the write succeeded, so both table and dataset references are
-            ' dropped after every OK click.
-            If dtIISLogFilesPath IsNot Nothing Then
-                dtIISLogFilesPath = Nothing
-            End If
-            If dsIISLogFilesPath IsNot Nothing Then
-                dsIISLogFilesPath = Nothing
+            ' Both table and dataset references are dropped only when the write succeeded, so a
+            ' failed OK click keeps the edits.
+            If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+                If dtIISLogFilesPath IsNot Nothing Then
+                    dtIISLogFilesPath = Nothing
+                End If
+                If dsIISLogFilesPath IsNot Nothing Then
+                    dsIISLogFilesPath = Nothing
+                End If
             End If
         End Try
     End Sub
@@ -311,9 +313,9 @@ Public Class LogFilePathSettingsForm
                 ' MultiSelect is off and selection is full-row, so the first selected row is the
                 ' only one.
                 rowIndex = Me.LogPathsGrid.SelectedRows(0).Index
-                ' Relies on grid row order matching table row order, since the grid is bound
-                ' directly to dtIISLogFilesPath.
-                dtIISLogFilesPath.Rows.RemoveAt(rowIndex)
+                ' The table row is taken from the grid row's bound item, so the grid's sort order
+                ' does not matter.
+                dtIISLogFilesPath.Rows.Remove(CType(Me.LogPathsGrid.SelectedRows(0).DataBoundItem, DataRowView).Row)
                 dtIISLogFilesPath.AcceptChanges()
                 Me.LogPathsGrid.DataSource = dtIISLogFilesPath
                 rowCount = Me.LogPathsGrid.Rows.Count
