@@ -35,19 +35,19 @@ Partial Class MonthRangeDialog
         '
         Me.StartMonthCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.StartMonthCombo.FormattingEnabled = True
-        Me.StartMonthCombo.Location = New System.Drawing.Point(90, 51)
+        Me.StartMonthCombo.Location = New System.Drawing.Point(90, 21)
         Me.StartMonthCombo.Name = "ComboBox1"
         Me.StartMonthCombo.Size = New System.Drawing.Size(94, 21)
-        Me.StartMonthCombo.TabIndex = 3
+        Me.StartMonthCombo.TabIndex = 1
         '
         'EndMonthCombo
         '
         Me.EndMonthCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.EndMonthCombo.FormattingEnabled = True
-        Me.EndMonthCombo.Location = New System.Drawing.Point(90, 21)
+        Me.EndMonthCombo.Location = New System.Drawing.Point(90, 51)
         Me.EndMonthCombo.Name = "ComboBox2"
         Me.EndMonthCombo.Size = New System.Drawing.Size(94, 21)
-        Me.EndMonthCombo.TabIndex = 1
+        Me.EndMonthCombo.TabIndex = 3
         '
         'OkButton
         '
