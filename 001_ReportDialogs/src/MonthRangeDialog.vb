@@ -38,7 +38,7 @@ Public Class MonthRangeDialog
                 Return
             End If
             If AuditHelpers.SessionState.ReportMonths.Count > 0 Then
-                StartMonthCombo.SelectedIndex = AuditHelpers.SessionState.ReportMonths.Count - 12
+                StartMonthCombo.SelectedIndex = Math.Max(0, AuditHelpers.SessionState.ReportMonths.Count - 12)
             End If
             EndMonthCombo.SelectedIndex = 0
         Catch ex As System.Exception
@@ -55,7 +55,7 @@ Public Class MonthRangeDialog
         Dim endIndex As Integer = AuditHelpers.SessionState.ReportMonths.IndexOf(EndMonthCombo.SelectedItem)
         ' A higher index in ReportMonths is treated as an earlier month, so the range is accepted
         ' when start's index is at or after end's, and equal months pass.
-        If startIndex >= endIndex Then
+        If startIndex >= 0 AndAlso endIndex >= 0 AndAlso startIndex >= endIndex Then
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Else
             ' DialogResult stays unset here, so the dialog remains open for another choice.
