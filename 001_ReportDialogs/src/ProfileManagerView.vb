@@ -82,7 +82,8 @@ Partial Public Class ProfileManagerView
 
     Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
 
-        With New AppPaths.AddProfileDialog
+        Using dlg As New AppPaths.AddProfileDialog
+        With dlg
 
             If (.ShowDialog(Me) = DialogResult.OK) Then
                 Dim okay As Boolean = True
@@ -99,6 +100,7 @@ Partial Public Class ProfileManagerView
                 UpdateControls()
             End If
         End With
+        End Using
     End Sub
 
     Private Sub RemoveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveButton.Click
