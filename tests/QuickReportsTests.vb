@@ -497,5 +497,7 @@ Public Class QuickReportsTests
         ' The farm stand-in keeps an uploaded file's content beside its farm file.
         Dim exported As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Path.GetDirectoryName(Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE")), "files", "Shared Documents"), "Farm" & fileType & ".*").Single())
         Assert.Contains("SharePoint - 8080", exported)
+        ' The whole file goes up, its last byte too.
+        Assert.EndsWith("</html>" & vbLf, exported)
     End Sub
 End Class

@@ -149,17 +149,17 @@ Public Class PublishReportForm
         Dim fileLength As Double = fileStream.Length
         ' The upload sends this whole buffer, and its size comes from the file length read just
         ' above.
-        Dim buffer(CInt(fileLength - 1)) As Byte
-        fileStream.Read(buffer, 0, CInt(fileLength - 1))
-        buffer(CInt(fileLength - 1)) = 13
+        Dim buffer(CInt(fileLength) - 1) As Byte
+        fileStream.Read(buffer, 0, CInt(fileLength))
 
         fileStream.Close()
         Dim spFolderExport As SPFolder
-        Dim spW As SPWeb = New SPSite(libraryUrl).OpenWeb
+        Dim spS As SPSite = New SPSite(libraryUrl)
+        Dim spW As SPWeb = spS.OpenWeb
         spFolderExport = spW.GetFolder(libraryUrl)
         If spFolderExport.Exists = True Then
             If DontOverwriteRadio.Checked Then
-                If spW.GetFile(spFolderExport.Url & "/" & ExportFileNameTextBox.Text & "." & fileExtension).Exists = False Then
+                If spW.GetFile(spFolderExport.Url & "/" & _fileName & "." & fileExtension).Exists = False Then
                     ' The stored name is the last segment of filePath. For example,
                     ' "C:\App\TempExport\Audit.PDF" is stored as "Audit.PDF" inside the folder
                     ' URL.
@@ -176,10 +176,10 @@ Public Class PublishReportForm
 
                 End If
             ElseIf OverwriteRadio.Checked Then
-                If spW.GetFile(spFolderExport.Url & "/" & ExportFileNameTextBox.Text & "." & fileExtension).Exists = True Then
+                If spW.GetFile(spFolderExport.Url & "/" & _fileName & "." & fileExtension).Exists = True Then
                     ' The existing file is deleted before Add, so the new upload replaces it
                     ' rather than being merged with it.
-                    spW.GetFolder(spFolderExport.Url).Files.Delete(ExportFileNameTextBox.Text & "." & fileExtension)
+                    spW.GetFolder(spFolderExport.Url).Files.Delete(_fileName & "." & fileExtension)
                     spW.Files.Add(spFolderExport.Url & "/" & Mid(filePath, InStrRev(filePath, "\") + 1), buffer, True)
                     StatusUpdater.MarqueeStyle = False
                     StatusUpdater.OnProcessStatusUpdate("Published", 100)
@@ -193,10 +193,10 @@ Public Class PublishReportForm
                     Me.DialogResult = DialogResult.OK
                 End If
             ElseIf CreateNewVersionRadio.Checked Then
-                If spW.GetFile(spFolderExport.Url & "/" & ExportFileNameTextBox.Text & "." & fileExtension).Exists = True Then
+                If spW.GetFile(spFolderExport.Url & "/" & _fileName & "." & fileExtension).Exists = True Then
                     ' A new version is added only when nobody has the file checked out. A
                     ' checked-out file stops the upload and leaves the library as it was.
-                    If spW.GetFile(spFolderExport.Url & "/" & ExportFileNameTextBox.Text & "." & fileExtension).CheckOutStatus = SPFile.SPCheckOutStatus.None Then
+                    If spW.GetFile(spFolderExport.Url & "/" & _fileName & "." & fileExtension).CheckOutStatus = SPFile.SPCheckOutStatus.None Then
                         spW.Files.Add(spFolderExport.Url & "/" & Mid(filePath, InStrRev(filePath, "\") + 1), buffer, True)
                         StatusUpdater.OnProcessStatusUpdate("Published", 100)
                         StatusUpdater.MarqueeStyle = False
@@ -225,6 +225,10 @@ Public Class PublishReportForm
             spW.Dispose()
             spW = Nothing
         End If
+        If Not (spS Is Nothing) Then
+            spS.Dispose()
+            spS = Nothing
+        End If
         GC.Collect()
         Exit Sub
 ' Any failure in opening, reading or uploading ends here. The status shows failure, the error is
@@ -234,6 +238,15 @@ ErrorHandler:
         StatusUpdater.OnProcessStatusUpdate("Unable to publish", 0)
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().Title)
         ErrorLog.ActiveErrorLogWriter.WriteToLog("PublishReport", "UploadFiletoLibrary()", Err.Number & Chr(9) & Err.Description & Chr(9) & PublishToComboBox.Text)
+        If Not (fileStream Is Nothing) Then
+            fileStream.Close()
+        End If
+        If Not (spW Is Nothing) Then
+            spW.Dispose()
+        End If
+        If Not (spS Is Nothing) Then
+            spS.Dispose()
+        End If
     End Sub
 
     Private Sub ExportForPublishing()
@@ -244,6 +257,7 @@ ErrorHandler:
         Dim reportManager As Main
         Dim connection As SqlConnection
         Dim exportFolder, exportFilePath, basePath As String
+        Dim cleaningUp As Boolean = False
         exportFolder = AppPaths.AppPaths.AppPath & IIf(AppPaths.AppPaths.AppPath.EndsWith("\"), "", "\")
         exportFolder = exportFolder & "TempExport"
         Directory.CreateDirectory(exportFolder)
@@ -292,7 +306,7 @@ ErrorHandler:
                     reportManager.LoadReportViewer()
                     ' Upload runs only when Export reports success. The file is then read from
                     ' exportFilePath, which is built from the trimmed name and _fileType.
-                    If reportManager.Export(exportFolder, ExportFileNameTextBox.Text, _fileType, False, TableNameTextBox.Text) Then
+                    If reportManager.Export(exportFolder, _fileName, _fileType, False, TableNameTextBox.Text) Then
                         UploadFiletoLibrary(exportFilePath, PublishToComboBox.Text, _fileType)
                     Else
                         StatusUpdater.MarqueeStyle = True
@@ -303,6 +317,8 @@ ErrorHandler:
             End If
         End If
 
+Cleanup:
+        cleaningUp = True
         If Not (dt Is Nothing) Then
             dt = Nothing
         End If
@@ -322,11 +338,16 @@ ErrorHandler:
             System.IO.Directory.Delete(exportFolder, True)
         End If
         Exit Sub
-' Resume Next logs the error and carries on with the next statement, so the connection close and
-' the TempExport deletion still run after a failed step.
+' The error is logged and reported, and execution resumes at Cleanup, so the connection close
+' and the TempExport deletion still run after a failed step.
 ErrorHandler:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("PublishReport", "ExportForPublishing()", Err.Number & Chr(9) & Err.Description & Chr(9) & PublishToComboBox.Text)
-        Resume Next
+        If cleaningUp Then
+            Resume Next
+        End If
+        StatusUpdater.OnProcessStatusUpdate("Unable to publish")
+        MsgBox("Unable to Publish the Report.", MsgBoxStyle.Exclamation, AppPaths.AppPaths.GetAppIdentity().Title)
+        Resume Cleanup
     End Sub
 
 
@@ -344,10 +365,10 @@ ErrorHandler:
         connectDialog.ShowDialog()
         If connectDialog.DialogResult = DialogResult.OK Then
             PublishToComboBox.Text = connectDialog.SelectedUrl
-            connectDialog.Close()
-            connectDialog.Dispose()
-            connectDialog = Nothing
         End If
+        connectDialog.Close()
+        connectDialog.Dispose()
+        connectDialog = Nothing
     End Sub
 
     Private Sub cmbFileType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileTypeComboBox.SelectedIndexChanged
@@ -368,7 +389,8 @@ ErrorHandler:
     ''' </summary>
     Private Function IsValidFolderURL(ByVal libraryUrl As String) As Boolean
         On Error GoTo ErrorHandler
-        Dim spW As SPWeb = New SPSite(libraryUrl).OpenWeb
+        Dim spS As SPSite = New SPSite(libraryUrl)
+        Dim spW As SPWeb = spS.OpenWeb
         Dim spFolder, folderTemp As SPFolder
         spFolder = Nothing : folderTemp = Nothing
         spFolder = spW.GetFolder(libraryUrl)
@@ -398,6 +420,10 @@ ErrorHandler:
             spW.Dispose()
             spW = Nothing
         End If
+        If Not (spS Is Nothing) Then
+            spS.Dispose()
+            spS = Nothing
+        End If
         Exit Function
 ErrorHandler:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("PublishReport", "IsValidFolderURL()", Err.Number & Chr(9) & Err.Description)
@@ -405,6 +431,10 @@ ErrorHandler:
             spW.Close()
             spW.Dispose()
             spW = Nothing
+        End If
+        If Not (spS Is Nothing) Then
+            spS.Dispose()
+            spS = Nothing
         End If
         IsValidFolderURL = False
     End Function
