@@ -162,13 +162,11 @@ Public Class ReportsManagerForm
 
                     Do While interfaceCount.MoveNext
                         With CType(interfaceCount.Current, DataRow)
-                            ' A DBNull in any of these four columns fails the string conversion.
-                            ' The exception is logged and the grid keeps whatever it showed
-                            ' before.
-                            strDescription = .Item("Description")
-                            strReportName = .Item("Report Name")
-                            SFields = .Item("Selected Fields")
-                            strCriteria = .Item("Criteria")
+                            ' A DBNull in any of these four columns is shown as an empty value.
+                            strDescription = .Item("Description").ToString
+                            strReportName = .Item("Report Name").ToString
+                            SFields = .Item("Selected Fields").ToString
+                            strCriteria = .Item("Criteria").ToString
                             ' FillDetails rebuilds the grid on every call, so if several rows
                             ' share this name only the last one stays on screen.
                             FillDetails(strDescription, strReportName, SFields, strCriteria)
@@ -275,6 +273,7 @@ Public Class ReportsManagerForm
             CustomReportsTree.SelectedNode = CustomReportsTree.Nodes(CustomReportsTree.Nodes.Count - 1)
         End If
         If Not objCustomReportWizardStep1 Is Nothing Then
+            objCustomReportWizardStep1.Dispose()
             objCustomReportWizardStep1 = Nothing
         End If
     End Sub
@@ -345,6 +344,7 @@ Public Class ReportsManagerForm
             End If
         End If
         If Not objCustomReportWizardStep1 Is Nothing Then
+            objCustomReportWizardStep1.Dispose()
             objCustomReportWizardStep1 = Nothing
         End If
     End Sub
@@ -374,10 +374,10 @@ Public Class ReportsManagerForm
     ''' Function to check if custom report is in use (ie configured in Report Settings)
     ''' </summary>
     ''' <param name="strCustomReportName">Contains Custom Report Name</param>
-    ''' <returns>Returns true if custom report exists and false if fails</returns>
+    ''' <returns>Returns true if custom report exists or the check fails, and false otherwise</returns>
     Private Function CheckForCustomReportExist(ByVal strCustomReportName As String) As Boolean
         ' Looks for the custom report name in the Report Name column of ReportSettings.xml. A
-        ' missing file or a read error gives False, which lets a delete go ahead.
+        ' missing file gives False, which lets a delete go ahead; a read error gives True.
         Dim myDataTable As DataTable
         Dim isExists As Boolean = False
         Dim foundRows() As DataRow
@@ -404,7 +404,7 @@ Public Class ReportsManagerForm
                 End If
             End If
         Catch SPexp As System.Exception
-            isExists = False
+            isExists = True
             ' Errors from this function are logged as IsCustomReportInUse(), so search the log for
             ' that name.
             ErrorLog.ActiveErrorLogWriter.WriteToLog(strModuleName, "IsCustomReportInUse()", SPexp.Message)
@@ -424,8 +424,8 @@ Public Class ReportsManagerForm
         Dim strCustomReportName As String
         Dim intSelectedReportIndex As Integer
         Try
-            ' The trimmed name is used both for the in-use check and for the delete filter.
-            strCustomReportName = Trim(CustomReportsTree.SelectedNode.Text)
+            ' The node's name is used both for the in-use check and for the delete filter.
+            strCustomReportName = CustomReportsTree.SelectedNode.Text
 
 
             If CheckForCustomReportExist(strCustomReportName) = False Then
