@@ -50,11 +50,8 @@ Public Class ScheduleTaskManager
                 End If
 
                 settingsFilePath = GetScheduleDetailsFilePath(ReportName)
-                ' The old settings file is deleted here. Until Serialize below succeeds, this
-                ' report has no settings file.
-                If File.Exists(settingsFilePath) Then
-                    File.Delete(settingsFilePath)
-                End If
+                ' The old settings file is replaced only after the new one has been written
+                ' in full, so it stays in place if anything below throws.
                 taskSettings.EnableDefaultScheduleParameter = False
                 ' The task is always run with the report name and "0" as separate quoted
                 ' arguments. For example, report Sales gives "Sales" "0", and a name with
@@ -64,11 +61,21 @@ Public Class ScheduleTaskManager
                 If showSettingsDialog Then
                     Dim frm As New CreateScheduleTaskForm(taskSettings)
                     frm.ShowDialog()
+                    frm.Dispose()
                 End If
 
                 ' This runs whether the dialog was confirmed or cancelled, because its result
                 ' is not checked.
-                XmlSerializationManager(Of ScheduleTaskSettings).Serialize(taskSettings, settingsFilePath)
+                Dim tempFilePath As String = settingsFilePath & ".tmp"
+                If File.Exists(tempFilePath) Then
+                    File.Delete(tempFilePath)
+                End If
+                XmlSerializationManager(Of ScheduleTaskSettings).Serialize(taskSettings, tempFilePath)
+                If File.Exists(settingsFilePath) Then
+                    File.Replace(tempFilePath, settingsFilePath, Nothing)
+                Else
+                    File.Move(tempFilePath, settingsFilePath)
+                End If
             End If
         Catch ex As Exception
             Dim ERROR_MESSAGE As String = "PRTaskSerializationManager"
@@ -122,6 +129,7 @@ Public Class ScheduleTaskManager
                     Else
                         frm = New CreateScheduleTaskForm(taskSettings)
                         frm.ShowDialog()
+                        frm.Dispose()
                     End If
                     ' Reached only when deserialization returned settings. If it returned
                     ' Nothing, nothing happens, and createIfMissing is not used because the
