@@ -24,6 +24,7 @@ Public Class SettingsDialog
     Private IISLogFiles As IisLogSettings = New IisLogSettings()
     Private ProfileManagerForm As ProfileManagerSettings = New ProfileManagerSettings()
     Dim strText As String = ""
+    Private SaveFailed As Boolean = False
     Public SelectedView As String
     Private Sub Navigator_ViewActivated(ByVal sender As Object, ByVal e As Pelvera.Office.Application.UI.ViewActivatedEventArgs) Handles Navigator.ViewActivated
         Try
@@ -122,7 +123,13 @@ ErrHandler:
                 Exit Sub
             End If
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+            SaveFailed = False
             If SelectedView <> "Audit Settings" And SelectedView <> "Profile Manager" Then SaveSettings()
+            If SaveFailed Then
+                System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+                MessageBox.Show("The settings could not be saved.", AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
             ' On a modal dialog, setting DialogResult closes it.
             Me.DialogResult = Windows.Forms.DialogResult.OK
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -132,8 +139,8 @@ ErrHandler:
     End Sub
 
     ''' <summary>
-    ''' Each page is written only when dirty, and its flag is cleared after its write returns. An
-    ''' exception skips the remaining pages and leaves their flags set.
+    ''' Each page is written only when dirty, and its flag is cleared after its write succeeds. A
+    ''' failed write skips the remaining pages, leaves their flags set and sets SaveFailed.
     ''' </summary>
     Private Sub SaveSettings()
         Try
@@ -141,18 +148,18 @@ ErrHandler:
                 ' Each registry call passes 1, 2 or 3 here together with only that page's fields;
                 ' the other field slots are passed empty.
                 Dim smtpServerType As Integer = 1
-                Call AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, SQLServerSetting.ServerName, SQLServerSetting.DatabaseName, SQLServerSetting.UserName, SQLServerSetting.Password, "", "", "", "", "", "", 2, #1/1/1111#, False)
+                If Not AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, SQLServerSetting.ServerName, SQLServerSetting.DatabaseName, SQLServerSetting.UserName, SQLServerSetting.Password, "", "", "", "", "", "", 2, #1/1/1111#, False) Then Throw New System.IO.IOException("Server settings were not saved.")
                 SQLServerSetting.Modified = False
             End If
             If EmailSetting.Modified Then
                 Dim smtpServerType As Integer = 2
-                Call AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", EmailSetting.SmtpServer, EmailSetting.SenderAddress, "", "", "", "", 2, #1/1/1111#, False)
+                If Not AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", EmailSetting.SmtpServer, EmailSetting.SenderAddress, "", "", "", "", 2, #1/1/1111#, False) Then Throw New System.IO.IOException("Server settings were not saved.")
                 SetTasksReportsExportSettings()
                 EmailSetting.Modified = False
             End If
             If DirectoryServerSetting.Modified Then
                 Dim smtpServerType As Integer = 3
-                Call AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", "", "", DirectoryServerSetting.ServerAddress, DirectoryServerSetting.SearchBase, DirectoryServerSetting.UserName, DirectoryServerSetting.Domain, 2, #1/1/1111#, False)
+                If Not AppPaths.AppPaths.SaveServerSettings("", GridDisplayFunctions2.StatusUpdater, smtpServerType, "", "", "", "", "", "", DirectoryServerSetting.ServerAddress, DirectoryServerSetting.SearchBase, DirectoryServerSetting.UserName, DirectoryServerSetting.Domain, 2, #1/1/1111#, False) Then Throw New System.IO.IOException("Server settings were not saved.")
                 DirectoryServerSetting.Modified = False
             End If
             If IISLogFiles.Modified Then
@@ -164,6 +171,7 @@ ErrHandler:
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ARKSPSettingsDialog", "SaveSettings()", ex.Message)
+            SaveFailed = True
         End Try
     End Sub
     ''' <summary>
@@ -195,6 +203,7 @@ ErrHandler:
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ARKSPSettingsDialog", "SetTasksReportsExportSettings()", ex.Message)
+            Throw
         End Try
     End Sub
 
