@@ -206,10 +206,12 @@ err1:
                             'Remove Total Hits in group by for STS rule
                             strSTSGroupBy = strSTSGroupBy.Replace("as [Total Hits]", "")
                             ' When strSTSGroupBy holds the form GetSelectedMonths builds, such as
-                            ' " (Select [A]+[B] as [Total Hits]) ", the two Replace calls turn it
+                            ' " (Select [A]+[B] as [Total Hits]) ", the Replace calls turn it
                             ' into " Update SiteMonthlyHitsTable Set [Total Hits]=( [A]+[B] ) ".
                             ' That writes the sum of the chosen month columns into [Total Hits] on
-                            ' every row before the report is read.
+                            ' every row before the report is read. The "[Total Hits]= " that
+                            ' MakeListGroupByFields puts in front is dropped first.
+                            strSTSGroupBy = strSTSGroupBy.Replace("[Total Hits]= (Select", "(Select")
                             strSTSGroupBy = strSTSGroupBy.Replace("(Select", "Update SiteMonthlyHitsTable Set [Total Hits]=(")
                             DatabaseHelper.ExecuteCommand(strSTSGroupBy, objtemp, "makequery -STS filter")
                         End If
@@ -314,7 +316,7 @@ err1:
                     End If
                 End If
             Else
-                Query = "SELECT " & strFields & " FROM " & _fullrptname
+                Query = "SELECT " & CStr(IIf(strFields = "", "*", strFields)) & " FROM " & _fullrptname
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "ConstructSelectQueryWithGroupByFields()", ex.Message)
@@ -987,6 +989,7 @@ err1:
                     CmdGo.Focus()
                 End If
             End If
+            frmDateRange.Dispose()
             frmDateRange = Nothing
         Else
             If Not SessionState.MonthColumns Is Nothing AndAlso SessionState.MonthColumns.Count > 0 Then
@@ -1025,6 +1028,8 @@ err1:
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListForm", "GetSTSReportMonthRange()", ex.Message)
+        Finally
+            frmdateRange.Dispose()
         End Try
     End Sub
 

@@ -247,6 +247,7 @@ Public Class SiteForm
                                 ' the summed value is stored in the table before the filtered
                                 ' query reads it.
                                 TotalColumnQuery = TotalColumnQuery.Replace("as [Total Hits]", "")
+                                TotalColumnQuery = TotalColumnQuery.Replace("[Total Hits]= (Select", "(Select")
                                 TotalColumnQuery = TotalColumnQuery.Replace("(Select", "Update SiteMonthlyHitsTable Set [Total Hits]=(")
                                 AppPaths.DatabaseHelper.__naeea3326130e4a14fc221e52(TotalColumnQuery, sqlConn, "makequery -STS filter")
                             End If
@@ -257,7 +258,7 @@ Public Class SiteForm
                             AppLauncher.AppServices.Forms.MainForm2.l4ruu.Visible = True
                         Else
                             strGrpByFields = MakeSiteGroupByFields(False, TotalColumnQuery)
-                            CurrentQuery = "SELECT " & strGrpByFields & " FROM " & mstrTableName
+                            CurrentQuery = "SELECT " & CStr(IIf(strGrpByFields = "", "*", strGrpByFields)) & " FROM " & mstrTableName
                             If UpdateTotalHits Then
                                 TotalColumnSelectedValue = TotalColumnQuery
                                 strAllSelectedColumns = strGrpByFields
@@ -497,6 +498,7 @@ ErrCmb:
                     GoButton.Focus()
                 End If
             End If
+            frmDateRange.Dispose()
             frmDateRange = Nothing
         ElseIf Not (AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396 Is Nothing) AndAlso (AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396.Count > 0) Then
             GetSTSReportMonthRange()
@@ -618,6 +620,8 @@ ErrCmb:
 
         Catch ex As Exception
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteForm", "GetSTSReportMonthRange()", ex.Message)
+        Finally
+            frmMonthRange.Dispose()
         End Try
     End Sub
 
