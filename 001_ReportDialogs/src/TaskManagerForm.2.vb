@@ -100,14 +100,15 @@ Partial Public Class TaskManagerForm
                     ' be read here until End Using disposes it.
                     AddTaskNode(objNewTaskDialog.TaskNameTextBox.Text)
                     ' The node is added before its rows are loaded. If loading throws, the node
-                    ' stays and the error goes to the log.
+                    ' stays and the error is logged and shown.
                     LoadReportRows(objNewTaskDialog.TaskGrid)
                 End If
             End Using
         Catch ex As Exception
-            ' Any failure in the dialog or the loading ends here. Only the message is logged, and
-            ' the user gets no prompt.
+            ' Any failure in the dialog or the loading ends here. The message is logged and shown
+            ' to the user.
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "NewTaskButton_Click()", ex.Message)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, AppGlobals.AppInfo.MessageBoxTitle)
         End Try
     End Sub
 End Class
