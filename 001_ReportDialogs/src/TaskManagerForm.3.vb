@@ -46,9 +46,9 @@ Partial Public Class TaskManagerForm
                 CopyTask.ShowDialog()
 
                 If CopyTask.DialogResult = Windows.Forms.DialogResult.OK Then
-                    ' The trimmed name is scheduled, but the untrimmed text is added to the tree.
+                    ' The trimmed name is scheduled, and the same trimmed name is added to the tree.
                     ScheduleTaskManager.CreateScheduleTask(Trim(CopyTask.TxtSaveAs.Text), False)
-                    AddTaskNode(CopyTask.TxtSaveAs.Text)
+                    AddTaskNode(Trim(CopyTask.TxtSaveAs.Text))
                 End If
 
             End Using
@@ -66,29 +66,23 @@ Partial Public Class TaskManagerForm
     End Sub
 
     ''' <summary>
-    ''' Runs on every activation. Each flag records whether its main-window control was visible at
-    ''' that moment and got hidden, so FormClosing shows again only what this method hid.
+    ''' Runs on every activation. Each flag records whether its main-window control was visible on
+    ''' any activation and got hidden, so FormClosing shows again only what this method hid.
     ''' </summary>
     Private Sub HidePanelsAndDisableControls(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
         If My.Forms.MainForm2.qtbTaskMgr.Visible Then
             My.Forms.MainForm2.qtbTaskMgr.Visible = False
             _isDirty = True
-        Else
-            _isDirty = False
         End If
         If My.Forms.MainForm2.EventViewer.Visible Then
             My.Forms.MainForm2.EventViewer.Visible = False
             _isLoading = True
-        Else
-            _isLoading = False
         End If
 
         If My.Forms.MainForm2.btnShowActivity.Visible Then
             My.Forms.MainForm2.btnShowActivity.Visible = False
             _isRunNowRequested = True
-        Else
-            _isRunNowRequested = False
         End If
 
 
@@ -169,7 +163,7 @@ Partial Public Class TaskManagerForm
 
     Private Sub OnTaskRowSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchButton.Click
         ' Rows whose status is the evaluation-expired text never open the activity viewer.
-        If CStr(HistoryGrid.SelectedRows(0).Cells("StatusColumn").Value) <> "Evaluation period expired." Then
+        If HistoryGrid.SelectedRows.Count > 0 AndAlso CStr(HistoryGrid.SelectedRows(0).Cells("StatusColumn").Value) <> "Evaluation period expired." Then
             ShowActivityViewer2()
         End If
     End Sub
@@ -195,7 +189,7 @@ Partial Public Class TaskManagerForm
                     If HistoryGrid.RowCount = 0 Then
                         PrintButton.Enabled = False
                         SearchButton.Enabled = False
-                    Else
+                    ElseIf HistoryGrid.SelectedRows.Count > 0 Then
                         ' UpdateRunButtonState receives the index of whichever row is selected
                         ' after the removal.
                         UpdateRunButtonState(HistoryGrid.SelectedRows(0).Index)
