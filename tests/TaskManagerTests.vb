@@ -416,6 +416,17 @@ Public Class TaskManagerTests
         Assert.True(gone(2))
     End Sub
 
+    ' The newest run comes first, by its time and not by the text of its time.
+    <Fact>
+    Public Sub HistoryListsTheNewestRunFirstAcrossAYearsEnd()
+        NewTask("Yearly", "Site Summary").Dispose()
+        WriteRun("Yearly", New Date(2025, 12, 31, 10, 0, 0), "", "")
+        WriteRun("Yearly", New Date(2026, 1, 1, 10, 0, 0), "", "")
+        Using manager As TaskManagerForm = OpenManager("Yearly")
+            Assert.Equal(2026, CDate(manager.HistoryGrid.Rows(0).Cells("StartTimeColumn").Value).Year)
+        End Using
+    End Sub
+
     ' The actions pane that the task manager hides is shown again from the main window.
     <Fact>
     Public Sub ActionsPaneHiddenInTheTaskManagerIsShownAgainFromTheMainWindow()

@@ -7,7 +7,6 @@ Partial Public Class TaskManagerForm
 
     Private Sub LoadTaskHistoryDetails2()
         HistoryGrid.Rows.Clear()
-        Dim ds As New DataSet()
         Dim dt As New DataTable("TaskHistory")
         Dim dataTaskHistoryEndDate As String = ""
         Dim dataTaskHistoryStartDate As String = ""
@@ -39,7 +38,7 @@ Partial Public Class TaskManagerForm
                         ' A run whose End Time equals LastRun has not finished, so the end column
                         ' stays blank. UpdateTaskStatus2 maps a blank end time back to LastRun, so
                         ' both places must use the same value.
-                        If r("End Time") = LastRun Then
+                        If Not IsDBNull(r("End Time")) AndAlso r("End Time") = LastRun Then
                             dataTaskHistoryEndDate = ""
                         Else
                             If Not IsDBNull(r("End Time")) Then
@@ -68,7 +67,7 @@ Partial Public Class TaskManagerForm
                             End If
                         End If
 
-                        If Not IsDBNull(r("Task Status").ToString()) Then
+                        If Not IsDBNull(r("Task Status")) Then
 
                             If r("Task Status").ToString() <> "Running" Then
                                 HistoryGrid.Item("StatusColumn", HistoryGrid.RowCount - 1).Value = r("Task Status").ToString()
@@ -96,33 +95,24 @@ Partial Public Class TaskManagerForm
                     Next
                     ' Sorting descending on start time puts the newest run in row 0. The loops
                     ' below rely on that order.
-                    HistoryGrid.Sort(HistoryGrid.Columns(0), System.ComponentModel.ListSortDirection.Descending)
+                    HistoryGrid.Sort(New HistoryStartTimeComparer())
                     ' Any later row still showing "Running" is marked as terminated. When
-                    ' _historyHasRows is set, row 0 (the newest run) is left alone. The same index
-                    ' is also written into dt.
+                    ' _historyHasRows is set, row 0 (the newest run) is left alone. Each such run
+                    ' is also marked in its own history file, as above.
                     If _historyHasRows Then
                         For i As Integer = 1 To HistoryGrid.Rows.Count - 1
                             If HistoryGrid.Rows(i).Cells(2).Value = "Running" Then
-                                dt.Rows.Item(i)("Task Status") = "Terminated abnormally."
+                                UpdateTaskStatus2("Terminated abnormally.", CDate(HistoryGrid.Rows(i).Cells(0).Value), CStr(HistoryGrid.Rows(i).Cells(1).Value))
                                 HistoryGrid.Rows(i).Cells(2).Value = "Terminated abnormally."
                             End If
                         Next
                     Else
                         For i As Integer = 0 To HistoryGrid.Rows.Count - 1
                             If HistoryGrid.Rows(i).Cells(2).Value = "Running" Then
-                                dt.Rows.Item(i)("Task Status") = "Terminated abnormally."
+                                UpdateTaskStatus2("Terminated abnormally.", CDate(HistoryGrid.Rows(i).Cells(0).Value), CStr(HistoryGrid.Rows(i).Cells(1).Value))
                                 HistoryGrid.Rows(i).Cells(2).Value = "Terminated abnormally."
                             End If
                         Next
-                    End If
-                    ' Save to XML
-                    Dim historyFilePath As String = ""
-
-                    ' The folder name is taken from the last grid row, which after the descending
-                    ' sort is the oldest run. The file is only written if it already exists.
-                    historyFilePath = TaskHistoryPath + ",\" & CDate(HistoryGrid.Item(0, HistoryGrid.RowCount - 1).Value).ToString("yyyyMMddhhmmss") & "\TaskHistory.xml"
-                    If File.Exists(historyFilePath) Then
-                        ds.Tables("TaskHistory").WriteXml(historyFilePath)
                     End If
                 End If
             End If
@@ -325,7 +315,6 @@ Partial Public Class TaskManagerForm
                     ' posted to DetailsBox. Nothing waits for that display to finish.
                     Dim taskProperties As TaskInfo = RetrieveScheduleProperties(False)
                     DetailsBox.BeginInvoke(propertiesCallback, taskProperties)
-                    DetailsBox.BeginInvoke(Nothing)
                     propertiesCallback = Nothing
                 Case "GetTaskList"
                     ' This is a pipe-separated list that LoadTaskList splits into tree nodes.
@@ -449,6 +438,16 @@ Partial Public Class TaskManagerForm
 
     End Function
 
+    Private Class HistoryStartTimeComparer
+        Implements System.Collections.IComparer
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+            Dim rowX As DataGridViewRow = CType(x, DataGridViewRow)
+            Dim rowY As DataGridViewRow = CType(y, DataGridViewRow)
+            Return Date.Compare(CDate(rowY.Cells(0).Value), CDate(rowX.Cells(0).Value))
+        End Function
+    End Class
+
     Public Sub AddTaskNode(ByRef Tasknm As String)
         Dim tree As New TreeNode(Tasknm)
         tree.ImageIndex = 9
@@ -479,7 +478,7 @@ Partial Public Class TaskManagerForm
         OuterSplitter.Height = MainPanel.Height
         HistoryGrid.Top = ListPanel.Bottom + 3
         HistoryGrid.Height = ListSplitter.Panel2.Height - (ListPanel.Height + 3)
-        TaskGrid.Top = FooterPanel.Bottom + 3
+        TaskGrid.Top = DetailPanel.Bottom + 3
         TaskGrid.Height = ListSplitter.Panel1.Height - (DetailPanel.Height + 3)
         DetailsBox.Top = StatusPanel.Bottom + 3
         DetailsBox.Height = InnerSplitter.Panel2.Height - (StatusPanel.Height + 3)
