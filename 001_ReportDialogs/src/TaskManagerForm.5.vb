@@ -248,6 +248,7 @@ Partial Public Class TaskManagerForm
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "GetTaskProperties() - LastRunTime - " & AppGlobals.AppInfo.interim_report_name, Err.Description)
                 End If
 
+                Err.Clear()
                 ' Drops the scheduler prefix from the status text, for example
                 ' "SCHED_S_TASK_READY" becomes "READY".
                 details.Arguments = xlJob.Status.ToString().Replace("SCHED_S_TASK_", "").Trim
@@ -257,6 +258,7 @@ Partial Public Class TaskManagerForm
                     details.Arguments = ""
                 End If
 
+                Err.Clear()
                 ' Only the first schedule's text is shown.
                 schedules = xlJob.GetSchedules(scheduleList)
 
