@@ -48,8 +48,6 @@ Partial Public Class TaskManagerForm
         Try
             If Not String.IsNullOrEmpty(TaskHistoryPath) Then
 
-                Dim XmlFile As String = ""
-
                 Dim XMLDataSet As New DataSet
                 Dim XMLDocTable As New DataTable("TaskHistory")
                 Dim dbname As String = ""
@@ -57,13 +55,12 @@ Partial Public Class TaskManagerForm
                 For Each sd As String In Directory.GetDirectories(TaskHistoryPath)
                     Dim taskHistoryPath As String
                     taskHistoryPath = Path.Combine(sd, "TaskHistory.xml")
+                    ' Each run's rows are added to the same table, so every run is cleared.
+                    If File.Exists(taskHistoryPath) Then XMLDataSet.ReadXml(taskHistoryPath)
 
                 Next
 
                 AppPaths.DataTableSchemas.CreateTaskHistorySchema(XMLDocTable)
-
-
-                XMLDataSet.ReadXml(XmlFile)
 
 
                 XMLDocTable = XMLDataSet.Tables("TaskHistory")
@@ -193,6 +190,7 @@ Partial Public Class TaskManagerForm
             ' The schedule form is always disposed, whether or not creation succeeded.
             t.Dispose()
             t = Nothing
+            odt.Dispose()
         End Try
 
 
@@ -277,7 +275,6 @@ Partial Public Class TaskManagerForm
             Else
                 Result = MgrVssScheduleMgr.StartTask(taskName)
             End If
-            Result = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, AppPaths.AppPaths.GetAppIdentity().Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
             ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "RunTaskNow()", ex.Message, taskName)
@@ -349,8 +346,8 @@ Partial Public Class TaskManagerForm
         Dim DateTo As String
         Dim res As Boolean = False
         Try
-            DateFrom = startDate.ToString("yyyyMMddhhmmss")
-            DateTo = endDate.ToString("yyyyMMddhhmmss")
+            DateFrom = startDate.ToString("yyyyMMddHHmmss")
+            DateTo = endDate.ToString("yyyyMMddHHmmss")
             If startText = DateFrom And endText = DateTo Then
                 res = True
             End If
