@@ -19,6 +19,7 @@ Partial Public Class TaskScheduleForm
         schedule = Nothing
         taskExists = False
         runnerPath = System.Windows.Forms.Application.StartupPath & "\ARKSPTaskRunner.exe"
+        On Error Resume Next
         Err.Clear()
         'Returns new JobScheduler Object
         scheduler = CreateObject("VSSSCHEDULEMGR.JobScheduler")
@@ -35,6 +36,7 @@ Partial Public Class TaskScheduleForm
             If Err.Number Then
                 MsgBox(Err.Description, MsgBoxStyle.Exclamation, AppGlobals.AppInfo.Title)
             Else
+                On Error GoTo ErrorHandler
                 If AppGlobals.AppState.IsTempTask = False Then
                     If runNow Then
                         ' A run-now job gets its own name, so "Sales" becomes "Sales-ARKSP-RUNNOW"
@@ -196,10 +198,17 @@ Partial Public Class TaskScheduleForm
                                     task.Parameters = """" & taskName & """ """ & "1" & """"
                                 End If
                             End If
+                            Err.Clear()
+                            On Error Resume Next
                             scheduler.SaveTask()
-                            ' An error during the save above is logged and execution continues, so
-                            ' True means only that this line was reached.
-                            created = True
+                            ' An error during the save above is logged and the function returns
+                            ' False; True means the save succeeded.
+                            If Err.Number Then
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("PRTask", "CreateSchedule()", Err.Description)
+                            Else
+                                created = True
+                            End If
+                            On Error GoTo ErrorHandler
                         End If
                     End If
                 Else
