@@ -139,7 +139,7 @@ Partial Public Class TaskScheduleForm
                             ' the existing RepeatDuration stays.
                             If Not intDuration Is Nothing Then ScheduleSettings.RepeatDuration = intDuration
                         Case Else
-                            ScheduleSettings.EndDate = False
+                            ScheduleSettings.HasEndDate = False
                             ScheduleSettings.RepeatTask = False
                     End Select
                     If Err.Number Then
