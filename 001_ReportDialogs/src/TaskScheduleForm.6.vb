@@ -74,9 +74,7 @@ Partial Public Class TaskScheduleForm
             Else
                 isDirty = True
             End If
-            ' This reset comes after the block above, so the profile-insertion branch below runs
-            ' only if isDirty is set to True again after this line.
-            isDirty = False
+            ' The profile-insertion branch below runs only when the block above sets isDirty to True.
             connectionType = _connectionSettings.ConnectionType
 
             If isDirty = True Then ' Insert the dataset mode info into table. Get the profile id and from that get the profile info.
@@ -131,7 +129,7 @@ Partial Public Class TaskScheduleForm
                         End If
                     Else
                         ' Insert record in the profile table for the specific user account.
-                        If Not AppNamespace.AppInfo.InsertProfileRecord("", userAccount, connectionType, userName, password) Then
+                        If Not AppNamespace.AppInfo.InsertProfileRecord("", userAccount, connectionType, directoryServerUserName, directoryServerPassword) Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("PRTask", "cmdOK_Click()", "SQL Server Profile cannot be created.")
                         End If
                     End If
@@ -176,6 +174,7 @@ Partial Public Class TaskScheduleForm
                         If (dlgRes = DialogResult.Yes) Then
                             ' Rows are removed from the grid before the report is dropped from the
                             ' scope selection string.
+                            Dim selectedIndex As Integer = TaskGrid.SelectedRows(0).Index
                             RemoveRowsByName(reportName)
                             Call RemoveReportFromSelection(reportName)
                             'Disable all controls on the task property window if no report is present 
@@ -183,7 +182,7 @@ Partial Public Class TaskScheduleForm
                                 If TaskGrid.Rows.Count = 1 Then
                                     TaskGrid.Rows(0).Selected = True
                                 Else
-                                    TaskGrid.Rows(TaskGrid.SelectedRows(0).Index - 1).Selected = True
+                                    TaskGrid.Rows(Math.Min(Math.Max(selectedIndex - 1, 0), TaskGrid.Rows.Count - 1)).Selected = True
                                 End If
                                 SetButtonsEnabled(True)
                             Else
