@@ -134,7 +134,7 @@ Public Class WebApplicationForm
                             ' No spaces are added around the field list. The square brackets
                             ' around every name keep it apart from the keywords, e.g.
                             ' SELECT[Site], [Owner]FROM ...
-                            Sql1 = "SELECT" & strGroupByFields & "FROM " & SQL
+                            Sql1 = "SELECT" & CStr(IIf(strGroupByFields = "", " * ", strGroupByFields)) & "FROM " & SQL
                             If strGroupByFields <> "" Then
                                 ' The GROUP BY repeats the same columns as the SELECT, so
                                 ' every shown column is a grouping column.
@@ -338,6 +338,7 @@ ErrorHandler:
                 Me.ButtonGo.Focus()
             End If
         End If
+        count.Dispose()
         count = Nothing
     End Sub
 End Class
