@@ -45,6 +45,7 @@ Public Class UninstallWizardForm
             m_isFinish = False ' Set the isFinish flag false
             CType(Navigator, WizardNavigator).RunCleanup()     'Call the cleanup process
         Catch ex As Exception
+            m_isFinish = True
             ErrorLog.ActiveErrorLogWriter.WriteToLog("CleanupUninstallWizard", "FinishButton_Click", ex.Message)
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
