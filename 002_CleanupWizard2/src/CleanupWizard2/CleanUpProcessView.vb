@@ -228,10 +228,10 @@ Friend Class CleanupProcessView
                     File.Delete(Path.Combine(SharedState.AppDataFolder, "ARKSP2007Configuration.xml"))
                 End If
 
-                ' Directory.Delete without the recursive flag succeeds only on an empty folder.
-                ' Anything left behind, such as the settings files kept above, makes it throw. The
-                ' outer Catch logs that, the later steps are skipped, and the Finally still runs.
-                If Directory.Exists(SharedState.ConfigurationPath) Then Directory.Delete(SharedState.ConfigurationPath)
+                ' Directory.Delete without the recursive flag succeeds only on an empty folder, so
+                ' the folder is removed here only when nothing, such as the settings files kept
+                ' above, is left in it.
+                If Directory.Exists(SharedState.ConfigurationPath) AndAlso Directory.GetFileSystemEntries(SharedState.ConfigurationPath).Length = 0 Then Directory.Delete(SharedState.ConfigurationPath)
 
                 If Directory.Exists(SharedState.AppDataFolder) Then Directory.Delete(SharedState.AppDataFolder)
 
