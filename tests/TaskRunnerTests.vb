@@ -180,6 +180,11 @@ Public Class TaskRunnerTests
         Dim csv As String = File.ReadAllText(CStr(history.Rows(0)("Exported Path")))
         Assert.Contains("Announcements", csv)
         Assert.DoesNotContain("Shared Documents", csv)
+        ' A line in parentheses, then one with nothing after its value.
+        SaveTask("Grouped", ListSummary("([List Name] contains 'nounce')" & vbCrLf & "AND [List Name] contains 'Announce'", "Out"))
+        csv = File.ReadAllText(CStr(Run("Grouped").Rows(0)("Exported Path")))
+        Assert.Contains("Announcements", csv)
+        Assert.DoesNotContain("Shared Documents", csv)
     End Sub
 
     ' A good report first: its run must not carry over to the report after it.

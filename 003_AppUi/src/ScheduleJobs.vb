@@ -109,6 +109,7 @@ Module ScheduleJobs
             Me.EmailCc = emailCc
             Me.EmailRecipients = emailRecipients
             Me.EmailSubject = emailSubject
+            Me.SenderAddress = senderAddress
             Me.EmailAttachmentName = emailAttachmentName
             Me.AttachmentFormatName = attachmentFormatName
             Me.IsEmailEnabled = isEmailEnabled
@@ -1030,11 +1031,13 @@ Module ScheduleJobs
                     contentType = "image/tiff"
                 Case ".pdf"
                     contentType = "application/pdf"
-                ' These extensions keep the "application/zip" set above. ".jpg" and ".tif" fall to
-                ' the Case Else.
-                Case ".doc", ".docx", ".ppt"
+                ' ".jpg" and ".tif" fall to the Case Else.
+                Case ".doc", ".docx"
+                    contentType = "application/msword"
+                Case ".ppt"
+                    contentType = "application/vnd.ms-powerpoint"
                 Case ".xls"
-                    contentType = "text/richtext"
+                    contentType = "application/vnd.ms-excel"
                 Case Else
                     contentType = "application/octet-stream"
             End Select
@@ -1695,11 +1698,12 @@ Module ScheduleJobs
         If stopPosition = 0 Then stopPosition = InStr(StrCriteria, "#")
         CriteriaValue = Mid(StrCriteria, 1, stopPosition - 1)
         nostep = nostep + 1
-        ' Datediff is only assigned when text follows the closing quote. Otherwise the caller's
-        ' variable keeps what the previous line left in it, because ProcessCriteriaString reuses
-        ' one dateString across all lines.
+        ' Datediff is cleared when no text follows the closing quote, because
+        ' ProcessCriteriaString reuses one dateString across all lines.
         If StrCriteria.Length > stopPosition Then
             Datediff = Trim(Mid(StrCriteria, stopPosition + 1))
+        Else
+            Datediff = ""
         End If
         nostep = nostep + 1
 
@@ -2065,6 +2069,7 @@ flagerror:
         Dim canUpload As Boolean
         Dim isFileSaved As Boolean
         Dim objWeb As Microsoft.SharePoint.SPWeb = Nothing
+        Dim objSite As Microsoft.SharePoint.SPSite = Nothing
 
         ofolder = Nothing
         canUpload = False
@@ -2096,7 +2101,8 @@ flagerror:
             Try
 
                 'Create a webserver instance
-                objWeb = (New Microsoft.SharePoint.SPSite(publishURL)).OpenWeb()
+                objSite = New Microsoft.SharePoint.SPSite(publishURL)
+                objWeb = objSite.OpenWeb()
 
             Catch exc As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MODULENAME, "UploadFiletoLibrary() - unable to connect", Err.Number & vbTab & Err.Description & vbTab & publishURL)
@@ -2131,18 +2137,17 @@ flagerror:
                                             isFileSaved = True
                                             isFileSaved = True
                                         End If
-                                    ' isFileSaved is set even when the file is checked out and
-                                    ' nothing was added, so no publish warning is raised in that
-                                    ' case.
+                                    ' A checked-out file is left as it is, and the run gets
+                                    ' PublishFailedNote.
                                     Case "Create a new version"
                                         If objWeb.GetFile(strDestinationFilepath).Exists Then
                                             If objWeb.GetFile(strDestinationFilepath).CheckOutStatus = SPFile.SPCheckOutStatus.None Then
                                                 objWeb.Files.Add(strDestinationFilepath, strBinaryContents, True)
+                                                isFileSaved = True
                                             Else
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MODULENAME, "File '" & reportName & "' already exists in '" & publishURL & "' and is checked out. Please check-in the file and re-publish the report.")
                                             End If
                                         End If
-                                        isFileSaved = True
                                     ' An existing file is kept, and the run gets
                                     ' PublishFailedNote. Any editAction not listed has the same
                                     ' result.
@@ -2173,6 +2178,11 @@ flagerror:
             objWeb.Close()
             objWeb.Dispose()
             objWeb = Nothing
+        End If
+
+        If Not objSite Is Nothing Then
+            objSite.Dispose()
+            objSite = Nothing
         End If
 
         If Not ofolder Is Nothing Then
