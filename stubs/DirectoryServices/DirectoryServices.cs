@@ -21,7 +21,7 @@ namespace System.DirectoryServices
         Secure = 1
     }
 
-    public class DirectoryEntry
+    public class DirectoryEntry : IDisposable
     {
         private readonly string host;
         private readonly int port;
@@ -138,6 +138,11 @@ namespace System.DirectoryServices
             return contexts[0];
         }
 
+        /// <summary>Holds no connection between calls, so there is nothing to release.</summary>
+        public void Dispose()
+        {
+        }
+
         internal DirectoryEntry At(string dn)
         {
             return new DirectoryEntry(this, dn);
@@ -187,7 +192,7 @@ namespace System.DirectoryServices
         }
     }
 
-    public class DirectorySearcher
+    public class DirectorySearcher : IDisposable
     {
         private readonly DirectoryEntry searchRoot;
         private readonly string filter;
@@ -198,6 +203,11 @@ namespace System.DirectoryServices
             this.searchRoot = searchRoot;
             this.filter = filter;
             this.propertiesToLoad = propertiesToLoad;
+        }
+
+        public DirectoryEntry SearchRoot
+        {
+            get { return searchRoot; }
         }
 
         /// <summary>Searches the root entry's whole subtree.</summary>
@@ -220,6 +230,10 @@ namespace System.DirectoryServices
             {
                 connection.Disconnect();
             }
+        }
+
+        public void Dispose()
+        {
         }
     }
 

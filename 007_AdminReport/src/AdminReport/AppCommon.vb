@@ -430,6 +430,7 @@ ErrH:
 
             Dim contentservice As SPWebService
             Dim WebApp As SPWeb = Nothing
+            Dim AdminSite As SPSite = Nothing
 
             CheckContentServicePermission = "Unable to load web applications in the server." & vbCrLf & vbCrLf _
             & "Ensure currently logged on user account is an Application Pool user account" & vbCrLf & _
@@ -453,7 +454,8 @@ ErrH:
                             Err.Clear()
                             ' Opening the Central Administration web is the last probe, and
                             ' success here is what clears the message.
-                            WebApp = New SPSite(SPAdministrationWebApplication.Local.GetResponseUri(SPUrlZone.Default).ToString()).OpenWeb()
+                            AdminSite = New SPSite(SPAdministrationWebApplication.Local.GetResponseUri(SPUrlZone.Default).ToString())
+                            If Err.Number = 0 Then WebApp = AdminSite.OpenWeb()
                             If Err.Number = 0 Then
                                 CheckContentServicePermission = ""
                             Else
@@ -484,6 +486,10 @@ ErrH:
                 WebApp.Close()
                 WebApp.Dispose()
                 WebApp = Nothing
+            End If
+            If Not AdminSite Is Nothing Then
+                AdminSite.Dispose()
+                AdminSite = Nothing
             End If
 
 
@@ -645,7 +651,7 @@ ErrH:
             Dim issplccpressen As Boolean
 
             'special characters not allowed in a file name
-            Dim specialChars() As String = New String() {"/", "\", ":", "*", "?", ChrW(34), ",", ">", "|"}
+            Dim specialChars() As String = New String() {"/", "\", ":", "*", "?", ChrW(34), ",", "<", ">", "|"}
             indexvalu = 0
 
             Try
@@ -1013,6 +1019,7 @@ ErrH:
                     End If
                     validpath = validpath & namingContext
                 End If
+                If rootentry IsNot Nothing Then rootentry.Dispose()
                 rootentry = Nothing
                 Try
                     rootentry = New DirectoryEntry(validpath)
@@ -1077,10 +1084,12 @@ ErrH:
                                                 usertype = Nothing
                                                 account = Nothing
                                                 sidObj = Nothing
+                                                rootentry.Dispose()
                                                 rootentry = Nothing
 
                                             Catch er As Exception
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADGroupMembers()", "Error in find of ads path to retrieve member properties", er.Message, validpath)
+                                                If rootentry IsNot Nothing Then rootentry.Dispose()
 
                                             End Try
                                             ' Added even when a step above failed. propn then
@@ -1106,12 +1115,17 @@ ErrH:
 
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADGroupMembers()", "Error in search of ads path to retrieve properties", er.Message, validpath)
                     End Try
+                    If searcher IsNot Nothing Then
+                        searcher.SearchRoot.Dispose()
+                        searcher.Dispose()
+                    End If
                     searcher = Nothing
                 Catch er As Exception
 
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADGroupMembers()", "Error in binding to ads path to retrieve properties", er.Message, validpath)
 
                 End Try
+                If rootentry IsNot Nothing Then rootentry.Dispose()
                 rootentry = Nothing
             Catch er As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADGroupMembers()", "Error in binding to ads path to retrieve naming context", er.Message, validpath)
@@ -1185,8 +1199,9 @@ ErrH:
                                 Try
                                     res = searcher.FindAll()
                                 Catch ex As Exception
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserProperties()", "Error in find of ads path to retrieve properties", ex.Message, validpath)
                                 End Try
-                                If res.Count >= 1 Then
+                                If res IsNot Nothing AndAlso res.Count >= 1 Then
                                     Try
                                         For Each result As SearchResult In res
                                             entry = result.GetDirectoryEntry
@@ -1213,7 +1228,7 @@ ErrH:
                                     End If
                                 End If
 
-                                res.Dispose()
+                                If res IsNot Nothing Then res.Dispose()
                                 res = Nothing
                             Catch er As Exception
 
@@ -1645,9 +1660,11 @@ ErrH:
                     Case ".pdf"
                         contentType = "application/pdf"
                     Case ".doc", ".docx"
+                        contentType = "application/msword"
                     Case ".ppt"
+                        contentType = "application/vnd.ms-powerpoint"
                     Case ".xls"
-                        contentType = "text/richtext"
+                        contentType = "application/vnd.ms-excel"
                     Case Else
                         'If not found make it as binary
                         contentType = "application/octet-stream"
@@ -1749,7 +1766,7 @@ ErrH:
             ' provider, searching from the forest root naming context. The result is ";"-joined
             ' with no trailing ";". Any error returns an empty string and drops every entry.
             Dim adapter As OleDbDataAdapter
-            Dim conct As OleDbConnection
+            Dim conct As OleDbConnection = Nothing
             Dim connectionString As String
             Dim split1 As Char = ";"c
             Dim eds As DataSet
@@ -1788,9 +1805,9 @@ ErrH:
                                 ' The trailing * makes this a prefix match, so "ann" matches "Ann
                                 ' Lee" and "Annette Roy". Entries with "@" match on mail, others
                                 ' on Name.
-                                spthsrt = "Select Name,mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and mail='" & dmuid & "*'"
+                                spthsrt = "Select Name,mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and mail='" & dmuid.Replace("'", "''") & "*'"
                             Else
-                                spthsrt = "Select Name,mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and Name='" & dmuid & "*'"
+                                spthsrt = "Select Name,mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and Name='" & dmuid.Replace("'", "''") & "*'"
                             End If
                             adapter = New OleDbDataAdapter(spthsrt, conct)
                             eds = New DataSet
@@ -1892,6 +1909,8 @@ ErrH:
                 sAdtrs = ""
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "RetrieveActiveDirectoryUsers()", ex.Message)
 
+            Finally
+                If conct IsNot Nothing Then conct.Dispose()
             End Try
 
             Return sAdtrs
@@ -1901,7 +1920,7 @@ ErrH:
         'To retrieve the e-mail addresses of the given accounts
         Public Function GetMailAddresses(ByVal usernaccdtls As String) As String
             Dim adapter As OleDbDataAdapter
-            Dim conct As OleDbConnection
+            Dim conct As OleDbConnection = Nothing
             Dim connectionString, emailadrs As String
             Dim split1 As Char = ";"c
             Dim childeds As DataSet
@@ -1932,9 +1951,9 @@ ErrH:
                     If Not String.IsNullOrEmpty(accid) Then
 
                         If accid.Contains("@") Then
-                            query = "Select mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and mail='" & accid & "*'"
+                            query = "Select mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and mail='" & accid.Replace("'", "''") & "*'"
                         Else
-                            query = "Select mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and Name='" & accid & "*'"
+                            query = "Select mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and Name='" & accid.Replace("'", "''") & "*'"
                         End If
 
                         adapter = New OleDbDataAdapter(query, conct)
@@ -1971,6 +1990,8 @@ ErrH:
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "GetMailAddress()", ex.Message)
                 mailAddresses = ""
 
+            Finally
+                If conct IsNot Nothing Then conct.Dispose()
             End Try
 
 
@@ -2276,8 +2297,8 @@ ErrH:
         End Sub
 
         ''' <summary>
-        ''' With datasource Nothing, or after a logged exception, nothing is assigned to the
-        ''' function. It then returns its default 0, which is MailResult.Cancelled.
+        ''' With datasource Nothing, nothing is assigned to the function. It then returns its
+        ''' default 0, which is MailResult.Cancelled. A logged exception gives MailResult.Error.
         ''' </summary>
         Public Function SendReportEmail(ByVal scheduleMode As Boolean, ByVal appct As String, ByVal sepdats As Boolean, ByVal maxrowlimits As Integer, ByVal serverName As String, ByVal report_category As String, ByVal nmerepor As String, ByVal reportTitle As String, ByVal scp As String, ByVal scripturl As String, ByVal pvManager As String, ByVal lstsem As String, ByVal reportType As String, ByVal depths As Integer, ByVal sd As Date, ByVal ed As Date, ByVal datasource As DataTable, ByVal emailSubject As String, ByVal emailBody As String, ByVal toAddress As String, ByVal cc As String, ByVal bcc As String, ByVal zipfile1 As String, ByVal asnm As String, ByVal attachfile As Boolean) As MailResult
 
@@ -2333,6 +2354,7 @@ ErrH:
 
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "SendEmailUsingMailer()", ex.Message)
+                SendReportEmail = MailResult.Error
             Finally
                 If Not maileapt Is Nothing Then
                     maileapt = Nothing
@@ -2341,9 +2363,9 @@ ErrH:
         End Function
 
         ''' <summary>
-        ''' Same return rule as SendReportEmail. Every line of user_report_properties must hold
-        ''' "Header: value". A line without ": ", including an empty last line left by a trailing
-        ''' line break, makes parts(1) fail and no mail is produced.
+        ''' Same return rule as SendReportEmail. Empty lines of user_report_properties are
+        ''' skipped; every other line must hold "Header: value". A line without ": " makes
+        ''' parts(1) fail and no mail is produced.
         ''' </summary>
         Public Function SendReportEmailWithTemplate(ByVal scheduleMode As Boolean, ByVal appct As String, ByVal sepdats As Boolean, ByVal maxrowlimits As Integer, ByVal serverName As String, ByVal report_category As String, ByVal nmerepor As String, ByVal reportTitle As String, ByVal scp As String, ByVal scripturl As String, ByVal pvManager As String, ByVal lstsem As String, ByVal reportType As String, ByVal depths As Integer, ByVal sd As Date, ByVal ed As Date, ByVal datasource As DataTable, ByVal emailSubject As String, ByVal emailBody As String, ByVal toAddress As String, ByVal cc As String, ByVal bcc As String, ByVal zipfile1 As String, ByVal asnm As String, ByVal attachfile As Boolean, ByVal user_report_properties As String) As MailResult
 
@@ -2403,6 +2425,7 @@ ErrH:
                         Dim propertyLines() As String = user_report_properties.Split(ControlChars.Cr)
                         For lineIndex As Integer = 0 To propertyLines.Length - 1
                             propertyLines(lineIndex) = propertyLines(lineIndex).Trim
+                            If propertyLines(lineIndex) = "" Then Continue For
                             ' Only the text between the first and second ": " is used: "Note: a:
                             ' b" gives header "Note" and value "a". A line such as "Site: <URL>
                             ' (<Scope>)" gets both placeholders replaced.
@@ -2431,6 +2454,7 @@ ErrH:
 
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "SendEmailUsingMailer()", ex.Message)
+                SendReportEmailWithTemplate = MailResult.Error
             Finally
                 If Not maileapt Is Nothing Then
                     maileapt = Nothing
