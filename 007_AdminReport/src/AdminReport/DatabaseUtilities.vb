@@ -582,7 +582,7 @@ Public Class DatabaseUtilities
                 ' ARKSP-<WebApplicationUrl>-RUNNOW.xml.
                 sqlCon = OpenConnection2(SPDBName, UseWindowsAuthentication, WebApplicationUrl)
                 strSqlQry = "Select Properties from Objects where Id='" & ChangeLogJobId & "'"
-                If Not sqlCon Is Nothing And sqlCon.State = ConnectionState.Open Then
+                If Not sqlCon Is Nothing AndAlso sqlCon.State = ConnectionState.Open Then
                     sqlCmd = New SqlCommand(strSqlQry, sqlCon)
                     If Not sqlCmd Is Nothing Then
                         strPropertiesFromSPDB = CStr(sqlCmd.ExecuteScalar())
@@ -615,10 +615,14 @@ Public Class DatabaseUtilities
             propertyNode = Nothing
             spJobDefColl = Nothing
         End If
+        If Not pSites Is Nothing Then
+            pSites.Site.Dispose()
+            pSites.Dispose()
+        End If
         Return ReturnDate
 ' Reached only on an error, because the normal path returns above.
 HandleErr:
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetLastUpdateTimeOfChangeLogJobFromSPConfigDb()", Err.Number & vbTab & Err.Description & vbTab & pSites.Url)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetLastUpdateTimeOfChangeLogJobFromSPConfigDb()", Err.Number & vbTab & Err.Description & vbTab & ListViewSiteUrl)
         Resume Next
     End Function
 
@@ -677,6 +681,13 @@ HandleErr:
                 End If
             End If
         End If
+        If Not spWeb Is Nothing Then
+            spWeb.Site.Dispose()
+            spWeb.Dispose()
+        End If
+        If Not pSites Is Nothing Then
+            pSites.Dispose()
+        End If
         Exit Sub
 HandleErr:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetLastRunTimeOfChangeLogJob()", Err.Number & vbTab & Err.Description & vbTab & WebApplicationUrl)
@@ -696,8 +707,9 @@ HandleErr:
         If Not pSites Is Nothing Then
             ws = pSites.WebApplication
             If Not ws Is Nothing Then
-                Return ws.ChangeLogRetentionPeriod.Days
+                GetChangeLogRetentionDays = ws.ChangeLogRetentionPeriod.Days
             End If
+            pSites.Dispose()
         End If
         Exit Function
 HandleErr:
