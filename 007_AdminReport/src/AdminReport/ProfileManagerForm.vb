@@ -21,7 +21,7 @@ Namespace AdminReport
         ''' </summary>
         Private Sub AddButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
 
-            Dim addForm As New AddProfileDialog
+            Using addForm As New AddProfileDialog
             If addForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 Dim success As Boolean = True
                 Try
@@ -34,6 +34,7 @@ Namespace AdminReport
                 Me.Refresh()
                 Me.SetRemoveButtonState()
             End If
+            End Using
         End Sub
 
         ''' <summary>
