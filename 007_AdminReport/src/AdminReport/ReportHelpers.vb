@@ -382,7 +382,7 @@ Public Module ReportHelpers
         Else
             If LDAP = 1 Then
                 NewUName = UserName
-                If UserName.IndexOf("\") <> 0 Then
+                If UserName.IndexOf("\") > 0 Then
                     arr = UserName.Split("\")
                     NewUName = "cn=" + arr(1) + ",dc=" + arr(0) & ",cn=admin"
                 Else
@@ -454,6 +454,7 @@ ErrHandler:
             ' The logged message includes the input string.
             ErrorLog.ActiveErrorLogWriter.WriteToLog("CommonFunctions", "CheckOrReplaceFSSpecialCharacters()", Err.Number.ToString, ex.Message & "-" & inputString)
         End Try
+        Return bFlag
     End Function
 
     ''' <summary>
@@ -487,6 +488,7 @@ ErrHandler:
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("CommonFunctions", "CheckOrReplaceSPSpecialCharacters()", Err.Number.ToString, ex.Message & "-" & inputString)
         End Try
+        Return bFlag
     End Function
 
 End Module
