@@ -257,6 +257,7 @@ Namespace AdminReport
                     DatabaseUtilities.ExecuteQuery2("Delete From WebPagesTable", _sqlConnection, "")
                     DatabaseUtilities.ExecuteQuery2("Delete From WebPartsTable", _sqlConnection, "")
                 End If
+                Return True
             End If
         End Function
 
@@ -275,6 +276,7 @@ Namespace AdminReport
                 If DatabaseUtilities.TableExists(_sqlConnection, tableName, "DropRequestedTable()") Then
                     DatabaseUtilities.ExecuteQuery2("Drop table " & tableName, _sqlConnection, "")
                 End If
+                Return True
             End If
         End Function
 
@@ -694,14 +696,14 @@ Namespace AdminReport
                             Exit For
                         End If
                     Next intField
-                    ' These tests are case-sensitive. Varchar or varchar gives System.String, Int
-                    ' gives System.Int32, Float gives System.Double, DateTime gives
-                    ' System.DateTime and sql_variant gives System.Object. Any other spelling,
-                    ' such as lowercase int, leaves the result empty, and so does a column that
+                    ' Varchar in any case gives System.String, Int or int gives System.Int32,
+                    ' Float gives System.Double, DateTime gives
+                    ' System.DateTime and sql_variant gives System.Object. Any other spelling
+                    ' leaves the result empty, and so does a column that
                     ' was not found.
-                    If field.Contains("Varchar") Or field.Contains("varchar") Then
+                    If field.ToLowerInvariant().Contains("varchar") Then
                         fieldType = "System.String"
-                    ElseIf field.Contains("Int") Then
+                    ElseIf field.Contains("Int") Or field.Contains("int") Then
                         fieldType = "System.Int32"
                     ElseIf field.Contains("Float") Then
                         fieldType = "System.Double"
@@ -1208,7 +1210,8 @@ Namespace AdminReport
         'Function for finding the URL field name of each report based on scope.
         Public Shared Function GetUrlColumnName(ByVal _scope As String, ByVal tableName As String) As String
 
-            ' tableName is not used; the result depends on scope alone. The name comes back
+            ' tableName matters only for ListVersionHistoryTable; otherwise the result depends
+            ' on scope alone. The name comes back
             ' already bracketed, ready to place in SQL text. Every table in
             ' WebApplicationTablesAndQueries has a [Web Application] column, which is why that
             ' scope does not use [Web URL]. An unknown scope returns "".
@@ -1220,6 +1223,9 @@ Namespace AdminReport
                 Case "Site", "SITE"
                     Return "[Web URL]"
                 Case "List", "LIST"
+                    If tableName = "ListVersionHistoryTable" Then
+                        Return "[Document URL]"
+                    End If
                     Return "[Web URL]"
                 Case Else
                     Return ""
