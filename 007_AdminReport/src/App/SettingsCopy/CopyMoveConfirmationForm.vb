@@ -39,7 +39,9 @@ Public Class CopyMoveConfirmationForm
     Public Sub New()
         MyBase.New()
         InitializeComponent()
-        Me.QueryTypePictureBox.Image = New System.Drawing.Icon(System.Drawing.SystemIcons.Question, 16, 16).ToBitmap()
+        Using questionIcon As New System.Drawing.Icon(System.Drawing.SystemIcons.Question, 16, 16)
+            Me.QueryTypePictureBox.Image = questionIcon.ToBitmap()
+        End Using
     End Sub
 End Class
 End Namespace
