@@ -230,6 +230,8 @@ ErrorHandler:
         Dim lValidLogEntry As Boolean
         Dim lLogRetentionPeriod As Double = 0
         Dim lLogFileHoleDaysCount As Double
+        Dim lInReader As Boolean = False
+        Dim lReadFailed As Boolean = False
         lLogFileHoleDaysCount = 0
         lValidLogEntry = False
         Dim logFileName As String
@@ -272,10 +274,12 @@ ErrorHandler:
             ReportProgress("Processing entries in the file " & logFileName)
             ' The file is always opened as W3C Extended format for the site's port. The first
             ' record is read before the loop tests AtEndOfLog.
+            lInReader = True
             RequestRecord.OpenLogFile(path, IISLog.IOMode.ForReading, "W3SVC", port, "W3C Extended Log File Format")
             RequestRecord.ReadLogRecord()
+            lInReader = False
 
-            While (Not RequestRecord.AtEndOfLog) And (_isRunning)
+            While (Not lReadFailed) AndAlso ((Not RequestRecord.AtEndOfLog) And (_isRunning))
                 If (_reportName = "List Visits") Then
                     Dim UserName As String
                     Dim content As String
@@ -308,9 +312,9 @@ ErrorHandler:
                             Dim difference As TimeSpan = [date1].Subtract(date3)
                             If difference.Days <= _daysBack Then
                                 If IsNothing(UserName) = False Then
-                                    ' The decoded URI stem must begin with the list's root
-                                    ' folder URL. The comparison is case-sensitive.
-                                    If HttpUtility.UrlDecode(CStr(SharePointHelper.ReplaceDbNullWithValue(content, True))).ToString().StartsWith(objectName) Then
+                                    ' The decoded URI stem must be the list's root folder
+                                    ' URL or lie under it. The comparison is case-sensitive.
+                                    If (HttpUtility.UrlDecode(CStr(SharePointHelper.ReplaceDbNullWithValue(content, True))).ToString() & "/").StartsWith(objectName & "/") Then
                                         WriteListVisitInfo(tmpwebApp, RequestRecord, _pendingObject)
                                     End If
                                 End If
@@ -318,7 +322,7 @@ ErrorHandler:
 
                         Else
                             If logDate >= ReportSettings.ReportGlobals.FromDate And logDate <= ReportSettings.ReportGlobals.ToDate Then
-                                If HttpUtility.UrlDecode(CStr(SharePointHelper.ReplaceDbNullWithValue(content, True))).ToString().StartsWith(objectName) Then
+                                If (HttpUtility.UrlDecode(CStr(SharePointHelper.ReplaceDbNullWithValue(content, True))).ToString() & "/").StartsWith(objectName & "/") Then
                                     WriteListVisitInfo(tmpwebApp, RequestRecord, _pendingObject)
                                 End If
                             End If
@@ -332,7 +336,9 @@ ErrorHandler:
                 End If
                 ' Advancing at the end of the loop makes sure the record read before the loop
                 ' is handled too.
+                lInReader = True
                 RequestRecord.ReadLogRecord()
+                lInReader = False
 
             End While
 
@@ -344,6 +350,9 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "ProcessFile()", Err.Number & vbTab & Err.Description & vbTab & _currentWeb.Url)
+        If lInReader Then
+            lReadFailed = True
+        End If
         Resume Next
 
     End Sub
@@ -357,6 +366,7 @@ ErrorHandler:
         Dim urlQueryArray() As String
         Dim itemCount As Integer
         Dim web As Microsoft.SharePoint.SPWeb = Nothing
+        Dim site As SPSite = Nothing
         Dim weburl As String
         Dim webServerName As String
         Dim webTempUrl As String
@@ -377,7 +387,7 @@ ErrorHandler:
             objectName = Microsoft.SharePoint.Utilities.SPEncode.UrlDecodeAsUrl(objectName)
 
 
-            If objectName.StartsWith(_currentList.RootFolder.ServerRelativeUrl) Then
+            If objectName = _currentList.RootFolder.ServerRelativeUrl OrElse objectName.StartsWith(_currentList.RootFolder.ServerRelativeUrl & "/") Then
 
 
                 webServerName = IIf(tmpwebApp.GetResponseUri(Microsoft.SharePoint.Administration.SPUrlZone.Default).ToString().EndsWith("/"), tmpwebApp.GetResponseUri(Microsoft.SharePoint.Administration.SPUrlZone.Default).ToString(), tmpwebApp.GetResponseUri(Microsoft.SharePoint.Administration.SPUrlZone.Default).ToString() + "/")
@@ -391,7 +401,8 @@ ErrorHandler:
                     objectName = tmpwebApp.GetResponseUri(Microsoft.SharePoint.Administration.SPUrlZone.Default).ToString() + webTempUrl
                 End If
 
-                web = New SPSite(objectName).OpenWeb
+                site = New SPSite(objectName)
+                web = site.OpenWeb
                 If Not web Is Nothing Then
                     weburl = web.Url
                 End If
@@ -423,6 +434,10 @@ ErrorHandler:
             web.Close()
             web.Dispose()
             web = Nothing
+        End If
+        If Not site Is Nothing Then
+            site.Dispose()
+            site = Nothing
         End If
 
         Exit Sub
