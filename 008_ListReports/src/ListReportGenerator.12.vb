@@ -29,11 +29,8 @@ Partial Public Class ListReportGenerator
      If NeedToCancelReportDataCollection2() Then
        Exit Sub
      End If
-     ' A zero total is raised to 1 instead of counting, so the percentage below never divides by
-     ' zero.
-     If _totalCount > 0 Then
-       _processedCount += 1
-     Else
+     ' A zero total is raised to 1, so the percentage below never divides by zero.
+     If _totalCount <= 0 Then
        _totalCount = 1
      End If
      ' Percentage is processed over total, e.g. 5 of 20 gives 25.
@@ -75,8 +72,8 @@ ErrorHandler:
  End Sub
 
  Private Sub RunReport()
-   ' Any failing step is skipped silently, and the method carries on.
-   On Error Resume Next
+   ' Any failing step is logged and skipped, and the method carries on.
+   On Error GoTo ErrorHandler
 
    _totalCount = 0
    _processedCount = 0
@@ -96,6 +93,10 @@ ErrorHandler:
      _totalCount = GetAllListCount2(_currentWeb, _listFilter)
      EnumerateLists2(_currentWeb, lists)
    End If
+   Exit Sub
+ErrorHandler:
+   ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "RunReport()", Err.Number & vbTab & Err.Description)
+   Resume Next
  End Sub
 
  Private Sub WriteVersionHistory(ByVal web As SPWeb, ByVal list As SPList, ByVal folder As SPFolder)
@@ -116,9 +117,7 @@ ErrorHandler:
        If Not file Is Nothing Then
          ' .aspx pages are left out of the version report.
          If Not file.Url.EndsWith(".aspx") Then
-           If _totalCount > 0 Then
-             _processedCount += 1
-           Else
+           If _totalCount <= 0 Then
              _totalCount = 1
            End If
            ReportProgress("Retrieving  " + _reportName + " information for '" & file.ServerRelativeUrl & "' in '" + web.Title + "'", _processedCount / _totalCount * 100)
