@@ -186,9 +186,10 @@ Partial Public Class ListReportGenerator
                                                     Select Case objAuditEntry.UserId.ToString
                                                         Case "-1"
                                                         Case Else
+                                                            objuser = Nothing
                                                             objuser = objUserCollection.GetByID(objAuditEntry.UserId)
                                                             ' The System Account gets empty detail columns.
-                                                            If Not (objuser Is Nothing) And Not (objuser.Name = "System Account") Then
+                                                            If Not (objuser Is Nothing) AndAlso Not (objuser.Name = "System Account") Then
                                                                 FillUserDetails(objuser, userFullName, userDisplayName, usaDesignation, usaCompany, boolNeedUserDetails)
                                                             End If
                                                     End Select
@@ -311,15 +312,23 @@ Partial Public Class ListReportGenerator
                                                                 currentsite = New SPSite(siteID)
                                                                 currentweb = currentsite.OpenWeb
                                                                 rowRecordsetRow.Item("Item Name") = currentweb.Title
+                                                                If Not currentweb Is Nothing Then currentweb.Dispose()
+                                                                If Not currentsite Is Nothing Then currentsite.Dispose()
+                                                                currentweb = Nothing
+                                                                currentsite = Nothing
                                                             Case SPAuditItemType.Web
                                                                 rowRecordsetRow.Item("Item Type") = "Web"
                                                                 ' This placeholder stays in the row if the site or
                                                                 ' web cannot be opened.
                                                                 rowRecordsetRow.Item("Item Name") = "WebSite"
-                                                                CurrentWebId = objAuditEntry.SiteId
-                                                                objSite = New SPSite(CurrentWebId)
-                                                                website = objSite.OpenWeb
+                                                                CurrentWebId = objAuditEntry.ItemId
+                                                                objSite = New SPSite(objAuditEntry.SiteId)
+                                                                website = objSite.OpenWeb(CurrentWebId)
                                                                 rowRecordsetRow.Item("Item Name") = website.Title
+                                                                If Not website Is Nothing Then website.Dispose()
+                                                                If Not objSite Is Nothing Then objSite.Dispose()
+                                                                website = Nothing
+                                                                objSite = Nothing
                                                         End Select
                                                     Else
                                                         ' Deleted items are not looked up. The type is
