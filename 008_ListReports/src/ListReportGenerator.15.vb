@@ -106,7 +106,7 @@ Partial Public Class ListReportGenerator
                 'this should be inside each list
 
                 If web.DoesUserHavePermissions(SPBasePermissions.ViewListItems) = False Then
-                    premmissionsStatus = " - View Pages"
+                    premmissionsStatus = " - View Items"
                 End If
 
             Case "List Permissions", "List Item Security", "Checked Out Documents (Library only)", "List Folders Security", "Audit – Visited Items", "Audit – Updated Items", "Audit – Copied Items", "Audit – Renamed Items", "Audit – Checked-In Items", "Audit – Checked-Out Items", "Audit – Deleted Items", "Audit – Restored Items", "Audit – Profile Changed"
@@ -515,15 +515,20 @@ ErrLine:
                         TryResolveRootFolder(iQuery, strUrl, itemName, itemRowID)
                     Else
                         Dim strID As String = ""
+                        Dim viewQuery As String = iQuery
+                        If iQuery.StartsWith("FolderCTID=") And iQuery.Contains("&View=") Then
+                            viewQuery = iQuery.Substring(iQuery.IndexOf("&View=") + 1)
+                        End If
 
-                        If iQuery.Contains("&") Then
-                            ' Takes the first query parameter and drops the 5-character
-                            ' "View=" prefix before unescaping. For example,
+                        If viewQuery.Contains("&") Then
+                            ' Takes the View parameter (the first one, or the one after
+                            ' FolderCTID) and drops its 5-character "View=" prefix before
+                            ' unescaping. For example,
                             ' "View=%7b11111111%2d2222%2d3333%2d4444%2d555555555555%7d&Paged=TRUE"
                             ' becomes "11111111-2222-3333-4444-555555555555".
-                            strID = iQuery.Substring(0, iQuery.IndexOf("&"))
+                            strID = viewQuery.Substring(0, viewQuery.IndexOf("&"))
                         Else
-                            strID = iQuery
+                            strID = viewQuery
                         End If
                         strID = strID.Substring(5)
                         strID = strID.Replace("%7b", "")
@@ -578,7 +583,7 @@ ErrLine:
                 strUrl = Trim(decodeQuery.Substring(1))
             End If
 
-            If iQuery.StartsWith("SortField=") Then
+            If Not String.IsNullOrEmpty(iQuery) AndAlso iQuery.StartsWith("SortField=") Then
                 strUrl = Trim(url.Substring(1))
             End If
 
