@@ -379,6 +379,24 @@ ErrorHandler:
                         If Not drRow Is Nothing Then drRow = Nothing
                         _reportAdapter.Update(_reportTable)
                     Next
+                    If tmpUsers.Count = 0 Then
+                        Dim drRow As DataRow = _reportTable.NewRow()
+                        drRow("Web URL") = strWebUrl
+                        drRow("Web Title") = strWebTitle
+                        drRow("Base Template") = strBaseTemplate
+                        drRow("List Name") = strListName
+                        'Groups/Users
+                        drRow("Groups/Users") = objRoleAssignment.Member.Name
+                        drRow("Group Owner") = objSPGroup.Owner
+                        drRow("Description") = objSPGroup.Description
+                        drRow("Account Type") = "SharePoint group"
+                        strAllRoleNames = objRoleDefinitionBinding.Name
+                        'Permission Levels
+                        drRow("Permission Levels") = strAllRoleNames
+                        _reportTable.Rows.Add(drRow)
+                        If Not drRow Is Nothing Then drRow = Nothing
+                        _reportAdapter.Update(_reportTable)
+                    End If
                     tmpUsers = Nothing
                     ' Resetting objSPGroup is required for the rule above. Otherwise a failed
                     ' lookup for the next member would reuse the previous group.
