@@ -398,9 +398,6 @@ ErrHandler:
                 Me._reportAdapter.Update(Me._reportTable)
             Next
 
-            ' The loop top already adds one, so each item adds two to _processedCount in this
-            ' report.
-            Me._processedCount += 1
         Next
 
         Exit Sub
