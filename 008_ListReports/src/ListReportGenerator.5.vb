@@ -10,8 +10,8 @@ Partial Public Class ListReportGenerator
 
     ''' <summary>
     ''' For each list template named in the filter, this deletes the hit rows of every list in
-    ''' listColl whose base template differs from that template's type. At scope 1 it repeats for
-    ''' every sub-web.
+    ''' listColl whose base template matches none of the selected templates' types. At scope 1 it
+    ''' repeats for every sub-web.
     ''' </summary>
     Private Sub SaveListTypeHits(ByVal web As SPWeb, ByVal listColl As SPListCollection)
         Try
@@ -48,7 +48,7 @@ Partial Public Class ListReportGenerator
                                 If NeedToCancelReportDataCollection2() Then Exit Sub
                                 Try
 
-                                    If splist.BaseTemplate <> whereQuery Then
+                                    If Not IsSelectedListType(listTempCollection, selectedTemplates, splist.BaseTemplate) Then
                                         tempStr = "Delete from SiteMonthlyHitsTable where [List Name]=@listName and [Web URL]=@webUrl"
                                         ExecuteHitsTableCommand(tempStr, "GetListMonthlyHitsForSelectedListType()", New SqlParameter("@listName", CStr(splist.Title)), New SqlParameter("@webUrl", CStr(web.Url)))
                                     End If
@@ -82,6 +82,13 @@ Partial Public Class ListReportGenerator
         End Try
     End Sub
 
+
+    Private Function IsSelectedListType(ByVal templates As SPListTemplateCollection, ByVal names() As String, ByVal baseTemplate As SPListTemplateType) As Boolean
+        For Each t As SPListTemplate In templates
+            If t.Type = baseTemplate AndAlso Array.IndexOf(names, t.Name) >= 0 Then Return True
+        Next
+        Return False
+    End Function
 
     Private Sub AddListNameColumn()
         Dim query As String = ""
@@ -501,7 +508,7 @@ Handler:
                             If Not fillTable Is Nothing Then
 
                                 resultTable.Merge(fillTable, True)
-                                fillTable = Nothing
+                                fillTable = New DataTable()
                             End If
 
 
@@ -596,16 +603,15 @@ Handler:
                 ' For example, _daysBack = 7 on UTC date 10 March gives 3 March 00:00. The upper
                 ' bound is the newest EventCache time, not the current time.
                 fromDate = DateTime.UtcNow.Date.AddDays(-_daysBack)
-                ' The date is concatenated as text, so its format follows the current thread
-                ' culture.
-                query &= " and ec.EventTime >='" & fromDate & "' and ec.EventTime <=(select max(Eventtime) from EventCache)"
+                ' The date is concatenated as text in an invariant ISO 8601 format.
+                query &= " and ec.EventTime >='" & fromDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and ec.EventTime <=(select max(Eventtime) from EventCache)"
             Else
                 fromDate = ReportSettings.ReportGlobals.FromDate
                 tillDate = ReportSettings.ReportGlobals.ToDate
                 ' The end date is moved to 23:59:59 so events throughout the final day are
                 ' included. For example, a ToDate of 5 March becomes 5 March 23:59:59.
                 tillDate = New DateTime(tillDate.Year, tillDate.Month, tillDate.Day, 23, 59, 59, DateTimeKind.Local)
-                query &= " and ec.EventTime >='" & fromDate & "' and ec.EventTime <='" & tillDate & "'"
+                query &= " and ec.EventTime >='" & fromDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and ec.EventTime <='" & tillDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
         End If
         Return query
