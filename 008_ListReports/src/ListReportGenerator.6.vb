@@ -265,9 +265,9 @@ L0:
 
 
             ' TotalWork must equal the number of lists EnumerateListIds visits with the same
-            ' filter and scope, or the percentage drifts. With 4 lists the first update shows 25.
+            ' filter and scope, or the percentage drifts. With 4 lists the first update shows 0.
             TotalWork = intListCount
-            BaseProgress = 1
+            BaseProgress = 0
             Progress = CInt((BaseProgress * 100) / TotalWork)
             ProcessStatus.OnProcessStatusUpdate("Retrieving " + _reportName + " information for " + _currentWeb.Url, Progress)
             EnumerateListIds(_currentWeb, _currentWeb.Lists, "", True, dtFilterDatLoad, False, 0)
@@ -440,6 +440,7 @@ L0:
                 If objWeb.Webs.Count > 0 Then
                     For Each o_O_Web As SPWeb In objWeb.Webs
                         CountLists(o_O_Web, intListCount)
+                        o_O_Web.Dispose()
                     Next
                 End If
             End If
@@ -465,11 +466,13 @@ L0:
         Dim objWebId As New Guid()
         Dim objSiteId As New Guid()
         Dim webFromGUID As SPWeb = Nothing
+        Dim siteFromGUID As SPSite = Nothing
         If Not String.IsNullOrEmpty(strWebGUID) Then
             If Not oLst_WebIDS.ContainsKey(strWebGUID) Then
                 objWebId = New Guid(strWebGUID)
                 objSiteId = New Guid(strsiteID)
-                webFromGUID = (New SPSite(objSiteId)).OpenWeb(objWebId)
+                siteFromGUID = New SPSite(objSiteId)
+                webFromGUID = siteFromGUID.OpenWeb(objWebId)
                 If Not webFromGUID Is Nothing Then
                     strURL = webFromGUID.Url
                     strName = webFromGUID.Title
@@ -479,11 +482,18 @@ L0:
                 strTemp = ""
                 objWebId = Nothing
                 objSiteId = Nothing
+                If Not webFromGUID Is Nothing Then
+                    webFromGUID.Dispose()
+                End If
+                If Not siteFromGUID Is Nothing Then
+                    siteFromGUID.Dispose()
+                End If
                 webFromGUID = Nothing
+                siteFromGUID = Nothing
             Else
                 strTemp = CType(oLst_WebIDS(strWebGUID), String)
                 ' The cached entry is split on '|' back into URL and title.
-                arrTemp = strTemp.Split(CType("|", Char))
+                arrTemp = strTemp.Split(New Char() {CType("|", Char)}, 2)
                 If Not arrTemp Is Nothing AndAlso arrTemp.Length > 0 Then
                     strURL = arrTemp(0)
                     strName = arrTemp(1)
@@ -546,6 +556,7 @@ L0:
                         If subsite.Webs.Count > 0 Then
                             strGuidTemp = GetSubSitesGUID(subsite, strGuidTemp)
                         End If
+                        subsite.Dispose()
                     End If
                 Next
             End If
