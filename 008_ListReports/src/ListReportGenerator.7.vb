@@ -107,6 +107,7 @@ Partial Public Class ListReportGenerator
                     For Each objWeb In Webs
 
                         If Me.NeedToCancelReportDataCollection2() = True Then
+                            objWeb.Dispose()
                             Exit Sub
                         End If
 
@@ -133,6 +134,7 @@ Partial Public Class ListReportGenerator
                             Me.ProcessWebLists(objWeb, ChangeAction)
                         End If
 
+                        objWeb.Dispose()
                     Next
                 End If
             End If
@@ -306,7 +308,7 @@ ErrHandler:
                                     FileLeafRef = objSPListItem.Name
 
                                 End If
-                                FileLeafRef = objSPListItem.Name
+                                If String.IsNullOrEmpty(FileLeafRef) Then FileLeafRef = objSPListItem.Name
 
 
                                 If objSPListItem.FileSystemObjectType = SPFileSystemObjectType.File Then
@@ -586,8 +588,10 @@ ErrHandler:
                                         ' Column 8 is that event's ModifiedBy. The columns are
                                         ' counted from 0 in the select list of
                                         ' GetDeletedItemsTable.
-                                        localDate = CDate(objRow.Item(7))
-                                        Row.Item("Last Modified Date") = localDate.ToLocalTime
+                                        If Not IsDBNull(objRow.Item(7)) Then
+                                            localDate = CDate(objRow.Item(7))
+                                            Row.Item("Last Modified Date") = localDate.ToLocalTime
+                                        End If
                                         If Not IsDBNull(objRow.Item(8)) Then
                                             ' ModifiedBy is matched against site users by
                                             ' display name, not by ID.
@@ -683,7 +687,7 @@ ErrHandler:
         Dim temp As Object = objSPWeb.ID
         ' Selects the recycle-bin entries whose document belongs to this web. Both subqueries
         ' pick the latest event of type 8194 for each document.
-        Sql = "select d.id,rb.title,d.DirName,rb.deleteuserid,d.size,d.TimeCreated,rb.AuthorId,(select eventtime from eventcache where eventtime = (select max(eventtime) from eventcache where docid=d.id and eventtype=8194)),(select ModifiedBy from eventcache where eventtime = (select max(eventtime) from eventcache where docid=d.id and eventtype=8194)) from Recyclebin rb inner join alldocs d on rb.docid=d.id and d.webid=@WebId"
+        Sql = "select d.id,rb.title,d.DirName,rb.deleteuserid,d.size,d.TimeCreated,rb.AuthorId,(select max(eventtime) from eventcache where docid=d.id and eventtype=8194),(select top 1 ModifiedBy from eventcache where docid=d.id and eventtype=8194 order by eventtime desc) from Recyclebin rb inner join alldocs d on rb.docid=d.id and d.webid=@WebId"
 
         If objSPWebApplication.ContentDatabases.Count > 0 Then
             For Each Contentdb In objSPWebApplication.ContentDatabases
