@@ -129,6 +129,7 @@ ErrorHandler:
                 ' batch comes back. For 2,350 changes the batches are 1000, 1000 and 350, and
                 ' the last change is item 349 of the third batch.
                 While spchgcollFirstChange.Count >= 1000
+                    objLastChange = spchgcollFirstChange.Item(spchgcollFirstChange.Count - 1)
                     spchqQuery.ChangeTokenStart = spchgcollFirstChange.LastChangeToken
                     spchgcollFirstChange = Nothing
                     ' iLoopCount holds the size of the most recent batch only, not a running
@@ -137,7 +138,9 @@ ErrorHandler:
                     spchgcollFirstChange = objList.GetChanges(spchqQuery)
                     iLoopCount = spchgcollFirstChange.Count
                 End While
-                objLastChange = spchgcollFirstChange.Item(iLoopCount - 1)
+                If iLoopCount > 0 Then
+                    objLastChange = spchgcollFirstChange.Item(iLoopCount - 1)
+                End If
             End If
             If Not objFirstChange Is Nothing Then
                 dr("First Activity Date") = objFirstChange.Time.ToLocalTime()
@@ -165,10 +168,10 @@ ErrorHandler:
 
             End If
 
-            ' When iLoopCount is 1, the strings looked up for the first change are kept, so
-            ' the last-activity columns repeat the first-activity values without a second
+            ' When the last change is the first change, the strings looked up for it are kept,
+            ' so the last-activity columns repeat the first-activity values without a second
             ' lookup.
-            If iLoopCount <> 1 Then
+            If Not objLastChange Is objFirstChange Then
                 strTransactionName = ""
                 strItemUrl = ""
                 strChangedBy = ""
@@ -565,10 +568,14 @@ ErrorHandler:
                 Else
                     Dim gView As Guid
                     Dim strInnerItem As String = ""
-                    If strItemName.Contains("&") Then
-                        strInnerItem = strItemName.Substring(0, strItemName.IndexOf("&"))
+                    Dim strViewQuery As String = strItemName
+                    If strViewQuery.StartsWith("FolderCTID=") And strViewQuery.Contains("&View=") Then
+                        strViewQuery = strViewQuery.Substring(strViewQuery.IndexOf("&View=") + 1)
+                    End If
+                    If strViewQuery.Contains("&") Then
+                        strInnerItem = strViewQuery.Substring(0, strViewQuery.IndexOf("&"))
                     Else
-                        strInnerItem = strItemName
+                        strInnerItem = strViewQuery
                     End If
                     ' Drops the first five characters, which is the length of "View=". The
                     ' encoded braces and hyphens are then undone so the text can be parsed as
