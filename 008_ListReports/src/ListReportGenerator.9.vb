@@ -87,7 +87,7 @@ Partial Public Class ListReportGenerator
                 For folderFrom = 0 To queryArr.Length - 1
                     querySpt = queryArr(folderFrom)
                     If (querySpt.StartsWith("RootFolder=")) Then
-                        folderPath = querySpt.Substring(12)
+                        folderPath = querySpt.Substring(11)
                         Exit For
                     End If
                 Next
@@ -110,6 +110,7 @@ Partial Public Class ListReportGenerator
                     listItemUrl = folder.Url
                     listItemUrl = listItemUrl.Replace("2f", "")
                     listItemUrl = listItemUrl.Replace("2F", "")
+                    TryResolveRootFolder = True
                 End If
 
             End If
@@ -283,6 +284,8 @@ Partial Public Class ListReportGenerator
 
         Finally
             listItem = Nothing
+            If (subWeb IsNot Nothing) Then subWeb.Dispose()
+            If (spSite IsNot Nothing) Then spSite.Dispose()
             subWeb = Nothing
             spSite = Nothing
         End Try
@@ -345,10 +348,12 @@ Partial Public Class ListReportGenerator
 
                         End If
 
+                        If (subWeb IsNot Nothing) Then subWeb.Dispose()
                         subWeb = Nothing
 
                     End If
 
+                    If (spSite IsNot Nothing) Then spSite.Dispose()
                     spSite = Nothing
 
                 End If
@@ -365,6 +370,8 @@ Partial Public Class ListReportGenerator
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemTitleUsingURL()", ex.Message)
 
         Finally
+            If (subWeb IsNot Nothing) Then subWeb.Dispose()
+            If (spSite IsNot Nothing) Then spSite.Dispose()
             spSite = Nothing
             subWeb = Nothing
             listItem = Nothing
@@ -381,6 +388,7 @@ Partial Public Class ListReportGenerator
 
         Dim listItemTitle As String = ""
         Dim spWeb As SPWeb = Nothing
+        Dim itemSite As SPSite = Nothing
 
         Dim listItem As SPListItem = Nothing
 
@@ -405,7 +413,8 @@ Partial Public Class ListReportGenerator
 
                         Dim relativeLink As String = listItem.Url
 
-                        spWeb = New SPSite(_currentWeb.Url).OpenWeb()
+                        itemSite = New SPSite(_currentWeb.Url)
+                        spWeb = itemSite.OpenWeb()
 
                         Dim itemFolder As SPFolder = spWeb.GetFolder(relativeLink)
 
@@ -423,6 +432,11 @@ Partial Public Class ListReportGenerator
 
                     Catch ex As Exception
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemTitleUsingUniqueID() - Getting list item Folder using ID", ex.Message, listItemId)
+                    Finally
+                        If (spWeb IsNot Nothing) Then spWeb.Dispose()
+                        If (itemSite IsNot Nothing) Then itemSite.Dispose()
+                        spWeb = Nothing
+                        itemSite = Nothing
                     End Try
 
                     ' The list-based title is used only when the folder lookup did not
@@ -575,12 +589,14 @@ Partial Public Class ListReportGenerator
         Catch ex As Exception
             ' Only an exception whose message is exactly this text yields "<Item deleted>".
             ' Other errors return an empty string.
-            If (ex.Message = "The system cannot find the file specified.") Then
+            If (ex.Message = "The system cannot find the file specified. (Exception from HRESULT: 0x80070002)") Then
                 listItemURL = "<Item deleted>"
             End If
 
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "GetListItemURLUsingURL()", ex.Message)
         Finally
+            If (subWeb IsNot Nothing) Then subWeb.Dispose()
+            If (spSite IsNot Nothing) Then spSite.Dispose()
             spSite = Nothing
             subWeb = Nothing
             listItem = Nothing
