@@ -112,7 +112,7 @@ Partial Public Class ListReportGenerator
 
         Exit Sub
 ErrorHandler:
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "New()", Err.Number & vbTab & Err.Description & vbTab & _currentWeb.Url)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "New()", Err.Number & vbTab & Err.Description & vbTab & _siteUrl)
         Resume Next
     End Sub
 #End Region
@@ -359,7 +359,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "CollectListReportData()", Err.Number & vbTab & Err.Description & vbTab & _currentWeb.Url)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("ListReportCategory", "CollectListReportData()", Err.Number & vbTab & Err.Description & vbTab & _siteUrl)
 
         If Not _reportTable Is Nothing Then
             _reportTable.Dispose()
