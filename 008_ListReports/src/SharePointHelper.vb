@@ -117,6 +117,7 @@ ErrHandler:
         On Error GoTo ErrHandler
         Dim isValid As Boolean
         Dim web As Microsoft.SharePoint.SPWeb
+        Dim site As Microsoft.SharePoint.SPSite = Nothing
 
         Dim sMsg As String = "Please ensure the following:" & vbCrLf & vbCrLf & _
                     "- Valid site URL" & vbCrLf & _
@@ -148,7 +149,8 @@ ErrHandler:
 
         ' OpenWeb opens the deepest existing web containing the URL, so a page or folder address
         ' still opens a web. The Url comparison below is what rejects such addresses.
-        web = New Microsoft.SharePoint.SPSite(Trim(lookForURL)).OpenWeb
+        site = New Microsoft.SharePoint.SPSite(Trim(lookForURL))
+        web = site.OpenWeb
         ' A web with an empty WebTemplate or a Configuration of -1 counts as invalid before the
         ' address is compared.
         If web.WebTemplate = "" OrElse web.Configuration = -1 Then
@@ -171,6 +173,10 @@ ErrHandler:
             web.Dispose()
             web = Nothing
         End If
+        If Not (site Is Nothing) Then
+            site.Dispose()
+            site = Nothing
+        End If
         GC.Collect()
 
 
@@ -185,6 +191,15 @@ ErrHandler:
 
         Exit Function
 ErrHandler:
+        If Not (web Is Nothing) Then
+            web.Close()
+            web.Dispose()
+            web = Nothing
+        End If
+        If Not (site Is Nothing) Then
+            site.Dispose()
+            site = Nothing
+        End If
         If isSiteAdministration = True Then
             MsgBox("Please select or enter a valid URL.", MsgBoxStyle.Exclamation, AppConfiguration.ReportSettings.GetMessageOwner().Title)
         End If
@@ -200,13 +215,15 @@ ErrHandler:
     Public Shared Function IsValidWeb2(ByVal siteUrl As String) As Boolean
         On Error GoTo ErrHandler
         Dim web As SPWeb = Nothing
+        Dim site As SPSite = Nothing
 
         If siteUrl = "" Then
             Return False
         End If
         Dim isValid As Boolean
 
-        web = New Microsoft.SharePoint.SPSite(siteUrl).OpenWeb
+        site = New Microsoft.SharePoint.SPSite(siteUrl)
+        web = site.OpenWeb
         If web.WebTemplate = "" OrElse web.Configuration = -1 Then
             If (web Is Nothing) = False Then
                 web.Close()
@@ -222,6 +239,10 @@ ErrHandler:
             End If
             isValid = True
         End If
+        If (site Is Nothing) = False Then
+            site.Dispose()
+            site = Nothing
+        End If
         Return isValid
         Exit Function
 ErrHandler:
@@ -229,6 +250,10 @@ ErrHandler:
             web.Close()
             web.Dispose()
             web = Nothing
+        End If
+        If (site Is Nothing) = False Then
+            site.Dispose()
+            site = Nothing
         End If
         ActiveErrorLogWriter.WriteToLog("CommonFunctions", "IsValidWeb()", Err.Number & vbTab & Err.Description & vbTab & siteUrl)
         Return False
@@ -242,6 +267,7 @@ ErrHandler:
     Public Shared Function ValidateListUrl(ByVal lookForURL As String, Optional ByVal ShowError As Boolean = False) As Boolean
         Dim sMsg As String
         Dim currWeb As Microsoft.SharePoint.SPWeb
+        Dim currSite As Microsoft.SharePoint.SPSite = Nothing
         Dim spFetchListCollection As SPListCollection
 
         Try
@@ -291,7 +317,8 @@ ErrHandler:
             ' /site/Lists/Tasks gives one ending in /site/Lists, and OpenWeb then opens the web
             ' containing it, the one ending in /site.
             strWebURL = Mid(strWebURL, 1, InStrRev(strWebURL, "/", -1, CompareMethod.Binary) - 1)
-            currWeb = New Microsoft.SharePoint.SPSite(strWebURL).OpenWeb
+            currSite = New Microsoft.SharePoint.SPSite(strWebURL)
+            currWeb = currSite.OpenWeb
 
             If (currWeb Is Nothing) = False Then
 
@@ -302,6 +329,11 @@ ErrHandler:
                         ' such as the web URL followed by /Lists/Tasks.
                         If LCase(spCurrList.ParentWeb.Url & "/" & spCurrList.RootFolder.Url) = LCase(lookForURL) Then
                             spFetchListCollection = Nothing
+                            currWeb.Close()
+                            currWeb.Dispose()
+                            currWeb = Nothing
+                            currSite.Dispose()
+                            currSite = Nothing
                             Return True
                         End If
                     Next
@@ -314,6 +346,10 @@ ErrHandler:
                 currWeb.Close()
                 currWeb.Dispose()
                 currWeb = Nothing
+            End If
+            If (currSite Is Nothing) = False Then
+                currSite.Dispose()
+                currSite = Nothing
             End If
             If ShowError = False Then
                 MsgBox("Unable to connect to '" & Trim(lookForURL) & "'. " & sMsg, MsgBoxStyle.Exclamation, AppConfiguration.ReportSettings.GetMessageOwner().Title)
@@ -333,6 +369,10 @@ ErrHandler:
                 currWeb.Dispose()
                 currWeb = Nothing
             End If
+            If (currSite Is Nothing) = False Then
+                currSite.Dispose()
+                currSite = Nothing
+            End If
             Return False
         End Try
     End Function
@@ -346,10 +386,13 @@ ErrHandler:
         Dim AdminAppName As String = Nothing
         If weburl <> "" Then
             Err.Clear()
-            Dim web As SPWeb = New Microsoft.SharePoint.SPSite(weburl).OpenWeb
+            Dim site As SPSite = New Microsoft.SharePoint.SPSite(weburl)
+            Dim web As SPWeb = Nothing
+            If Err.Number = 0 Then web = site.OpenWeb
 
             If Err.Number <> 0 Then
                 ActiveErrorLogWriter.WriteToLog("CommonFunctions", "GetCentralAdminName()", Err.Number & vbTab & Err.Description & vbTab & weburl)
+                If (site Is Nothing) = False Then site.Dispose()
                 Return ""
             End If
             Err.Clear()
@@ -363,6 +406,10 @@ ErrHandler:
                 web.Close()
                 web.Dispose()
                 web = Nothing
+            End If
+            If (site Is Nothing) = False Then
+                site.Dispose()
+                site = Nothing
             End If
         End If
         Return AdminAppName
@@ -425,6 +472,7 @@ ErrHandler:
     Public Shared Function IsValidLibraryUrl(ByVal strListName As String) As Boolean
         Dim objTargetList As SPList = Nothing
         Dim currWeb As SPWeb = Nothing
+        Dim currSite As SPSite = Nothing
         Try
             Dim currWebURL As String = Mid(strListName, 1, InStrRev(strListName, "/", -1, CompareMethod.Binary) - 1)
 
@@ -432,7 +480,8 @@ ErrHandler:
                 currWebURL = Mid(currWebURL, 1, InStrRev(currWebURL, "/", -1, CompareMethod.Binary) - 1)
             End If
             Dim currWebTitle As String = Mid(strListName, InStrRev(strListName, "/", -1, CompareMethod.Binary) + 1)
-            currWeb = New Microsoft.SharePoint.SPSite(currWebURL).OpenWeb
+            currSite = New Microsoft.SharePoint.SPSite(currWebURL)
+            currWeb = currSite.OpenWeb
             objTargetList = FindListByRootFolder(currWebTitle, currWeb)
             ' The web is closed as soon as the list has been found; Finally repeats this only if
             ' the web is still open.
@@ -459,6 +508,10 @@ ErrHandler:
                 currWeb.Close()
                 currWeb.Dispose()
                 currWeb = Nothing
+            End If
+            If (currSite Is Nothing) = False Then
+                currSite.Dispose()
+                currSite = Nothing
             End If
         End Try
     End Function
@@ -734,7 +787,7 @@ ErrHandler:
                     strEventText = AuditFlagsToString(.AuditFlags)
                 End With
                 bytMasked = AuditNameToMask(strEventType)
-                If strEventText.Contains(bytMasked.ToString) = True Then
+                If Array.IndexOf(Split(strEventText, ", "), bytMasked.ToString) >= 0 Then
                     bSuccess = True
                 Else
                     bSuccess = False
@@ -929,10 +982,12 @@ ErrHandler:
     Public Shared Function IsValidSiteCollectionUrl(ByVal strsiteUrl As String) As Boolean
         On Error Resume Next
         Dim web As SPWeb = Nothing
+        Dim site As SPSite = Nothing
         Dim isValid As Boolean = False
         Err.Clear()
 
-        web = New Microsoft.SharePoint.SPSite(strsiteUrl).OpenWeb
+        site = New Microsoft.SharePoint.SPSite(strsiteUrl)
+        If Err.Number = 0 Then web = site.OpenWeb
         If Err.Number <> 0 Then
             ActiveErrorLogWriter.WriteToLog("CommonFunctions", "IsValidSiteCollectionURL() - Open Web", Err.Number & vbTab & Err.Description & vbTab & strsiteUrl)
             isValid = False
@@ -951,6 +1006,10 @@ ErrHandler:
             web.Dispose()
             web = Nothing
         End If
+        If (site Is Nothing) = False Then
+            site.Dispose()
+            site = Nothing
+        End If
         If isValid = False Then
             MsgBox("The entered URL '" & strsiteUrl & "' is not a valid site collection URL. Please enter a valid top level site collection URL.", MsgBoxStyle.Exclamation, AppConfiguration.ReportSettings.GetMessageOwner().Title)
             ActiveErrorLogWriter.WriteToLog("CommonFunctions", "IsValidSiteCollectionURL()", Err.Number & vbTab & Err.Description & vbTab & "'" & strsiteUrl & "' is not a valid site collection URL.")
@@ -967,6 +1026,8 @@ ErrHandler:
     Public Shared Function AuditFlagsToString(ByRef bytMask As Double) As String
         Dim strEventText As String = ""
 
+        ' A negative mask, such as the one for all events, keeps only its low flag bits.
+        If bytMask < 0 Then bytMask = ((bytMask Mod 16384) + 16384) Mod 16384
         If bytMask >= 8192 Then
             bytMask = bytMask - 8192
             strEventText = strEventText & SPAuditMaskType.Search.ToString & ", "
@@ -1699,7 +1760,7 @@ ErrHandler:
 
             Case "Microsoft.SharePoint.SPChangeUser"
                 changeUser = CType(change, SPChangeUser)
-                strContent = web.SiteUsers(changeUser.Id).LoginName
+                strContent = web.SiteUsers.GetByID(changeUser.Id).LoginName
 
             Case "Microsoft.SharePoint.SPChangeContentType"
                 changeContentType = CType(change, SPChangeContentType)
@@ -1707,9 +1768,9 @@ ErrHandler:
                 strContent = spContentType.Name
             Case "Microsoft.SharePoint.SPChangeGroup"
                 changeGroup = CType(change, SPChangeGroup)
-                Dim spGroup As SPGroup = web.Groups(changeGroup.Id)
+                Dim spGroup As SPGroup = web.Groups.GetByID(changeGroup.Id)
                 strContent = spGroup.Name
-                strUser = web.SiteUsers(spGroup.Owner.ID).LoginName
+                strUser = web.SiteUsers.GetByID(spGroup.Owner.ID).LoginName
         End Select
 
         Exit Sub
