@@ -100,6 +100,9 @@ Partial Public Class SiteReportGenerator
 
         Err.Clear()
 
+        auditQuery = Nothing
+        auditQuery = New SPAuditQuery(web.Site)
+
         If auditQuery IsNot Nothing Then
 
             auditQuery.AddEventRestriction(SPAuditEventType.SecRoleBindBreakInherit)
