@@ -195,8 +195,7 @@ Partial Public Class SiteReportGenerator
                     If Not xmlDocArguments Is Nothing Then
 
                         'Retrieving the user from the InnerText of the 'user' node
-                        strModerator = SharePointHelper.GetUserById(collSiteUsers, xmlDocArguments.ChildNodes(0)("user").InnerText)
-                        objNewRow.Item("User Name") = strModerator
+                        objNewRow.Item("User Name") = SharePointHelper.GetUserById(collSiteUsers, xmlDocArguments.ChildNodes(0)("user").InnerText)
 
                         'Retrieving the group from the InnerText of the 'groupid' node
                         strGroupName = SharePointHelper.GetGroupById(collSiteGroup, xmlDocArguments.ChildNodes(0)("groupid").InnerText)
@@ -291,12 +290,13 @@ Partial Public Class SiteReportGenerator
                     ' changed.
                     objNewRow.Item("URL") = objAuditEntryValue.DocLocation
 
+                    strPermissionPrincipalName = ""
                     If Not xmlDocArguments Is Nothing Then
                         'Retrieving the group or user from the InnerText of the 'principalid' node
                         strPermissionPrincipalName = SharePointHelper.GetGroupOrUsernameById(pobjSite, xmlDocArguments.ChildNodes(0)("principalid").InnerText)
                     End If
                     ' strPermissionPrincipalName is declared outside the loop. If the lookup above
-                    ' is skipped by an error, the value from the previous entry is written here.
+                    ' is skipped by an error, an empty string is written here.
                     objNewRow.Item("Groups/Users") = strPermissionPrincipalName
 
                     Call Err.Clear()
