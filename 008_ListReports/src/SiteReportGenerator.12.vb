@@ -59,6 +59,7 @@ Partial Public Class SiteReportGenerator
                                 ' check; returning here leaves the remaining siblings and their
                                 ' subtrees without rows.
                                 If ShouldCancel() = True Then
+                                    spwWeb.Dispose()
                                     Return
                                 End If
                                 ' A zero total would divide by zero, so progress stays at 0 and
@@ -232,6 +233,7 @@ Partial Public Class SiteReportGenerator
                 Dim listWebs As SPWebCollection = web.GetSubwebsForCurrentUser
                 For Each wb As SPWeb In listWebs
                     If ShouldCancel() = True Then
+                        wb.Dispose()
                         Return
                     End If
                     CheckSitePermission2(wb)
@@ -444,14 +446,14 @@ ReadError:
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function GetWebTemplateName(ByVal website As SPWeb) As String
-        ' Templates are read for LCID 1033 only; the result is the web's template name when it
-        ' appears in that list and an empty string otherwise.
+        ' Templates are read for LCID 1033 only; the result is the title of the template whose
+        ' name matches the web's template and configuration, and an empty string otherwise.
         Dim Webtemplt_Coll As SPWebTemplateCollection = website.Site.GetWebTemplates(1033)
         GetWebTemplateName = ""
         Dim Webtemplt As SPWebTemplate
         For Each Webtemplt In Webtemplt_Coll
-            If website.WebTemplate.ToString = Webtemplt.Name Then
-                GetWebTemplateName = Webtemplt.Name
+            If website.WebTemplate.ToString & "#" & website.Configuration.ToString() = Webtemplt.Name Then
+                GetWebTemplateName = Webtemplt.Title
             End If
 
         Next
