@@ -257,6 +257,7 @@ LogError:
             ' Example: file 3 of 8 gives 37.5, which CInt rounds to 38. totalFiles is never zero
             ' inside this loop, because the loop only runs when there are files.
             percentDone = CInt(fileIndex * 100 / totalFiles)
+            ReDim fileLines(-1)
             fileLines = File.ReadAllLines(logFile)
             If fileLines.Length > 0 Then
                 headerIndex = Array.FindIndex(fileLines, 0, fileLines.Length, AddressOf IsFieldsHeader)
@@ -638,7 +639,7 @@ LogError:
                     Return workHr
                 ElseIf hr > 720 Then
                     workHr = hr \ 60
-                    workHr = workHr - 12 & " PM"
+                    workHr = (workHr - 1) Mod 12 + 1 & " PM"
                 Else
                     workHr = hr \ 60
                     workHr += " AM"
