@@ -15,6 +15,7 @@ Partial Public Class SiteReportGenerator
         Dim rootFolder As SPFolder
         Dim folderSize As Double
         Dim web As SPWeb
+        Dim site As SPSite = Nothing
         Dim subWebs As SPWebCollection
         web = Nothing
         rootFolder = Nothing
@@ -24,7 +25,8 @@ Partial Public Class SiteReportGenerator
             ' _scale collects subsite bytes through the recursive walk and must start at zero
             ' for each site.
             Me._scale = 0
-            web = New SPSite(siteUrl).OpenWeb()
+            site = New SPSite(siteUrl)
+            web = site.OpenWeb()
             If Not web Is Nothing Then
                 Try
                     rootFolder = web.RootFolder
@@ -80,6 +82,7 @@ Partial Public Class SiteReportGenerator
                 web.Dispose()
                 web = Nothing
             End If
+            If Not site Is Nothing Then site.Dispose()
             rootFolder = Nothing
             subWebs = Nothing
         End Try
@@ -181,6 +184,7 @@ Partial Public Class SiteReportGenerator
                 For Each file In files
                     If Err.Number <> 0 Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetFolderSize() - File enumeration", Err.Number & vbTab & Err.Description & vbTab & Me._errorMessage & " - " & folder.Name)
+                        Err.Clear()
                     ElseIf Not file Is Nothing Then
                         ' Only files that report Exists add their length in bytes.
                         If file.Exists = True Then
@@ -415,7 +419,7 @@ ErrorHandler:
                     For Each subWeb As SPWeb In subWebs
                         ' Cancellation is checked before each subsite. Exit Sub leaves only
                         ' this level, and the parent's loop checks again on its next pass.
-                        If ShouldCancel() = True Then Exit Sub
+                        If ShouldCancel() = True Then subWeb.Dispose() : Exit Sub
                         ' A zero total would divide by zero, so progress is held at 0 instead.
                         If Me._totalCount > 0 Then
                             Me._processedCount = Me._processedCount + 1
@@ -469,10 +473,10 @@ ErrorHandler:
                 dr("Allow Unsafe Updates") = sWeb.AllowUnsafeUpdates
                 dr("Authentication Mode") = sWeb.AuthenticationMode.ToString
                 dr("Has External Security Provider") = sWeb.HasExternalSecurityProvider
-                ' These two columns store HasUniqueRoleAssignments and
-                ' HasUniqueRoleDefinitions exactly as read, with no inversion.
-                dr("Inherits Role Assignments") = sWeb.HasUniqueRoleAssignments
-                dr("Inherits Role Definitions") = sWeb.HasUniqueRoleDefinitions
+                ' These two columns store the inverse of HasUniqueRoleAssignments and
+                ' HasUniqueRoleDefinitions, so True means the web inherits them.
+                dr("Inherits Role Assignments") = Not sWeb.HasUniqueRoleAssignments
+                dr("Inherits Role Definitions") = Not sWeb.HasUniqueRoleDefinitions
                 dr("Request Access Enabled") = sWeb.RequestAccessEnabled
                 dr("Request Access E-Mail") = sWeb.RequestAccessEmail
 
@@ -489,7 +493,7 @@ ErrorHandler:
                     For Each web As SPWeb In subWebs
                         ' Same cancellation, progress and recursion rules as in
                         ' WriteSiteSettings.
-                        If ShouldCancel() = True Then Exit Sub
+                        If ShouldCancel() = True Then web.Dispose() : Exit Sub
                         CheckSitePermission2(web)
                         If Me._totalCount > 0 Then
                             Me._processedCount = Me._processedCount + 1
