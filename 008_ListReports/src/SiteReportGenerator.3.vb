@@ -156,6 +156,7 @@ Partial Public Class SiteReportGenerator
                     For Each subWeb In tmpWeb
 
                         If Me.ShouldCancel() Then
+                            subWeb.Dispose()
                             Return
                         End If
 
@@ -296,6 +297,7 @@ ErrMsg:
                         Dim subWeb As SPWeb
                         For Each subWeb In tmpWeb
                             If Me.ShouldCancel() Then
+                                subWeb.Dispose()
                                 Return
                             End If
 
@@ -315,6 +317,8 @@ ErrMsg:
 
                             'Recursive call to get all other sub webs
                             Call Me.WriteSiteColumnsInfo(subWeb)
+
+                            subWeb.Dispose()
 
                         Next
                         tmpWeb = Nothing
@@ -400,6 +404,7 @@ ErrMsg:
                     For Each subWeb In tmpWeb 'recursive
 
                         If Me.ShouldCancel() Then
+                            subWeb.Dispose()
                             Return
                         End If
 
@@ -418,6 +423,8 @@ ErrMsg:
                             Me.UpdateProgressStatus2(("Retrieving " & Me.ReportName) & " information for '" & CStr(IIf(Not subWeb.Title.ToString() = "", subWeb.Title, subWeb.Url)) & _
                             "'", Me._progressPercent)
                             Call Me.WritePermissionLevelsInfo(subWeb)
+
+                            subWeb.Dispose()
 
                     Next
                 End If
@@ -661,6 +668,7 @@ ErrMsg:
                     For Each subWeb In tmpWeb
 
                         If Me.ShouldCancel() Then
+                            subWeb.Dispose()
                             Return
                         End If
 
@@ -681,6 +689,8 @@ ErrMsg:
 
                             'Recursive call to get all other sub webs
                             Call Me.WriteSitePermissionsInfo(subWeb)
+
+                            subWeb.Dispose()
 
                     Next
                 End If
