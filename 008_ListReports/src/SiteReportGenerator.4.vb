@@ -87,6 +87,7 @@ Partial Public Class SiteReportGenerator
                                 Next
                             End If
                         Next
+                        Exit For
                     Next
                     list = Nothing
                 End If
@@ -96,7 +97,7 @@ Partial Public Class SiteReportGenerator
         If (_reportScope = 2 Or _reportScope = 1) Then
             Dim subwebs As Microsoft.SharePoint.SPWebCollection = e.GetSubwebsForCurrentUser
             For Each subweb As SPWeb In subwebs
-                If ShouldCancel() Then Return
+                If ShouldCancel() Then subweb.Dispose() : Return
 
                 CheckSitePermission2(subweb)
                 ' This guard avoids dividing by zero. CInt rounds to even, so 3 of 12 gives 25,
@@ -147,19 +148,18 @@ ErrorHandler:
         ' The site collection feature is checked only on the root web. Every subsite reports "No"
         ' in that column.
         If e.IsRootWeb Then
-            Using site As SPSite = e.Site
-                If site.Features.Count > 0 Then
-                    ' The Features indexer returns Nothing for a feature ID that is not activated,
-                    ' which is reported as "No".
-                    If (Not site.Features(siteCollectionFeatureId) Is Nothing) Then
-                        row("Enterprise Site Collection Features") = "Yes"
-                    Else
-                        row("Enterprise Site Collection Features") = "No"
-                    End If
+            Dim site As SPSite = e.Site
+            If site.Features.Count > 0 Then
+                ' The Features indexer returns Nothing for a feature ID that is not activated,
+                ' which is reported as "No".
+                If (Not site.Features(siteCollectionFeatureId) Is Nothing) Then
+                    row("Enterprise Site Collection Features") = "Yes"
                 Else
                     row("Enterprise Site Collection Features") = "No"
                 End If
-            End Using
+            Else
+                row("Enterprise Site Collection Features") = "No"
+            End If
         Else
             row("Enterprise Site Collection Features") = "No"
         End If
@@ -220,7 +220,7 @@ ErrorHandler:
             myRow("Web Title") = e.Title
             myRow("Group Name") = group.Name
             myRow("Account Type") = AccountType
-            myRow("Inherits Permission") = e.HasUniqueRoleAssignments.ToString
+            myRow("Inherits Permission") = (Not e.HasUniqueRoleAssignments).ToString
             ' OnlyAllowMembersViewMembership True shows "Group Members", otherwise "Everyone".
             myRow("View Membership") = IIf(group.OnlyAllowMembersViewMembership = True, "Group Members", "Everyone")
             myRow("Edit Membership") = IIf(group.AllowMembersEditMembership = False, "Group Owner", "Group Members")
@@ -248,7 +248,7 @@ ErrorHandler:
         If _reportScope = 2 Or _reportScope = 1 Then
             Dim subwebs As SPWebCollection = e.GetSubwebsForCurrentUser
             For Each subweb As SPWeb In subwebs
-                If ShouldCancel() Then Return
+                If ShouldCancel() Then subweb.Dispose() : Return
                 CheckSitePermission2(subweb)
                 If _totalCount > 0 Then
                     _processedCount += 1
@@ -259,6 +259,7 @@ ErrorHandler:
                 End If
                 UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(subweb.Title.ToString <> "", subweb.Title, subweb.Url) & "'", _percentComplete)
                 WriteSiteGroupsandUsersInfoIntoDB(subweb)
+                subweb.Dispose()
             Next
         End If
         Exit Sub
@@ -362,7 +363,7 @@ ErrorHandler:
         If _reportScope = 2 Or _reportScope = 1 Then
             Dim subwebs As SPWebCollection = e.GetSubwebsForCurrentUser
             For Each subweb As SPWeb In subwebs
-                If ShouldCancel() Then Return
+                If ShouldCancel() Then subweb.Dispose() : Return
                 CheckSitePermission2(subweb)
                 If _totalCount > 0 Then
                     _processedCount += 1
@@ -373,6 +374,7 @@ ErrorHandler:
                 End If
                 UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(subweb.Title.ToString <> "", subweb.Title, subweb.Url) & "'", _percentComplete)
                 WriteSiteAlertsInfoIntoDB(subweb)
+                subweb.Dispose()
             Next
         End If
         Exit Sub
@@ -400,7 +402,7 @@ ErrorHandler:
         For Each site As SPSite In sites
             Dim webs As SPWebCollection = site.AllWebs
             For Each web In webs
-                If ShouldCancel() Then Return
+                If ShouldCancel() Then web.Dispose() : site.Dispose() : Return
                 CheckSitePermission2(web)
                 If _totalCount > 0 Then
                     _processedCount += 1
@@ -410,12 +412,14 @@ ErrorHandler:
                 If Not String.IsNullOrEmpty(CatalogName) Then Progress.Refresh(False)
                 UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(web.Title.ToString <> "", web.Title, web.Url) & "'", CInt(_processedCount / _totalCount * 100))
                 WriteListTemplatesInfoIntoDB(web)
+                web.Dispose()
             Next
+            site.Dispose()
         Next
         webApplication = Nothing
         Exit Sub
 ErrorHandler:
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetListTemplatesInformation()", Err.Number & vbTab & Err.Description & vbTab & web.Url)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetListTemplatesInformation()", Err.Number & vbTab & Err.Description & vbTab & If(web Is Nothing, _siteUrl, web.Url))
         Resume Next
     End Sub
 
