@@ -447,9 +447,9 @@ ErrorHandler:
                         For Each siteUrl In Me._resultsByUrl.Keys
                             ' Each site is opened on its own and its errors are swallowed, so one
                             ' unreachable URL does not stop titles for the rest. Using disposes
-                            ' the opened web.
+                            ' the opened site and web.
                             Try
-                                Using siteWeb As SPWeb = New SPSite(siteUrl).OpenWeb()
+                                Using siteObj As New SPSite(siteUrl), siteWeb As SPWeb = siteObj.OpenWeb()
                                     webTitle = ""
                                     webTitle = siteWeb.Title
                                     ' An empty title leaves the stored Web Title unchanged.

@@ -73,6 +73,7 @@ Partial Public Class SiteReportGenerator
             siteSubcollection = siteCurrent.GetSubwebsForCurrentUser()
             For Each oWeb As SPWeb In siteSubcollection
                 If ShouldCancel() Then
+                    oWeb.Dispose()
                     Exit Sub
                 End If
                 CheckSitePermission2(oWeb)
@@ -88,6 +89,7 @@ Partial Public Class SiteReportGenerator
                 End If
                 UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(oWeb.Title.ToString() <> "", oWeb.Title, oWeb.Url) & "'", _percentCompleted)
                 WritePageHitsToDb(oWeb)
+                oWeb.Dispose()
             Next
         End If
         Exit Sub
@@ -179,7 +181,7 @@ Err_WritePageHitsInfoIntoDB:
                                 ' Each cache key is a site URL. A failure for one site is
                                 ' swallowed so the remaining titles still get set. An empty title
                                 ' leaves that URL's Web Title unset.
-                                Using curWeb As SPWeb = New SPSite(siteKey).OpenWeb()
+                                Using curSite As New SPSite(siteKey), curWeb As SPWeb = curSite.OpenWeb()
                                     Dim strTitle As String = ""
                                     strTitle = curWeb.Title
                                     If Not String.IsNullOrEmpty(strTitle) Then
@@ -340,14 +342,16 @@ Err_WritePageHitsInfoIntoDB:
                         ' SqlBulkCopy maps by ordinal when no mappings are set, so the summed rows
                         ' line up with the emptied SiteMonthlyHitsTable.
                         Dim sqlCopy As SqlBulkCopy = New SqlBulkCopy(Connection)
+                        Try
+                            If dtSummary.Rows.Count > 1000 Then
+                                sqlCopy.BatchSize = 1000
+                            End If
 
-                        If dtSummary.Rows.Count > 1000 Then
-                            sqlCopy.BatchSize = 1000
-                        End If
-
-                        sqlCopy.DestinationTableName = "SiteMonthlyHitsTable"
-                        sqlCopy.WriteToServer(dtSummary)
-                        sqlCopy.Close()
+                            sqlCopy.DestinationTableName = "SiteMonthlyHitsTable"
+                            sqlCopy.WriteToServer(dtSummary)
+                        Finally
+                            sqlCopy.Close()
+                        End Try
                         sqlCopy = Nothing
                     End If
                     dtSummary.Dispose()
@@ -441,6 +445,7 @@ Err_WritePageHitsInfoIntoDB:
             siteSubcollection = siteCurrent.GetSubwebsForCurrentUser()
             For Each oWeb As SPWeb In siteSubcollection
                 If ShouldCancel() Then
+                    oWeb.Dispose()
                     Exit Sub
                 End If
                 CheckSitePermission2(oWeb)
@@ -459,6 +464,7 @@ Err_WritePageHitsInfoIntoDB:
                     ' caller's value.
                     ProcessSiteHits(oWeb, False)
                 End If
+                oWeb.Dispose()
             Next
 
             siteSubcollection = Nothing
@@ -475,6 +481,7 @@ Err_WriteMonthlyPageHitsInfoIntoDB:
         On Error GoTo Err_GetSiteVisitors
         UpdateProgressStatus2("Retrieving details for '" & _siteUrl & "'", 0)
         Dim oSite As SPWeb = Nothing
+        Dim oSiteRoot As SPSite = Nothing
 
         If _reportScope = 1 Then
             ' Scope 1 counts and visits every web of every site collection in the web application,
@@ -495,6 +502,8 @@ Err_WriteMonthlyPageHitsInfoIntoDB:
                     AllSubWebs = oSite1.AllWebs
                     For Each oSite In AllSubWebs
                         If ShouldCancel() Then
+                            oSite.Dispose()
+                            oSite1.Dispose()
                             Exit Sub
                         End If
 
@@ -516,12 +525,16 @@ Err_WriteMonthlyPageHitsInfoIntoDB:
 
                         UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(oSite.Title.ToString() <> "", oSite.Title, oSite.Url) & "'", _percentCompleted)
                         WriteSiteVisitorsInfo(oSite)
+                        oSite.Dispose()
+                        oSite = Nothing
                     Next
+                    oSite1.Dispose()
                 Next
                 oWebApp = Nothing
             End If
         Else
-            oSite = New SPSite(_siteUrl).OpenWeb
+            oSiteRoot = New SPSite(_siteUrl)
+            oSite = oSiteRoot.OpenWeb
             CheckSitePermission2(oSite)
 
             ' Scope 3 sets the total to zero, so its percentage stays at 0.
@@ -556,9 +569,13 @@ Err_WriteMonthlyPageHitsInfoIntoDB:
             oSite = Nothing
 
         End If
+        If oSiteRoot IsNot Nothing Then
+            oSiteRoot.Dispose()
+            oSiteRoot = Nothing
+        End If
         Exit Sub
 Err_GetSiteVisitors:
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetSiteVisitorsInformation()", Err.Number & vbTab & Err.Description & vbTab & oSite.Url)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetSiteVisitorsInformation()", Err.Number & vbTab & Err.Description & vbTab & If(oSite IsNot Nothing, oSite.Url, _siteUrl))
         Resume Next
     End Sub
 
