@@ -86,11 +86,12 @@ Partial Public Class SiteReportGenerator
                                 _reportTable.Rows.Add(rwArkTable)
                                 If rwArkTable IsNot Nothing Then rwArkTable = Nothing
                                 ' Each row is sent to the database as soon as it is added. A row
-                                ' whose save fails stays in _reportTable as added, so the next
-                                ' Update sends it again. A failure is logged and the loop goes on
+                                ' whose save fails is dropped from _reportTable, so the next
+                                ' Update does not send it again. A failure is logged and the loop goes on
                                 ' with the next row.
                                 _dataAdapter.Update(_reportTable)
                             Catch ex As Exception
+                                _reportTable.RejectChanges()
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "WriteSiteVisitorsInfoIntoDB()", ex.Message & vbTab & objWeb.Url)
                             End Try
                         End If
@@ -112,7 +113,7 @@ Partial Public Class SiteReportGenerator
                     For Each swSubweb In swcSubwebs
                         ' Cancelling returns at once. Subwebs not yet visited are skipped, and
                         ' rows already saved stay in the database.
-                        If ShouldCancel() Then Exit Sub
+                        If ShouldCancel() Then swSubweb.Dispose() : Exit Sub
                         CheckSitePermission2(swSubweb)
                         If _totalCount > 0 Then
                             _processedCount = _processedCount + 1
@@ -123,6 +124,7 @@ Partial Public Class SiteReportGenerator
                         End If
                         UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(swSubweb.Title.ToString <> "", swSubweb.Title, swSubweb.Url) & "'", _percentage)
                         WriteSiteVisitorsInfo(swSubweb)
+                        swSubweb.Dispose()
                     Next
 
                 End If
@@ -183,6 +185,13 @@ Partial Public Class SiteReportGenerator
                     For Each rwLoop In rcSiteHitsSummaryInfo
                         rw = tblSiteHitsSummaryInfo.NewRow
                         If _reportScope = 3 Then
+                            If _totalCount > 0 Then
+                                _processedCount = _processedCount + 1
+                                _percentage = _processedCount / _totalCount * 100
+                            Else
+                                _processedCount = _processedCount + 0
+                                _percentage = 0
+                            End If
                             UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(objWeb.Title.ToString <> "", objWeb.Title, objWeb.Url) & "'", _percentage)
                         End If
                         rw.Item("Web URL") = objWeb.Url
@@ -357,7 +366,7 @@ L0:
                     If _reportScope = 3 Then
                         UpdateProgressStatus2("Retrieving Web Parts information for '" & IIf(objWeb.Title.ToString <> "", objWeb.Title, objWeb.Url) & "'", _percentage)
                     End If
-                    If ShouldCancel() Then Exit Sub
+                    If ShouldCancel() Then spsSite.Dispose() : Exit Sub
                     UpdateProgressStatus2("Retrieving Web Parts information for '" & splWPLibrary.Items(iItemCount).File.Name & "' in '" & objWeb.Title & "'", _percentage)
                     ' EndsWith compares with case, so names ending in ".DWP" or ".WebPart" are not
                     ' reported.
@@ -394,6 +403,7 @@ L0:
                 Next
 
 
+                If Not spsSite Is Nothing Then spsSite.Dispose()
                 spsSite = Nothing
 
 
@@ -406,10 +416,11 @@ L0:
                         swcSubwebs = objWeb.GetSubwebsForCurrentUser
                         For Each swSubweb In swcSubwebs
 
-                            If ShouldCancel() Then Exit Sub
+                            If ShouldCancel() Then swSubweb.Dispose() : Exit Sub
                             CheckSitePermission2(swSubweb)
 
                             WriteSiteWebPartsInfo(swSubweb)
+                            swSubweb.Dispose()
 
                         Next
 
@@ -453,15 +464,18 @@ L0:
                     ' current user can reach.
                     clsColSPWebs = clsColSite.AllWebs
                     For Each objSPWeb In clsColSPWebs
-                        If ShouldCancel() Then Exit Sub
+                        If ShouldCancel() Then objSPWeb.Dispose() : clsColSite.Dispose() : Exit Sub
                         CheckSitePermission2(objSPWeb)
                         WriteWebPagesInfo(objSPWeb)
+                        objSPWeb.Dispose()
                     Next objSPWeb
+                    clsColSite.Dispose()
                 Next clsColSite
                 clsColSPWebApp = Nothing
             End If
         Else
-            objSPWeb = New SPSite(_siteUrl).OpenWeb()
+            Dim spsRoot As SPSite = New SPSite(_siteUrl)
+            objSPWeb = spsRoot.OpenWeb()
             CheckSitePermission2(objSPWeb)
             If _reportScope = 2 Then
                 ' Webs.Count counts direct subwebs only.
@@ -470,11 +484,15 @@ L0:
                 _totalCount = 1
             End If
             WriteWebPagesInfo(objSPWeb)
+            If Not objSPWeb Is Nothing Then objSPWeb.Dispose()
+            If Not spsRoot Is Nothing Then spsRoot.Dispose()
         End If
 
         Exit Sub
 L0:
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetWebPagesInformation()", Err.Number & vbTab & Err.Description & vbTab & objSPWeb.Url)
+        Dim strErrUrl As String = _siteUrl
+        If Not objSPWeb Is Nothing Then strErrUrl = objSPWeb.Url
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetWebPagesInformation()", Err.Number & vbTab & Err.Description & vbTab & strErrUrl)
         Resume Next
     End Sub
     ''' <summary>
