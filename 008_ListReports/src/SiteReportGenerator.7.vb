@@ -73,7 +73,7 @@ Partial Public Class SiteReportGenerator
                         Dim arrWeb() As String
                         Dim iLoop As Integer
                         Dim drRowInner As DataRow
-                        sWebURL = oWeb.Url.Replace("http://", "")
+                        sWebURL = oWeb.Url.Replace("http://", "").Replace("https://", "")
                         Dim arrStringSep As Char() = New Char(0) {}
                         arrStringSep(0) = "/"
                         arrWeb = swebUrl.Split(arrStringSep)
@@ -103,7 +103,9 @@ Partial Public Class SiteReportGenerator
 
                         ' A page without shared web parts still gets one row, with its total size
                         ' equal to its page size.
-                        If oWeb.GetLimitedWebPartManager(sWebURL, PersonalizationScope.Shared).WebParts.Count = 0 Then
+                        Dim oWpManager As Microsoft.SharePoint.WebPartPages.SPLimitedWebPartManager = Nothing
+                        oWpManager = oWeb.GetLimitedWebPartManager(sWebURL, PersonalizationScope.Shared)
+                        If oWpManager.WebParts.Count = 0 Then
 
                             If ShouldCancel() Then Exit Sub
 
@@ -131,7 +133,7 @@ Partial Public Class SiteReportGenerator
                             _dataAdapter.Update(_reportTable)
                         Else
 
-                            For Each collWp As Microsoft.SharePoint.WebPartPages.WebPart In oWeb.GetLimitedWebPartManager(sWebURL, PersonalizationScope.Shared).WebParts
+                            For Each collWp As Microsoft.SharePoint.WebPartPages.WebPart In oWpManager.WebParts
 
                                 If ShouldCancel() Then Exit Sub
 
@@ -181,6 +183,10 @@ Partial Public Class SiteReportGenerator
                                 _dataAdapter.Update(_reportTable)
                                 collWp.Dispose()
                             Next
+                        End If
+                        If Not oWpManager Is Nothing Then
+                            oWpManager.Web.Dispose()
+                            oWpManager.Dispose()
                         End If
 
                     Next
@@ -288,6 +294,9 @@ LogToErrorLog:
             sWebGUID = ""
 
         Catch ex As Exception
+            If Not oConnection Is Nothing Then
+                oConnection.Close()
+            End If
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "PopulateContentDBRecords()", Err.Number & "" & vbTab & "" & Err.Description)
         End Try
         Return dsRecords
@@ -327,7 +336,7 @@ LogToErrorLog:
         Dim oWeb As SPWeb = Nothing
         Dim caWebApp As Microsoft.SharePoint.Administration.SPWebApplication
         Dim subweb As Microsoft.SharePoint.SPWebCollection
-        Dim oSite As SPSite
+        Dim oSite As SPSite = Nothing
         Dim collSiteCollections As Microsoft.SharePoint.Administration.SPSiteCollection
 
         If _reportScope = 1 Then
@@ -352,14 +361,17 @@ LogToErrorLog:
                         End If
                         WriteRecycleBinSummary(oWeb)
                         UpdateProgressStatus2("Retrieving Recycle Bin Summary information for '" & IIf(oWeb.Title.ToString <> "", oWeb.Title, oWeb.Url) & "'", _percentComplete)
+                        oWeb.Dispose()
 
                     Next
+                    oSite.Dispose()
                 Next
                 caWebApp = Nothing
 
             End If
         Else
-            oWeb = New SPSite(_siteUrl).OpenWeb
+            oSite = New SPSite(_siteUrl)
+            oWeb = oSite.OpenWeb
             CheckSitePermission2(oWeb)
             If _reportScope = 3 Then
                 _totalCount = 0
@@ -386,17 +398,21 @@ LogToErrorLog:
             oWeb.Dispose()
             oWeb = Nothing
         End If
+        If Not oSite Is Nothing Then
+            oSite.Dispose()
+        End If
 
         Exit Sub
 LogToErrorLog:
 
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetRecycleBinSummaryInformation()", "" & Err.Number & "" & vbTab & "" & Err.Description & "" & vbTab & "" & oWeb.Url & "")
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetRecycleBinSummaryInformation()", "" & Err.Number & "" & vbTab & "" & Err.Description & "" & vbTab & "" & If(oWeb Is Nothing, _siteUrl, oWeb.Url) & "")
         Resume Next
     End Sub
 
     ''' <summary>
-    ''' Writes one recycle bin row for the web and, for scope 1 or 2, recurses into the subwebs the
-    ''' current user can see. A web failing ValidateSiteUrl is skipped together with its subwebs.
+    ''' Writes one recycle bin row for the web and, for scope 2 or below a scope 1 root web, recurses
+    ''' into the subwebs the current user can see; CollectWebDetails dispatches a root web's immediate
+    ''' subwebs itself. A web failing ValidateSiteUrl is skipped together with its subwebs.
     ''' </summary>
     Private Sub WriteRecycleBinSummary(ByVal oWeb As SPWeb)
         On Error GoTo LogToErrorLog
@@ -442,7 +458,7 @@ LogToErrorLog:
                 drAllListInner = Nothing
             End If
             _dataAdapter.Update(_reportTable)
-            If _reportScope = 2 Or _reportScope = 1 Then
+            If _reportScope = 2 Or (_reportScope = 1 And Not oWeb.IsRootWeb) Then
                 Dim subweb As Microsoft.SharePoint.SPWebCollection
                 subweb = oWeb.GetSubwebsForCurrentUser
                 For Each oSubWeb As SPWeb In subweb
@@ -457,6 +473,7 @@ LogToErrorLog:
                     End If
                     UpdateProgressStatus2("Retrieving Recycle Bin Summary information for '" & IIf(oSubWeb.Title.ToString <> "", oSubWeb.Title, oSubWeb.Url) & "'", _percentComplete)
                     WriteRecycleBinSummary(oSubWeb)
+                    oSubWeb.Dispose()
                 Next
             End If
         End If

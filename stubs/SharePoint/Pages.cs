@@ -35,7 +35,8 @@ namespace Microsoft.SharePoint.WebPartPages
     public class SPLimitedWebPartManager : IDisposable
     {
         readonly XElement _page;
-        internal SPLimitedWebPartManager(XElement page) { _page = page; }
+        internal SPLimitedWebPartManager(XElement page, SPWeb web) { _page = page; Web = web; }
+        public SPWeb Web { get; }
         public SPLimitedWebPartCollection WebParts
         {
             get

@@ -165,7 +165,7 @@ namespace Microsoft.SharePoint
             }
             return t;
         }
-        public Microsoft.SharePoint.WebPartPages.SPLimitedWebPartManager GetLimitedWebPartManager(string pageUrl, System.Web.UI.WebControls.WebParts.PersonalizationScope scope) => new Microsoft.SharePoint.WebPartPages.SPLimitedWebPartManager(FindFile(WebRelative(pageUrl)));
+        public Microsoft.SharePoint.WebPartPages.SPLimitedWebPartManager GetLimitedWebPartManager(string pageUrl, System.Web.UI.WebControls.WebParts.PersonalizationScope scope) => new Microsoft.SharePoint.WebPartPages.SPLimitedWebPartManager(FindFile(WebRelative(pageUrl)), this);
         public void Close() { }
         public void Dispose() { }
         public enum WebAnonymousState { Disabled, Enabled, On }
