@@ -179,6 +179,7 @@ Partial Public Class SiteReportGenerator
                         Dim oSubWeb As SPWeb
                         For Each oSubWeb In oSubWebCollection
                             If ShouldCancel() Then
+                                oSubWeb.Dispose()
                                 Exit Sub
                             End If
                             CheckSitePermission2(oSubWeb)
@@ -554,11 +555,13 @@ L0:
                             web = Nothing
                         End If
                     Next
+                    subsite.Dispose()
                 Next
                 oMOssWebapp = Nothing
             End If
         Else
-            web = New SPSite(_siteUrl).OpenWeb()
+            Dim oSite As New SPSite(_siteUrl)
+            web = oSite.OpenWeb()
             CheckSitePermission2(web)
             WriteSiteLogonUsers(web, strSITE, ClientIP, strCS_URLStem, userid, dtStartDate, dDateTime, sStatus)
             If web IsNot Nothing Then
@@ -566,6 +569,7 @@ L0:
                 web.Dispose()
                 web = Nothing
             End If
+            oSite.Dispose()
         End If
         System.GC.Collect()
         Exit Sub
