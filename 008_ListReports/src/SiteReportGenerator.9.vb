@@ -6,8 +6,8 @@ Partial Public Class SiteReportGenerator
     Private iPercentageCompleted As Integer
 
     ''' <summary>
-    ''' Adds one row when the request URL falls under a list of this web. When the scope
-    ''' includes subsites, it repeats the check for each accessible subsite.
+    ''' Adds one row when the request URL falls under a list of this web. For scope 2 it repeats
+    ''' the check for each accessible subsite.
     ''' </summary>
     Private Sub WriteSiteLogonUsers(ByVal oWeb As SPWeb, ByVal sServerName As String, ByVal sClientIP As String, ByVal sRequestUrl As String, ByVal sUsername As String, ByVal dtLogonDate As Date, ByVal dtLogonTime As Date, ByVal str_Event As String)
         On Error GoTo ErrorHandler
@@ -57,15 +57,17 @@ Partial Public Class SiteReportGenerator
                         dr = Nothing
                     End If
                 End If
-                ' Scope values 1 and 2 walk into subsites; any other value reports this web
+                ' Scope 2 walks into subsites. Scope 1 does not, as ScanSiteLogons already
+                ' passes every web of each site collection; any other value reports this web
                 ' only.
-                If _reportScope = 2 Or _reportScope = 1 Then
+                If _reportScope = 2 Then
                     ' Only subsites the current user can access are returned, and each one
                     ' receives the same logon values as its parent.
                     webCollection = oWeb.GetSubwebsForCurrentUser
                     For Each subWeb In webCollection
                         CheckSitePermission2(subWeb)
                         WriteSiteLogonUsers(subWeb, sServerName, sClientIP, sRequestUrl, sUsername, dtLogonDate, dtLogonTime, str_Event)
+                        subWeb.Dispose()
                     Next
                 End If
             End If
@@ -82,8 +84,11 @@ ErrorHandler:
         Dim oWeb As SPWeb = Nothing
         Dim ht_list As New Collections.Hashtable
         Try
-            oWeb = New SPSite(_siteUrl).OpenWeb
-            EnumerateLists3(oWeb, ht_list)
+            Using oSite As New SPSite(_siteUrl)
+                oWeb = oSite.OpenWeb
+                EnumerateLists3(oWeb, ht_list)
+                oWeb.Dispose()
+            End Using
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetAllLists()", ex.Message)
         End Try
@@ -115,6 +120,7 @@ ErrorHandler:
             If web.Webs.Count > 0 Then
                 For Each subWeb As SPWeb In web.Webs
                     EnumerateLists3(subWeb, ht)
+                    subWeb.Dispose()
                 Next
             End If
         Catch ex As Exception
@@ -140,7 +146,10 @@ ErrorHandler:
                     For Each subWeb In webCollection
                         ' Every level checks before each subsite, so a cancel unwinds the
                         ' whole recursion without visiting more webs.
-                        If ShouldCancel() Then Return
+                        If ShouldCancel() Then
+                            subWeb.Dispose()
+                            Return
+                        End If
                         CheckSitePermission2(subWeb)
                         ' A zero total would make the division infinite and CInt would
                         ' overflow, so progress stays at 0 instead.
@@ -159,6 +168,7 @@ ErrorHandler:
                         ' Sites with an empty title are shown by URL.
                         Call UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(CStr(subWeb.Title.ToString()) <> "", subWeb.Title, subWeb.Url) & "'", iPercentageCompleted)
                         CollectSiteActivities(subWeb)
+                        subWeb.Dispose()
                     Next
                 End If
             End If
@@ -239,15 +249,19 @@ ErrorHandler:
                 Else
                     ' The loop treats a batch of exactly 1000 changes as possibly incomplete
                     ' and resumes from that batch's last token. The first batch with fewer
-                    ' than 1000 holds the last change.
+                    ' than 1000 holds the last change, or, when it is empty, the full batch
+                    ' before it does.
                     While True
                         If changeColl.Count < 1000 Then
                             ' Here changeCount is the size of the current batch, so this picks
                             ' that batch's final entry. For example, a first batch of 1000 and
                             ' a second of 250 give index 249 of the second batch.
-                            LastChange = changeColl(changeCount - 1)
+                            If changeCount > 0 Then
+                                LastChange = changeColl(changeCount - 1)
+                            End If
                             Exit While
                         End If
+                        LastChange = changeColl(changeColl.Count - 1)
                         changeQuery.ChangeTokenStart = changeColl.LastChangeToken
                         changeColl = Nothing
                         changeCount = 0
@@ -278,7 +292,7 @@ ErrorHandler:
                 End If
                 ' With a single change, the transaction and user found for the first change
                 ' stay in place and are reused for the last-activity columns.
-                If changeCount <> 1 Then
+                If Not LastChange Is FirstChange Then
                     userId = ""
                     embeddedUserId = ""
                     groupId = ""
@@ -405,7 +419,7 @@ ErrorHandler:
         UpdateProgressStatus2("Retrieving details for '" & _siteUrl & "'", 0)
         Err.Clear()
         Try
-            Using oWeb As SPWeb = New SPSite(_siteUrl).OpenWeb
+            Using oSite As New SPSite(_siteUrl), oWeb As SPWeb = oSite.OpenWeb
                 If Not oWeb Is Nothing Then
                     CheckSitePermission2(oWeb)
                     Call GetAuditInformationFromWeb2(oWeb)
