@@ -109,6 +109,17 @@ Public Class CollectorTests
     End Sub
 
     <Fact>
+    Public Sub SiteSummaryOfTheWebApplicationWritesEachWebOnce()
+        UseFarm()
+        Dim database As String = NewDatabase("SITE", "Site Summary")
+        Collect(New SiteReport(database, "SITE", 1, "http://localhost", 30, True, False, "Task"), "Site Summary")
+
+        Dim webs = Rows(database, "SITE", "Site Summary").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Web URL"))).ToArray()
+        Assert.Contains("http://localhost/hr", webs)
+        Assert.Equal(webs.Distinct().Count(), webs.Length)
+    End Sub
+
+    <Fact>
     Public Sub SitePermissionsListTheMembersOfADirectoryGroupFromTheDirectory()
         UseFarm()
         ' The directory holds the group Sales Team (Ann Lee, Bob Stone); the farm gives it two levels.

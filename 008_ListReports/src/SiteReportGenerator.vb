@@ -231,11 +231,15 @@ Partial Public Class SiteReportGenerator
         Dim web As SPWeb
         ' This web is used only for the permission check of the starting site and is closed
         ' before collection begins.
-        web = New SPSite(_siteUrl).OpenWeb()
+        Dim permSite As SPSite = New SPSite(_siteUrl)
+        web = permSite.OpenWeb()
         CheckSitePermission2(web)
 
         If Not web Is Nothing Then
             web.Close() : web.Dispose() : web = Nothing
+        End If
+        If Not permSite Is Nothing Then
+            permSite.Dispose() : permSite = Nothing
         End If
 
 
@@ -396,9 +400,9 @@ ErrorHandler:
                 If (Not collec Is Nothing) Then
                     For Each getInfoSiteColl As SPSite In collec
 
-                        ' Using disposes the root web when the loop moves on or when a cancel
-                        ' returns early.
-                        Using getWebinfo As SPWeb = getInfoSiteColl.RootWeb
+                        ' Using disposes the root web and its site collection when the loop
+                        ' moves on or when a cancel returns early.
+                        Using getInfoSite As SPSite = getInfoSiteColl, getWebinfo As SPWeb = getInfoSite.RootWeb
                             'gets user permission of the current site
                             CheckSitePermission2(getWebinfo)
 
@@ -419,7 +423,7 @@ ErrorHandler:
 
                                         ' Return leaves the whole walk, and the Using block
                                         ' still disposes the root web.
-                                        If (ShouldCancel()) Then Return
+                                        If (ShouldCancel()) Then getWeb.Dispose() : Return
 
                                         'Gets user permission of the current web
                                         CheckSitePermission2(getWeb)
@@ -453,6 +457,7 @@ ErrorHandler:
                                         valSCWeb = ""
 
                                     End If
+                                    getWeb.Dispose()
                                 Next
                             End If
                         End Using
@@ -465,7 +470,7 @@ ErrorHandler:
                 webApplication = Nothing
             End If
         Else
-            Using getWebInfo As SPWeb = New SPSite(_siteUrl).OpenWeb()
+            Using siteInfo As SPSite = New SPSite(_siteUrl), getWebInfo As SPWeb = siteInfo.OpenWeb()
 
                 'Gets permissions of the current web
                 CheckSitePermission2(getWebInfo)
@@ -473,6 +478,13 @@ ErrorHandler:
                 'Bind web count
                 If (_reportScope = 1) Then
                     _totalCount = 1
+                ElseIf (_reportScope = 2) Then
+                    ' The root web and every subweb level visible to the current user are
+                    ' counted, and the root web then takes the first step. Example: 4 subwebs
+                    ' with no deeper levels makes the root web 20 percent.
+                    Dim webTotal As Long = 0
+                    CountSubwebs(getWebInfo, webTotal)
+                    _totalCount = CInt(webTotal)
                 Else
                     ' Only the immediate subwebs visible to the current user are counted, and
                     ' the root web then takes the first step. Example: 4 subwebs makes the
@@ -744,10 +756,11 @@ ErrorHandler:
                 End If
 
                 'Handles sites and subsites
-                If _reportScope = 2 Or _reportScope = 1 Then
+                If _reportScope = 2 Or (_reportScope = 1 And Not getWeb.IsRootWeb) Then
 
-                    ' Scopes 1 and 2 recurse through every subweb level here, and each subweb
-                    ' gets its own row.
+                    ' Scope 2 recurses through every subweb level here, and each subweb gets
+                    ' its own row. Scope 1 recurses only below the root web, whose immediate
+                    ' subwebs CollectWebDetails dispatches.
                     Dim subWebsColl As SPWebCollection
                     Dim webInfoOfSiteColl As SPWeb
 
@@ -761,7 +774,7 @@ ErrorHandler:
                         CheckSitePermission2(webInfoOfSiteColl)
 
                         ' Checks whether the cancel operation is initiated from UI or by scheduling report
-                        If (ShouldCancel()) Then Return
+                        If (ShouldCancel()) Then webInfoOfSiteColl.Dispose() : Return
 
                         ' Calculate progress in percentage
                         If (_totalCount > 0) Then
@@ -781,6 +794,7 @@ ErrorHandler:
 
                         ' Collects the summary of the subweb
                         WriteSiteSummaryInfoIntoDB2(webInfoOfSiteColl)
+                        webInfoOfSiteColl.Dispose()
 
                     Next webInfoOfSiteColl
 
