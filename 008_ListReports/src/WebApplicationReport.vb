@@ -614,6 +614,7 @@ StopExecution:
                                 End If
 
                                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in ' " & objWebApplication.Name & "'", noOfRows)
+                                objsharedSPSite.Dispose()
                             End If
                         Next
 
@@ -640,6 +641,7 @@ StopExecution:
                             Context.SetWorking(False)
                         End If
                         UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in 'Central Administration'", noOfRows)
+                        objsharedSPSite.Dispose()
                     End If
 
                 Next
@@ -671,6 +673,7 @@ StopExecution:
                 End If
                 WriteWebApplicationSiteCollectionSummaryInfoIntoDB(objWebApplication, objsharedSPSite)
                 UpdateProgressStatus("Retrieving details for '" & objsharedSPSite.OpenWeb.Title & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
+                objsharedSPSite.Dispose()
             Next
 
         End If
@@ -690,6 +693,7 @@ StopExecution:
     Private Sub WriteWebApplicationSiteCollectionSummaryInfoIntoDB(ByVal objWebApplication As SPWebApplication, ByVal objSPsite As SPSite)
         Dim noOfSiteCount As Long
         Dim itemRow As System.Data.DataRow
+        Dim rootWeb As SPWeb = Nothing
         On Error GoTo StopExecution
         If Not objWebApplication Is Nothing Then
             'define a new row of data table
@@ -703,9 +707,10 @@ StopExecution:
             End If
 
             itemRow("Site Collection URL") = objSPsite.Url
-            itemRow("Created Date") = objSPsite.OpenWeb.Created
+            rootWeb = objSPsite.OpenWeb
+            itemRow("Created Date") = rootWeb.Created
 
-            itemRow("Last Item Modified Date") = objSPsite.OpenWeb.LastItemModifiedDate
+            itemRow("Last Item Modified Date") = rootWeb.LastItemModifiedDate
             itemRow("Last Content Modified Date") = objSPsite.LastContentModifiedDate
 
             itemRow("Last Security Modified Date") = objSPsite.LastSecurityModifiedDate
@@ -720,7 +725,7 @@ StopExecution:
             itemRow("Secondary Owner E-Mail") = IIf(objSPsite.SecondaryContact.Email.ToString() <> "", objSPsite.SecondaryContact.Email.ToString(), "")
             ' CountSubWebs fills noOfSiteCount by reference, and the total includes the root
             ' web. Example: a root web with three subwebs gives 4, which is stored as 3.
-            SharePointHelper.CountSubWebs(objSPsite.OpenWeb, noOfSiteCount)
+            SharePointHelper.CountSubWebs(rootWeb, noOfSiteCount)
             ' count - 1, because this counts the root web itself also
             If noOfSiteCount > 0 Then
                 noOfSiteCount = noOfSiteCount - 1
@@ -728,15 +733,19 @@ StopExecution:
 
             itemRow("Number of Subwebs") = noOfSiteCount
 
-            itemRow("Number of Users") = objSPsite.OpenWeb.Users.Count
-            itemRow("Number of Groups") = objSPsite.OpenWeb.RoleDefinitions.Count
-            itemRow("Number of Alerts") = objSPsite.OpenWeb.Alerts.Count
+            itemRow("Number of Users") = rootWeb.Users.Count
+            itemRow("Number of Groups") = rootWeb.Groups.Count
+            itemRow("Number of Alerts") = rootWeb.Alerts.Count
 
             'add the row to data table
             sharedDataTable.Rows.Add(itemRow)
             'update data table object
             sharedSqlDataAdapter.Update(sharedDataTable)
             'Dispose objects
+            If Not (rootWeb Is Nothing) Then
+                rootWeb.Dispose()
+                rootWeb = Nothing
+            End If
             If Not (itemRow Is Nothing) Then
                 itemRow = Nothing
             End If
@@ -807,6 +816,7 @@ StopExecution:
                                 CheckUserPermissions(objSPWeb, objWebApplication, flag)
 
                                 WriteWebApplicationSiteCollectionAdministratorsInfoIntoDB(objWebApplication, objsharedSPSite, flag)
+                                objSPWeb.Dispose()
 
                                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in ' " & objWebApplication.Name & "'", noOfRows)
                                 If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
@@ -834,6 +844,7 @@ StopExecution:
                         CheckUserPermissions(objSPWeb, objWebApplication, flag)
 
                         WriteWebApplicationSiteCollectionAdministratorsInfoIntoDB(objWebApplication, objsharedSPSite, flag)
+                        objSPWeb.Dispose()
 
                         UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in 'Central Administration'", noOfRows)
                         If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
@@ -872,6 +883,7 @@ StopExecution:
                 End If
 
                 UpdateProgressStatus("Retrieving details for '" & objSPWeb.Title & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
+                objSPWeb.Dispose()
 
             Next
         End If
@@ -1212,6 +1224,7 @@ StopExecution:
                                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in ' " & objWebApplication.Name & "'", noOfRows)
 
                                 WriteWebApplicationSiteCollectionWorkflowTemplatesInfoIntoDB(objWebApplication, objsharedSPSite)
+                                objSPWeb.Dispose()
                             End If
                         Next
 
@@ -1231,6 +1244,7 @@ StopExecution:
                         'get user permissions
                         CheckUserPermissions(objSPWeb, objWebApplication)
                         WriteWebApplicationSiteCollectionWorkflowTemplatesInfoIntoDB(objWebApplication, objsharedSPSite)
+                        objSPWeb.Dispose()
 
                         UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in 'Central Administration'", noOfRows)
                     End If
@@ -1262,6 +1276,7 @@ StopExecution:
                 'get user permissions
                 CheckUserPermissions(objSPWeb, objWebApplication)
                 WriteWebApplicationSiteCollectionWorkflowTemplatesInfoIntoDB(objWebApplication, objsharedSPSite)
+                objSPWeb.Dispose()
                 If Not String.IsNullOrEmpty(_currentSiteUrl) Then
                     Context.SetWorking(False)
                 End If
@@ -1616,7 +1631,7 @@ StopExecution:
             itemRow("Security Validation Enabled") = objWebApplication.FormDigestSettings.Enabled
             itemRow("Security Validation Expires") = objWebApplication.FormDigestSettings.Expires
             If objWebApplication.FormDigestSettings.Expires = True Then
-                itemRow("Security Validation Timeout (in mins)") = objWebApplication.FormDigestSettings.Timeout.Minutes
+                itemRow("Security Validation Timeout (in mins)") = CInt(objWebApplication.FormDigestSettings.Timeout.TotalMinutes)
             End If
             itemRow("Send Login Credentials By E-Mail") = objWebApplication.SendLoginCredentialsByEmail
             itemRow("Event Handlers Enabled") = objWebApplication.EventHandlersEnabled
@@ -2397,6 +2412,7 @@ StopExecution:
             ' takes effect within one record.
             Do While Not _icrunState.AtEndOfLog And _continueProcessing
                 If (NeedToCancelReportDataCollection() = True) Then
+                    _icrunState.CloseLogFiles(IISLog.IOMode.ForReading)
                     Exit Sub
                 End If
 
@@ -2689,6 +2705,9 @@ StopExecution:
                 _webApplicationCounter = 0
                 Try
                     For Each objwebApp In webApplicationCol
+                        If (NeedToCancelReportDataCollection() = True) Then
+                            Exit Sub
+                        End If
                         _webApplicationCounter = _webApplicationCounter + 1
                         If _totalNoOfWebApplication = 0 Then _totalNoOfWebApplication = 1
                         If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
@@ -2774,6 +2793,9 @@ StopExecution:
                                     ' continues with the next application.
                                     Try
                                         For Each siteInWebApp In objSiteColl
+                                            If NeedToCancelReportDataCollection() = True Then
+                                                Exit Sub
+                                            End If
                                             'get user permissions
                                             CheckUserPermissions(siteInWebApp.OpenWeb, objWebApp)
                                             If Not (siteInWebApp Is Nothing) Then
