@@ -18,8 +18,24 @@ Public Class AdvancedScheduleForm
         Dim fDateDiff As Long
         Try
             With Settings
-                ' The start date is stored as month/day/year text and read back with CDate when
-                ' the form loads.
+                'compares enddate less than startdate
+                fDateDiff = DateDiff(DateInterval.Day, StartDatePicker.Value, EndDatePicker.Value)
+                ' Settings is not written when a check rejects the input. The form
+                ' stays open because DialogResult is not set. A same-day end date passes because
+                ' both texts match, so only an earlier end date is rejected.
+                If (fDateDiff <= 0 And StartDatePicker.Text <> EndDatePicker.Text And EndDateCheckBox.Checked = True) Then
+                    MsgBox("The end date must be later than the start date.", MsgBoxStyle.Exclamation, DatabaseManager.ApplicationTitle)
+                    Exit Sub
+                End If
+                'the duration must be greater than the repetition interval
+                If (Val(HourUpDown.Text) * 60 + Val(MinuteUpDown.Text) <= Val(EveryUpDown.Text) * IIf(EveryComboBox.SelectedIndex = 1, 60, 1)) And RepeatTaskCheckBox.Checked Then
+                    ' An equal duration also fails: every 1 Hours (60) with a duration of 1:00
+                    ' (60) is rejected.
+                    MsgBox("The duration must be greater than the repetition interval.", MsgBoxStyle.Exclamation, DatabaseManager.ApplicationTitle)
+                    Exit Sub
+                End If
+                ' The start date is stored as month/day/year text and read back with the invariant
+                ' culture when the form loads.
                 .Arguments = CStr(StartDatePicker.Value.Month) & "/" & CStr(StartDatePicker.Value.Day) & "/" & CStr(StartDatePicker.Value.Year)
                 If EndDateCheckBox.Checked Then 'end date is checked
                     Settings.IsPrompted = True
@@ -36,22 +52,6 @@ Public Class AdvancedScheduleForm
                     Settings.Tag = Val(EveryUpDown.Text) * IIf(EveryComboBox.SelectedIndex = 1, 60, 1) 'interval in minutes
                     ' Duration in minutes, for example 1 hour 30 minutes gives 90.
                     Settings.Owner = Val(HourUpDown.Text) * 60 + Val(MinuteUpDown.Text) 'duration in minutes
-                End If
-                'compares enddate less than startdate
-                fDateDiff = DateDiff(DateInterval.Day, StartDatePicker.Value, EndDatePicker.Value)
-                ' Settings has already been written above when a check rejects the input. The form
-                ' stays open because DialogResult is not set. A same-day end date passes because
-                ' both texts match, so only an earlier end date is rejected.
-                If (fDateDiff <= 0 And StartDatePicker.Text <> EndDatePicker.Text And EndDateCheckBox.Checked = True) Then
-                    MsgBox("The end date must be later than the start date.", MsgBoxStyle.Exclamation, DatabaseManager.ApplicationTitle)
-                    Exit Sub
-                End If
-                'the duration must be greater than the repetition interval
-                If (Val(HourUpDown.Text) * 60 + Val(MinuteUpDown.Text) <= Val(EveryUpDown.Text) * IIf(EveryComboBox.SelectedIndex = 1, 60, 1)) And RepeatTaskCheckBox.Checked Then
-                    ' An equal duration also fails: every 1 Hours (60) with a duration of 1:00
-                    ' (60) is rejected.
-                    MsgBox("The duration must be greater than the repetition interval.", MsgBoxStyle.Exclamation, DatabaseManager.ApplicationTitle)
-                    Exit Sub
                 End If
                 If StopTaskCheckBox.Checked Then
                     Settings.RetryCount = 1
@@ -99,9 +99,6 @@ Public Class AdvancedScheduleForm
             MinuteUpDown.Enabled = EveryLabel.Enabled
             MinutesLabel.Enabled = EveryLabel.Enabled
             StopTaskCheckBox.Enabled = EveryLabel.Enabled
-            ' This reloads the stored value each time Repeat is toggled, which discards any
-            ' unsaved change to the stop option.
-            StopTaskCheckBox.Checked = (Settings.RetryCount <> 0)
             EveryComboBox.BackColor = System.Drawing.ColorTranslator.FromOle(IIf(EveryLabel.Enabled, System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window), System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)))
         Catch ex As Exception
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ClassName, "ChkRepeatTask_CheckStateChanged()", ex.Message)
@@ -147,7 +144,7 @@ Public Class AdvancedScheduleForm
                     EndDatePicker.Enabled = False
                 Else
                     If .Arguments <> "" Then
-                        StartDatePicker.Value = CDate(.Arguments)
+                        StartDatePicker.Value = Date.Parse(.Arguments, System.Globalization.CultureInfo.InvariantCulture)
                     End If
                     EndDateCheckBox.Checked = .IsPrompted
                     EndDatePicker.Enabled = .IsPrompted
@@ -156,7 +153,7 @@ Public Class AdvancedScheduleForm
                     End If
                 End If
                 RepeatTaskCheckBox.Checked = .IsHidden
-                If Settings.RetryCount = 1 Then
+                If Settings.RetryCount <> 0 Then
                     StopTaskCheckBox.Checked = True
                 Else
                     StopTaskCheckBox.Checked = False

@@ -121,7 +121,7 @@ Namespace Global.AppGlobals
         Public Property StartDate() As Date
             Get
                 If Arguments = "" Then Return Today
-                Return CDate(Arguments)
+                Return Date.Parse(Arguments, System.Globalization.CultureInfo.InvariantCulture)
             End Get
             Set(ByVal value As Date)
                 Arguments = CStr(value.Month) & "/" & CStr(value.Day) & "/" & CStr(value.Year)
