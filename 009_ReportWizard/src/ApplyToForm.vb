@@ -3,6 +3,7 @@ Public Class ApplyToForm
 
     Dim reportScope As String
     Dim functionType As String
+    Dim nodeFont As Font
     Const FormName As String = "ApplyTo"
 
     'To populate the treeview
@@ -67,7 +68,8 @@ Public Class ApplyToForm
                             ' Only new names reach this line, so each report appears once however
                             ' often the list repeats it.
                             Dim reportNode As New TreeNode(reportNames(reportIndex).ToString)
-                            reportNode.NodeFont = New Font(ReportTree.Font, FontStyle.Bold)
+                            If nodeFont Is Nothing Then nodeFont = New Font(ReportTree.Font, FontStyle.Bold)
+                            reportNode.NodeFont = nodeFont
                             ReportTree.Nodes.Add(reportNode)
                             reportNode = Nothing
                         End If
@@ -198,4 +200,11 @@ Public Class ApplyToForm
         Return False
 
     End Function
+
+    Private Sub ApplyToForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If nodeFont IsNot Nothing Then
+            nodeFont.Dispose()
+            nodeFont = Nothing
+        End If
+    End Sub
 End Class
