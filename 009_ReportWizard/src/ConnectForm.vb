@@ -291,7 +291,8 @@ EH:
         Dim objAppendNode As New NodeAddCallback(AddressOf AddTreeNode)
 
         xintProgressValue = 0.0
-        Dim cntWeb As SPWeb = New SPSite(strCurrentnode).OpenWeb()
+        Dim cntRootSite As SPSite = New SPSite(strCurrentnode)
+        Dim cntWeb As SPWeb = cntRootSite.OpenWeb()
         If Not cntWeb Is Nothing Then
             Dim cntws As SPWebCollection = cntWeb.Webs()
             If Not cntws Is Nothing Then
@@ -301,6 +302,10 @@ EH:
 
                     If processStatusUpdater.IsCancelRequested = True Then
                         processStatusUpdater.CancelProcess()
+                        cntwebs.Dispose()
+                        cntWeb.Dispose()
+                        cntRootSite.Dispose()
+                        Me.Cursor = Cursors.Default
                         Exit Sub
                     End If
 
@@ -348,6 +353,7 @@ EH:
             cntWeb.Dispose()
             cntWeb = Nothing
         End If
+        If Not cntRootSite Is Nothing Then cntRootSite.Dispose()
         TargetTree.Refresh()
         Me.Cursor = Cursors.Default
 
@@ -357,6 +363,8 @@ EH:
         ' Unlike the other loaders this handler does not resume: an error ends the load after
         ' logging, and the cursor is reset.
         ErrorLog.ActiveErrorLogWriter.WriteToLog("frmConnect", "LoadSubsites()", Err.Description)
+        If Not cntWeb Is Nothing Then cntWeb.Dispose()
+        If Not cntRootSite Is Nothing Then cntRootSite.Dispose()
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -370,7 +378,8 @@ EH:
 
         Dim objAppendNode As New NodeAddCallback(AddressOf AddTreeNode)
 
-        Dim cntSubSite As SPWeb = New SPSite(strCurrentnode).OpenWeb()
+        Dim cntListSite As SPSite = New SPSite(strCurrentnode)
+        Dim cntSubSite As SPWeb = cntListSite.OpenWeb()
 
         cntLists = cntSubSite.Lists
         xintProgressValue = 0.0
@@ -387,6 +396,8 @@ EH:
 
             If processStatusUpdater.IsCancelRequested = True Then
                 processStatusUpdater.CancelProcess()
+                cntSubSite.Dispose()
+                cntListSite.Dispose()
                 Exit Sub
             End If
 
@@ -485,6 +496,7 @@ EH:
             cntSubSite.Dispose()
             cntSubSite = Nothing
         End If
+        If Not cntListSite Is Nothing Then cntListSite.Dispose()
         TargetTree.Refresh()
         Me.Cursor = Cursors.Default
 
@@ -492,6 +504,9 @@ EH:
 
 EH:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("frmConnect", "LoadLists()", Err.Description)
+        If Not cntSubSite Is Nothing Then cntSubSite.Dispose()
+        If Not cntListSite Is Nothing Then cntListSite.Dispose()
+        Me.Cursor = Cursors.Default
 
 
     End Sub
@@ -564,7 +579,9 @@ EH:
 
         permissionMessage = vbCrLf & vbCrLf & "- Basic rights (View Pages, Browse Directories, Manage Lists) are enabled for the corresponding web application" & vbCrLf & "- Currently logged on user account has basic rights (View Pages, Browse Directories, Manage Lists) in the respective site"
 
-        openWeb = New SPSite(siteurl).OpenWeb
+        Dim permSite As SPSite = Nothing
+        permSite = New SPSite(siteurl)
+        openWeb = permSite.OpenWeb
         If Not openWeb Is Nothing Then
             If Not openWeb.DoesUserHavePermissions(SPBasePermissions.BrowseDirectories) Then
                 flag = False
@@ -577,16 +594,20 @@ EH:
                 openWeb.Dispose()
                 openWeb = Nothing
             End If
+            permSite.Dispose()
             If flag = False Then
                 MsgBox("Unable to connect to '" & siteurl & "'. Please ensure the following:" & permissionMessage, MsgBoxStyle.Exclamation, AppCore.AppEnvironment.AppInfo().ProductName)
             End If
             Return flag
         End If
+        If Not permSite Is Nothing Then permSite.Dispose()
         Exit Function
 
 EH:
         MsgBox(Err.Description & vbCrLf & vbCrLf & "Please ensure currently logged on user has permission to access the database.", MsgBoxStyle.Exclamation, AppCore.AppEnvironment.AppInfo().ProductName)
         ErrorLog.ActiveErrorLogWriter.WriteToLog("frmConnect", "CheckPermission()", Err.Description)
+        If Not openWeb Is Nothing Then openWeb.Dispose()
+        If Not permSite Is Nothing Then permSite.Dispose()
         Return False
     End Function
 
