@@ -244,6 +244,7 @@ Partial Public Class CriteriaPage
         End If
         ' This needs a current row. The dialog receives the row's URL (cell 1), its filter (cell
         ' 5) and the grid itself.
+        If CriteriaGrid.CurrentRow Is Nothing Then Exit Sub
         CriteriaEntryForm = New CriteriaForm2(ReportManager.CurrentReport.ReportName, ReportTitle, CStr(CriteriaGrid.CurrentRow.Cells(1).Value), CriteriaGrid, CStr(CriteriaGrid.CurrentRow.Cells(5).Value))
         Try
             CriteriaEntryForm.ShowDialog()
