@@ -833,12 +833,14 @@ Public Class EmailSettingsForm
                                     End If
                                     frmCustomize.ResolvedName = ""
                                     strEmailIDs = ""
+                                    frmCustomize.Dispose()
                                     frmCustomize = Nothing
 
                                 Else
                                     displayName = str
                                     RetrieveDirectoryUsers = RetrieveDirectoryUsers & displayName & ";"
                                     AddItem(displayName, False, "", "")
+                                    frmCustomize.Dispose()
                                 End If
 
                             Else
@@ -1004,12 +1006,14 @@ Public Class EmailSettingsForm
                                     End If
                                     frmCustomize.ResolvedName = ""
                                     strEmailIDs = ""
+                                    frmCustomize.Dispose()
                                     frmCustomize = Nothing
 
                                 Else
                                     displayName = str
                                     ResolveDirectoryUser = ResolveDirectoryUser & displayName & ";"
                                     bChecked = False
+                                    frmCustomize.Dispose()
                                 End If
 
                             Else
@@ -1048,12 +1052,13 @@ Public Class EmailSettingsForm
         End Try
     End Function
 
+    Private ReadOnly TypingFont As New Font("Arial", 8, FontStyle.Regular)
     ''' <summary>
     ''' Without this, typed characters would take on the red or underlined style of the text
     ''' inserted last.
     ''' </summary>
     Private Sub rtbAddress_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToAddressTextBox.KeyPress
-        ToAddressTextBox.SelectionFont = New Font("Arial", 8, FontStyle.Regular)
+        ToAddressTextBox.SelectionFont = TypingFont
 
         ToAddressTextBox.SelectionColor = Color.Black
 

@@ -89,9 +89,10 @@ Partial Public Class DeliveryOptionsPage
             End If
         End If
 
-        ' Toggling Publish sets the stored choice to the "Do not overwrite" caption, whichever
-        ' radio button is checked at that moment.
+        ' Toggling Publish sets the stored choice to the caption of the checked radio button,
+        ' or to the "Do not overwrite" caption when none is checked.
         PublishOverwriteOption = Replace(DoNotOverwriteRadioButton.Text, "&", "")
+        ReportOverwriteStatus_CheckedChanged(sender, e)
 
     End Sub
 
@@ -328,8 +329,9 @@ Partial Public Class DeliveryOptionsPage
                 End If
 
                 ExportFolderDialog.Description = "Select the place where you want to export the selected report. Then click OK button"
-                ExportFolderDialog.ShowDialog()
-                ExportPathTextBox.Text = ExportFolderDialog.SelectedPath
+                If ExportFolderDialog.ShowDialog() = DialogResult.OK Then
+                    ExportPathTextBox.Text = ExportFolderDialog.SelectedPath
+                End If
             End Using
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("DeliveryOptionsPage", "cmdExportBrowse_Click()", ex.Message)
@@ -366,7 +368,7 @@ Partial Public Class DeliveryOptionsPage
             ' overwrite", "O&verwrite" gives "Overwrite", and "Crea&te a new version" gives
             ' "Create a new version". Renaming a caption stops a saved choice from being restored.
             ' This must come after checking PublishCheckBox, because when that box changes,
-            ' chkPublish_CheckedChanged resets the stored option to "Do not overwrite".
+            ' chkPublish_CheckedChanged resets the stored option from the radio buttons.
             If ReportManager.CurrentReport.PublishFormat = "Do not overwrite" Then
                 DoNotOverwriteRadioButton.Checked = True
             ElseIf ReportManager.CurrentReport.PublishFormat = "Overwrite" Then
@@ -642,10 +644,10 @@ Partial Public Class DeliveryOptionsPage
         ' Only an OK result replaces the publish URL.
         If LaunchListTreeListBox.DialogResult = DialogResult.OK Then
             PublishUrlTextBox.Text = LaunchListTreeListBox.SelectedUrl
-            LaunchListTreeListBox.Close()
-            LaunchListTreeListBox.Dispose()
-            LaunchListTreeListBox = Nothing
         End If
+        LaunchListTreeListBox.Close()
+        LaunchListTreeListBox.Dispose()
+        LaunchListTreeListBox = Nothing
 
     End Sub
 
@@ -693,6 +695,7 @@ Partial Public Class DeliveryOptionsPage
             End If
 
         End If
+        EmailSettingsObj.Dispose()
         EmailSettingsObj = Nothing
     End Sub
 
@@ -781,7 +784,7 @@ Partial Public Class DeliveryOptionsPage
         Dim strDisName As String
         Dim strMailName As String
         Dim bValidMailAddress As Boolean
-        Dim objConn As OleDb.OleDbConnection
+        Dim objConn As OleDb.OleDbConnection = Nothing
         Dim da As OleDb.OleDbDataAdapter
         Dim ds As DataSet
         Dim dt As DataTable
@@ -802,6 +805,8 @@ Partial Public Class DeliveryOptionsPage
             AD_All_users = "LDAP://" & AD_All_users
             If Not String.IsNullOrEmpty(names) Then
 
+                ' The box is rebuilt only from the tokens written during this call.
+                ToAddressTextBox.Text = ""
                 array_linestr = names.Split(separator)
                 For Each linestr In array_linestr
                     strDisName = ""
@@ -826,9 +831,6 @@ Partial Public Class DeliveryOptionsPage
                         da.Fill(ds, "ADUsers")
                         objConn.Close()
                         dt = ds.Tables("ADUsers")
-                        If dt.Rows.Count > 0 Then
-                            ToAddressTextBox.Text = ""
-                        End If
                         If (dt.Rows.Count > 0 And dt.Rows.Count < 2) Then
                             For Each dr In dt.Rows
                                 strMailName = dr(0).ToString
@@ -890,11 +892,14 @@ Partial Public Class DeliveryOptionsPage
                                     End If
                                     CIDObject.ClassNameConfiguration = ""
                                     strClassName = ""
+                                    CIDObject.Dispose()
                                     CIDObject = Nothing
                                 Else
                                     ' Closing the dialog any other way keeps the typed text, shown
                                     ' as an unresolved red token.
                                     strDisName = linestr
+                                    strClassName = ""
+                                    CIDObject.Dispose()
 
 
                                     was &= strDisName & ";"
@@ -924,16 +929,21 @@ Partial Public Class DeliveryOptionsPage
         Catch ex As Exception
             was = ""
             ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "RetrieveActiveDirectoryUsers()", ex.Message)
+        Finally
+            If objConn IsNot Nothing Then
+                objConn.Dispose()
+            End If
         End Try
         Return was
     End Function
 
+    Private ReadOnly TypingFont As New System.Drawing.Font("Arial", 10, FontStyle.Regular)
     ''' <summary>
     ''' Typed text would otherwise take on the format of the token before the caret. This resets the
     ''' insertion format to plain black before each key.
     ''' </summary>
     Private Sub rtbToAddress_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToAddressTextBox.KeyPress
-        ToAddressTextBox.SelectionFont = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
+        ToAddressTextBox.SelectionFont = TypingFont
         ToAddressTextBox.SelectionColor = Color.Black
     End Sub
     Public Function ValidateRecipients(ByVal rtbToAddress As RichTextBox, ByRef getMailAddress As String) As Boolean
@@ -953,7 +963,7 @@ Partial Public Class DeliveryOptionsPage
                     ' piece and a value from the previous piece is never carried over.
                     getMailAddress = ""
                     If Not String.IsNullOrEmpty(Stringarray(Count)) Then
-                        If IsValidMailAddress(Stringarray(Count)) Then
+                        If IsValidMailAddress(Stringarray(Count).Trim) Then
                             getMailAddress = Stringarray(Count).Trim
                         Else
                             Dim idClassObj As New ActiveDirectory("Admin Report Kit for SharePoint 2007", "Admin Report Kit for SharePoint 2007", AppEnvironment.ApplicationPath & "\log\arksperrorlog.txt")

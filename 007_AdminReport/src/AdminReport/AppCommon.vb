@@ -1876,12 +1876,15 @@ ErrH:
                                         End If
                                         dv._selectedName = ""
                                         matchList = ""
+                                        dv.Dispose()
                                         dv = Nothing
 
                                     Else
                                         ' Cancelling the dialog keeps the entry as typed.
                                         domnus = dmuid
                                         sAdtrs = sAdtrs + domnus + ";"
+                                        matchList = ""
+                                        dv.Dispose()
                                     End If
                                 Else
                                     sAdtrs = sAdtrs + domnus + ";"
