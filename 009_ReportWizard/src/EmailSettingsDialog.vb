@@ -128,7 +128,7 @@ Public Class EmailSettingsDialog
         Dim EmailsList() As String
         Dim SvCmd As String
         Dim Acmndo As OleDbDataAdapter
-        Dim conn As OleDbConnection
+        Dim conn As OleDbConnection = Nothing
         Dim AdsPath As String = ""
         Dim argDelimiter As Char = ";"
         Dim ResolvedEmail As String
@@ -245,11 +245,14 @@ Public Class EmailSettingsDialog
                                     ' Clearing the candidate list keeps one entry's matches out of
                                     ' the next entry's chooser.
                                     UserEmails = ""
+                                    showemailaddress.Dispose()
                                     showemailaddress = Nothing
                                 Else
                                     displayname1 = InputName
                                     DisplainNames = DisplainNames & displayname1 & ";"
                                     AddRecipient(displayname1, False)
+                                    UserEmails = ""
+                                    showemailaddress.Dispose()
                                 End If
 
                             Else
@@ -280,14 +283,19 @@ Public Class EmailSettingsDialog
             ' entries added before the failure.
             DisplainNames = ""
             ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "RetrieveActiveDirectoryUsers()", ex.Message)
+        Finally
+            If conn IsNot Nothing Then
+                conn.Dispose()
+            End If
         End Try
         Return DisplainNames
     End Function
 
+    Private ReadOnly TypingFont As New Font("Arial", 10, FontStyle.Regular)
     Private Sub ToAddressBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToAddressBox.KeyPress
         ' Typed text is reset to regular black so it does not inherit the underline or red of a
         ' neighbouring name.
-        ToAddressBox.SelectionFont = New Font("Arial", 10, FontStyle.Regular)
+        ToAddressBox.SelectionFont = TypingFont
         ToAddressBox.SelectionColor = Color.Black
     End Sub
 
