@@ -351,6 +351,7 @@ Err_Handler:
             Next
             FieldsTreeView.EndUpdate()
         Catch ex As Exception
+            FieldsTreeView.EndUpdate()
             ErrorLog.ActiveErrorLogWriter.WriteToLog("Filter", "Filter_Load()", ex.Message)
         End Try
     End Sub

@@ -142,6 +142,7 @@ Public Class FieldSelectionPage
             If (strReportCode <> "") And (strEntityDisplayName <> "") Then
                 AvailableFieldsList.Items.Clear()
                 AvailableFieldsList.BeginUpdate()
+                Try
                 If AppCore.DateFieldHelper.IsDailyLogEntity(strEntityDisplayName) = True Then
                     'Daily Log - Dynamic Fields between the start date and end date
                     strTemp = AppCore.DateFieldHelper.GetDailyLogFields(strEntityDisplayName)
@@ -172,7 +173,9 @@ Public Class FieldSelectionPage
                         Next
                     End If
                 End If
-                AvailableFieldsList.EndUpdate()
+                Finally
+                    AvailableFieldsList.EndUpdate()
+                End Try
             End If
             Me.Cursor = Cursors.Default
 
@@ -186,16 +189,17 @@ Public Class FieldSelectionPage
         Dim k As Integer = 0
         Try
             If SelectedFieldsList.SelectedItems.Count > 0 Then
+                If SelectedFieldsList.GetSelected(0) Then k = 1
                 For i As Integer = 1 To SelectedFieldsList.Items.Count - 1
                     If k < SelectedFieldsList.SelectedItems.Count Then
                         If SelectedFieldsList.GetSelected(i) = True Then
-                            ' Inserting at 0 shifts the original to i + 1, which is removed after
-                            ' the text check. For example, A,B,C with C selected becomes C,A,B,C,
-                            ' then C,A,B. The loop starts at 1 because the item at 0 is already
-                            ' first.
-                            SelectedFieldsList.Items.Insert(0, SelectedFieldsList.Items(i))
-                            SelectedFieldsList.SetSelected(0, True)
-                            If SelectedFieldsList.Items(i + 1).ToString = SelectedFieldsList.Items(0).ToString Then
+                            ' Inserting at k, after the fields already moved, shifts the original
+                            ' to i + 1, which is removed after the text check. For example, A,B,C
+                            ' with C selected becomes C,A,B,C, then C,A,B. The loop starts at 1
+                            ' because the item at 0 is already first, and counts it in k.
+                            SelectedFieldsList.Items.Insert(k, SelectedFieldsList.Items(i))
+                            SelectedFieldsList.SetSelected(k, True)
+                            If SelectedFieldsList.Items(i + 1).ToString = SelectedFieldsList.Items(k).ToString Then
                                 SelectedFieldsList.Items.RemoveAt(i + 1)
                                 k = (k + 1)
                             End If
@@ -211,15 +215,17 @@ Public Class FieldSelectionPage
         Dim k As Integer = 0
         Try
             If SelectedFieldsList.SelectedItems.Count > 0 Then
+                If SelectedFieldsList.GetSelected(SelectedFieldsList.Items.Count - 1) Then k = 1
                 For i As Integer = (SelectedFieldsList.Items.Count - 2) To 0 Step -1
                     If k < SelectedFieldsList.SelectedItems.Count Then
                         If SelectedFieldsList.GetSelected(i) = True Then
-                            ' The copy is appended and the original at i is removed. For example,
-                            ' A,B,C with A selected becomes A,B,C,A, then B,C,A. The loop starts
-                            ' at Count - 2 because the last item is already last.
-                            SelectedFieldsList.Items.Insert(SelectedFieldsList.Items.Count, SelectedFieldsList.Items(i))
-                            SelectedFieldsList.SetSelected(SelectedFieldsList.Items.Count - 1, True)
-                            If SelectedFieldsList.Items(i).ToString = SelectedFieldsList.Items(SelectedFieldsList.Items.Count - 1).ToString Then
+                            ' The copy goes in before the k fields already moved and the original
+                            ' at i is removed. For example, A,B,C with A selected becomes A,B,C,A,
+                            ' then B,C,A. The loop starts at Count - 2 because the last item is
+                            ' already last, and counts it in k.
+                            SelectedFieldsList.Items.Insert(SelectedFieldsList.Items.Count - k, SelectedFieldsList.Items(i))
+                            SelectedFieldsList.SetSelected(SelectedFieldsList.Items.Count - 1 - k, True)
+                            If SelectedFieldsList.Items(i).ToString = SelectedFieldsList.Items(SelectedFieldsList.Items.Count - 1 - k).ToString Then
                                 SelectedFieldsList.Items.RemoveAt(i)
                                 k = (k + 1)
                             End If
@@ -242,7 +248,7 @@ Public Class FieldSelectionPage
                 For i As Integer = 1 To SelectedFieldsList.Items.Count - 1
                     If k < intTotalItemsSelected Then
 
-                        If SelectedFieldsList.GetSelected(i) = True Then
+                        If SelectedFieldsList.GetSelected(i) = True AndAlso SelectedFieldsList.GetSelected(i - 1) = False Then
                             ' Inserting the copy at i - 1 pushes the original to i + 1, which is
                             ' then removed. For example, A,B,C with B selected becomes B,A,B,C,
                             ' then B,A,C. Walking upward, a moved item lands on an index already
@@ -271,7 +277,7 @@ Public Class FieldSelectionPage
                 For i As Integer = SelectedFieldsList.Items.Count - 2 To 0 Step -1
                     If k < intTempCount Then
 
-                        If SelectedFieldsList.GetSelected(i) = True Then
+                        If SelectedFieldsList.GetSelected(i) = True AndAlso SelectedFieldsList.GetSelected(i + 1) = False Then
                             ' The copy goes in after the next item, and the original at i is
                             ' removed. For example, A,B,C with A selected becomes A,B,A,C, then
                             ' B,A,C. Walking from the bottom up keeps a moved item from being
