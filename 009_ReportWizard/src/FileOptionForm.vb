@@ -159,9 +159,9 @@ Public Class FileOptionForm
             ResultFileNameBox.Text = ResultFileNameBox.Text.Replace(" ", "")
             ' Adjacent masks are split by exactly one space for the Split below. For example,
             ' "<ReportName><DateandTimeStamp>" becomes "<ReportName> <DateandTimeStamp>". The
-            ' value is stored in CurrentReport before it is checked.
-            ReportManager.CurrentReport.FileNameMask = Trim(ResultFileNameBox.Text.Replace("><", "> <"))
-            If Trim(ReportManager.CurrentReport.FileNameMask) = "" Then
+            ' value is stored in CurrentReport only after it is checked.
+            Dim mask As String = Trim(ResultFileNameBox.Text.Replace("><", "> <"))
+            If Trim(mask) = "" Then
                 MsgBox("Select atleast one file name mask.", MsgBoxStyle.Exclamation, DatabaseManager.ApplicationTitle)
                 bFlagOK = False
                 ' Leaves the dialog open without setting DialogResult.
@@ -169,7 +169,7 @@ Public Class FileOptionForm
             End If
             ' Text outside the brackets stays joined to a mask, so "abc<ReportName>" is one token
             ' and is rejected.
-            Dim s() As String = ReportManager.CurrentReport.FileNameMask.Split(" "c)
+            Dim s() As String = mask.Split(" "c)
             For i As Integer = 0 To s.Length - 1
                 If s(i) <> "" Then
                     ' Every mask from any category is accepted here, whatever the current report
@@ -188,6 +188,9 @@ Public Class FileOptionForm
                     End If
                 End If
             Next
+            If bFlagOK Then
+                ReportManager.CurrentReport.FileNameMask = mask
+            End If
         Else
             ' Header mode only checks that both boxes are non-empty. The header value tokens are
             ' not checked, and text of only spaces passes.
