@@ -684,7 +684,7 @@ Module ScheduleJobs
 
                                         For lngCount As Integer = 0 To paramstr.Length() - 1
                                             paramstr(lngCount) = paramstr(lngCount).Trim()
-                                            paramBody = paramstr(lngCount).Split(New String() {": "}, StringSplitOptions.None)
+                                            paramBody = paramstr(lngCount).Split(New String() {": "}, 2, StringSplitOptions.None)
 
                                             reportPropertyName = paramBody(0).ToString
                                             reportPropertyValue = paramBody(1).ToString

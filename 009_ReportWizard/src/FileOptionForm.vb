@@ -146,6 +146,7 @@ Public Class FileOptionForm
         ' The token goes in at the caret, and the caret then moves past it so repeated inserts
         ' stay in click order. For example, with "<ReportName>" and the caret at 12, inserting
         ' "<SiteName>" (10 chars) puts the caret at 22.
+        If FileNameMaskList.FocusedItem Is Nothing Then Exit Sub
         Dim x As Object = "<" & FileNameMaskList.FocusedItem.Text & ">"
         start = ResultFileNameBox.SelectionStart
         ResultFileNameBox.Text = ResultFileNameBox.Text.Insert(start, x)
@@ -222,6 +223,7 @@ Public Class FileOptionForm
             isFirstInsert = False
         End If
         Dim start As Integer
+        If HeaderMaskList.FocusedItem Is Nothing Then Exit Sub
         Dim x As Object = "<" & HeaderMaskList.FocusedItem.Text & ">"
         start = ResultHeaderValueBox.SelectionStart
         ResultHeaderValueBox.Text = ResultHeaderValueBox.Text.Insert(start, x)
@@ -235,6 +237,7 @@ Public Class FileOptionForm
             isFirstInsert = False
         End If
         Dim start As Integer
+        If FileNameMaskList.FocusedItem Is Nothing Then Exit Sub
         Dim x As Object = "<" & FileNameMaskList.FocusedItem.Text & ">"
         start = ResultFileNameBox.SelectionStart
         ResultFileNameBox.Text = ResultFileNameBox.Text.Insert(start, x)
@@ -248,6 +251,7 @@ Public Class FileOptionForm
             isFirstInsert = False
         End If
         Dim start As Integer
+        If HeaderMaskList.FocusedItem Is Nothing Then Exit Sub
         Dim x As Object = "<" & HeaderMaskList.FocusedItem.Text & ">"
         start = ResultHeaderValueBox.SelectionStart
         ResultHeaderValueBox.Text = ResultHeaderValueBox.Text.Insert(start, x)

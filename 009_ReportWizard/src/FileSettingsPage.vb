@@ -19,8 +19,8 @@ Public Class FileSettingsPage
 
     Private pageReady As Boolean
     ''' <summary>
-    ''' Set to "Separate File" only when Initialize finds that header or the radio is clicked; until
-    ''' then it is Nothing, and ValidateSettings copies it to Header as it stands.
+    ''' Set to "Separate File" when Initialize finds that header, the radio is clicked, or
+    ''' ValidateSettings finds the radio checked; ValidateSettings then copies it to Header.
     ''' </summary>
     Dim filetype As String
 
@@ -31,6 +31,7 @@ Public Class FileSettingsPage
     ''' <remarks></remarks>
     Public Overrides Function ValidateSettings() As Boolean
         Dim ret As Boolean = True
+        If SeparateFileRadio.Checked Then filetype = "Separate File"
         ReportManager.CurrentReport.Header = filetype
         ' The radio is hidden and starts checked in the designer, and nothing on this page clears
         ' it, so this branch always runs.
@@ -202,10 +203,10 @@ Public Class FileSettingsPage
             Dim Item As String()
             For Each Header In ReportManager.CurrentReport.FieldNames
                 If Header <> "" Then
-                    ' Only the text between the first and second ": " becomes the value:
-                    ' "Criteria: a: b" gives "Criteria" and "a". An entry without ": " has no
+                    ' All text after the first ": " becomes the value:
+                    ' "Criteria: a: b" gives "Criteria" and "a: b". An entry without ": " has no
                     ' Item(1).
-                    Item = Header.Split(New String() {": "}, System.StringSplitOptions.None)
+                    Item = Header.Split(New String() {": "}, 2, System.StringSplitOptions.None)
                     Me.HeaderMaskList.Items.Add(Item(0)).SubItems.Add(Item(1))
 
                 Else
@@ -355,6 +356,7 @@ Public Class FileSettingsPage
         If ModifyFileName.DialogResult = DialogResult.OK Then
             Me.FileNameMaskTextBox.Text = ModifyFileName.ResultFileNameBox.Text
         End If
+        ModifyFileName.Dispose()
     End Sub
 
     Private Sub ModifyReportHeaderButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ModifyReportHeaderButton.Click
@@ -371,6 +373,7 @@ Public Class FileSettingsPage
 
             End If
         End If
+        ModifyReportHead.Dispose()
     End Sub
 
     Private Sub RemoveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveButton.Click

@@ -2429,10 +2429,10 @@ ErrH:
                         For lineIndex As Integer = 0 To propertyLines.Length - 1
                             propertyLines(lineIndex) = propertyLines(lineIndex).Trim
                             If propertyLines(lineIndex) = "" Then Continue For
-                            ' Only the text between the first and second ": " is used: "Note: a:
-                            ' b" gives header "Note" and value "a". A line such as "Site: <URL>
-                            ' (<Scope>)" gets both placeholders replaced.
-                            Dim parts() As String = propertyLines(lineIndex).Split(New String() {": "}, StringSplitOptions.None)
+                            ' All text after the first ": " is the value: "Note: a: b" gives header
+                            ' "Note" and value "a: b". A line such as "Site: <URL> (<Scope>)" gets
+                            ' both placeholders replaced.
+                            Dim parts() As String = propertyLines(lineIndex).Split(New String() {": "}, 2, StringSplitOptions.None)
                             Dim headerName As String = parts(0).ToString()
                             Dim headerValue As String = parts(1).ToString()
                             headerValue = headerValue.Replace("<Report Name>", nmerepor)
