@@ -34,7 +34,7 @@ Friend Module GridDisplayFunctions2
 
 #Region "API Declare Statements - ARKSP"
 
-    Declare Function LockWindowUpdate Lib "user32" Alias "LockWindowUpdate" (ByVal hwndLock As Long) As Long
+    Declare Function LockWindowUpdate Lib "user32" Alias "LockWindowUpdate" (ByVal hwndLock As IntPtr) As Integer
 
 #End Region
 

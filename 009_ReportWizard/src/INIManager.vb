@@ -179,7 +179,7 @@ Public Class ReportWindow
     ''' <summary>
     ''' Freezes repainting of one window. Only one window can be locked at a time.
     ''' </summary>
-    Public Declare Function LockWindowUpdate Lib "user32" Alias "LockWindowUpdate" (ByVal hwndLock As Long) As Long
+    Public Declare Function LockWindowUpdate Lib "user32" Alias "LockWindowUpdate" (ByVal hwndLock As IntPtr) As Integer
 
     Private Const ModuleName = "ReportManager"
 

@@ -13,7 +13,7 @@ Public Class ReportManager
 	Public Shared PendingReportCount As Integer
 	Public Shared CurrentReport As New ReportSettings
 	Private Const ReportManagerLog As String = "ReportManager"
-	Public Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As Long) As Long
+	Public Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As IntPtr) As Integer
 	Public Shared ReportGrid As New DataGridView
 	Public Shared DetailGrid As New DataGridView
 	Public Shared SummaryGrid As New DataGridView
