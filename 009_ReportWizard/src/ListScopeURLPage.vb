@@ -23,8 +23,7 @@ Partial Public Class ListScopeUrlPage
     End Sub
 
     Public Overrides Function ValidatePage() As Boolean
-        ' Any runtime error is logged and execution resumes at the statement after the failing
-        ' one, so the function still returns whatever isValid holds at that point.
+        ' Any runtime error is logged and the function returns False.
         On Error GoTo errHandler
         Dim strmark1 As String = "Please ensure the following:" & vbCrLf & vbCrLf & _
         "- Valid library URL" & vbCrLf & _
@@ -141,7 +140,7 @@ Partial Public Class ListScopeUrlPage
 
 errHandler:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListScopeURLPage", "DoesPageContainValidData()", Err.Number & vbTab & Err.Description)
-        Resume Next
+        Return False
     End Function
 
     Public Overrides Sub SaveState()
@@ -189,7 +188,8 @@ errHandler:
 
             Dim eURL As String = ListUrlBox.Text
             Dim webcol As Microsoft.SharePoint.SPListTemplateCollection
-            Dim web As Microsoft.SharePoint.SPWeb = New SPSite(eURL).OpenWeb
+            Dim site As SPSite = New SPSite(eURL)
+            Dim web As Microsoft.SharePoint.SPWeb = site.OpenWeb
             webcol = web.ListTemplates
             Dim listtemp As Microsoft.SharePoint.SPListTemplate
 
@@ -228,13 +228,17 @@ errHandler:
                 web.Dispose()
                 web = Nothing
             End If
+            site.Dispose()
         End If
         GC.Collect()
         Me.Cursor = Cursors.Default
         Exit Sub
 errHandler:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ListScopeURLPage", "cmdListTypes_Click()", Err.Number & vbTab & Err.Description)
-        Resume Next
+        If ListTypeBox.Items.Count = 0 Then ListTypeBox.Items.Add("All")
+        ListTypeBox.SelectedIndex = 0
+        Me.Cursor = Cursors.Default
+        MsgBox("Unable to load list types from '" & Trim(ListUrlBox.Text) & "'.", 48, AppCore.AppEnvironment.AppInfo.Title)
     End Sub
 
     Private Sub OpenURL(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseListButton.Click
