@@ -82,7 +82,7 @@ Public Class NewReportForm
         ' On the first arrival at PRCriteriaPage or ReportSummaryPage this steps back and forward
         ' once more, so that page is entered a second time. m_FirstTime stops the nested Next
         ' click from repeating the round trip.
-        If Not m_FirstTime AndAlso ((wizard.CurrentPage.Name = "PRCriteriaPage") Or (wizard.CurrentPage.Name = "ReportSummaryPage")) Then
+        If Not m_FirstTime AndAlso ((wizard.CurrentPage.Name = "PRCriteriaPage") Or (wizard.CurrentPage.Name = "PRReportSummaryPage")) Then
             m_FirstTime = True
             BackButton_Click(Me, Nothing)
             NextButton_Click(Me, Nothing)
