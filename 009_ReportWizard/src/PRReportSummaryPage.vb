@@ -207,7 +207,7 @@ Public Class PRReportSummaryPage
                 ' Keeps the text after the last "|", e.g. "A|B|Landscape" gives "Landscape". With
                 ' no "|", InStrRev returns 0 and the whole value is shown. The length argument may
                 ' run past the end, which Mid allows.
-                SummaryGrid(1, SummaryGrid.RowCount - 1).Value = Mid(ReportManager.CurrentReport.Footer, InStrRev(ReportManager.CurrentReport.Footer, "|") + 1, Len(ReportManager.CurrentReport.Footer) - 1)
+                SummaryGrid(1, SummaryGrid.RowCount - 1).Value = Mid(ReportManager.CurrentReport.Footer, InStrRev(ReportManager.CurrentReport.Footer, "|") + 1, Len(ReportManager.CurrentReport.Footer))
             End If
             SummaryGrid.RowCount += 1
             SummaryGrid(0, SummaryGrid.RowCount - 1).Value = "File Settings"
