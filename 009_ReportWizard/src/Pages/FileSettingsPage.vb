@@ -293,7 +293,8 @@ Namespace Global.Pages
                 caretNeedsMove = False
             End If
 
-            ' Needs a focused list item. It throws if the list was left empty.
+            ' Needs a focused list item. Nothing is inserted if the list was left empty.
+            If Me.FileNameMaskList.FocusedItem Is Nothing Then Exit Sub
             obj = "<" & DirectCast(Me.FileNameMaskList.FocusedItem.Text, String) & ">"
 
             ' Read before assigning Text, because setting Text resets the caret to 0.
@@ -316,6 +317,7 @@ Namespace Global.Pages
 
             ' Same insertion as the Insert button. The caret position must be read before Text is
             ' reassigned.
+            If Me.FileNameMaskList.FocusedItem Is Nothing Then Exit Sub
             Dim obj As Object = "<" & DirectCast(Me.FileNameMaskList.FocusedItem.Text, String) & ">"
             Dim _lenght As Integer = ResultFileNameBox.SelectionStart
             ResultFileNameBox.Text = ResultFileNameBox.Text.Insert(_lenght, obj)
