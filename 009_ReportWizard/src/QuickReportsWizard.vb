@@ -70,8 +70,10 @@ L0:
     End Sub
 
     Private Sub Back_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Back_Button.Click
-        WizardPage_Selection.MoveFocus(NavigationDirection.Backward)
-        Me.Focus()
+        If (Not WizardPage_Selection Is Nothing) Then
+            WizardPage_Selection.MoveFocus(NavigationDirection.Backward)
+            Me.Focus()
+        End If
 
     End Sub
 
@@ -140,9 +142,11 @@ L0:
         End If
         Me.Cursor = Cursors.Default
         Exit Sub
-' Errors are logged, not shown to the user.
+' Errors are logged and the user is told; the wizard stays open.
 L3:
+        Me.Cursor = Cursors.Default
         ErrorLog.ActiveErrorLogWriter.WriteToLog("QuickReportsWizard", "Finish_Button_Click()", Err.Number & vbTab & Err.Description)
+        MsgBox("Unable to finish the Quick Reports wizard.", MsgBoxStyle.Exclamation, AppEnvironment.AppInfo().ProductName)
     End Sub
 
     'The Back and next buttons are enabled and disabled based on the status of the wizard
