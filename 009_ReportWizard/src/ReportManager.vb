@@ -191,10 +191,9 @@ Public Class ReportManager
 						If WebApplicationNames = "" Then
 							WebApplicationNames = "|" & DisplayName
 						Else
-							' Contains is a substring test on the whole list, so a name that
-							' is part of an entry already present counts as present and is not
-							' added.
-							If WebApplicationNames.Contains(DisplayName) = False Then
+							' The name is matched between separators, so only an identical
+							' entry already present counts as present and is not added.
+							If (WebApplicationNames & "|").Contains("|" & DisplayName & "|") = False Then
 								WebApplicationNames = WebApplicationNames & "|" & DisplayName
 							End If
 						End If
@@ -202,7 +201,7 @@ Public Class ReportManager
 						If SiteNames = "" Then
 							SiteNames = "|" & DisplayName
 						Else
-							If SiteNames.Contains(DisplayName) = False Then
+							If (SiteNames & "|").Contains("|" & DisplayName & "|") = False Then
 								SiteNames = SiteNames & "|" & DisplayName
 							End If
 						End If
@@ -210,7 +209,7 @@ Public Class ReportManager
 						If ListNames = "" Then
 							ListNames = "|" & DisplayName
 						Else
-							If ListNames.Contains(DisplayName) = False Then
+							If (ListNames & "|").Contains("|" & DisplayName & "|") = False Then
 								ListNames = ListNames & "|" & DisplayName
 							End If
 						End If
@@ -251,7 +250,7 @@ Public Class ReportManager
 		Dim CurrentReportName As String
 		Dim ActualReportName As String = ""
 		Try
-			Grid.Rows(Grid.RowCount - 1).Cells("DeliveryOption").Value = "Export,Publish"
+			Grid.Rows(RowIndex).Cells("DeliveryOption").Value = "Export,Publish"
 			ReportDetails.Author = Grid.Rows(RowIndex).Cells("ExportPath").Value
 			ReportDetails.Subject = Grid.Rows(RowIndex).Cells("ExportFormat").Value
 			ReportDetails.Keywords = Grid.Rows(RowIndex).Cells("PublishPath").Value
@@ -260,7 +259,7 @@ Public Class ReportManager
 			ReportDetails.Header = Grid.Rows(RowIndex).Cells("FileSettings").Value
 			ReportDetails.Watermark = Grid.Rows(RowIndex).Cells("FileNameMask").Value
 
-			If Grid.Rows(RowIndex).Cells("HeaderNameMasks").Value.ToString() <> "" Then
+			If Convert.ToString(Grid.Rows(RowIndex).Cells("HeaderNameMasks").Value) <> "" Then
 				Dim HeaderNameMasks() As String = Grid.Rows(RowIndex).Cells("HeaderNameMasks").Value.ToString().Split(Chr(13))
 				Dim i As Integer
 				For i = 0 To HeaderNameMasks.Length - 1
@@ -274,15 +273,15 @@ Public Class ReportManager
 			End If
 
 			ReportDetails.Footer = Grid.Rows(RowIndex).Cells("Print").Value
-			ReportDetails.IsLandscape = Grid.Rows(RowIndex).Cells("IsLandscapeMode").Value
+			ReportDetails.IsLandscape = CellToBoolean(Grid.Rows(RowIndex).Cells("IsLandscapeMode").Value, ReportDetails.IsLandscape)
 			' Addition for margin and papersize.
-			ReportDetails.PageMargins.Right = Grid.Rows(RowIndex).Cells("PageRightMargin").Value
-			ReportDetails.PageMargins.Left = Grid.Rows(RowIndex).Cells("PageLeftMargin").Value
-			ReportDetails.PageMargins.Top = Grid.Rows(RowIndex).Cells("PageTopMargin").Value
-			ReportDetails.PageMargins.Bottom = Grid.Rows(RowIndex).Cells("PageBottomMargin").Value
-			ReportDetails.SelectedPaperSize.RawKind = Grid.Rows(RowIndex).Cells("PageRawKind").Value
-			ReportDetails.SelectedPaperSize.Height = Grid.Rows(RowIndex).Cells("PageHeight").Value
-			ReportDetails.SelectedPaperSize.Width = Grid.Rows(RowIndex).Cells("PageWidth").Value
+			ReportDetails.PageMargins.Right = CellToInteger(Grid.Rows(RowIndex).Cells("PageRightMargin").Value, ReportDetails.PageMargins.Right)
+			ReportDetails.PageMargins.Left = CellToInteger(Grid.Rows(RowIndex).Cells("PageLeftMargin").Value, ReportDetails.PageMargins.Left)
+			ReportDetails.PageMargins.Top = CellToInteger(Grid.Rows(RowIndex).Cells("PageTopMargin").Value, ReportDetails.PageMargins.Top)
+			ReportDetails.PageMargins.Bottom = CellToInteger(Grid.Rows(RowIndex).Cells("PageBottomMargin").Value, ReportDetails.PageMargins.Bottom)
+			ReportDetails.SelectedPaperSize.RawKind = CellToInteger(Grid.Rows(RowIndex).Cells("PageRawKind").Value, ReportDetails.SelectedPaperSize.RawKind)
+			ReportDetails.SelectedPaperSize.Height = CellToInteger(Grid.Rows(RowIndex).Cells("PageHeight").Value, ReportDetails.SelectedPaperSize.Height)
+			ReportDetails.SelectedPaperSize.Width = CellToInteger(Grid.Rows(RowIndex).Cells("PageWidth").Value, ReportDetails.SelectedPaperSize.Width)
 			ReportDetails.PrinterName = Grid.Rows(RowIndex).Cells("SMTPServerName").Value
 			ReportDetails.OutputFolder = Grid.Rows(RowIndex).Cells("EmailSenderAddress").Value
 			ReportDetails.Format = Grid.Rows(RowIndex).Cells("EmailOutboundAddress").Value
@@ -338,6 +337,24 @@ Public Class ReportManager
 			End Try
 		End If
 		Return ReportDetails
+	End Function
+
+	Private Shared Function CellToInteger(ByVal Value As Object, ByVal Current As Integer) As Integer
+		Try
+			Return CInt(Value)
+		Catch ex As Exception
+			ErrorLog.ActiveErrorLogWriter.WriteToLog(ReportManagerLog, "CellToInteger()", ex.Message)
+			Return Current
+		End Try
+	End Function
+
+	Private Shared Function CellToBoolean(ByVal Value As Object, ByVal Current As Boolean) As Boolean
+		Try
+			Return CBool(Value)
+		Catch ex As Exception
+			ErrorLog.ActiveErrorLogWriter.WriteToLog(ReportManagerLog, "CellToBoolean()", ex.Message)
+			Return Current
+		End Try
 	End Function
 
 	Public Shared Sub UpdateApplyToValues(ByVal Control As String, ByVal changedReports() As String)
