@@ -173,6 +173,7 @@ Partial Public Class ReportSelectionPage
             ReportTree.EndUpdate()
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("CRReportSelectionPage", "LoadReports()", ex.Message)
+            ReportTree.EndUpdate()
         End Try
     End Sub
 
@@ -217,6 +218,7 @@ Partial Public Class ReportSelectionPage
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("CRReportSelectionPage", "LoadReports()", ex.Message)
+            FieldsTree.EndUpdate()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -228,9 +230,9 @@ Partial Public Class ReportSelectionPage
         Dim boolValidate As Boolean
         ' Category nodes (matched by text) and the root (no parent) are rejected, so only report
         ' leaves pass.
-        If ReportTree.SelectedNode.Text = "Web Application" Or _
+        If ReportTree.SelectedNode Is Nothing OrElse (ReportTree.SelectedNode.Text = "Web Application" Or _
                  ReportTree.SelectedNode.Text = "Site" Or _
-                 ReportTree.SelectedNode.Text = "List" Then
+                 ReportTree.SelectedNode.Text = "List") Then
             boolValidate = False
         Else
             If ReportTree.SelectedNode.Parent Is Nothing Then
