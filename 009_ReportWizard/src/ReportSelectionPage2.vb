@@ -217,10 +217,10 @@ Public Class ReportSelectionPage2
             rootNode.Expand()
             ReportTree.Select()
 
-            ReportTree.EndUpdate()
-
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ReportSelectionPage", "LoadReports()", ex.Message)
+        Finally
+            ReportTree.EndUpdate()
         End Try
     End Sub
 
@@ -358,6 +358,7 @@ Public Class ReportSelectionPage2
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ReportSelectionPage", "LoadReportFields()", ex.Message)
+            FieldsTree.EndUpdate()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
