@@ -64,7 +64,7 @@ ErrHandler:
 
         ' Rejects the root and category levels; only a node with a parent and grandparent is a
         ' report.
-        If ReportsTree.SelectedNode.Parent Is Nothing OrElse _
+        If ReportsTree.SelectedNode Is Nothing OrElse ReportsTree.SelectedNode.Parent Is Nothing OrElse _
            ReportsTree.SelectedNode.Parent.Parent Is Nothing Then
             MessageBox.Show("Select a valid report", AppEnvironment.AppInfo.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
