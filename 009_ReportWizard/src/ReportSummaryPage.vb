@@ -5,6 +5,7 @@ Public Class ReportSummaryPage
 
     Private PageName As String
     Private bEditMode As Boolean
+    Private strOriginalDescription As String
 
     Private Sub OnPageShow(ByVal page As UiFramework.WizardPageBase)
         ClearGrid()
@@ -17,6 +18,9 @@ Public Class ReportSummaryPage
             TemplateNameTextBox.ReadOnly = True
             TemplateNameTextBox.Text = ReportWindow.DefaultOptions.DefaultCRTitle
             DescriptionTextBox.Text = ReportWindow.DefaultOptions.DefaultCRDescription
+            ' Taken on the first show only; leaving the page stores the box text in
+            ' DefaultCRDescription, so a later show would hide the change.
+            If strOriginalDescription Is Nothing Then strOriginalDescription = Trim(DescriptionTextBox.Text)
             DescriptionTextBox.Focus()
         End If
     End Sub
@@ -93,7 +97,7 @@ Public Class ReportSummaryPage
                         TemplateNameTextBox.Focus()
                     End If
                 Else
-                    If (ReportWindow.DefaultOptions.DefaultCRDescription <> Trim(DescriptionTextBox.Text)) Then
+                    If (strOriginalDescription <> Trim(DescriptionTextBox.Text)) Then
                         DatabaseManager.IsExportLoaded = True
                     End If
                     Return True
