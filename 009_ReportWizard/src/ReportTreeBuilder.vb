@@ -60,11 +60,12 @@ ErrorHandler:
                 ' The category description goes in Tag, as the root's server details do.
                 Sub_ConditionNode.Tag = Column_Name(2)
                 Sub_ConditionNode.NodeFont = New Drawing.Font(Node.TreeView.Font, FontStyle.Regular)
-                ' Split of an empty list returns one empty string, so a category without
-                ' reports gets a single blank child.
+                ' Split of an empty list returns one empty string, which is skipped so a
+                ' category without reports gets no blank child.
                 Sub_NodeChildText = Split(AppCore.ReportCatalog.GetReportList(Column_Name(0)), ";")
                 Array.Sort(Sub_NodeChildText)
                 For Each ChildNodeText_In As String In Sub_NodeChildText
+                    If ChildNodeText_In = "" Then Continue For
                     Dim Sub_ChildNode As TreeNode = Sub_ConditionNode.Nodes.Add(ChildNodeText_In)
                     Sub_ChildNode.NodeFont = Sub_ConditionNode.NodeFont
 
