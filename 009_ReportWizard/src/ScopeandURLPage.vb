@@ -32,10 +32,11 @@ Public Class ScopeAndUrlPage
         Cursor.Current = Cursors.WaitCursor
 
         If IsValidInput() = True Then
+            Dim intRowCountBefore As Integer = ScopeAndUrlGrid.RowCount
             AddUrlToTheList(SiteUrlComboBox.Text)
             ' PendingReportCount tracks rows to be inserted into the report details table;
             ' BeforeEnter resets it and Remove decrements it.
-            ReportManager.PendingReportCount += 1
+            If ScopeAndUrlGrid.RowCount > intRowCountBefore Then ReportManager.PendingReportCount += 1
         End If
 
         SiteUrlComboBox.Focus()
@@ -599,7 +600,7 @@ Public Class ScopeAndUrlPage
                 End If
             End If
 
-            If Not (UCase(strURL) = "ALL") Or Not (strURL = "NOT APPLICABLE") Then
+            If UCase(strURL) = "ALL/" Or UCase(strURL) = "NOT APPLICABLE/" Then
                 If strURL.EndsWith("/") Then
                     strURL = Mid(strURL, 1, strURL.Length - 1)
                 End If
@@ -767,14 +768,21 @@ Public Class ScopeAndUrlPage
                     ConnectedSiteOnlyOption.Checked = True
                     SelectedScope = Replace(ConnectedSiteOnlyOption.Text, "&", "")
                 Case Else
-                    AllSitesOption.Checked = False
+                    If DatabaseManager.IsReportLoaded = False Then AllSitesOption.Checked = False
                     AllSitesOption.Enabled = True
                     ConnectedAndSubSitesOption.Enabled = True
                     ConnectedSiteOnlyOption.Enabled = True
                     If DatabaseManager.IsReportLoaded = False Then
                         ConnectedSiteOnlyOption.Checked = True
                     End If
-                    SelectedScope = Replace(ConnectedSiteOnlyOption.Text, "&", "")
+                    ' The scope text follows the checked option, so a loaded report keeps its choice.
+                    If AllSitesOption.Checked Then
+                        SelectedScope = Replace(AllSitesOption.Text, "&", "")
+                    ElseIf ConnectedAndSubSitesOption.Checked Then
+                        SelectedScope = Replace(ConnectedAndSubSitesOption.Text, "&", "")
+                    Else
+                        SelectedScope = Replace(ConnectedSiteOnlyOption.Text, "&", "")
+                    End If
             End Select
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ScopeandURLPage", "SetSiteOptionsStatus()", ex.Message)
@@ -791,9 +799,9 @@ Public Class ScopeAndUrlPage
                     ConnectedListOnlyOption.Checked = True
                     ConnectedListOnlyOption.Enabled = True
                 Case Else
-                    AllListsInConnectedAndSubSitesOption.Checked = False
+                    If DatabaseManager.IsReportLoaded = False Then AllListsInConnectedAndSubSitesOption.Checked = False
                     AllListsInConnectedAndSubSitesOption.Enabled = True
-                    AllListsInConnectedSiteOption.Checked = False
+                    If DatabaseManager.IsReportLoaded = False Then AllListsInConnectedSiteOption.Checked = False
                     AllListsInConnectedSiteOption.Enabled = True
             End Select
             ' A fresh report starts on connected list only; a loaded one keeps its checked option.
@@ -801,7 +809,14 @@ Public Class ScopeAndUrlPage
                 ConnectedListOnlyOption.Checked = True
             End If
             ConnectedListOnlyOption.Enabled = True
-            SelectedScope = Replace(ConnectedListOnlyOption.Text, "&", "")
+            ' The scope text follows the checked option, so a loaded report keeps its choice.
+            If AllListsInConnectedAndSubSitesOption.Checked Then
+                SelectedScope = Replace(AllListsInConnectedAndSubSitesOption.Text, "&", "")
+            ElseIf AllListsInConnectedSiteOption.Checked Then
+                SelectedScope = Replace(AllListsInConnectedSiteOption.Text, "&", "")
+            Else
+                SelectedScope = Replace(ConnectedListOnlyOption.Text, "&", "")
+            End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ScopeandURLPage", "SetListOptionsStatus()", ex.Message)
         End Try
@@ -854,8 +869,9 @@ Public Class ScopeAndUrlPage
                         BrowseButton.Enabled = False
 
                         If IsValidInput() = True Then
+                            Dim intRowCountBefore As Integer = ScopeAndUrlGrid.RowCount
                             AddUrlToTheList(SiteUrlComboBox.Text)
-                            ReportManager.PendingReportCount += 1
+                            If ScopeAndUrlGrid.RowCount > intRowCountBefore Then ReportManager.PendingReportCount += 1
                         End If
 
                         SetGridColumnsWidth()
@@ -1075,7 +1091,7 @@ ErrHandler:
     ''' </summary>
     Private Function GetBrowseLevel(ByVal scope As String) As Integer
         Select Case UCase(scope)
-            Case "WEB APPLICATION"
+            Case "WEB APPLICATION", "WEBAPPLICATION"
                 GetBrowseLevel = IIf(AllWebApplicationsOption.Checked, 1, 2)
             Case "SITE"
                 If AllSitesOption.Checked Then
@@ -1351,9 +1367,8 @@ ErrorHandler:
 
 ErrorHandler:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ScopeandURLPage", "IsValidListData()", CStr(Err.Number) & vbTab & Err.Description)
-        ' Execution continues at the statement after the one that failed, so checking goes on with
-        ' bIsSearchEnabled as it stood.
-        Resume Next
+        ' An error ends the checks, and the URL is treated as not valid.
+        IsValidListData2 = False
 
     End Function
 
