@@ -107,12 +107,13 @@ L0:
         If frmSelectVirtualServer.DialogResult = DialogResult.OK Then
             Call VirtualServerComboBox.Items.Add(frmSelectVirtualServer.SelectedUrl)
         End If
-        If VirtualServerComboBox.Items.Count > 0 Then
+        If frmSelectVirtualServer.DialogResult = DialogResult.OK AndAlso VirtualServerComboBox.Items.Count > 0 Then
             ' Selecting the item changes the text, and TextChanged sets bIsModified, so it is
             ' reset afterwards and a browsed URL skips the text check.
             VirtualServerComboBox.SelectedItem = frmSelectVirtualServer.SelectedUrl
             bIsModified = False
         End If
+        frmSelectVirtualServer.Dispose()
         Exit Sub
 L0:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("VirtualServerScopeURLPage", "cmdBrowseVS_Click()", Err.Number & vbTab & Err.Description)
