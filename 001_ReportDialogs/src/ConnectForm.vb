@@ -277,6 +277,8 @@ err_Renamed:
 ' libraries loaded.
 err_Renamed:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "LoadSubSites()", Err.Number & Chr(9) & Err.Description)
+        If Not rootWeb Is Nothing Then rootWeb.Dispose()
+        If Not siteObj Is Nothing Then siteObj.Dispose()
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -484,6 +486,7 @@ err_Renamed:
         Dim smgIcon As MsgBoxStyle = MsgBoxStyle.Exclamation
         MsgBox(errMsg, smgIcon, AppPaths.AppPaths.GetAppIdentity().ProductName)
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "CheckPermission()", Err.Number & Chr(9) & Err.Description)
+        If Not objSite Is Nothing Then objSite.Dispose()
     End Function
 
     ''' <summary>
@@ -578,7 +581,7 @@ err_Renamed:
         End If
         ' A node coloured red never enables OK, whatever its tag.
         If eventArgs.Node.ForeColor <> Color.Red Then
-            ' "Searching..." placeholders are added without a Tag, so they never enable OK.
+            ' "Searching..." placeholders are added without a Tag, so they turn OK off.
             If eventArgs.Node.Tag <> "" Then
 
                 nodeTag = Split(eventArgs.Node.Tag, "|")
@@ -590,6 +593,8 @@ err_Renamed:
                     End If
                 End If
                 nodeTag = Nothing
+            Else
+                OkButton.Enabled = False
             End If
             nodeTag = Nothing
         Else

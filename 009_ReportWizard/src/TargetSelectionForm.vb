@@ -257,6 +257,8 @@ err_Renamed:
 ' posted so far remain.
 err_Renamed:
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "LoadSubSites()", CStr(Err.Number) & vbTab & Err.Description)
+        If Not rootWeb Is Nothing Then rootWeb.Dispose()
+        If Not siteColl Is Nothing Then siteColl.Dispose()
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -423,6 +425,7 @@ err_Renamed:
 CheckPermissionErr:
         MsgBox(Err.Description & vbCrLf & vbCrLf & "Please ensure currently logged on user is able to access the target web application.", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, AppCore.AppEnvironment.AppInfo().ProductCaption)
         ErrorLog.ActiveErrorLogWriter.WriteToLog("ConnectforPublish", "CheckPermission()", CStr(Err.Number) & vbTab & Err.Description)
+        If Not oSPSite Is Nothing Then oSPSite.Dispose()
     End Function
 
 
@@ -522,6 +525,8 @@ err_Renamed:
                     End If
                 End If
                 arrA = Nothing
+            Else
+                OkButton.Enabled = False
             End If
             arrA = Nothing
         Else
