@@ -97,6 +97,14 @@ Public Class CustomReportsTests
                                                         fields.Add(CStr(available.SelectedItem))
                                                         Find(Of Button)(host.CurrentPage, "AddFieldButton").PerformClick()
                                                     Next
+                                                    ' Move First keeps the picked fields in their order: f0, f2, f1.
+                                                    Dim chosen As ListBox = Find(Of ListBox)(host.CurrentPage, "SelectedFieldsList")
+                                                    chosen.ClearSelected()
+                                                    chosen.SetSelected(0, True)
+                                                    chosen.SetSelected(2, True)
+                                                    Find(Of Button)(host.CurrentPage, "MoveFirstButton").PerformClick()
+                                                    fields.Reverse(1, 2)
+                                                    Assert.Equal(fields, chosen.Items.Cast(Of String)())
                                                     Find(Of Button)(f, "NextButton").PerformClick()
                                                     Find(Of Button)(host.CurrentPage, "EditButton").PerformClick()
                                                     Find(Of Button)(f, "NextButton").PerformClick()

@@ -286,15 +286,33 @@ Public Class WizardPartTests
             Assert.Same(scope, pages.CurrentPage)
             Assert.Equal({"Please select or enter a valid URL.", "Please specify the scope and URL."}, messages)
 
-            scope.SiteUrlComboBox.Text = "http://localhost/Shared Documents"
-            scope.AddButton.PerformClick()
+            For i As Integer = 1 To 2
+                scope.SiteUrlComboBox.Text = "http://localhost/Shared Documents"
+                scope.AddButton.PerformClick()
+            Next
+            Dim pending As Integer = ReportManager.PendingReportCount
             wizard.NextButton.PerformClick()
+            Assert.Equal("Specified URL already exists.", messages.Last())
+            Assert.Equal(1, pending)
             wizard.NextButton.PerformClick()
             Dim delivery As DeliveryOptionsPage = CType(pages.CurrentPage, DeliveryOptionsPage)
             delivery.ExportCheckBox.Checked = False
             wizard.NextButton.PerformClick()
             Assert.Same(delivery, pages.CurrentPage)
             Assert.Equal("Select at least one delivery option.", messages.Last())
+
+            ' Ticking Publish again keeps the checked overwrite choice; an address after "; " is valid.
+            delivery.PublishCheckBox.Checked = True
+            delivery.PublishUrlTextBox.Text = "http://localhost/Shared Documents"
+            delivery.OverwriteRadioButton.Checked = True
+            delivery.PublishCheckBox.Checked = False
+            delivery.PublishCheckBox.Checked = True
+            delivery.EmailCheckBox.Checked = True
+            delivery.ToAddressTextBox.Text = "jane@contoso.test; joe@example.org"
+            wizard.NextButton.PerformClick()
+            Assert.NotSame(delivery, pages.CurrentPage)
+            Assert.Equal("Overwrite", ReportManager.CurrentReport.PublishFormat)
+            Assert.Equal("jane@contoso.test;joe@example.org", ReportManager.CurrentReport.EmailReportTo)
         End Using
     End Sub
 
@@ -391,5 +409,68 @@ Public Class WizardPartTests
             Assert.Equal(DialogResult.OK, wizard.DialogResult)
             Assert.Equal({"List Summary", "LIST", "3", "http://localhost/Lists/Announcements"}, {wizard.Context.Label, wizard.Context.Caption, CStr(wizard.Context.Order), wizard.Context.Format})
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub QuickWizardChecksAWebApplicationUrlTypedAfterACancelledBrowse()
+        handlers(GetType(ConnectForm)) = Browse("SharePoint - 80")
+        Using wizard As New WizardForm()
+            wizard.Show()
+            Pump()
+            Dim selection As ReportSelectionPage3 = CType(QuickPages(wizard).CurrentPage, ReportSelectionPage3)
+            selection.ReportsTree.SelectedNode = FindNode(selection.ReportsTree.Nodes, "Site Collection Summary")
+            wizard.NextButton.PerformClick()
+            Dim scope As VirtualServerScopePage = CType(QuickPages(wizard).CurrentPage, VirtualServerScopePage)
+            scope.ConnectedWebApplicationOption.Checked = True
+            scope.BrowseButton.PerformClick()
+            handlers(GetType(ConnectForm)) = Function(f As Form)
+                                                 f.DialogResult = DialogResult.Cancel
+                                                 Return True
+                                             End Function
+            scope.VirtualServerComboBox.Text = "http://elsewhere.test/"
+            scope.BrowseButton.PerformClick()
+            wizard.FinishButton.PerformClick()
+            Assert.NotEqual(DialogResult.OK, wizard.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportsWizardKeepsTheChosenSiteScopeOnReturn()
+        ReportManager.ReportGrid = TaskGrid()
+        Using wizard As New NewReportForm(ReportManager.ReportGrid, False, False)
+            wizard.Show()
+            Pump()
+            Dim pages As PageContainer2 = CType(wizard.MainPanel.Controls(0), PageContainer2)
+            Dim selection As ReportSelectionPage2 = CType(pages.CurrentPage, ReportSelectionPage2)
+            selection.ReportTree.SelectedNode = FindNode(selection.ReportTree.Nodes, "Site Summary")
+            wizard.NextButton.PerformClick()
+            Dim scope As ScopeAndUrlPage = CType(pages.CurrentPage, ScopeAndUrlPage)
+            scope.AllSitesOption.PerformClick()
+            scope.SiteUrlComboBox.Text = "http://localhost"
+            scope.AddButton.PerformClick()
+            wizard.NextButton.PerformClick()
+            wizard.BackButton.PerformClick()
+            Dim kept As Boolean = scope.AllSitesOption.Checked
+            scope.SiteUrlComboBox.Text = "http://localhost/sites/projects"
+            scope.AddButton.PerformClick()
+            Dim added As Object = scope.ScopeAndUrlGrid.Item(0, 1).Value
+            ' Leaves the scope page first: under Mono, disposing its grid runs RowsRemoved with no
+            ' columns.
+            wizard.NextButton.PerformClick()
+            Assert.True(kept)
+            Assert.Equal("All sites in web application", added)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheTaskGridListsAReportWhoseNameIsPartOfAnother()
+        ReportManager.SiteNames = ""
+        For Each name As String In {"Web Parts Utilization", "Web Parts"}
+            Dim report As New ReportSettings With {.ReportPath = name}
+            ReportManager.SetReportTableProperties2(report.ReportData)
+            report.ReportData.Rows.Add("Connected site only", "http://localhost", "", "", "0", " ")
+            ReportManager.LoadReportDetailsIntoTaskGrid2(report, TaskGrid())
+        Next
+        Assert.Equal("|Web Parts Utilization|Web Parts", ReportManager.SiteNames)
     End Sub
 End Class
