@@ -142,7 +142,6 @@ Public Class FieldSelectionPage
             If (strReportCode <> "") And (strEntityDisplayName <> "") Then
                 AvailableFieldsList.Items.Clear()
                 AvailableFieldsList.BeginUpdate()
-                Try
                 If AppCore.DateFieldHelper.IsDailyLogEntity(strEntityDisplayName) = True Then
                     'Daily Log - Dynamic Fields between the start date and end date
                     strTemp = AppCore.DateFieldHelper.GetDailyLogFields(strEntityDisplayName)
@@ -173,14 +172,13 @@ Public Class FieldSelectionPage
                         Next
                     End If
                 End If
-                Finally
-                    AvailableFieldsList.EndUpdate()
-                End Try
+                AvailableFieldsList.EndUpdate()
             End If
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CRFieldSelectionPage", "LoadReportFields()", ex.Message)
+            AvailableFieldsList.EndUpdate()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
