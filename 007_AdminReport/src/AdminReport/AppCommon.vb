@@ -547,7 +547,7 @@ ErrH:
             Return retvalu
         End Function
 
-        Public Function RunProfileManagerProcess(ByVal userdomn As String, ByVal username As String, ByVal userpassword As String, ByVal prsmpath As String, ByVal prscmargs As String) As Boolean
+        Public Function RunProfileManagerProcess(ByVal userdomn As String, ByVal username As String, ByVal userpassword As String, ByVal profileName As String, ByVal prscmargs As String) As Boolean
             Dim launchnewprocess As Boolean = False
             Try
                 ' ProcessStartInfo.Password takes a SecureString; a Nothing password leaves it
@@ -560,7 +560,7 @@ ErrH:
                     Next
                 End If
                 Dim ProfileManagerPath As String = My.Application.Info.DirectoryPath & "\ARKSPProfileManager.exe"
-                Dim executargs As String = prsmpath & " " & prscmargs
+                Dim executargs As String = profileName & " " & prscmargs
 
 
                 Dim StartInfo As Object = New ProcessStartInfo()
@@ -598,7 +598,7 @@ ErrH:
                 Proc = Nothing
 
             Catch ex As Exception
-                _errorLog.WriteToLog("Common", "LaunchNewProcess()", ex.Message, username, prsmpath, userdomn)
+                _errorLog.WriteToLog("Common", "LaunchNewProcess()", ex.Message, username, profileName, userdomn)
             End Try
             Return launchnewprocess
         End Function
@@ -642,13 +642,13 @@ ErrH:
         End Function
 
         ''' <summary>
-        ''' Returns whether the name held any listed character before replacement. With replaeformt
+        ''' Returns whether the name held any listed character before replacement. With replaceFlag
         ''' set, each one is also replaced by "_" in the caller's string, so "Q1/Q2: sales" returns
         ''' True and becomes "Q1_Q2_ sales". A Nothing name is logged and returns False.
         ''' </summary>
-        Public Function ValidateFileNameCharacters(ByRef jobtaskname As String, ByVal replaeformt As Boolean) As Boolean
+        Public Function ValidateFileNameCharacters(ByRef jobtaskname As String, ByVal replaceFlag As Boolean) As Boolean
             Dim indexvalu As Integer
-            Dim issplccpressen As Boolean
+            Dim hasSpecialChars As Boolean
 
             'special characters not allowed in a file name
             Dim specialChars() As String = New String() {"/", "\", ":", "*", "?", ChrW(34), ",", "<", ">", "|"}
@@ -659,15 +659,15 @@ ErrH:
                 For indexvalu = 0 To UBound(specialChars)
                     If jobtaskname.Contains(specialChars(indexvalu)) Then
                         'if string contains any of the special characters return true
-                        issplccpressen = True
+                        hasSpecialChars = True
                         Exit For
                     Else
-                        issplccpressen = False
+                        hasSpecialChars = False
                     End If
                 Next
 
                 'if string contains special characters replace those with _ 
-                If replaeformt Then
+                If replaceFlag Then
                     For indexvalu = 0 To UBound(specialChars)
                         If jobtaskname.Contains(specialChars(indexvalu)) Then
                             jobtaskname = jobtaskname.Replace(specialChars(indexvalu), "_")
@@ -678,7 +678,7 @@ ErrH:
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "CheckOrReplaceSpecialCharacters()", ex.Message)
             End Try
 
-            Return issplccpressen
+            Return hasSpecialChars
         End Function
 
         ''' <summary>
@@ -688,21 +688,21 @@ ErrH:
         ''' </summary>
         Public Function IsValidTaskName(ByVal taskname As String) As Boolean
             Dim inde As Integer
-            Dim errexml1 As Boolean
+            Dim hasSpecialChar As Boolean
             'check whether any special character is present
             Dim specialChars() As String = New String() {"~", "`", "!", "@", "#", "$", "%", "^", "&", "*", "(", ")", "_", "-", "+", "=", "|", "\", "{", "}", "[", "]", ":", ";", ChrW(34), "'", "<", ",", ">", "?", "/", ".", " "}
             inde = 0
-            errexml1 = False
+            hasSpecialChar = False
             Try
                 For inde = 0 To UBound(specialChars)
                     If taskname.Contains(specialChars(inde)) Then
-                        errexml1 = True
+                        hasSpecialChar = True
                         Exit For
                     Else
-                        errexml1 = False
+                        hasSpecialChar = False
                     End If
                 Next
-                Return errexml1
+                Return hasSpecialChar
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "IsValidTaskname()", Err.Number.ToString, ex.Message + "-" + taskname)
             End Try
@@ -1136,23 +1136,23 @@ ErrH:
 
         'Get Users information From Active directory using the global catalog
         Public Sub GetAdUserProperties(ByVal domain As String, ByVal adminusername As String, ByVal adminpassword As String, _
-                         ByVal unm As String, ByVal sid As String, _
-                         ByRef fullnem As String, ByRef usernme As String, ByRef title As String, ByRef compname As String, ByRef errenamespc As Boolean)
+                         ByVal accountName As String, ByVal sid As String, _
+                         ByRef fullnem As String, ByRef usernme As String, ByRef title As String, ByRef company As String, ByRef namingContextFailed As Boolean)
 
             ' Looks the user up by SID in the global catalog and fills the four outputs from the
             ' match. If any output is still empty, or there is no match,
             ' GetAdUserPropertiesUsingLdap fills only the empty ones from the domain copy.
-            ' errenamespc is only ever set to True, when the naming context cannot be read; the
+            ' namingContextFailed is only ever set to True, when the naming context cannot be read; the
             ' caller has to reset it.
             Dim validpath As String
-            Dim nmcontxts As String
+            Dim namingContext As String
             Dim rootentry As DirectoryEntry = Nothing
             Dim searcher As DirectorySearcher = Nothing
             validpath = ""
-            nmcontxts = ""
+            namingContext = ""
             Dim entry As DirectoryEntry
             Dim propertiesToLoad As String() = {"name", "displayName", "title", "company"}
-            Dim usrclassfier As String = "(&(objectClass=user)(objectSid=" & sid & "))"
+            Dim userFilter As String = "(&(objectClass=user)(objectSid=" & sid & "))"
             validpath = "GC://" & domain
 
             If domain <> "" Then
@@ -1170,13 +1170,13 @@ ErrH:
                 End If
 
                 Try
-                    nmcontxts = rootentry.Properties("DefaultNamingContext").Value.ToString()
+                    namingContext = rootentry.Properties("DefaultNamingContext").Value.ToString()
                     validpath = "GC://" & domain
-                    If nmcontxts <> "" Then
+                    If namingContext <> "" Then
                         If domain <> "" Then
                             validpath = validpath & "/"
                         End If
-                        validpath = validpath & nmcontxts
+                        validpath = validpath & namingContext
                     End If
                     rootentry = Nothing
 
@@ -1192,7 +1192,7 @@ ErrH:
                         End If
                         Dim res As SearchResultCollection
                         Try
-                            searcher = New DirectorySearcher(rootentry, usrclassfier, propertiesToLoad)
+                            searcher = New DirectorySearcher(rootentry, userFilter, propertiesToLoad)
 
                             Try
                                 res = Nothing
@@ -1208,23 +1208,23 @@ ErrH:
                                             fullnem = CStr(entry.Properties("displayName").Value)
                                             usernme = CStr(entry.Properties("name").Value)
                                             title = CStr(entry.Properties("title").Value)
-                                            compname = CStr(entry.Properties("company").Value)
+                                            company = CStr(entry.Properties("company").Value)
                                             entry = Nothing
                                             ' Global catalog entries can hold fewer attributes
                                             ' than the domain copy, so any empty value triggers
                                             ' the LDAP lookup. With several matches each one
                                             ' overwrites the outputs and the last wins.
-                                            If fullnem = "" Or usernme = "" Or title = "" Or compname = "" Then
-                                                GetAdUserPropertiesUsingLdap(domain, adminusername, adminpassword, unm, sid, fullnem, usernme, title, compname)
+                                            If fullnem = "" Or usernme = "" Or title = "" Or company = "" Then
+                                                GetAdUserPropertiesUsingLdap(domain, adminusername, adminpassword, accountName, sid, fullnem, usernme, title, company)
                                             End If
                                         Next
                                     Catch er As Exception
-                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserProperties()", "Error while retrieving properties", er.Message, unm)
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserProperties()", "Error while retrieving properties", er.Message, accountName)
                                     End Try
                                 Else
-                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserProperties()", "No matching user found, since search result is zero", unm)
-                                    If fullnem = "" Or usernme = "" Or title = "" Or compname = "" Then
-                                        GetAdUserPropertiesUsingLdap(domain, adminusername, adminpassword, unm, sid, fullnem, usernme, title, compname)
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserProperties()", "No matching user found, since search result is zero", accountName)
+                                    If fullnem = "" Or usernme = "" Or title = "" Or company = "" Then
+                                        GetAdUserPropertiesUsingLdap(domain, adminusername, adminpassword, accountName, sid, fullnem, usernme, title, company)
                                     End If
                                 End If
 
@@ -1247,7 +1247,7 @@ ErrH:
 
                 Catch er As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserProperties()", "Error in retrieving naming context", er.Message, validpath)
-                    errenamespc = True
+                    namingContextFailed = True
                 End Try
             Catch er As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserProperties()", "Error in binding to ads path to retrieve naming context", er.Message, validpath)
@@ -1258,21 +1258,21 @@ ErrH:
         End Sub
 
         'Get Users information From Active directory using LDAP
-        Public Sub GetAdUserPropertiesUsingLdap(ByVal domain As String, ByVal adminusername As String, ByVal adminpassword As String, ByVal unm As String, ByVal sid As String, ByRef fullnem As String, ByRef usernme As String, ByRef title As String, ByRef compname As String)
+        Public Sub GetAdUserPropertiesUsingLdap(ByVal domain As String, ByVal adminusername As String, ByVal adminpassword As String, ByVal accountName As String, ByVal sid As String, ByRef fullnem As String, ByRef usernme As String, ByRef title As String, ByRef company As String)
             ' RootDSE is still read through the global catalog, but the search runs over LDAP
             ' against the domain naming context. Outputs already holding text are kept, so global
             ' catalog values take precedence. With several matches the first non-empty value for
             ' each output wins.
             Dim validpath As String
-            Dim nmcontxts As String
+            Dim namingContext As String
             Dim rootentry As DirectoryEntry = Nothing
             Dim searcher As DirectorySearcher = Nothing
             validpath = ""
-            nmcontxts = ""
+            namingContext = ""
             Dim entry As DirectoryEntry
 
             Dim propertiesToLoad As String() = {"name", "displayName", "title", "company"}
-            Dim usrclassfier As String = "(&(objectClass=user)(objectSid=" & sid & "))"
+            Dim userFilter As String = "(&(objectClass=user)(objectSid=" & sid & "))"
             validpath = "GC://" & domain
 
             If domain <> "" Then
@@ -1290,13 +1290,13 @@ ErrH:
                 End If
 
                 Try
-                    nmcontxts = rootentry.Properties("DefaultNamingContext").Value.ToString()
+                    namingContext = rootentry.Properties("DefaultNamingContext").Value.ToString()
                     validpath = "LDAP://" & domain
-                    If nmcontxts <> "" Then
+                    If namingContext <> "" Then
                         If domain <> "" Then
                             validpath = validpath & "/"
                         End If
-                        validpath = validpath & nmcontxts
+                        validpath = validpath & namingContext
                     End If
                     rootentry = Nothing
                     Try
@@ -1310,7 +1310,7 @@ ErrH:
                         End If
                         Dim res As SearchResultCollection
                         Try
-                            searcher = New DirectorySearcher(rootentry, usrclassfier, propertiesToLoad)
+                            searcher = New DirectorySearcher(rootentry, userFilter, propertiesToLoad)
 
                             Try
                                 res = Nothing
@@ -1334,15 +1334,15 @@ ErrH:
                                             If title = "" Then
                                                 title = CStr(entry.Properties("title").Value)
                                             End If
-                                            If compname = "" Then
-                                                compname = CStr(entry.Properties("company").Value)
+                                            If company = "" Then
+                                                company = CStr(entry.Properties("company").Value)
                                             End If
                                         Next
                                     Catch er As Exception
-                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserPropertiesUsingLDAP()", "Error while retrieving properties", er.Message, unm)
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserPropertiesUsingLDAP()", "Error while retrieving properties", er.Message, accountName)
                                     End Try
                                 Else
-                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserPropertiesUsingLDAP()", "No matching user found, since search result is zero", unm)
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "GetADUserPropertiesUsingLDAP()", "No matching user found, since search result is zero", accountName)
                                 End If
 
                                 res.Dispose()
@@ -1425,7 +1425,7 @@ ErrH:
             ' Returns True only when the SMTP server accepted the message. An empty smtpServerName
             ' sends nothing and is only logged.
             Dim smtpServerNme As String = ""
-            Dim imageAttachment As Attachment = Nothing
+            Dim mailAttachment As Attachment = Nothing
             Dim smtpMail As SmtpClient
             Dim mailSent As Boolean = False
             Dim separator As Char = ";"c
@@ -1460,16 +1460,16 @@ ErrH:
                             isZipped = ZipFilesAndFolders2(attachfileName, zipfileName)
                         End If
                         If isZipped Then
-                            imageAttachment = New Attachment(zipfileName)
+                            mailAttachment = New Attachment(zipfileName)
                         End If
 
                     Else
-                        imageAttachment = New Attachment(attachfileName)
+                        mailAttachment = New Attachment(attachfileName)
                     End If
                     ' Every send carries one attachment. If zipping failed, the attachment is
                     ' Nothing and Add throws. If no file was given, the Attachment constructor
                     ' throws. Either way the outer Catch logs it and no mail is sent.
-                    sendmessage.Attachments.Add(imageAttachment)
+                    sendmessage.Attachments.Add(mailAttachment)
 
 
                     Try
@@ -1504,8 +1504,8 @@ ErrH:
             Finally
                 ' Disposing the attachment releases its handle on the file, so the zip or report
                 ' can be deleted or overwritten afterwards.
-                If imageAttachment IsNot Nothing Then
-                    imageAttachment.Dispose()
+                If mailAttachment IsNot Nothing Then
+                    mailAttachment.Dispose()
                 End If
                 sendmessage = Nothing
                 smtpMail = Nothing
@@ -1533,7 +1533,7 @@ ErrH:
             Dim sourceFile As FileInfo
             Dim zipPackage As Package
             Dim rtnval As Boolean
-            Dim targetf As String
+            Dim sourcePath As String
             Try
                 rtnval = False
                 'Delete the target file if it exists
@@ -1551,17 +1551,17 @@ ErrH:
                 End If
                 zipPackage = Package.Open(pathTarget, FileMode.OpenOrCreate, FileAccess.ReadWrite)
                 'Add all the files and folders of the source path(s)
-                For Each targetf In pathSource.Split(separator)
-                    If Directory.Exists(targetf) Then
+                For Each sourcePath In pathSource.Split(separator)
+                    If Directory.Exists(sourcePath) Then
                         ' AddFilesAndFolder cuts _zipRootPath off every file path, so it is set
                         ' before each source. A folder's own name is therefore not part of its
                         ' entries. Being module-level, it is shared by every zip being built.
-                        _zipRootPath = targetf
-                        AddFilesAndFolder(targetf, zipPackage)
-                    ElseIf File.Exists(targetf) Then
-                        sourceFile = New FileInfo(targetf)
+                        _zipRootPath = sourcePath
+                        AddFilesAndFolder(sourcePath, zipPackage)
+                    ElseIf File.Exists(sourcePath) Then
+                        sourceFile = New FileInfo(sourcePath)
                         _zipRootPath = sourceFile.Directory.FullName
-                        AddFilesAndFolder(targetf, zipPackage)
+                        AddFilesAndFolder(sourcePath, zipPackage)
                     End If
                 Next
 
@@ -1616,7 +1616,7 @@ ErrH:
         End Sub
 
         'To add the file into ZIP
-        Private Sub AddFileToZip(ByVal f1Name As String, ByVal fsource As String, ByVal zipstream As Package)
+        Private Sub AddFileToZip(ByVal entryName As String, ByVal filePath As String, ByVal zipPackage As Package)
             Dim contentType As String
             Dim uriFileName As String = ""
             contentType = ""
@@ -1625,25 +1625,25 @@ ErrH:
             Dim partUri As Uri
             Try
 
-                If f1Name.Contains(" ") Then
+                If entryName.Contains(" ") Then
                     ' "My Report.xml" becomes "My_Report.xml". A file already named
                     ' "My_Report.xml" maps to the same part and replaces it.
-                    uriFileName = f1Name.Replace(" ", "_")
+                    uriFileName = entryName.Replace(" ", "_")
                 Else
-                    uriFileName = f1Name
+                    uriFileName = entryName
                 End If
                 'creating URI address for the file
                 partUri = PackUriHelper.CreatePartUri(New Uri(uriFileName, UriKind.Relative))
 
                 'if the part already exists in the package it is replaced
-                If zipstream.PartExists(partUri) Then zipstream.DeletePart(partUri)
+                If zipPackage.PartExists(partUri) Then zipPackage.DeletePart(partUri)
 
                 ' The content type only labels the part in the package's [Content_Types].xml; it
                 ' does not change how the bytes are stored. Extensions are compared lowercased,
                 ' and any not listed get application/octet-stream.
                 contentType = "application/zip"
 
-                Select Case Path.GetExtension(fsource).ToLower()
+                Select Case Path.GetExtension(filePath).ToLower()
 
                     Case ".xml"
                         contentType = "text/xml"
@@ -1672,9 +1672,9 @@ ErrH:
                 End Select
 
                 ' A failure on one file is logged here and the remaining files are still added.
-                packagePart = zipstream.CreatePart(partUri, contentType, CompressionOption.Normal)
+                packagePart = zipPackage.CreatePart(partUri, contentType, CompressionOption.Normal)
 
-                fileBytes = File.ReadAllBytes(fsource)
+                fileBytes = File.ReadAllBytes(filePath)
                 ' The whole file is read into memory before it is written to the part.
                 packagePart.GetStream().Write(fileBytes, 0, fileBytes.Length)
             Catch ae As Exception
@@ -1682,32 +1682,32 @@ ErrH:
             End Try
         End Sub
 
-        Public Function ValidateEmailAddresses(ByVal userentcad As String, Optional ByVal showMessage As Boolean = False) As Boolean
+        Public Function ValidateEmailAddresses(ByVal addresses As String, Optional ByVal showMessage As Boolean = False) As Boolean
             Dim isValid As Boolean = False
             Dim address As String = ""
-            Dim recipientar() As String = Nothing
+            Dim recipients() As String = Nothing
             Dim partIndex As Integer
             Dim domainParts() As String
-            Dim mailadrschrs() As String
+            Dim addressParts() As String
             Dim mailPart As String
             Dim chrs1() As Char
-            If userentcad.Contains(";") Then
+            If addresses.Contains(";") Then
                 chrs1 = New Char() {";"c}
-                recipientar = userentcad.Split(chrs1)
+                recipients = addresses.Split(chrs1)
             Else
                 'single recipient
-                Array.Resize(recipientar, 1)
-                recipientar(0) = userentcad
+                Array.Resize(recipients, 1)
+                recipients(0) = addresses
             End If
 
-            For Each address In recipientar
+            For Each address In recipients
                 If address.Contains("@") Then
                     chrs1 = New Char() {"@"c}
-                    mailadrschrs = address.Split(chrs1)
+                    addressParts = address.Split(chrs1)
                     partIndex = 0
 
-                    If mailadrschrs.Length <= 2 Then
-                        For Each mailPart In mailadrschrs
+                    If addressParts.Length <= 2 Then
+                        For Each mailPart In addressParts
                             If mailPart = "" Then
                                 'One of the parts is empty
                                 isValid = False
@@ -1760,7 +1760,7 @@ ErrH:
         End Function
 
         'to resolve the users entered in the e-mail settings dialog
-        Public Function RetrieveActiveDirectoryUsers2(ByVal namesaccndetaile As String, Optional ByVal showframe As Boolean = True) As String
+        Public Function RetrieveActiveDirectoryUsers2(ByVal enteredNames As String, Optional ByVal showframe As Boolean = True) As String
 
             ' Resolves each ";"-separated entry against Active Directory through the ADSI OLE DB
             ' provider, searching from the forest root naming context. The result is ";"-joined
@@ -1771,45 +1771,45 @@ ErrH:
             Dim split1 As Char = ";"c
             Dim eds As DataSet
             Dim DataTbl As DataTable
-            Dim stradctryc As Object
-            Dim spthsrt As String
-            Dim apth1 As String
-            Dim sAdtrs As String = ""
+            Dim rootDse As Object
+            Dim query As String
+            Dim ldapRoot As String
+            Dim resolvedNames As String = ""
             connectionString = ""
-            apth1 = ""
+            ldapRoot = ""
             Dim matchList As String = ""
-            Dim dv As CheckNamesDialog
+            Dim namesDialog As CheckNamesDialog
             Try
 
                 connectionString = "Provider=ADsDSOObject;Data Source=Active Directory Provider"
                 conct = New OleDbConnection(connectionString)
                 conct.Open()
                 ' Binds through ADSI to RootDSE of the current user's domain.
-                stradctryc = GetObject("LDAP://RootDSE")
+                rootDse = GetObject("LDAP://RootDSE")
 
-                apth1 = stradctryc.Get("RootDomainNamingContext")
+                ldapRoot = rootDse.Get("RootDomainNamingContext")
 
-                apth1 = "LDAP://" & apth1
+                ldapRoot = "LDAP://" & ldapRoot
 
-                If Not String.IsNullOrEmpty(namesaccndetaile) Then
+                If Not String.IsNullOrEmpty(enteredNames) Then
 
-                    For Each dmuid As String In namesaccndetaile.Split(split1)
+                    For Each enteredName As String In enteredNames.Split(split1)
 
-                        Dim domnus As String = ""
-                        Dim accnus As String = ""
-                        Dim closingquot As Boolean = True
+                        Dim resolvedName As String = ""
+                        Dim mailAddress As String = ""
+                        Dim noExactMatch As Boolean = True
 
-                        If Not String.IsNullOrEmpty(dmuid) Then
+                        If Not String.IsNullOrEmpty(enteredName) Then
 
-                            If dmuid.Contains("@") Then
+                            If enteredName.Contains("@") Then
                                 ' The trailing * makes this a prefix match, so "ann" matches "Ann
                                 ' Lee" and "Annette Roy". Entries with "@" match on mail, others
                                 ' on Name.
-                                spthsrt = "Select Name,mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and mail='" & dmuid.Replace("'", "''") & "*'"
+                                query = "Select Name,mail from '" & ldapRoot & "' where objectcategory ='user' and objectclass='user' and mail='" & enteredName.Replace("'", "''") & "*'"
                             Else
-                                spthsrt = "Select Name,mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and Name='" & dmuid.Replace("'", "''") & "*'"
+                                query = "Select Name,mail from '" & ldapRoot & "' where objectcategory ='user' and objectclass='user' and Name='" & enteredName.Replace("'", "''") & "*'"
                             End If
-                            adapter = New OleDbDataAdapter(spthsrt, conct)
+                            adapter = New OleDbDataAdapter(query, conct)
                             eds = New DataSet
                             adapter.Fill(eds, "ADUsers")
                             ' DataAdapter.Fill opens a closed connection itself and closes it
@@ -1822,27 +1822,27 @@ ErrH:
                             ' Exactly one match: its Name replaces the entry.
                             If DataTbl.Rows.Count > 0 And DataTbl.Rows.Count < 2 Then
                                 For Each drw As DataRow In DataTbl.Rows
-                                    accnus = drw(0).ToString()
-                                    If Not String.IsNullOrEmpty(accnus) Then
+                                    mailAddress = drw(0).ToString()
+                                    If Not String.IsNullOrEmpty(mailAddress) Then
                                         'only one mail address for the given user
-                                        domnus = drw("Name")
+                                        resolvedName = drw("Name")
                                     End If
                                 Next
 
                             ElseIf DataTbl.Rows.Count >= 2 Then
                                 'More than one user matches
-                                domnus = DataTbl.Rows(0)("Name") & " [" & DataTbl.Rows(0)(0) & "]"
+                                resolvedName = DataTbl.Rows(0)("Name") & " [" & DataTbl.Rows(0)(0) & "]"
 
                                 For Each drw As DataRow In DataTbl.Rows
 
-                                    accnus = drw(0).ToString()
+                                    mailAddress = drw(0).ToString()
                                     ' An exact Name match among several results keeps the entry as
                                     ' typed, without asking.
-                                    If drw("Name").ToString = dmuid Then
-                                        closingquot = False
+                                    If drw("Name").ToString = enteredName Then
+                                        noExactMatch = False
                                         Exit For
                                     End If
-                                    If Not String.IsNullOrEmpty(accnus) Then
+                                    If Not String.IsNullOrEmpty(mailAddress) Then
                                         'collect all the matches separated with (;)
                                         matchList = matchList & drw("Name") & " [" & drw(0) & "];"
                                     End If
@@ -1853,110 +1853,110 @@ ErrH:
 
                             Else
                                 'No user available. Keep the entered value
-                                domnus = dmuid
+                                resolvedName = enteredName
                             End If
 
-                            If closingquot = True Then
+                            If noExactMatch = True Then
 
                                 ' Zero matches also open the dialog, with an empty match list.
                                 If DataTbl.Rows.Count >= 2 Or DataTbl.Rows.Count = 0 Then
 
                                     'let the user pick the intended account
-                                    dv = New CheckNamesDialog(matchList, dmuid)
-                                    dv.ShowDialog()
-                                    If dv.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                                        If dv._changeSelected Then
-                                            domnus = dv._selectedName
-                                            sAdtrs = sAdtrs + domnus + ";"
+                                    namesDialog = New CheckNamesDialog(matchList, enteredName)
+                                    namesDialog.ShowDialog()
+                                    If namesDialog.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                                        If namesDialog._changeSelected Then
+                                            resolvedName = namesDialog._selectedName
+                                            resolvedNames = resolvedNames + resolvedName + ";"
                                         Else
                                             ' OK without a changed selection drops the entry from
                                             ' the result and sets HasSkippedUsers.
-                                            sAdtrs = sAdtrs
+                                            resolvedNames = resolvedNames
                                             HasSkippedUsers = True
                                         End If
-                                        dv._selectedName = ""
+                                        namesDialog._selectedName = ""
                                         matchList = ""
-                                        dv.Dispose()
-                                        dv = Nothing
+                                        namesDialog.Dispose()
+                                        namesDialog = Nothing
 
                                     Else
                                         ' Cancelling the dialog keeps the entry as typed.
-                                        domnus = dmuid
-                                        sAdtrs = sAdtrs + domnus + ";"
+                                        resolvedName = enteredName
+                                        resolvedNames = resolvedNames + resolvedName + ";"
                                         matchList = ""
-                                        dv.Dispose()
+                                        namesDialog.Dispose()
                                     End If
                                 Else
-                                    sAdtrs = sAdtrs + domnus + ";"
+                                    resolvedNames = resolvedNames + resolvedName + ";"
 
                                 End If
                             Else
                                 matchList = ""
-                                domnus = dmuid
+                                resolvedName = enteredName
 
-                                sAdtrs = sAdtrs + domnus + ";"
+                                resolvedNames = resolvedNames + resolvedName + ";"
 
                             End If
                             eds = Nothing
                             DataTbl = Nothing
                         End If
                     Next
-                    If Not String.IsNullOrEmpty(sAdtrs) Then
-                        If sAdtrs.EndsWith(";") Then
-                            sAdtrs = sAdtrs.Remove(sAdtrs.Length - 1, 1)
+                    If Not String.IsNullOrEmpty(resolvedNames) Then
+                        If resolvedNames.EndsWith(";") Then
+                            resolvedNames = resolvedNames.Remove(resolvedNames.Length - 1, 1)
                         End If
                     End If
                 End If
 
             Catch ex As Exception
-                sAdtrs = ""
+                resolvedNames = ""
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettings", "RetrieveActiveDirectoryUsers()", ex.Message)
 
             Finally
                 If conct IsNot Nothing Then conct.Dispose()
             End Try
 
-            Return sAdtrs
+            Return resolvedNames
 
         End Function
 
         'To retrieve the e-mail addresses of the given accounts
-        Public Function GetMailAddresses(ByVal usernaccdtls As String) As String
+        Public Function GetMailAddresses(ByVal accountNames As String) As String
             Dim adapter As OleDbDataAdapter
             Dim conct As OleDbConnection = Nothing
             Dim connectionString, emailadrs As String
             Dim split1 As Char = ";"c
             Dim childeds As DataSet
             Dim DataTbl As DataTable
-            Dim stradctryc As Object
-            Dim roworde As DataRow
-            Dim query, apth1 As String
+            Dim rootDse As Object
+            Dim row As DataRow
+            Dim query, ldapRoot As String
             Dim mailAddresses As String = ""
             connectionString = ""
             query = ""
             childeds = New DataSet()
-            roworde = Nothing
-            apth1 = ""
+            row = Nothing
+            ldapRoot = ""
             emailadrs = ""
             Try
 
                 connectionString = "Provider=ADsDSOObject;Data Source=Active Directory Provider"
                 conct = New OleDbConnection(connectionString)
                 conct.Open()
-                stradctryc = GetObject("LDAP://RootDSE")
+                rootDse = GetObject("LDAP://RootDSE")
 
-                apth1 = stradctryc.Get("RootDomainNamingContext")
-                apth1 = "LDAP://" & apth1
+                ldapRoot = rootDse.Get("RootDomainNamingContext")
+                ldapRoot = "LDAP://" & ldapRoot
 
 
-                For Each accid As String In usernaccdtls.Split(split1)
+                For Each accid As String In accountNames.Split(split1)
 
                     If Not String.IsNullOrEmpty(accid) Then
 
                         If accid.Contains("@") Then
-                            query = "Select mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and mail='" & accid.Replace("'", "''") & "*'"
+                            query = "Select mail from '" & ldapRoot & "' where objectcategory ='user' and objectclass='user' and mail='" & accid.Replace("'", "''") & "*'"
                         Else
-                            query = "Select mail from '" & apth1 & "' where objectcategory ='user' and objectclass='user' and Name='" & accid.Replace("'", "''") & "*'"
+                            query = "Select mail from '" & ldapRoot & "' where objectcategory ='user' and objectclass='user' and Name='" & accid.Replace("'", "''") & "*'"
                         End If
 
                         adapter = New OleDbDataAdapter(query, conct)
@@ -1969,8 +1969,8 @@ ErrH:
                         DataTbl = childeds.Tables("ADUsers")
                         If Not DataTbl Is Nothing Then
                             If DataTbl.Rows.Count > 0 Then
-                                roworde = DataTbl.Rows(0)
-                                emailadrs = roworde(0).ToString()
+                                row = DataTbl.Rows(0)
+                                emailadrs = row(0).ToString()
                             End If
                         End If
 
@@ -2164,27 +2164,27 @@ ErrH:
             ' stop the rest.
             Try
                 If withmoveing Then
-                    For Each fileeapprt As FileInfo In sourcedirr.GetFiles()
+                    For Each sourceFile As FileInfo In sourcedirr.GetFiles()
                         Try
                             'To move a file to the new location
-                            fileeapprt.MoveTo(Path.Combine(newdest.FullName, fileeapprt.Name))
+                            sourceFile.MoveTo(Path.Combine(newdest.FullName, sourceFile.Name))
 
                         Catch ex As Exception
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "CopyDirectoryRecursively", "MoveFiles", fileeapprt.FullName, newdest.FullName, ex.Message)
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "CopyDirectoryRecursively", "MoveFiles", sourceFile.FullName, newdest.FullName, ex.Message)
                         End Try
                     Next
 
                 Else
 
                     'To copy a file to the new location
-                    For Each fileeapprt As FileInfo In sourcedirr.GetFiles()
+                    For Each sourceFile As FileInfo In sourcedirr.GetFiles()
                         Try
                             ' CopyTo does not overwrite, so a file already at the destination is
                             ' logged and the existing copy kept. MoveTo above likewise fails when
                             ' the target exists and leaves the source file in place.
-                            fileeapprt.CopyTo(Path.Combine(newdest.FullName, fileeapprt.Name))
+                            sourceFile.CopyTo(Path.Combine(newdest.FullName, sourceFile.Name))
                         Catch ex As Exception
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "CopyDirectoryRecursively", "CopyFiles", fileeapprt.FullName, newdest.FullName, ex.Message)
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "CopyDirectoryRecursively", "CopyFiles", sourceFile.FullName, newdest.FullName, ex.Message)
                         End Try
                     Next
 
@@ -2269,7 +2269,7 @@ ErrH:
         End Function
 
 
-        Public Sub ShowAboutDialog2(ByVal frm As System.Windows.Forms.Form, ByVal icbm As Bitmap, Optional ByVal nmslf As Boolean = False)
+        Public Sub ShowAboutDialog2(ByVal frm As System.Windows.Forms.Form, ByVal logo As Bitmap, Optional ByVal nmslf As Boolean = False)
 
             Dim evaluation As EvaluationManager = Nothing
             Try
@@ -2285,7 +2285,7 @@ ErrH:
 
                     ' CheckEvaluationLicense runs after the dialog closes, so ProductInfo picks up
                     ' any licence change made in it.
-                    evaluation.ShowAboutDialog(frm, nmslf, icbm, EvaluationFilePath, CommonAppDataDirectory, AppDataPath, ProductId, nmslf, _appDataFolderChangeHandler, _licenseActivatedHandler)
+                    evaluation.ShowAboutDialog(frm, nmslf, logo, EvaluationFilePath, CommonAppDataDirectory, AppDataPath, ProductId, nmslf, _appDataFolderChangeHandler, _licenseActivatedHandler)
 
                     'Validation
                     CheckEvaluationLicense(False)
@@ -2303,54 +2303,54 @@ ErrH:
         ''' With datasource Nothing, nothing is assigned to the function. It then returns its
         ''' default 0, which is MailResult.Cancelled. A logged exception gives MailResult.Error.
         ''' </summary>
-        Public Function SendReportEmail(ByVal scheduleMode As Boolean, ByVal appct As String, ByVal sepdats As Boolean, ByVal maxrowlimits As Integer, ByVal serverName As String, ByVal report_category As String, ByVal nmerepor As String, ByVal reportTitle As String, ByVal scp As String, ByVal scripturl As String, ByVal pvManager As String, ByVal lstsem As String, ByVal reportType As String, ByVal depths As Integer, ByVal sd As Date, ByVal ed As Date, ByVal datasource As DataTable, ByVal emailSubject As String, ByVal emailBody As String, ByVal toAddress As String, ByVal cc As String, ByVal bcc As String, ByVal zipfile1 As String, ByVal asnm As String, ByVal attachfile As Boolean) As MailResult
+        Public Function SendReportEmail(ByVal scheduleMode As Boolean, ByVal errorLogFile As String, ByVal sepdats As Boolean, ByVal maxrowlimits As Integer, ByVal serverName As String, ByVal report_category As String, ByVal reportName As String, ByVal reportTitle As String, ByVal scp As String, ByVal reportUrl As String, ByVal criteria As String, ByVal listTemplate As String, ByVal reportType As String, ByVal days As Integer, ByVal sd As Date, ByVal ed As Date, ByVal datasource As DataTable, ByVal emailSubject As String, ByVal emailBody As String, ByVal toAddress As String, ByVal cc As String, ByVal bcc As String, ByVal zipfile1 As String, ByVal exportFolder As String, ByVal attachfile As Boolean) As MailResult
 
-            Dim maileapt As Pelvera.DirectoryServices.Mailer = Nothing
+            Dim reportMailer As Pelvera.DirectoryServices.Mailer = Nothing
             Try
 
                 If datasource IsNot Nothing Then
 
-                    maileapt = New Pelvera.DirectoryServices.Mailer("Pelvera's Admin Report Kit for SharePoint 2007", "ARKSP", "4.1", reportTitle, asnm, appct, sepdats, maxrowlimits, emailSubject, emailBody)
+                    reportMailer = New Pelvera.DirectoryServices.Mailer("Pelvera's Admin Report Kit for SharePoint 2007", "ARKSP", VersionNumber, reportTitle, exportFolder, errorLogFile, sepdats, maxrowlimits, emailSubject, emailBody)
 
-                    maileapt.AddReportHeader("Server Name", serverName)
-                    maileapt.AddReportHeader("Report Category", report_category)
-                    maileapt.AddReportHeader("Report Name", nmerepor)
-                    maileapt.AddReportHeader("Scope", scp)
-                    maileapt.AddReportHeader("URL", scripturl)
+                    reportMailer.AddReportHeader("Server Name", serverName)
+                    reportMailer.AddReportHeader("Report Category", report_category)
+                    reportMailer.AddReportHeader("Report Name", reportName)
+                    reportMailer.AddReportHeader("Scope", scp)
+                    reportMailer.AddReportHeader("URL", reportUrl)
 
-                    If pvManager <> "" Then
-                        maileapt.AddReportHeader("Criteria", pvManager)
+                    If criteria <> "" Then
+                        reportMailer.AddReportHeader("Criteria", criteria)
                     End If
-                    If lstsem <> "" Then
-                        maileapt.AddReportHeader("List Template", lstsem)
+                    If listTemplate <> "" Then
+                        reportMailer.AddReportHeader("List Template", listTemplate)
                     End If
                     If ReportHelpers.IsAuditStyleReport(reportType) Then
-                        If depths > 0 Then
-                            ' A depths above zero gives a rolling window, e.g. 7 gives "Last 7
+                        If days > 0 Then
+                            ' A days value above zero gives a rolling window, e.g. 7 gives "Last 7
                             ' days". Otherwise the fixed sd to ed range is shown, dates only.
-                            maileapt.AddReportHeader("Date range", "Last " & depths & " days")
+                            reportMailer.AddReportHeader("Date range", "Last " & days & " days")
                         Else
-                            maileapt.AddReportHeader("Date range", "Between " & sd.Date & " and " & ed.Date)
+                            reportMailer.AddReportHeader("Date range", "Between " & sd.Date & " and " & ed.Date)
                         End If
                         If ReportHelpers.IsActivityReport(reportType) Then
-                            maileapt.AddReportHeader("Data available since", CStr(DataAvailableSince))
+                            reportMailer.AddReportHeader("Data available since", CStr(DataAvailableSince))
                         End If
                     End If
                     'To find the number of records
-                    Dim numrecods As Integer = 0
-                    numrecods = datasource.Rows.Count
-                    If numrecods > 0 Then
+                    Dim recordCount As Integer = 0
+                    recordCount = datasource.Rows.Count
+                    If recordCount > 0 Then
                         If sepdats Then
                             ' When rows go as an attachment the header count is capped, so 250
                             ' rows show as "100". The header is skipped for an empty table.
-                            If numrecods > 100 Then numrecods = 100
+                            If recordCount > 100 Then recordCount = 100
                         End If
-                        maileapt.AddReportHeader("Number of records", CStr(numrecods))
+                        reportMailer.AddReportHeader("Number of records", CStr(recordCount))
                     End If
                     If scheduleMode Then
-                        SendReportEmail = maileapt.SendMailInScheduleMode(datasource, toAddress, cc, bcc, zipfile1, attachfile)
+                        SendReportEmail = reportMailer.SendMailInScheduleMode(datasource, toAddress, cc, bcc, zipfile1, attachfile)
                     Else
-                        SendReportEmail = maileapt.ShowEmailDialog(datasource)
+                        SendReportEmail = reportMailer.ShowEmailDialog(datasource)
                     End If
 
                 End If
@@ -2359,8 +2359,8 @@ ErrH:
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "SendEmailUsingMailer()", ex.Message)
                 SendReportEmail = MailResult.Error
             Finally
-                If Not maileapt Is Nothing Then
-                    maileapt = Nothing
+                If Not reportMailer Is Nothing Then
+                    reportMailer = Nothing
                 End If
             End Try
         End Function
@@ -2370,13 +2370,13 @@ ErrH:
         ''' skipped; every other line must hold "Header: value". A line without ": " makes
         ''' parts(1) fail and no mail is produced.
         ''' </summary>
-        Public Function SendReportEmailWithTemplate(ByVal scheduleMode As Boolean, ByVal appct As String, ByVal sepdats As Boolean, ByVal maxrowlimits As Integer, ByVal serverName As String, ByVal report_category As String, ByVal nmerepor As String, ByVal reportTitle As String, ByVal scp As String, ByVal scripturl As String, ByVal pvManager As String, ByVal lstsem As String, ByVal reportType As String, ByVal depths As Integer, ByVal sd As Date, ByVal ed As Date, ByVal datasource As DataTable, ByVal emailSubject As String, ByVal emailBody As String, ByVal toAddress As String, ByVal cc As String, ByVal bcc As String, ByVal zipfile1 As String, ByVal asnm As String, ByVal attachfile As Boolean, ByVal user_report_properties As String) As MailResult
+        Public Function SendReportEmailWithTemplate(ByVal scheduleMode As Boolean, ByVal errorLogFile As String, ByVal sepdats As Boolean, ByVal maxrowlimits As Integer, ByVal serverName As String, ByVal report_category As String, ByVal reportName As String, ByVal reportTitle As String, ByVal scp As String, ByVal reportUrl As String, ByVal criteria As String, ByVal listTemplate As String, ByVal reportType As String, ByVal days As Integer, ByVal sd As Date, ByVal ed As Date, ByVal datasource As DataTable, ByVal emailSubject As String, ByVal emailBody As String, ByVal toAddress As String, ByVal cc As String, ByVal bcc As String, ByVal zipfile1 As String, ByVal exportFolder As String, ByVal attachfile As Boolean, ByVal user_report_properties As String) As MailResult
 
-            Dim maileapt As Pelvera.DirectoryServices.Mailer = Nothing
+            Dim reportMailer As Pelvera.DirectoryServices.Mailer = Nothing
             Try
                 If datasource IsNot Nothing Then
 
-                    maileapt = New Pelvera.DirectoryServices.Mailer("Pelvera's Admin Report Kit for SharePoint 2007", "ARKSP", "4.1", reportTitle, asnm, appct, sepdats, maxrowlimits, emailSubject, emailBody)
+                    reportMailer = New Pelvera.DirectoryServices.Mailer("Pelvera's Admin Report Kit for SharePoint 2007", "ARKSP", VersionNumber, reportTitle, exportFolder, errorLogFile, sepdats, maxrowlimits, emailSubject, emailBody)
                     Dim criteriaText, availableSince, dateRange, listTemplateText As String
                     criteriaText = ""
                     listTemplateText = ""
@@ -2395,19 +2395,19 @@ ErrH:
 
                     ' Absent values read "Not applicable", so a placeholder for them is not left
                     ' blank.
-                    If pvManager <> "" Then
-                        criteriaText = pvManager
+                    If criteria <> "" Then
+                        criteriaText = criteria
                     Else
                         criteriaText = "Not applicable"
                     End If
-                    If lstsem <> "" Then
-                        listTemplateText = lstsem
+                    If listTemplate <> "" Then
+                        listTemplateText = listTemplate
                     Else
                         listTemplateText = "Not applicable"
                     End If
                     If ReportHelpers.IsAuditStyleReport(reportType) Then
-                        If depths > 0 Then
-                            dateRange = "Last " & depths & " days"
+                        If days > 0 Then
+                            dateRange = "Last " & days & " days"
                         Else
                             dateRange = "Between " & sd.Date & " and " & ed.Date
                         End If
@@ -2435,8 +2435,8 @@ ErrH:
                             Dim parts() As String = propertyLines(lineIndex).Split(New String() {": "}, 2, StringSplitOptions.None)
                             Dim headerName As String = parts(0).ToString()
                             Dim headerValue As String = parts(1).ToString()
-                            headerValue = headerValue.Replace("<Report Name>", nmerepor)
-                            headerValue = headerValue.Replace("<URL>", scripturl)
+                            headerValue = headerValue.Replace("<Report Name>", reportName)
+                            headerValue = headerValue.Replace("<URL>", reportUrl)
                             headerValue = headerValue.Replace("<Scope>", scp)
                             headerValue = headerValue.Replace("<Report Category>", report_category)
                             headerValue = headerValue.Replace("<Number of records>", recordCount.ToString)
@@ -2444,14 +2444,14 @@ ErrH:
                             headerValue = headerValue.Replace("<List Template>", listTemplateText)
                             headerValue = headerValue.Replace("<Date range>", dateRange)
                             headerValue = headerValue.Replace("<Data available since>", availableSince)
-                            maileapt.AddReportHeader(headerName.ToString(), headerValue)
+                            reportMailer.AddReportHeader(headerName.ToString(), headerValue)
                         Next
                     End If
 
                     If scheduleMode Then
-                        SendReportEmailWithTemplate = maileapt.SendMailInScheduleMode(datasource, toAddress, cc, bcc, zipfile1, attachfile)
+                        SendReportEmailWithTemplate = reportMailer.SendMailInScheduleMode(datasource, toAddress, cc, bcc, zipfile1, attachfile)
                     Else
-                        SendReportEmailWithTemplate = maileapt.ShowEmailDialog(datasource)
+                        SendReportEmailWithTemplate = reportMailer.ShowEmailDialog(datasource)
                     End If
                 End If
 
@@ -2459,8 +2459,8 @@ ErrH:
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Common", "SendEmailUsingMailer()", ex.Message)
                 SendReportEmailWithTemplate = MailResult.Error
             Finally
-                If Not maileapt Is Nothing Then
-                    maileapt = Nothing
+                If Not reportMailer Is Nothing Then
+                    reportMailer = Nothing
                 End If
             End Try
         End Function
