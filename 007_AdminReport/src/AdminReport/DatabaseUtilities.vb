@@ -151,12 +151,12 @@ Public Class DatabaseUtilities
                 ' Nothing without logging.
                 If authMode = "SQL Authentication" Then
                     If CredentialStore.LoadCredentials(username) Then
-                        Dim password As System.Net.NetworkCredential = CType(CredentialStore.GetCredentials(username), System.Net.NetworkCredential)
+                        Dim credential As System.Net.NetworkCredential = CType(CredentialStore.GetCredentials(username), System.Net.NetworkCredential)
                         ' The stored credential's UserName becomes uid and its Password becomes
                         ' pwd.
-                        Dim passwordAsString As String = password.UserName
-                        Dim passwordDecodeString As String = password.Password
-                        retSqlConn = New SqlConnection(("Data Source=" & (Server & (";Initial catalog=" & (DBName & (";uid=" & (passwordAsString & (";pwd=" & passwordDecodeString))))))))
+                        Dim credentialUserName As String = credential.UserName
+                        Dim credentialPassword As String = credential.Password
+                        retSqlConn = New SqlConnection(("Data Source=" & (Server & (";Initial catalog=" & (DBName & (";uid=" & (credentialUserName & (";pwd=" & credentialPassword))))))))
                         retSqlConn.Open()
                     Else
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("Data", "OpenConnection()", "Stored profile for the username '" & username & "' not available.")
@@ -628,7 +628,7 @@ HandleErr:
 
     'This method returns lastrunDateTime and whether the lastrun time is null or not
 
-    Public Shared Sub GetLastRunTimeOfChangeLogJob2(ByVal WebApplicationUrl As String, ByRef lastRunDateTime As DateTime, ByRef blnLastRunDateInEqusl115 As Boolean, Optional ByVal UseActualValueOfExpirationTime As Boolean = False, Optional ByRef GetExpirationTime As DateTime = Nothing)
+    Public Shared Sub GetLastRunTimeOfChangeLogJob2(ByVal WebApplicationUrl As String, ByRef lastRunDateTime As DateTime, ByRef blnNeverRun As Boolean, Optional ByVal UseActualValueOfExpirationTime As Boolean = False, Optional ByRef GetExpirationTime As DateTime = Nothing)
 
         On Error GoTo HandleErr
         Dim JobFound As Boolean
@@ -655,7 +655,7 @@ HandleErr:
                             ' A job that has never run reports DateTime.MinValue. Comparing only
                             ' the date ignores hours that ToLocalTime may add to it.
                             If lastRunDateTime.Date = Date.MinValue Then
-                                blnLastRunDateInEqusl115 = True
+                                blnNeverRun = True
                                 spWeb = New SPSite(WebApplicationUrl).OpenWeb()
                                 If Not spWeb Is Nothing Then
                                     ' For a job that never ran, the expiration time falls back to
@@ -664,7 +664,7 @@ HandleErr:
                                 End If
                             Else
 
-                                blnLastRunDateInEqusl115 = False
+                                blnNeverRun = False
                                 If UseActualValueOfExpirationTime Then
                                     If IsDate(lastRunDateTime.Subtract(ws.ChangeLogRetentionPeriod)) Then
                                         ' Expiration is the last run minus the retention period.

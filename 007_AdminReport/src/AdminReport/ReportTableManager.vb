@@ -646,7 +646,7 @@ Namespace AdminReport
         ''' Example: ("Site", "SiteSummaryTable", "Number of Users") returns "System.Int32". An
         ''' unknown scope, table or column returns "". Errors are logged, not rethrown.
         ''' </summary>
-        Public Shared Function GetFieldDataType2(ByVal scope As String, ByVal reportName As String, ByVal fieldName As String) As String
+        Public Shared Function GetFieldDataType2(ByVal scope As String, ByVal tableName As String, ByVal fieldName As String) As String
             Dim fieldType As String = ""
             Dim TablInf As Hashtable = New Hashtable
             Dim TablData As String()
@@ -662,18 +662,18 @@ Namespace AdminReport
                         TablInf = ListTablesAndQueries()
                 End Select
 
-                ' reportName is matched against the keys of the map, and those keys are table
+                ' tableName is matched against the keys of the map, and those keys are table
                 ' names such as "SiteSummaryTable", not report titles such as "Site Summary".
                 ' Passing a report title finds no key and returns an empty string. Hashtable keys
                 ' compare case-sensitively.
-                If TablInf.ContainsKey(reportName) Then
+                If TablInf.ContainsKey(tableName) Then
                     param = ""
                     field = ""
                     ' Wrapping the name in brackets makes the search match whole column names
                     ' only. For example, "Size (in KB)" on its own would also be found inside
                     ' "[Page Size (in KB)]", but "[Size (in KB)]" is not.
                     fieldName = "[" & fieldName & "]"
-                    param = CStr(TablInf(reportName))
+                    param = CStr(TablInf(tableName))
                     ' Splitting on commas assumes that no column name or type in the maps contains
                     ' a comma. A type written with a comma, such as decimal(18,2), would be cut
                     ' into two pieces and the type after the bracket would be lost.
