@@ -49,14 +49,6 @@ Namespace Global.AppCore
         Public Shared ListUrl As String = ""
         Public Shared Scope As String = ""
 
-        Public Shared Property JQdrQZ() As String
-            Get
-                Return ReportType
-            End Get
-            Set(ByVal value As String)
-                ReportType = value
-            End Set
-        End Property
         Public Shared Property __n44e50735949f44cf15161f1c() As String
             Get
                 Return ListUrl

@@ -162,9 +162,6 @@ Namespace Global.UiFramework
         Public Sub SetPageShowHandler(ByVal handler As PageEventHandler)
             AddHandler BeforeEnter, handler
         End Sub
-        Public Sub wYsjcZ(ByVal handler As PageEventHandler)
-            SetPageShowHandler(handler)
-        End Sub
         Public Sub SetPageLeaveHandler(ByVal handler As PageEventHandler)
             AddHandler BeforeExit, handler
         End Sub
@@ -235,9 +232,6 @@ Namespace Global.UiFramework
             End Set
         End Property
         Public Sub SetTitle(ByVal value As String)
-            StepTitle = value
-        End Sub
-        Public Sub BYMBGZ(ByVal value As String)
             StepTitle = value
         End Sub
         Public Sub SetDescription(ByVal value As String)

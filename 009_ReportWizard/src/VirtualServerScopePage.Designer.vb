@@ -150,7 +150,7 @@ Partial Public Class VirtualServerScopePage
         Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Name = "VirtualServerScopeURLPage"
         Me.Size = New System.Drawing.Size(534, 273)
-        Me.BYMBGZ("Specify Scope and URL")
+        Me.SetTitle("Specify Scope and URL")
         Me.ScopePanel.ResumeLayout(False)
         Me.ScopePanel.PerformLayout()
         Me.ResumeLayout(False)

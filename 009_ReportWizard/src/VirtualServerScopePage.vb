@@ -12,7 +12,7 @@ Partial Public Class VirtualServerScopePage
     ''' </summary>
     Public Sub New(ByVal oReportDetails As RecordState)
         MyBase.New()
-        MyBase.wYsjcZ(New UiFramework.PageEventHandler(AddressOf FirstImportTimeData))
+        MyBase.SetPageShowHandler(New UiFramework.PageEventHandler(AddressOf FirstImportTimeData))
         Me.oReportDetails = oReportDetails
 
         'This call is required by the Windows Form Designer.
@@ -125,7 +125,7 @@ L0:
     ''' </summary>
     Private Sub FirstImportTimeData(ByVal sender As UiFramework.WizardPageBase)
         If DatabaseManager.IsReportLoaded = False Then
-            If UCase(AppCore.AppEnvironment.JQdrQZ) = "WEBAPPLICATION" Then
+            If UCase(AppCore.AppEnvironment.ReportType) = "WEBAPPLICATION" Then
                 ' The value "All" is never copied into the URL box.
                 If AppCore.AppEnvironment.__n44e50735949f44cf15161f1c <> "All" Then
                     VirtualServerComboBox.Text = AppCore.AppEnvironment.__n44e50735949f44cf15161f1c
