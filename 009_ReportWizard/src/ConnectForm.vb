@@ -37,16 +37,16 @@ Public Class ConnectForm
 
 
     ''' <summary>
-    ''' tempVar sets blnFirstLoad, and the RecordState passed in is kept as Options.
+    ''' firstLoad sets blnFirstLoad, and the RecordState passed in is kept as Options.
     ''' </summary>
     ' The page that opened the dialog.
-    Public hv, ShowOwned, ParentPage As Control
+    Public ParentPage As Control
 
-    Public Sub New(ByVal objtest As RecordState, Optional ByVal tempVar As Boolean = False)
+    Public Sub New(ByVal oRecordState As RecordState, Optional ByVal firstLoad As Boolean = False)
         MyBase.New()
-        _options = objtest
+        _options = oRecordState
         Me.InitializeComponent()
-        blnFirstLoad = tempVar
+        blnFirstLoad = firstLoad
 
     End Sub
 

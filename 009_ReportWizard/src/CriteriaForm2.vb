@@ -25,7 +25,7 @@ Public Class CriteriaForm2
     ''' <summary>
     ''' Used as the source name in error log entries.
     ''' </summary>
-    Private Const C_STRING_MANDATORY_FOR_OPERATOR As String = "PRCriteria"
+    Private Const ModuleName As String = "PRCriteria"
 
     ''' <summary>
     ''' varName becomes the report name shown and varTabName becomes the URL shown.
@@ -206,7 +206,7 @@ Public Class CriteriaForm2
             End If
 
         Catch ex As Exception
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(C_STRING_MANDATORY_FOR_OPERATOR, "LoadGroupByFields()", ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName, "LoadGroupByFields()", ex.Message)
         End Try
     End Sub
 
@@ -763,7 +763,7 @@ Public Class CriteriaForm2
         IsValidData = True
         Exit Function
 
-        ErrorLog.ActiveErrorLogWriter.WriteToLog(C_STRING_MANDATORY_FOR_OPERATOR, "IsValidData()", CStr(Err.Number) & vbTab & Err.Description)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName, "IsValidData()", CStr(Err.Number) & vbTab & Err.Description)
         Resume Next
     End Function
 

@@ -4,8 +4,8 @@ Public Class PageContainer
     Inherits UiFramework.ContainerControlBase
 
     Private _ReadOnly As Boolean
-    Private _pgeNavigator As ReportSelectionPage
-    Private _onruntimePg As FieldSelectionPage
+    Private _reportSelectionPg As ReportSelectionPage
+    Private _fieldSelectionPg As FieldSelectionPage
     Private _criteriaPg As CriteriaPage2
     Private _summaryPg As ReportSummaryPage
 
@@ -24,12 +24,12 @@ Public Class PageContainer
 
             ' Read-only mode leaves out the report-choice page.
             If _ReadOnly = False Then
-                _pgeNavigator = New ReportSelectionPage
-                AddDockedPage(_pgeNavigator)
+                _reportSelectionPg = New ReportSelectionPage
+                AddDockedPage(_reportSelectionPg)
             End If
 
-            _onruntimePg = New FieldSelectionPage(_ReadOnly)
-            AddDockedPage(_onruntimePg)
+            _fieldSelectionPg = New FieldSelectionPage(_ReadOnly)
+            AddDockedPage(_fieldSelectionPg)
 
             _criteriaPg = New CriteriaPage2(_ReadOnly)
             AddDockedPage(_criteriaPg)

@@ -6,11 +6,11 @@ Partial Public Class PageContainer2
     Dim bCheckBoxCheckedStatus As Boolean
     Private WithEvents selectOptionsPage As ReportSelectionPage2
     Private pageSelectOptions As ReportSelectionPage2
-    Private pageGeneralSettings As CriteriaPage
-    Private pagePagesPages As ScopeAndUrlPage
-    Private pageSiteCollectionSetup As DeliveryOptionsPage
-    Private pageMetaDataNavigation As FileSettingsPage
-    Private _eventSearchRelevancePage As PRReportSummaryPage
+    Private pageCriteria As CriteriaPage
+    Private pageScopeAndUrl As ScopeAndUrlPage
+    Private pageDeliveryOptions As DeliveryOptionsPage
+    Private pageFileSettings As FileSettingsPage
+    Private pageReportSummary As PRReportSummaryPage
     Public Shared WzPageScopeandURL As ScopeAndUrlPage
     Public Sub New(ByRef bSourceGrid As DataGridView, ByVal bMode As Boolean, ByVal bCheckBoxCheckedStatusValue As Boolean)
         bPageVisibility = bMode
@@ -44,18 +44,18 @@ Partial Public Class PageContainer2
                 bShowScopePage = True
             End If
             If bShowScopePage = True Then
-                pagePagesPages = New ScopeAndUrlPage()
-                AddChildControl(pagePagesPages)
-                WzPageScopeandURL = pagePagesPages
+                pageScopeAndUrl = New ScopeAndUrlPage()
+                AddChildControl(pageScopeAndUrl)
+                WzPageScopeandURL = pageScopeAndUrl
             End If
-            pageGeneralSettings = New CriteriaPage(bPageVisibility, bCheckBoxCheckedStatus)
-            AddChildControl(pageGeneralSettings)
-            pageSiteCollectionSetup = New DeliveryOptionsPage(bPageVisibility)
-            AddChildControl(pageSiteCollectionSetup)
-            pageMetaDataNavigation = New FileSettingsPage()
-            AddChildControl(pageMetaDataNavigation)
-            _eventSearchRelevancePage = New PRReportSummaryPage(False)
-            AddChildControl(_eventSearchRelevancePage)
+            pageCriteria = New CriteriaPage(bPageVisibility, bCheckBoxCheckedStatus)
+            AddChildControl(pageCriteria)
+            pageDeliveryOptions = New DeliveryOptionsPage(bPageVisibility)
+            AddChildControl(pageDeliveryOptions)
+            pageFileSettings = New FileSettingsPage()
+            AddChildControl(pageFileSettings)
+            pageReportSummary = New PRReportSummaryPage(False)
+            AddChildControl(pageReportSummary)
 
         Catch exp As Exception
             ' Only the message is logged. Pages added before the failure stay in place.

@@ -13,11 +13,11 @@ Inherits WizardPageBase
 
 #Region " Constructor "
 
-Public Sub New(ByVal thepnlWebAppScope As RecordState)
+Public Sub New(ByVal oRecordState As RecordState)
     MyBase.New() 'This call is required by the Windows Form Designer.
     ' Assign before InitializeComponent, because its Checked = True on ConnectedSiteOnlyOption
-    ' can raise CheckedChanged, and that handler writes pnlWebAppScope.Order.
-    pnlWebAppScope = thepnlWebAppScope
+    ' can raise CheckedChanged, and that handler writes oReportDetails.Order.
+    oReportDetails = oRecordState
     InitializeComponent() 'Add any initialization after the InitializeComponent() call
 
 End Sub
@@ -28,7 +28,7 @@ End Sub
 '*********************************************************************
 '   VARIABLES used by the user interface (GUI)
 '**********************************************************************
-Private pnlWebAppScope As RecordState
+Private oReportDetails As RecordState
 ''' <summary>
 ''' True after typing or a scope change. False right after a URL is picked by browsing.
 ''' </summary>
@@ -60,7 +60,7 @@ Public Overrides Function DoesPageContainValidData4() As Boolean
         ' Order comes from the scope options: 1 is all sites in web application, 2 is
         ' connected site and sub-sites, 3 is connected site only. Any other value leaves the
         ' result False and skips the farm check.
-        Select Case pnlWebAppScope.Order
+        Select Case oReportDetails.Order
             Case 1 'Referring the Portal DB
                 If (LocalizedText.ListValidator.IsValidWebUrl(Trim(SiteUrlBox.Text), False) = True) Then
                     DoesPageContainValidData4 = True
@@ -77,7 +77,7 @@ Public Overrides Function DoesPageContainValidData4() As Boolean
                 DoesPageContainValidData4 = False
             End If
         End If
-    ElseIf pnlWebAppScope.Order = 1 Then
+    ElseIf oReportDetails.Order = 1 Then
         If (LocalizedText.ListValidator.CheckForSiteUrl(Trim(SiteUrlBox.Text), False, True) = True) Then
             DoesPageContainValidData4 = True
         Else
@@ -90,7 +90,7 @@ Public Overrides Function DoesPageContainValidData4() As Boolean
         ' These labels must match the report names exactly. The audit list is repeated in
         ' AddControlValue, and the two must stay in step. Labels not listed keep the earlier
         ' result.
-        Select Case pnlWebAppScope.Label
+        Select Case oReportDetails.Label
 
             Case "Page Hits", "Site Hits Summary", "Site Visitors", "Page Hits - Monthly Usage", "Site Visitors - Monthly Usage", "Site Hits Summary - Monthly Usage"
                 If LocalizedText.ListValidator.IsUsageAnalysisEnabled() = True Then
@@ -100,7 +100,7 @@ Public Overrides Function DoesPageContainValidData4() As Boolean
                 End If
             Case "Audit - Page Visits", "Audit - Deleted Sites", "Audit - Deleted Lists", "Audit - Search", "Audit - Group Created", "Audit - Group Deleted", "Audit - Group Member Added", "Audit - Group Member Deleted", "Audit - Permissions Changed", "Audit - Permission Inheritance Changed", "Audit - Permission Level Added", "Audit - Permission Level Modified", "Audit - Permission Level Deleted"
                 If LocalizedText.ListValidator.IsAuditEnabled(Trim(SiteUrlBox.Text)) = True Then
-                    If LocalizedText.ListValidator.IsAuditConfigured(SiteUrlBox.Text, pnlWebAppScope.Label) = True Then
+                    If LocalizedText.ListValidator.IsAuditConfigured(SiteUrlBox.Text, oReportDetails.Label) = True Then
                         DoesPageContainValidData4 = True
                     Else
                         ' This method raises no message of its own for the other failures.
@@ -122,7 +122,7 @@ Public Overrides Sub SavePageData()
     MyBase.SavePageData()
 
     ' The URL is saved untrimmed, as typed or picked.
-    pnlWebAppScope.Format = SiteUrlBox.Text
+    oReportDetails.Format = SiteUrlBox.Text
 End Sub
 
 
@@ -136,14 +136,14 @@ End Sub
 ''' </summary>
 Private Sub ReportScopeClickevent(ByVal sender As Object, ByVal e As EventArgs) Handles ConnectedSiteOnlyOption.CheckedChanged, ConnectedAndSubSitesOption.CheckedChanged, AllSitesOption.CheckedChanged
     If AllSitesOption.Checked = True Then
-        pnlWebAppScope.Order = 1
+        oReportDetails.Order = 1
         ' All sites takes a web application root, not a site path.
         SiteExampleLabel.Text = "e.g. http://Server Name"
     ElseIf ConnectedAndSubSitesOption.Checked = True Then
-        pnlWebAppScope.Order = 2
+        oReportDetails.Order = 2
         SiteExampleLabel.Text = "e.g. http://Server Name/Site Name"
     ElseIf ConnectedSiteOnlyOption.Checked = True Then
-        pnlWebAppScope.Order = 3
+        oReportDetails.Order = 3
         SiteExampleLabel.Text = "e.g. http://Server Name/Site Name"
     End If
     _isInputValueChanged = True
@@ -156,8 +156,8 @@ Private Sub cmdBrowseSite_Click(ByVal sender As Object, ByVal e As EventArgs) Ha
     On Error GoTo Err_cmdBrowse_Click
 
     Dim Browse_WebAppScope_Dialog As ConnectForm
-    Browse_WebAppScope_Dialog = New ConnectForm(pnlWebAppScope, False)
-    Browse_WebAppScope_Dialog.ShowOwned = Me
+    Browse_WebAppScope_Dialog = New ConnectForm(oReportDetails, False)
+    Browse_WebAppScope_Dialog.ParentPage = Me
     Browse_WebAppScope_Dialog.ShowDialog()
 
     If Browse_WebAppScope_Dialog.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -186,13 +186,13 @@ Private Sub AddControlValue(ByVal sender As WizardPageBase) Handles MyBase.PageL
     ' Defaults apply only while IsReportLoaded is False. The check and text changes below can
     ' fire handlers that set it True, so later loads keep the user's choices.
     If DatabaseManager.IsReportLoaded = False Then
-        Select Case pnlWebAppScope.Label
+        Select Case oReportDetails.Label
             Case "List Templates"
                 AllSitesOption.Checked = True
                 ConnectedAndSubSitesOption.Enabled = False
                 ConnectedSiteOnlyOption.Enabled = False
                 AllSitesOption.Enabled = True
-                pnlWebAppScope.Order = 1
+                oReportDetails.Order = 1
             Case "Audit - Page Visits", "Audit - Deleted Sites", "Audit - Deleted Lists", "Audit - Search", "Audit - Group Created", "Audit - Group Deleted", "Audit - Group Member Added", "Audit - Group Member Deleted", "Audit - Permissions Changed", "Audit - Permission Inheritance Changed", "Audit - Permission Level Added", "Audit - Permission Level Modified", "Audit - Permission Level Deleted"
                 AllSitesOption.Checked = False
                 AllSitesOption.Enabled = False
@@ -201,14 +201,14 @@ Private Sub AddControlValue(ByVal sender As WizardPageBase) Handles MyBase.PageL
                 ConnectedSiteOnlyOption.Checked = True
                 ' Order is set here as well because checking an option that is already checked
                 ' raises no CheckedChanged, so the handler would not set it.
-                pnlWebAppScope.Order = 3
+                oReportDetails.Order = 3
             Case Else
                 AllSitesOption.Checked = False
                 AllSitesOption.Enabled = True
                 ConnectedAndSubSitesOption.Enabled = True
                 ConnectedSiteOnlyOption.Enabled = True
                 ConnectedSiteOnlyOption.Checked = True
-                pnlWebAppScope.Order = 3
+                oReportDetails.Order = 3
         End Select
 
         If UCase(AppEnvironment.ReportType) = "SITE" Then

@@ -102,7 +102,7 @@ L0:
         Handles BrowseButton.Click
         On Error GoTo L0
         Dim frmSelectVirtualServer As New ConnectForm(oReportDetails, False)
-        frmSelectVirtualServer.hv = Me
+        frmSelectVirtualServer.ParentPage = Me
         frmSelectVirtualServer.ShowDialog()
         If frmSelectVirtualServer.DialogResult = DialogResult.OK Then
             Call VirtualServerComboBox.Items.Add(frmSelectVirtualServer.SelectedUrl)
