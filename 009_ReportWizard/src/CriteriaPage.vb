@@ -60,9 +60,9 @@ Partial Public Class CriteriaPage
                     'Browsable libraries and lists it is not necessary
                     If Utilities.TextNormalizer.Trim(ReportManager.CurrentReport.ReportPath, True) <> "" Then
                         ' GroupBy and Days both depend on whether ReportPath has content.
-                        CType(CriteriaGrid.Columns("GroupBy"), DataGridViewColumn).Visible = True
+                        CriteriaGrid.Columns("GroupBy").Visible = True
                     Else
-                        CType(CriteriaGrid.Columns("GroupBy"), DataGridViewColumn).Visible = False
+                        CriteriaGrid.Columns("GroupBy").Visible = False
                     End If
 
                     If Utilities.TextNormalizer.HasValue(ReportManager.CurrentReport.ReportPath) Then

@@ -121,9 +121,9 @@ L0:
             End If
         End If
 
-        ' Or evaluates both sides, so ActivePage is always cast to Control here. A cast
-        ' failure jumps to L3.
-        If ValidatePage1 = True Or CType(WizardPage_Selection.ActivePage(), Control).Name = "ReportSelectionPage" Then
+        ' Or evaluates both sides, so ActivePage().Name is always read here. An error jumps
+        ' to L3.
+        If ValidatePage1 = True Or WizardPage_Selection.ActivePage().Name = "ReportSelectionPage" Then
             If WizardPage_Selection.ActivePage().QuickReportsDataTreeView() = True Then
                 ValidatePage2 = True
             Else
