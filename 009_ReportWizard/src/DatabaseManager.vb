@@ -88,7 +88,6 @@ Public Module DatabaseManager
         Dim description As String = ""
         Dim dsSettings As New System.Data.DataSet
         Dim dtSettings As New DataTable("CustomReportSettings")
-        Dim dtTempTable As New DataTable
         Try
             dsSettings.Tables.Add(dtSettings)
             AppCore.ReportCatalog.GetReportCustomReportSettingsStructure(dtSettings)
@@ -273,7 +272,6 @@ Public Module DatabaseManager
         Dim setFlag As Integer
         Dim exitFlag As Boolean = False
 
-        Dim objDataService As New AppCore.SqlDatabaseHelper
         Try
             If flag = True Then
                 setFlag = 1
@@ -729,7 +727,6 @@ Public Module DatabaseManager
                         finalSummary.Footer = printSettings
                         finalSummary.Watermark = fileNameMask
                         If headerNameMasks <> "" Then
-                            Dim strTemp As String = headerNameMasks
                             ' The String argument is converted to a single Char, so the text
                             ' is split on the carriage return alone and every later piece
                             ' starts with the line feed; Trim removes it. Example: "Title" &
@@ -737,7 +734,7 @@ Public Module DatabaseManager
                             ' after trimming gives "Title" and "Owner". A blank line in the
                             ' masks gives an empty entry, and a trailing vbCrLf gives an empty
                             ' last entry.
-                            result = strTemp.Split(vbCrLf)
+                            result = headerNameMasks.Split(vbCrLf)
                             For loopVar = 0 To result.Length - 1
                                 result(loopVar) = result(loopVar).Trim()
                             Next
@@ -1375,7 +1372,6 @@ Public Module DatabaseManager
         dtTaskExportSettings = New DataTable("ReportExportSettings")
         dtReportSettings = New DataTable("ReportSettings")
         dtTaskHistory = New DataTable("TaskHistory")
-        Dim reportSummaries As String = ""
         Dim taskHistoryPath As String = ""
         Dim taskPropertiesPath As String = ""
         Dim taskExportSettingsPath As String

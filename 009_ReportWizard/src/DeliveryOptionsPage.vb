@@ -46,8 +46,7 @@ Partial Public Class DeliveryOptionsPage
                     End If
                 End Using
             Catch Ex As Exception
-                Dim ERR As Exception = Ex
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("DeliveryOptionsPage", "cmdApplyTo_Click()", ERR.Message)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DeliveryOptionsPage", "cmdApplyTo_Click()", Ex.Message)
             End Try
         End If
     End Sub
@@ -140,7 +139,6 @@ Partial Public Class DeliveryOptionsPage
     Private Function ValidateInput() As Boolean
         Dim sErrMsg As String
         Dim ValidInput As Boolean = True
-        Dim m_Ialerts As New ScopeAndUrlPage()
         Dim bValidityCheck, bValidURL As Boolean
         sErrMsg = ""
         bValidityCheck = False : bValidURL = False
@@ -283,8 +281,7 @@ Partial Public Class DeliveryOptionsPage
             End If
             Return ValidInput
         Catch Ex As Exception
-            Dim Ar As Exception = Ex
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("DeliveryOptionsPage", "ValidateInput()", Ar.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("DeliveryOptionsPage", "ValidateInput()", Ex.Message)
             Return False
         End Try
 
@@ -464,8 +461,7 @@ Partial Public Class DeliveryOptionsPage
             ProvidePrinterRange = ReportManager.CurrentReport.PrinterRange
             PpaperSource.RawKind = ReportManager.CurrentReport.PaperSource.RawKind
         Catch Ex As Exception
-            Dim Err As Exception = Ex
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("DeliveryOptionsPage", "SetPageSetupDetails()", Err.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("DeliveryOptionsPage", "SetPageSetupDetails()", Ex.Message)
         End Try
     End Sub
 
@@ -774,7 +770,6 @@ Partial Public Class DeliveryOptionsPage
     Public Function ResolveActiveDirectoryUsers(ByVal names As String) As String
         Dim separator As Char = ";"c
         Dim was As String = ""
-        Dim un As String = ""
         Dim connString As String = ""
         Dim i As Integer = 0
         Dim AD_All_users As String = ""

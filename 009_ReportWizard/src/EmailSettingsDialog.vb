@@ -137,7 +137,6 @@ Public Class EmailSettingsDialog
         Dim rowEmailDetails As DataRow
         Dim displayname1 As String
         Dim Svn As String = ""
-        Dim Dn As String = ""
         Dim UserEmails As String = ""
         Dim count As Integer = 0
         Dim DisplainNames As String = ""
@@ -237,7 +236,6 @@ Public Class EmailSettingsDialog
                                         DisplainNames = DisplainNames & displayname1 & ";"
                                         AddRecipient(displayname1, True)
                                     Else
-                                        DisplainNames = DisplainNames
 
                                         AppEnvironment.ErrorMessageMailAddress = True
                                     End If

@@ -189,16 +189,14 @@ ErrHandler:
 
         '-- Select the previously selected node in the treeview
         Dim oNodeX As Windows.Forms.TreeNode
-        Dim ols As New Windows.Forms.TreeNode
-        ols = o
 
         ' The saved node may belong to an earlier tree, so the match is by its category's position
         ' under the first root and by its text. If several texts match, the last one wins.
-        ReportsTree.Nodes(0).Nodes(ols.Parent.Index).Expand()
-        For Each oNodeX In ReportsTree.Nodes(0).Nodes(ols.Parent.Index).Nodes
-            If oNodeX.Text = ols.Text Then
+        ReportsTree.Nodes(0).Nodes(o.Parent.Index).Expand()
+        For Each oNodeX In ReportsTree.Nodes(0).Nodes(o.Parent.Index).Nodes
+            If oNodeX.Text = o.Text Then
                 ReportsTree.Select()
-                ReportsTree.Nodes(0).Nodes(ols.Parent.Index).TreeView.SelectedNode = oNodeX
+                ReportsTree.Nodes(0).Nodes(o.Parent.Index).TreeView.SelectedNode = oNodeX
             End If
         Next
 
