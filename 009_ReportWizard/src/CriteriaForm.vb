@@ -413,7 +413,7 @@ Public Class CriteriaForm
     End Sub
 
     Private Sub txtFilterValue_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FilterValueTextBox.KeyDown
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             AddCriteriaFromButton(AndButton)
         End If
     End Sub
@@ -427,7 +427,7 @@ Public Class CriteriaForm
     Private Sub cmbOperator_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OperatorCombo.SelectedIndexChanged
         ' Null operators take no value, so the box is disabled and AddToCriteria writes the field
         ' and operator alone.
-        If CType(OperatorCombo.Text, String) = "Is Null" Or CType(OperatorCombo.Text, String) = "Is Not Null" Then
+        If OperatorCombo.Text = "Is Null" Or OperatorCombo.Text = "Is Not Null" Then
             FilterValueTextBox.Enabled = False
         Else
             FilterValueTextBox.Enabled = True
@@ -456,7 +456,7 @@ Public Class CriteriaForm
                 End If
                 strCondition = FilterValueTextBox.Text
             Case "System.Int32", "System.Double"
-                If CType(OperatorCombo.Text, String) = "Is Null" Or CType(OperatorCombo.Text, String) = "Is Not Null" Then
+                If OperatorCombo.Text = "Is Null" Or OperatorCombo.Text = "Is Not Null" Then
                     strCondition = FilterValueTextBox.Text
                 Else
                     If Not IsNumeric(FilterValueTextBox.Text) Then
@@ -466,7 +466,7 @@ Public Class CriteriaForm
                     strCondition = FilterValueTextBox.Text
                 End If
             Case "System.DateTime"
-                If CType(OperatorCombo.Text, String) = "Is Null" Or CType(OperatorCombo.Text, String) = "Is Not Null" Then
+                If OperatorCombo.Text = "Is Null" Or OperatorCombo.Text = "Is Not Null" Then
                     strCondition = FilterValueTextBox.Text
                 Else
                     If IsDate(FilterValueTextBox.Text) Then

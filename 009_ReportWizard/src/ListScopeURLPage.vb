@@ -37,12 +37,12 @@ Partial Public Class ListScopeUrlPage
         ' ListTypeBox reports Enabled as False while ListTypePanel is disabled, so a list type is
         ' required only for the two site scopes.
         If ListTypeBox.Enabled = True And ListTypeBox.Text = "" Then
-            MsgBox("Please choose a List type.", 48, AppCore.AppEnvironment.AppInfo.Title)
+            MsgBox("Please choose a List type.", MsgBoxStyle.Exclamation, AppCore.AppEnvironment.AppInfo.Title)
             Return False
         End If
 
         If Trim(ListUrlBox.Text) = "" Then
-            MsgBox("Please select or enter a valid URL.", 48, AppCore.AppEnvironment.AppInfo.Title)
+            MsgBox("Please select or enter a valid URL.", MsgBoxStyle.Exclamation, AppCore.AppEnvironment.AppInfo.Title)
             Return False
         End If
 
@@ -66,7 +66,7 @@ Partial Public Class ListScopeUrlPage
                             If LocalizedText.ListValidator.IsValidLibraryUrl(strURL) Then
                                 isValid = True
                             Else
-                                MsgBox("Unable to connect to '" & Trim(strURL) & "'. " & strmark1, 48, AppCore.AppEnvironment.AppInfo.Title)
+                                MsgBox("Unable to connect to '" & Trim(strURL) & "'. " & strmark1, MsgBoxStyle.Exclamation, AppCore.AppEnvironment.AppInfo.Title)
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("ListScopeURLPage", "DoesPageContainValidData()", "Unable to connect to '" & Trim(strURL) & "'. Invalid library URL.")
                                 isValid = False
                             End If
@@ -117,7 +117,7 @@ Partial Public Class ListScopeUrlPage
                     If LocalizedText.ListValidator.IsAuditConfigured(ListUrlBox.Text, Me.ReportMaster.Label) = True Then
                         isValid = True
                     Else
-                        MsgBox("Audit settings are not configured for the selected report.", 48, _
+                        MsgBox("Audit settings are not configured for the selected report.", MsgBoxStyle.Exclamation, _
                         AppCore.AppEnvironment.AppInfo.Title)
                         isValid = False
                     End If
@@ -238,7 +238,7 @@ errHandler:
         If ListTypeBox.Items.Count = 0 Then ListTypeBox.Items.Add("All")
         ListTypeBox.SelectedIndex = 0
         Me.Cursor = Cursors.Default
-        MsgBox("Unable to load list types from '" & Trim(ListUrlBox.Text) & "'.", 48, AppCore.AppEnvironment.AppInfo.Title)
+        MsgBox("Unable to load list types from '" & Trim(ListUrlBox.Text) & "'.", MsgBoxStyle.Exclamation, AppCore.AppEnvironment.AppInfo.Title)
     End Sub
 
     Private Sub OpenURL(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseListButton.Click

@@ -126,9 +126,9 @@ Public Class ReportSummaryPage
             e.SuppressKeyPress = True
         End If
 
-        ' 56 is Keys.D8. These checks block only the Shift combinations, which give * : < > on a
-        ' US layout, and they need Shift alone as the modifier.
-        If e.Modifiers = Keys.Shift And e.KeyValue = 56 Then
+        ' These checks block only the Shift combinations, which give * : < > on a US layout,
+        ' and they need Shift alone as the modifier.
+        If e.Modifiers = Keys.Shift And e.KeyValue = Keys.D8 Then
             e.SuppressKeyPress = True
         End If
         If e.Modifiers = Keys.Shift And e.KeyValue = Keys.Oem1 Then

@@ -284,11 +284,11 @@ err_Renamed:
                 Exit Sub
             End If
             'Document Library Template
-            If ((SList.BaseTemplate >= 100) And (SList.BaseTemplate <= 109) Or (SList.BaseTemplate = 119)) AndAlso (SList.BaseTemplate = 101) Then
+            If ((SList.BaseTemplate >= SPListTemplateType.GenericList) And (SList.BaseTemplate <= SPListTemplateType.PictureLibrary) Or (SList.BaseTemplate = SPListTemplateType.WebPageLibrary)) AndAlso (SList.BaseTemplate = SPListTemplateType.DocumentLibrary) Then
                 m_dblCounter += 1
                 NewNode = New TreeNode(SList.Title)
                 Select Case SList.BaseTemplate
-                    Case 101
+                    Case SPListTemplateType.DocumentLibrary
                         NewNode.ImageIndex = 6
                         NewNode.SelectedImageIndex = 6
                         ' The node's tag has the form "url|child loader|selectable kind". "List"
