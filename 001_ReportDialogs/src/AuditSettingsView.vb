@@ -95,7 +95,7 @@ Public Class AuditSettingsView
             ' asked to recompute its buttons.
             MyBase.Save()
             Me.IsDirty = (False)
-            mARKSPSettings.s3WBlZ = False
+            mARKSPSettings.Modified = False
             Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
         End Try
     End Sub
@@ -143,7 +143,7 @@ Public Class AuditSettingsView
                     UrlList.Items.Add(oFrm.SelectedUrl)
                     UrlList.SelectedIndex = UrlList.Items.Count - 1
                     Me.IsDirty = True
-                    mARKSPSettings.s3WBlZ = True
+                    mARKSPSettings.Modified = True
                     Me.Navigator.IsDirty = True
                     Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
                 End If
@@ -191,7 +191,7 @@ Public Class AuditSettingsView
             ExecuteAudit = True
             Me.IsDirty = True
             Me.Navigator.IsDirty = True
-            mARKSPSettings.s3WBlZ = True
+            mARKSPSettings.Modified = True
             Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
             Me.UrlTextBox.Focus()
         Catch ex As Exception
@@ -354,7 +354,7 @@ Public Class AuditSettingsView
                                 If Me.ConfiguredUrlList.Items.Count > 0 Then
                                     ExecuteAudit = True
                                     Me.IsDirty = True
-                                    mARKSPSettings.s3WBlZ = True
+                                    mARKSPSettings.Modified = True
                                     Me.Navigator.IsDirty = True
                                     Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
                                     Me.ConfiguredUrlList.SelectedIndex = Me.ConfiguredUrlList.Items.Count - 1
@@ -527,7 +527,7 @@ Public Class AuditSettingsView
                             Dim dblValue As Double = (.AuditFlags)
                             ' Only the string produced from the flag value drives the checkboxes
                             ' below.
-                            Dim strPaths As String = AuditHelpers.SessionState.rEIeWZ(dblValue)
+                            Dim strPaths As String = AuditHelpers.SessionState.GetAuditFlagsText(dblValue)
                             .AuditFlags = (dblValue)
                             SetCheckBoxesFromFlags(strPaths)
                         End With
@@ -604,14 +604,14 @@ Public Class AuditSettingsView
             UrlsTab.SelectedIndex = 0
             ' AndAlso makes the duplicate check, and its message, come first. The two helper
             ' checks run only for URLs not yet listed.
-            If (DoesSelectedURLExists(txturlcontents) = False AndAlso AuditHelpers.SessionState.b0kDGZ(txturlcontents, False, False) AndAlso AuditHelpers.SessionState.__naad393a5c0bc6eed100bad56(txturlcontents)) Then
+            If (DoesSelectedURLExists(txturlcontents) = False AndAlso AuditHelpers.SessionState.UrlExists(txturlcontents, False, False) AndAlso AuditHelpers.SessionState.__naad393a5c0bc6eed100bad56(txturlcontents)) Then
                 Me.UpdateAuditInfoStatusUpdater.OnProcessStatusUpdate("Adding URL into ListBox...")
                 Me.UrlList.Items.Add(txturlcontents)
                 Me.UrlTextBox.Text = ""
                 Me.UrlList.SelectedIndex = Me.UrlList.Items.Count - 1
                 Me.IsDirty = True
                 Me.Navigator.IsDirty = True
-                mARKSPSettings.s3WBlZ = True
+                mARKSPSettings.Modified = True
                 Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
             End If
 
@@ -683,7 +683,7 @@ Public Class AuditSettingsView
         If ExecuteAudit = True And (Me.UrlList.Items.Count > 0 Or Me.ConfiguredUrlList.Items.Count > 0) Then
             Me.IsDirty = True
             Me.Navigator.IsDirty = True
-            mARKSPSettings.s3WBlZ = True
+            mARKSPSettings.Modified = True
             Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
         End If
     End Sub

@@ -3,14 +3,14 @@ Imports Pelvera.Office.Application.Logging
 
 Partial Public Class EmailSettingsView
     Implements IWizardViewTransition
-    Private ajp As New EmailSettings
-    Private ajq As Boolean = False
+    Private mEmailSettings As New EmailSettings
+    Private mLoaded As Boolean = False
     ''' <summary>
     ''' Parameterized constructor
     ''' </summary>
     Friend Sub New(ByVal Status As String, ByRef emailSettings As EmailSettings)
         MyBase.New(Status)
-        Me.ajp = emailSettings
+        Me.mEmailSettings = emailSettings
         'This call is required by the Windows Form Designer.
         InitializeComponent()
     End Sub
@@ -61,8 +61,8 @@ Partial Public Class EmailSettingsView
     Public Overrides Sub Save()
         Try
             ' The untrimmed text is stored, while Validate checks the trimmed text.
-            ajp.SmtpServer = SmtpServerTextBox.Text
-            ajp.SenderAddress = FromAddressTextBox.Text
+            mEmailSettings.SmtpServer = SmtpServerTextBox.Text
+            mEmailSettings.SenderAddress = FromAddressTextBox.Text
             Me.IsDirty = False
             Navigator.IsDirty = False
         Catch exp As Exception
@@ -118,7 +118,7 @@ Partial Public Class EmailSettingsView
                 ' Cleared before the text boxes are filled so the TextChanged handlers ignore
                 ' these assignments; otherwise loading would mark the page dirty and enable
                 ' Finish.
-                Me.ajq = False
+                Me.mLoaded = False
                 If Me.SmtpServerTextBox.CanFocus Then
                     Me.SmtpServerTextBox.Focus()
                 End If
@@ -142,11 +142,11 @@ Partial Public Class EmailSettingsView
                 GridDisplayFunctions2.LockWindowUpdate(0)
                 ' Set only after both boxes hold the stored values, so from here on only user
                 ' edits count as changes.
-                Me.ajq = True
+                Me.mLoaded = True
                 Me.IsDirty = False
                 Me.Navigator.IsDirty = False
                 'set the changed flag as false
-                Me.ajp.Modified = False
+                Me.mEmailSettings.Modified = False
             Catch exp As Exception
                 GridDisplayFunctions2.LockWindowUpdate(0)
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("EmailSettingsView", "Load()", exp.Message)
@@ -157,21 +157,21 @@ Partial Public Class EmailSettingsView
         End Try
     End Sub
     Private Sub FromAddressTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FromAddressTextBox.TextChanged
-        If ajq Then
+        If mLoaded Then
             Me.IsDirty = True
             Navigator.IsDirty = True
-            Me.ajp.Modified = True
+            Me.mEmailSettings.Modified = True
 
             ' Lets the navigator re-query SupportsFinish, which follows IsDirty.
             Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
     Private Sub SmtpServerTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SmtpServerTextBox.TextChanged
-        If Me.ajq Then
+        If Me.mLoaded Then
             Me.IsDirty = True
             Navigator.IsDirty = True
             'set the changed flag
-            Me.ajp.Modified = True
+            Me.mEmailSettings.Modified = True
             ' Lets the navigator re-query SupportsFinish, which follows IsDirty.
             Navigator.SendInvalidateRequest(Me)
         End If

@@ -185,8 +185,8 @@ err1:
         Dim RowFilter As DataRow
         Dim strGroupbyName As String
 
-        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
-        objtemp = DatabaseHelper.OpenConnection(objccc.strSQLConnection, False, "", "ListForm-MakeQuery()")
+        Dim objConnectionInfo As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
+        objtemp = DatabaseHelper.OpenConnection(objConnectionInfo.strSQLConnection, False, "", "ListForm-MakeQuery()")
         ' UpdateVisitCounts chooses its counting mode from SelectedPageName.
         DatabaseHelper.SelectedPageName = CmbGrpBy.Text
         If Not objtemp Is Nothing Then
@@ -339,8 +339,8 @@ err1:
         ' CreateAuditReport reads AppPaths.reportdays, so _days has to be copied there first.
         AppPaths.AppPaths.reportdays = _days
 
-        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
-        Dim objAuditReport As CachedItem = CType(ReportDataFactory.CreateAuditReport(objccc.strSQLConnection, ReportContext.GetReportCategory(), ReportContext.GetScope(), ReportContext.GetUrl(), ReportContext.GetUrlRecursiveAll(), AppPaths.AppPaths.reportdays, False, False, ""), CachedItem)
+        Dim objConnectionInfo As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
+        Dim objAuditReport As CachedItem = CType(ReportDataFactory.CreateAuditReport(objConnectionInfo.strSQLConnection, ReportContext.GetReportCategory(), ReportContext.GetScope(), ReportContext.GetUrl(), ReportContext.GetUrlRecursiveAll(), AppPaths.AppPaths.reportdays, False, False, ""), CachedItem)
         objAuditReport.SetListName(TxtReportName.Text)
 
         With objAuditReport
@@ -680,8 +680,8 @@ err1:
         Dim strFullRptName As String = ""
         Err.Clear()
         Dim objTempDataTable4 As DataTable
-        Dim objccc As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
-        objTempAdoCon = DatabaseHelper.OpenConnection(objccc.strSQLConnection, False, "", "")
+        Dim objConnectionInfo As AppPaths.AppPaths.ConnectionInfo = AppPaths.AppPaths.GetConnectionInfo()
+        objTempAdoCon = DatabaseHelper.OpenConnection(objConnectionInfo.strSQLConnection, False, "", "")
         strFullRptName = DataTableSchemas.Filters(ReportContext.GetReportCategory(), ReportContext.GetReportName())
         ' Both count columns are cleared first so that rows no update matches end up null rather
         ' than keeping counts from an earlier grouping.

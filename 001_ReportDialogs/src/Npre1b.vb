@@ -90,7 +90,6 @@ End Class
 ''' </summary>
 Public Class AuditSettings
     Implements IWelcomeContract
-    Public s3WBlZ As Boolean
     Private _modified As Boolean
     Public Property Modified() As Boolean
         Get

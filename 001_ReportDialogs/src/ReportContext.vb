@@ -40,12 +40,6 @@ Public Class ReportContext
     Public Function GetUrlRecursiveAll() As Boolean
         Return ScopeOfReport = 1
     End Function
-    Public Function gBBLq() As String
-        Return GetReportName()
-    End Function
-    Public Function zUsbmZ() As Integer
-        Return GetScope()
-    End Function
     Public Function __n9ebc962ef89a3d498e5b5697() As String
         Return GetUrl()
     End Function

@@ -56,15 +56,15 @@ Public Class SiteForm
     ''' stay in step.
     ''' </summary>
     Private Sub ChangeControlsOnForm_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        AppLauncher.AppServices.Forms.MainForm2.qoNLZ.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.yyEGNZ.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.aym.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.ayl.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.ayh.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.pTFyE.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.ayj.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.azo.Enabled = True
-        AppLauncher.AppServices.Forms.MainForm2.QUp2OZ.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
+        AppLauncher.AppServices.Forms.MainForm2.FilterButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.CustomizeButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.ReportViewerButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.RefreshButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.EmailButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.FindButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.ExportButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.PublishButton.Enabled = True
+        AppLauncher.AppServices.Forms.MainForm2.RowCountLabel.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
 
     End Sub
 
@@ -72,15 +72,15 @@ Public Class SiteForm
     ''' Also clears the row count shown for this form.
     ''' </summary>
     Private Sub ChangeControlsOnForm_ToolBarEnable(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        AppLauncher.AppServices.Forms.MainForm2.qoNLZ.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.yyEGNZ.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.aym.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.ayl.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.ayh.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.pTFyE.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.ayj.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.azo.Enabled = False
-        AppLauncher.AppServices.Forms.MainForm2.QUp2OZ.Text = ""
+        AppLauncher.AppServices.Forms.MainForm2.FilterButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.CustomizeButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.ReportViewerButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.RefreshButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.EmailButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.FindButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.ExportButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.PublishButton.Enabled = False
+        AppLauncher.AppServices.Forms.MainForm2.RowCountLabel.Text = ""
     End Sub
 
     ''' <summary>
@@ -93,7 +93,7 @@ Public Class SiteForm
     Private Sub SiteForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         AppPaths.AppPaths.__n15855cf8f6847e122f40851d = False
         Me.WindowState = FormWindowState.Maximized
-        AppLauncher.AppServices.Forms.MainForm2.QUp2OZ.Text = ""
+        AppLauncher.AppServices.Forms.MainForm2.RowCountLabel.Text = ""
     End Sub
 
     Private Sub SiteForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -102,15 +102,15 @@ Public Class SiteForm
         Me.Refresh()
 
         'Display the report Name and URL in Heading
-        ReportNameBox.Text = Context.gBBLq()
-        Me.Text = Context.gBBLq() & " - [" & Context.__n9ebc962ef89a3d498e5b5697() & "]"
+        ReportNameBox.Text = Context.GetReportName()
+        Me.Text = Context.GetReportName() & " - [" & Context.__n9ebc962ef89a3d498e5b5697() & "]"
 
         ' Scope codes 1 to 3 have fixed texts. Any other value leaves the box blank.
-        If Context.zUsbmZ() = 1 Then
+        If Context.GetScope() = 1 Then
             ScopeTextBox.Text = "All sites in web application"
-        ElseIf Context.zUsbmZ() = 2 Then
+        ElseIf Context.GetScope() = 2 Then
             ScopeTextBox.Text = "Connected site and its sub-sites"
-        ElseIf Context.zUsbmZ() = 3 Then
+        ElseIf Context.GetScope() = 3 Then
             ScopeTextBox.Text = "Connected site only"
         Else
             ScopeTextBox.Text = ""
@@ -174,23 +174,23 @@ Public Class SiteForm
         Dim ocn As AuditHelpers.ReportDataSource
         Try
             AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 = ""
-            AuditHelpers.SessionState.gJmK6Z = ""
+            AuditHelpers.SessionState.EndMonth = ""
             AppPaths.AppPaths.__n477c75a77b13cf3b8bc64025 = False
             SiteGrid.DataSource = Nothing
             ' Starts from the form's day count, which is 7 until the user changes it.
-            AppPaths.AppPaths.ZFl8jZ = mintNoOfDays
-            ocn = CType(AuditHelpers.ReportDataFactory.mlN5G(AppPaths.AppPaths.__n37f0011195e16e094cd7f840().FN1JHZ, Context.__n55433307fa7642c3c7c08b01(), Context.zUsbmZ(), Context.__n9ebc962ef89a3d498e5b5697(), "", AppPaths.AppPaths.ZFl8jZ, False, False, ""), AuditHelpers.ReportDataSource)
+            AppPaths.AppPaths.reportdays = mintNoOfDays
+            ocn = CType(AuditHelpers.ReportDataFactory.CreateSiteReport(AppPaths.AppPaths.__n37f0011195e16e094cd7f840().ConnectionString, Context.__n55433307fa7642c3c7c08b01(), Context.GetScope(), Context.__n9ebc962ef89a3d498e5b5697(), "", AppPaths.AppPaths.reportdays, False, False, ""), AuditHelpers.ReportDataSource)
             ocn.__n767d67e293bb87f09e288027(ReportNameBox.Text)
             With ocn
                 .__n81c54cb6ad4aa142267b8f48(False, False)
 
                 ' The table name must be resolved before BuildQuery, which puts it in the FROM
                 ' clause.
-                mstrTableName = CStr(AppPaths.DataTableSchemas.__n8af4396c748cbceb94310773(Context.__n55433307fa7642c3c7c08b01(), Context.gBBLq()))
+                mstrTableName = CStr(AppPaths.DataTableSchemas.__n8af4396c748cbceb94310773(Context.__n55433307fa7642c3c7c08b01(), Context.GetReportName()))
                 CurrentQuery = BuildQuery(True)
                 BindGrid(CurrentQuery)
-                If AppPaths.GroupByOptionsProvider.__n110de6848b66dd97d07ffea5(Context.gBBLq()) Then
-                    ReportDateValueLabel.Text = CStr(AppPaths.AppPaths.rsAjUZ)
+                If AppPaths.GroupByOptionsProvider.__n110de6848b66dd97d07ffea5(Context.GetReportName()) Then
+                    ReportDateValueLabel.Text = CStr(AppPaths.AppPaths.FirstLogDate)
                 End If
             End With
         Catch ex As Exception
@@ -226,16 +226,16 @@ Public Class SiteForm
 
 
         With AppPaths.AppPaths.__n37f0011195e16e094cd7f840()
-            sqlConn = AppPaths.DatabaseHelper.__nb9b1a7da17cc43d7221b6a2c(.FN1JHZ, False, "", "")
+            sqlConn = AppPaths.DatabaseHelper.__nb9b1a7da17cc43d7221b6a2c(.ConnectionString, False, "", "")
             If Not sqlConn Is Nothing Then
                 If sqlConn.State = ConnectionState.Open Then
 
                     ' Single quotes are doubled so that a name containing an apostrophe stays
                     ' inside the SQL literal. For example, A'B becomes 'A''B'.
-                    sqlDT = AppPaths.DatabaseHelper.__n4332a333bbef901110670a36("SELECT * FROM FilterTable WHERE [Report Category]='" & Replace(Context.__n55433307fa7642c3c7c08b01(), "'", "''") & "' AND [Report Name]='" & Replace(Context.gBBLq(), "'", "''") & "'", sqlConn, "")
+                    sqlDT = AppPaths.DatabaseHelper.__n4332a333bbef901110670a36("SELECT * FROM FilterTable WHERE [Report Category]='" & Replace(Context.__n55433307fa7642c3c7c08b01(), "'", "''") & "' AND [Report Name]='" & Replace(Context.GetReportName(), "'", "''") & "'", sqlConn, "")
                     If Not sqlDT Is Nothing Then
                         ' When saved filter rows exist for this report, only the first row is
-                        ' applied. The MainForm2 item l4ruu is visible only in this case.
+                        ' applied. The MainForm2 item ClearFilterToolStripButton is visible only in this case.
                         If (sqlDT.Rows.Count > 0) Then
                             strGrpByFields = MakeSiteGroupByFields(True, TotalColumnQuery)
 
@@ -255,7 +255,7 @@ Public Class SiteForm
                             drTempRowFilterTable = sqlDT.Rows(0)
                             CurrentQuery = GridDisplayFunctions2.MakeFilterQuery2(mstrTableName, GridDisplayFunctions2.FilterText, drTempRowFilterTable("Field Name").ToString(), drTempRowFilterTable("Operator").ToString(), drTempRowFilterTable("Value").ToString(), False)
                             drTempRowFilterTable = Nothing
-                            AppLauncher.AppServices.Forms.MainForm2.l4ruu.Visible = True
+                            AppLauncher.AppServices.Forms.MainForm2.ClearFilterToolStripButton.Visible = True
                         Else
                             strGrpByFields = MakeSiteGroupByFields(False, TotalColumnQuery)
                             CurrentQuery = "SELECT " & CStr(IIf(strGrpByFields = "", "*", strGrpByFields)) & " FROM " & mstrTableName
@@ -264,7 +264,7 @@ Public Class SiteForm
                                 strAllSelectedColumns = strGrpByFields
                             End If
                             GridDisplayFunctions2.FilterText = strGrpByFields
-                            AppLauncher.AppServices.Forms.MainForm2.l4ruu.Visible = False
+                            AppLauncher.AppServices.Forms.MainForm2.ClearFilterToolStripButton.Visible = False
                         End If
                     End If
                     ' When the sum was built as "[Total Hits]= (Select ...)", the GROUP BY list
@@ -320,7 +320,7 @@ ErrMakeQuery:
         Dim strTotalRowHits As String = ""
 
 
-        bMonthCal = AppPaths.GroupByOptionsProvider.S5kgu(Context.gBBLq())
+        bMonthCal = AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport(Context.GetReportName())
 
         If bMonthCal = True Then
             ' calculate and add the default month columns
@@ -353,7 +353,7 @@ ErrMakeQuery:
             strTotalRowHits = GridDisplayFunctions2.GetReportFields2(False)
             If strTotalRowHits <> "" Then
                 arrSplit = (Split(strTotalRowHits, "|"))
-                Select Case Context.gBBLq()
+                Select Case Context.GetReportName()
                     Case "Site Security", "Site Permission Levels", "Alerts", "Site Features", "Site Users", "Site Permissions", _
                         "Web Pages", "Site Visitors", "List Templates", "Site Summary", "Site Group Settings", "Audit - Page Visits", _
                         "Audit - Deleted Sites", "Audit - Deleted Lists", "Audit - Search", "Audit - Group Created", _
@@ -445,7 +445,7 @@ ErrCmb:
         GroupByCombo.Items.Clear()
         Dim strAllColNames As String = ""
         Dim arrSplit As String() = Nothing
-        strAllColNames = AppPaths.GroupByOptionsProvider.Oq9N9Z(Context.gBBLq(), False)
+        strAllColNames = AppPaths.GroupByOptionsProvider.WebApplicationGroupByFields(Context.GetReportName(), False)
         If strAllColNames <> "" Then
             'Fill all the columns in the combo
             arrSplit = (Split(strAllColNames, "|"))
@@ -467,11 +467,11 @@ ErrCmb:
     End Sub
 
     Private Sub ModifyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModifyButton.Click
-        If Not AppPaths.GroupByOptionsProvider.S5kgu("") Then
+        If Not AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport("") Then
             ' Reset so that a later Go builds the query again instead of reusing a month
             ' selection.
             mValuesEntered = False
-            Dim frmDateRange As New ReportDaysDateRangeDialog(Context.gBBLq(), 30, Context.__n9ebc962ef89a3d498e5b5697(), mintNoOfDays)
+            Dim frmDateRange As New ReportDaysDateRangeDialog(Context.GetReportName(), 30, Context.__n9ebc962ef89a3d498e5b5697(), mintNoOfDays)
             frmDateRange.ShowDialog()
 
             If frmDateRange.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -486,13 +486,13 @@ ErrCmb:
                     If AppPaths.AppPaths.__n04e7996b538f9a1922ed7a8b = True Then
                         mintNoOfDays = frmDateRange.Days
                     Else
-                        mintNoOfDays = AppPaths.AppPaths.ZFl8jZ
+                        mintNoOfDays = AppPaths.AppPaths.reportdays
                     End If
                 Else
                     DateRangePanel.Width = 320
-                    AppPaths.AppPaths.ow4oUZ = frmDateRange.StartDate
+                    AppPaths.AppPaths.SiteRangeStartDate = frmDateRange.StartDate
                     AppPaths.AppPaths.__n6ee27b8d1ee22b2a535cba41 = frmDateRange.EndDate
-                    LastLabel.Text = "Between " & AppPaths.AppPaths.ow4oUZ & " and " & AppPaths.AppPaths.__n6ee27b8d1ee22b2a535cba41
+                    LastLabel.Text = "Between " & AppPaths.AppPaths.SiteRangeStartDate & " and " & AppPaths.AppPaths.__n6ee27b8d1ee22b2a535cba41
                 End If
                 If GoButton.CanFocus Then
                     GoButton.Focus()
@@ -511,7 +511,7 @@ ErrCmb:
     Private Sub GoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GoButton.Click
         SiteGrid.DataSource = Nothing
         Dim ocn As AuditHelpers.ReportDataSource
-        If AppPaths.GroupByOptionsProvider.S5kgu(Context.gBBLq()) Then
+        If AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport(Context.GetReportName()) Then
             Try
                 ' For month reports with no chosen range, an empty month list stops here with the
                 ' rights message and the grid stays cleared.
@@ -527,23 +527,23 @@ ErrCmb:
         End If
 
 
-        ocn = CType(AuditHelpers.ReportDataFactory.mlN5G(AppPaths.AppPaths.__n37f0011195e16e094cd7f840().FN1JHZ, Context.__n55433307fa7642c3c7c08b01(), Context.zUsbmZ(), Context.__n9ebc962ef89a3d498e5b5697(), "", AppPaths.AppPaths.ZFl8jZ, False, False, ""), AuditHelpers.ReportDataSource)
+        ocn = CType(AuditHelpers.ReportDataFactory.CreateSiteReport(AppPaths.AppPaths.__n37f0011195e16e094cd7f840().ConnectionString, Context.__n55433307fa7642c3c7c08b01(), Context.GetScope(), Context.__n9ebc962ef89a3d498e5b5697(), "", AppPaths.AppPaths.reportdays, False, False, ""), AuditHelpers.ReportDataSource)
         ocn.__n767d67e293bb87f09e288027(ReportNameBox.Text)
         With ocn
             .__n81c54cb6ad4aa142267b8f48(False, False)
             ' Resolved again here because BuildQuery and GetSelectedMonths both read it.
-            mstrTableName = CStr(AppPaths.DataTableSchemas.__n8af4396c748cbceb94310773(Context.__n55433307fa7642c3c7c08b01(), Context.gBBLq()))
-            If AppPaths.GroupByOptionsProvider.S5kgu("") Then
+            mstrTableName = CStr(AppPaths.DataTableSchemas.__n8af4396c748cbceb94310773(Context.__n55433307fa7642c3c7c08b01(), Context.GetReportName()))
+            If AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport("") Then
 
                 ' A chosen month range deletes this report's ReportCustomizeTable rows and uses
                 ' the query from GetSelectedMonths instead of BuildQuery.
                 If mValuesEntered Then
                     Dim sqlConn As SqlClient.SqlConnection = Nothing
                     Try
-                        sqlConn = AppPaths.DatabaseHelper.__nb9b1a7da17cc43d7221b6a2c(AppPaths.AppPaths.__n37f0011195e16e094cd7f840().FN1JHZ, False, "", "")
+                        sqlConn = AppPaths.DatabaseHelper.__nb9b1a7da17cc43d7221b6a2c(AppPaths.AppPaths.__n37f0011195e16e094cd7f840().ConnectionString, False, "", "")
                         If Not sqlConn Is Nothing Then
                             If sqlConn.State = ConnectionState.Open Then
-                                AppPaths.DatabaseHelper.__naeea3326130e4a14fc221e52("Delete from ReportCustomizeTable WHERE [Report Name]='" & Replace(Context.gBBLq(), "'", "''") & "'", sqlConn, "")
+                                AppPaths.DatabaseHelper.__naeea3326130e4a14fc221e52("Delete from ReportCustomizeTable WHERE [Report Name]='" & Replace(Context.GetReportName(), "'", "''") & "'", sqlConn, "")
                                 AppPaths.AppPaths.__n830abd40ae752966edb65979 = False
                             End If
                         End If
@@ -564,8 +564,8 @@ ErrCmb:
             End If
 
             BindGrid(CurrentQuery)
-            If AppPaths.GroupByOptionsProvider.__n110de6848b66dd97d07ffea5(Context.gBBLq()) Then
-                ReportDateValueLabel.Text = CStr(AppPaths.AppPaths.rsAjUZ)
+            If AppPaths.GroupByOptionsProvider.__n110de6848b66dd97d07ffea5(Context.GetReportName()) Then
+                ReportDateValueLabel.Text = CStr(AppPaths.AppPaths.FirstLogDate)
             End If
             ocn = Nothing
         End With
@@ -573,10 +573,10 @@ ErrCmb:
     End Sub
 
     ''' <summary>
-    ''' Each cell paint goes through every column. This happens only when S5kgu("") is False.
+    ''' Each cell paint goes through every column. This happens only when IsMonthlyUsageReport("") is False.
     ''' </summary>
     Private Sub SiteGrid_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles SiteGrid.CellPainting
-        If Not AppPaths.GroupByOptionsProvider.S5kgu("") Then
+        If Not AppPaths.GroupByOptionsProvider.IsMonthlyUsageReport("") Then
             For lCt As Integer = 0 To (SiteGrid.Columns.Count - 1)
                 GridDisplayFunctions2.PaintGridCell(sender, lCt, e)
             Next
@@ -610,7 +610,7 @@ ErrCmb:
                 LastLabel.Text = "Between " & mstrMonthBy_EndSTSColumn & " and " & mstrMonthBy_StartSTSColumn
 
                 AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 = mstrMonthBy_StartSTSColumn
-                AuditHelpers.SessionState.gJmK6Z = mstrMonthBy_EndSTSColumn
+                AuditHelpers.SessionState.EndMonth = mstrMonthBy_EndSTSColumn
                 ' GetSelectedMonths reads the two session values set just above, so it must run
                 ' after them.
                 GetSelectedMonths()
@@ -647,12 +647,12 @@ ErrCmb:
                     ' the user is kept.
                     If plngEndMonth = (AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396.Count - 1) Then
                         AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 = CStr(AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396(plngStartMonth))
-                        AuditHelpers.SessionState.gJmK6Z = CStr(AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396(plngEndMonth))
+                        AuditHelpers.SessionState.EndMonth = CStr(AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396(plngEndMonth))
                         ShowStartAndEndMonths()
                     Else
-                        If (String.IsNullOrEmpty(AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2) Or String.IsNullOrEmpty(AuditHelpers.SessionState.gJmK6Z)) Then
+                        If (String.IsNullOrEmpty(AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2) Or String.IsNullOrEmpty(AuditHelpers.SessionState.EndMonth)) Then
                             AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 = CStr(AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396(plngStartMonth))
-                            AuditHelpers.SessionState.gJmK6Z = CStr(AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396(plngEndMonth))
+                            AuditHelpers.SessionState.EndMonth = CStr(AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396(plngEndMonth))
                             ShowStartAndEndMonths()
                         Else
 
@@ -664,13 +664,13 @@ ErrCmb:
 
                 ' Column layout depends on the report name. The sum is placed between the fixed
                 ' columns and the month columns.
-                If (Context.gBBLq() = "Site Hits Summary - Monthly Usage") Then
+                If (Context.GetReportName() = "Site Hits Summary - Monthly Usage") Then
                     strTotalStsHitColumns = " [Web URL],[Web Title],[Total Hits]=" + pstrTotalHits + ", " + strTotalStsHitValues
                 Else
                     Dim strUserPageCol = "[Page URL]"
-                    If Context.gBBLq() = "Page Hits - Monthly Usage" Then
+                    If Context.GetReportName() = "Page Hits - Monthly Usage" Then
                         strUserPageCol = "[Page URL]"
-                    ElseIf Context.gBBLq() = "Site Visitors - Monthly Usage" Then
+                    ElseIf Context.GetReportName() = "Site Visitors - Monthly Usage" Then
                         strUserPageCol = "[User]"
                     End If
                     strTotalStsHitColumns = " [Web URL],[Web Title]," + strUserPageCol + ",[Last Accessed Date],[Total Hits]=" + pstrTotalHits + ", " + strTotalStsHitValues
@@ -697,7 +697,7 @@ ErrCmb:
             ' Positions in the month list set the range, whichever order the two values were
             ' picked in.
             lngStartMonth = AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396.IndexOf(AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2)
-            lngEndMonth = AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396.IndexOf(AuditHelpers.SessionState.gJmK6Z)
+            lngEndMonth = AuditHelpers.SessionState.__nbbe2eea1c91be778dfb28396.IndexOf(AuditHelpers.SessionState.EndMonth)
             ' After the swap lngStartMonth is the larger index, so the loop runs from the lower
             ' index up. For example, indexes 2 and 5 give columns 2, 3, 4 and 5 in list order.
             If lngEndMonth > lngStartMonth Then
@@ -726,16 +726,16 @@ ErrCmb:
             If strAllMonths.EndsWith(",") Then
                 strAllMonths = strAllMonths.Remove(strAllMonths.Length - 1)
             End If
-            If Context.gBBLq() = "Site Hits Summary - Monthly Usage" Then
+            If Context.GetReportName() = "Site Hits Summary - Monthly Usage" Then
                 ' The T-SQL form "[Total Hits]=expr" names the computed column. Only the selected
                 ' month columns follow it.
                 mstrSelectedMonthsQuery = " SELECT [Web URL],[Web Title],[Total Hits]=" & strTotalWithSelectedMonths & " , " & strAllMonths & " FROM " & mstrTableName
             Else
                 ' Every report other than "Site Visitors - Monthly Usage" uses [Page URL] here.
                 Dim strUserPageCol = "[Page URL]"
-                If Context.gBBLq() = "Page Hits - Monthly Usage" Then
+                If Context.GetReportName() = "Page Hits - Monthly Usage" Then
                     strUserPageCol = "[Page URL]"
-                ElseIf Context.gBBLq() = "Site Visitors - Monthly Usage" Then
+                ElseIf Context.GetReportName() = "Site Visitors - Monthly Usage" Then
                     strUserPageCol = "[User]"
                 End If
                 mstrSelectedMonthsQuery = " SELECT [Web URL],[Web Title]," + strUserPageCol + ",[Last Accessed Date],[Total Hits]=" & strTotalWithSelectedMonths & " , " & strAllMonths & " FROM " & mstrTableName
@@ -796,26 +796,26 @@ ErrCmb:
             Dim sStartMonth As String = ""
             Dim sEndMonth As String = ""
             Dim iStartYear As Integer = CInt(AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2.Substring(4))
-            Dim iEndYear As Integer = CInt(AuditHelpers.SessionState.gJmK6Z.Substring(4))
+            Dim iEndYear As Integer = CInt(AuditHelpers.SessionState.EndMonth.Substring(4))
 
             ' check which one is displayed as start year.. year is different & year is same but different month
             If iStartYear > iEndYear Then 'different year
-                LastLabel.Text = "Between " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 & " and " & AuditHelpers.SessionState.gJmK6Z
+                LastLabel.Text = "Between " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 & " and " & AuditHelpers.SessionState.EndMonth
             Else
                 If iStartYear = iEndYear Then
                     'same year...compare with month.
                     sStartMonth = AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2.Substring(0, 3)
-                    sEndMonth = AuditHelpers.SessionState.gJmK6Z.Substring(0, 3)
+                    sEndMonth = AuditHelpers.SessionState.EndMonth.Substring(0, 3)
                     iStartMonth = GetMonthName(sStartMonth)
                     iEndMonth = GetMonthName(sEndMonth)
                     If iStartMonth > iEndMonth Then
-                        LastLabel.Text = "Between " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 & " and " & AuditHelpers.SessionState.gJmK6Z
+                        LastLabel.Text = "Between " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2 & " and " & AuditHelpers.SessionState.EndMonth
                     Else
-                        LastLabel.Text = "Between " & AuditHelpers.SessionState.gJmK6Z & " and " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2
+                        LastLabel.Text = "Between " & AuditHelpers.SessionState.EndMonth & " and " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2
                     End If
 
                 Else
-                    LastLabel.Text = "Between " & AuditHelpers.SessionState.gJmK6Z & " and " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2
+                    LastLabel.Text = "Between " & AuditHelpers.SessionState.EndMonth & " and " & AuditHelpers.SessionState.__n4f31bdb9eafa9efce7445fd2
                 End If
             End If
 

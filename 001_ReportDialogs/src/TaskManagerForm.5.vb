@@ -428,8 +428,8 @@ Partial Public Class TaskManagerForm
             DetailsBox.SelectionFont = regularFont
 
 
-        Catch xEr23 As Exception
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "AddTaskPropertiesintoPanel()", xEr23.Message)
+        Catch ex As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "AddTaskPropertiesintoPanel()", ex.Message)
         End Try
 
         ' Runs outside the Try, so history loads even if the panel formatting failed.

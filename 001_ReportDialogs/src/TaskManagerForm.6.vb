@@ -300,14 +300,14 @@ Partial Public Class TaskManagerForm
         Dim TempTableHistory As DataTable = New DataTable("TaskHistory")
         Dim Res As Boolean = False
         Try
-            Dim ravr As Date = startTime
-            startTime = ravr.ToString("yyyyMMddHHmmss")
+            Dim parsedTime As Date = startTime
+            startTime = parsedTime.ToString("yyyyMMddHHmmss")
             If Trim(endTime) = "" Then
-                ravr = LastRun
+                parsedTime = LastRun
             Else
-                ravr = endTime
+                parsedTime = endTime
             End If
-            endTime = ravr.ToString("yyyyMMddHHmmss")
+            endTime = parsedTime.ToString("yyyyMMddHHmmss")
             ds.Tables.Add(TempTableHistory)
             If File.Exists(TaskHistoryPath) Then
                 AppPaths.DataTableSchemas.CreateTaskHistorySchema(TempTableHistory)

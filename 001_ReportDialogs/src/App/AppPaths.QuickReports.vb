@@ -21,7 +21,7 @@ Namespace Global.AppPaths
 
         ''' <summary>The site window's connection details.</summary>
         Public Class SiteConnection
-            Public ReadOnly Property FN1JHZ() As String
+            Public ReadOnly Property ConnectionString() As String
                 Get
                     Return GetConnectionInfo().ConnectionString
                 End Get

@@ -359,8 +359,8 @@ Namespace Global.AppPaths
             Return AppCommon.CheckIisLogUsageSettings()
         End Function
 
-        ''' <summary>The site window's name for the date the site collector's change log starts (008).</summary>
-        Public ReadOnly Property rsAjUZ() As Object
+        ''' <summary>The date the site collector's change log starts (008), shown by the site window.</summary>
+        Public ReadOnly Property FirstLogDate() As Object
             Get
                 Return ListReports.ReportSettings.ReportGlobals.FirstLogDate
             End Get
@@ -384,15 +384,6 @@ Namespace Global.AppPaths
 #Region "The report windows' day or date-range choice (ReportDaysDateRangeDialog)"
         Public rddok As Boolean
         Public reportdays As Integer = 7
-        ''' <summary>The site window's name for the day count.</summary>
-        Public Property ZFl8jZ() As Object
-            Get
-                Return reportdays
-            End Get
-            Set(ByVal value As Object)
-                reportdays = value
-            End Set
-        End Property
         ''' <summary>Days (True) or a date range: the collectors of 008 read the choice and the range.</summary>
         Public Property useDays() As Boolean
             Get
@@ -486,7 +477,7 @@ Namespace Global.AppPaths
         Public deploymentDate As Object
         Public gstrDisplayName As Object
         Public gstrReportListName As Object
-        Public ow4oUZ As Object
+        Public SiteRangeStartDate As Object
         Public sDaysChange As Object
         Public strQueryName As Object
         Public strReportCategory As Object
@@ -567,12 +558,6 @@ Namespace Global.AppPaths
     End Class
 
     Partial Public Class GroupByOptionsProvider
-        Public Shared Function Oq9N9Z(ByVal reportName As String, ByVal isSite As Boolean) As String
-            Return WebApplicationGroupByFields(reportName, isSite)
-        End Function
-        Public Shared Function S5kgu(ByVal reportName As String) As Boolean
-            Return IsMonthlyUsageReport(reportName)
-        End Function
         Public Shared Function __n110de6848b66dd97d07ffea5(ByVal reportName As String) As Boolean
             Return IsDataSinceReport(reportName)
         End Function

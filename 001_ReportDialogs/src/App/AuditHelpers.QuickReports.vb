@@ -19,7 +19,7 @@ Namespace Global.AuditHelpers
             Return New CachedItem(Create(database, category, scope, url, days, flag, isRunNow, taskName))
         End Function
         ''' <summary>The site collector.</summary>
-        Public Shared Function mlN5G(ByVal database As String, ByVal category As String, ByVal scope As Integer, ByVal url As String, ByVal listTemplate As String, ByVal days As Object, ByVal flag As Boolean, ByVal isRunNow As Boolean, ByVal taskName As String) As Object
+        Public Shared Function CreateSiteReport(ByVal database As String, ByVal category As String, ByVal scope As Integer, ByVal url As String, ByVal listTemplate As String, ByVal days As Object, ByVal flag As Boolean, ByVal isRunNow As Boolean, ByVal taskName As String) As Object
             Return New ReportDataSource(Create(database, category, scope, url, days, flag, isRunNow, taskName))
         End Function
         ''' <summary>Callers name the database or give its connection string.</summary>

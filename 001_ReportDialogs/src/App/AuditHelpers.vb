@@ -47,19 +47,5 @@ Namespace Global.AuditHelpers
                 Return MonthColumns
             End Get
         End Property
-        Public Shared Function b0kDGZ(ByVal url As String, ByVal showError As Boolean, ByVal isSiteAdministration As Boolean) As Boolean
-            Return UrlExists(url, showError, isSiteAdministration)
-        End Function
-        Public Shared Property gJmK6Z() As Object
-            Get
-                Return EndMonth
-            End Get
-            Set(ByVal value As Object)
-                EndMonth = value
-            End Set
-        End Property
-        Public Shared Function rEIeWZ(ByVal flags As Double) As String
-            Return GetAuditFlagsText(flags)
-        End Function
     End Class
 End Namespace
