@@ -96,7 +96,7 @@ Public Class AuditSettingsView
             MyBase.Save()
             Me.IsDirty = (False)
             mARKSPSettings.Modified = False
-            Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
+            Me.Navigator.SendInvalidateRequest(Me)
         End Try
     End Sub
 #End Region
@@ -145,7 +145,7 @@ Public Class AuditSettingsView
                     Me.IsDirty = True
                     mARKSPSettings.Modified = True
                     Me.Navigator.IsDirty = True
-                    Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
+                    Me.Navigator.SendInvalidateRequest(Me)
                 End If
             End If
             ' The form is released only after SelectedUrl has been read.
@@ -192,7 +192,7 @@ Public Class AuditSettingsView
             Me.IsDirty = True
             Me.Navigator.IsDirty = True
             mARKSPSettings.Modified = True
-            Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
+            Me.Navigator.SendInvalidateRequest(Me)
             Me.UrlTextBox.Focus()
         Catch ex As Exception
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ARKSPSettingsDialog", "cmdGetAuditInfo_Click()", ex.Message)
@@ -356,7 +356,7 @@ Public Class AuditSettingsView
                                     Me.IsDirty = True
                                     mARKSPSettings.Modified = True
                                     Me.Navigator.IsDirty = True
-                                    Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
+                                    Me.Navigator.SendInvalidateRequest(Me)
                                     Me.ConfiguredUrlList.SelectedIndex = Me.ConfiguredUrlList.Items.Count - 1
                                 End If
                             End If
@@ -612,7 +612,7 @@ Public Class AuditSettingsView
                 Me.IsDirty = True
                 Me.Navigator.IsDirty = True
                 mARKSPSettings.Modified = True
-                Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
+                Me.Navigator.SendInvalidateRequest(Me)
             End If
 
             If UrlList.Items.Count >= 1 Then
@@ -684,7 +684,7 @@ Public Class AuditSettingsView
             Me.IsDirty = True
             Me.Navigator.IsDirty = True
             mARKSPSettings.Modified = True
-            Me.Navigator.SendInvalidateRequest(CType(Me, Pelvera.Office.Application.UI.IWizardViewTransition))
+            Me.Navigator.SendInvalidateRequest(Me)
         End If
     End Sub
 End Class
