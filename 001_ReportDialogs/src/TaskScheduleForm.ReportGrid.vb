@@ -87,7 +87,7 @@ Partial Public Class TaskScheduleForm
                 Dim dateMode As DateTime = #1/1/1111#
                 Dim useLiveStatus As Boolean = False
 
-                AppPaths.AppPaths.ReadServerSettings(updateProfileName, server, databaseConnectionType, userName, password, databaseConnectionWindowsUserName, databaseConnectionWindowsPassword, directoryServerName, directoryServerConnectionType, directoryServerUserName, directoryServerPassword, accessPollInterval, dateMode, useLiveStatus) 'ID#VIS-331 Get the profile information from profile name
+                AppPaths.AppPaths.ReadServerSettings(updateProfileName, server, databaseConnectionType, userName, password, databaseConnectionWindowsUserName, databaseConnectionWindowsPassword, directoryServerName, directoryServerConnectionType, directoryServerUserName, directoryServerPassword, accessPollInterval, dateMode, useLiveStatus) 'Get the profile information from profile name
 
                 If databaseConnectionType = "SQL Authentication" Then ' The task is having the database profile
 
@@ -97,7 +97,7 @@ Partial Public Class TaskScheduleForm
                         ' dialog opens when that check fails. Any other account gets a new profile
                         ' record instead.
                         If (Environment.UserDomainName.ToLower() = Domain.ToLower() And Environment.UserName.ToLower = windowsUsername.ToLower) Then
-                            If Not AppPaths.ProfileCatalog.InvokeRuntimeVerification(userName) Then 'ID#VIS-352
+                            If Not AppPaths.ProfileCatalog.InvokeRuntimeVerification(userName) Then
                                 Dim sp As New SettingsDialog("")
                                 sp.ShowDialog()
                                 sp = Nothing
@@ -325,7 +325,7 @@ Partial Public Class TaskScheduleForm
         TaskGrid.AllowUserToResizeColumns = True
         ' No placeholder new row is shown, so Rows.Count equals the number of reports, which the
         ' empty-grid checks rely on.
-        TaskGrid.AllowUserToAddRows = False ''ID#VIS-159
+        TaskGrid.AllowUserToAddRows = False
         TaskGrid.AllowUserToDeleteRows = False
     End Sub
 
@@ -347,9 +347,9 @@ Partial Public Class TaskScheduleForm
                     ' report name. The same cell is then treated as a site URL (see the setSiteUrl
                     ' call and the removal by getSiteUrl below).
                     If AppGlobals.AppState.GetReportFromByReportName(TaskGrid.SelectedRows.Item(0).Cells("ReportName").Value) = "" Then
-                        AppGlobals.AppInfo.FlagEditExport = True 'ID#VIS-343
+                        AppGlobals.AppInfo.FlagEditExport = True
                     Else
-                        AppGlobals.AppInfo.FlagEditExport = False 'ID#VIS-343
+                        AppGlobals.AppInfo.FlagEditExport = False
                     End If
                     AppGlobals.AppState.IndexCriteria = AppGlobals.AppState.GetCriteria(TaskGrid, TaskGrid.SelectedRows.Item(0).Index, True)
                     ' The grid is copied into the shared ReportGrid before the dialog opens. It is
@@ -412,7 +412,7 @@ Partial Public Class TaskScheduleForm
                 ' ReportGrid is given the grid control itself, not a copy, so the shared state
                 ' works on the rows currently shown in this form.
                 AppGlobals.AppState.ReportGrid = TaskGrid
-                If (CreateSchedule2(False)) Then 'ID#VIS-293
+                If (CreateSchedule2(False)) Then
                     If AppGlobals.AppState.SaveTask(intTaskID) Then
                         DialogResult = DialogResult.OK
                     Else
