@@ -19,7 +19,7 @@ Public Class UninstallWizardForm
 #Region "IsFinish"
     ''' <summary>
     ''' This one state object goes to the navigator and on to each view, and Activate later reads
-    ''' IsFlagThree from it.
+    ''' UninstallProduct from it.
     ''' </summary>
     Private m_uninstallWizardReport As SharedState = New SharedState
     'Holds the flag to cancel the task.
@@ -112,7 +112,7 @@ Public Class UninstallWizardForm
                 m_isFinish = True 'Sets the finish flag true
                 ' Invoke runs the handler on the UI thread, so the flag is set there even when
                 ' Activate is called from another thread.
-                Invoke(New UninstallInvokeHandler(AddressOf Me.OnUninstallInvoked), m_uninstallWizardReport.IsFlagThree)
+                Invoke(New UninstallInvokeHandler(AddressOf Me.OnUninstallInvoked), m_uninstallWizardReport.UninstallProduct)
                 ' An OK result skips the cancel confirmation in FormClosing.
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()

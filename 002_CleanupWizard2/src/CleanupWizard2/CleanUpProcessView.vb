@@ -120,14 +120,14 @@ Friend Class CleanupProcessView
 
 #Region "Method: ScheduleTaskCleanup"
     ''' <summary>
-    ''' Returns True when IsFlagTwo is off or the loop finished. It returns False only when an
+    ''' Returns True when CleanUpTasks is off or the loop finished. It returns False only when an
     ''' exception escaped the loop; that exception is logged here and not rethrown.
     ''' </summary>
     Public Function CleanScheduledTasks() As Boolean
         Dim bCleanScheduledTasks As Boolean = True
         Dim strTaskname As String
         Dim strTaskNames As String = String.Empty
-        If appData.IsFlagTwo = True Then
+        If appData.CleanUpTasks = True Then
             Try
                 OnProcessStatusUpdate("Cleaning up scheduled tasks...")
                 ' An empty result splits into one empty entry, which the IsNullOrEmpty check below
@@ -149,13 +149,13 @@ Friend Class CleanupProcessView
     End Function
 
     ''' <summary>
-    ''' With IsFlagTwo this removes the Log folder, the product databases, the Export folder (only
-    ''' with IsFlagOne), PowerReports, the settings and the configuration file. Without IsFlagTwo
-    ''' but with IsFlagThree, it drops every matching database and leaves the files alone.
+    ''' With CleanUpTasks this removes the Log folder, the product databases, the Export folder (only
+    ''' with DeleteExports), PowerReports, the settings and the configuration file. Without CleanUpTasks
+    ''' but with UninstallProduct, it drops every matching database and leaves the files alone.
     ''' </summary>
     Public Sub CleanTaskEntries()
 
-        If appData.IsFlagTwo = True Then
+        If appData.CleanUpTasks = True Then
             Dim strExportFileDirectory As String = ""
             Dim strPowerReportsFileDirectory As String = ""
             Dim strApplicationLogFileDirectory As String = ""
@@ -186,7 +186,7 @@ Friend Class CleanupProcessView
                 ' could be made and no database would be dropped.
                 DeleteAllApplicationDatabases2(False)
 
-                If ((appData.IsFlagOne = True) AndAlso (Directory.Exists(strExportFileDirectory))) Then
+                If ((appData.DeleteExports = True) AndAlso (Directory.Exists(strExportFileDirectory))) Then
                     Directory.Delete(strExportFileDirectory, True)
                 End If
 
@@ -196,7 +196,7 @@ Friend Class CleanupProcessView
 
 
                 'Code added for Cleaning Up Server Setting file based on user option
-                If appData.IsFlagThree = False Then
+                If appData.UninstallProduct = False Then
                         ' Keeps the files whose names, without extension, are ServerSettings,
                         ' ApplicationLaunchSettings, AuditSettingsUrlList or IISLogFilesDirectory,
                         ' and deletes every other file in the settings folder. Subfolders are left
@@ -218,7 +218,7 @@ Friend Class CleanupProcessView
                             End If
                         Next
                 Else
-                    ' With IsFlagThree the whole settings folder goes, ServerSettings.xml
+                    ' With UninstallProduct the whole settings folder goes, ServerSettings.xml
                     ' included. The databases were already dropped above.
                     Directory.Delete(strApplicationSettingsDirectory, True)
                 End If
@@ -260,7 +260,7 @@ Friend Class CleanupProcessView
                 ' directory inside the folders removed above.
                 Environment.CurrentDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             End Try
-        ElseIf appData.IsFlagThree Then
+        ElseIf appData.UninstallProduct Then
             DeleteAllApplicationDatabases2(True)
         End If
 
@@ -268,8 +268,8 @@ Friend Class CleanupProcessView
     ''' <summary>
     ''' Lists databases whose names start with ProductInfo.ProductShortName. With SharedDBOnly every
     ''' listed database is dropped. Otherwise only the one named exactly the short name is dropped,
-    ''' unless IsFlagThree is set. Example with short name "X" and databases "X" and "X_Site1":
-    ''' False with IsFlagThree off drops only "X", and True drops both. Errors are logged, not
+    ''' unless UninstallProduct is set. Example with short name "X" and databases "X" and "X_Site1":
+    ''' False with UninstallProduct off drops only "X", and True drops both. Errors are logged, not
     ''' rethrown.
     ''' </summary>
     Public Function DeleteAllApplicationDatabases2(Optional ByVal SharedDBOnly As Boolean = False) As Boolean
@@ -294,7 +294,7 @@ Friend Class CleanupProcessView
                                         ' not stop the loop over the rest.
                                         ExecuteQuery2("Use master Drop Database [" & databaseName & "]", MSqlServerConnection)
                                     Else
-                                        If databaseName = ProductInfo.ProductShortName Or appData.IsFlagThree = True Then
+                                        If databaseName = ProductInfo.ProductShortName Or appData.UninstallProduct = True Then
                                             ExecuteQuery2("Use master Drop Database [" & databaseName & "]", MSqlServerConnection)
                                         End If
                                     End If

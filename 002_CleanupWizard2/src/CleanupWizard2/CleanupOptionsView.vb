@@ -30,9 +30,9 @@ Friend Class CleanupOptionsView
     End Sub
 
     Public Overrides Sub Save()
-        m_Frame.IsFlagOne = ExportCheckBox.Checked
-        m_Frame.IsFlagTwo = CleanupCheckBox.Checked
-        m_Frame.IsFlagThree = UninstallCheckBox.Checked
+        m_Frame.DeleteExports = ExportCheckBox.Checked
+        m_Frame.CleanUpTasks = CleanupCheckBox.Checked
+        m_Frame.UninstallProduct = UninstallCheckBox.Checked
     End Sub
 
     Public ReadOnly Property SupportsCancel() As Boolean Implements Pelvera.Office.Application.UI.IWizardViewTransition.SupportsCancel

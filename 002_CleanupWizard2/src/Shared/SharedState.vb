@@ -2,9 +2,9 @@ Namespace [Shared]
 
     Public Class SharedState
 
-        Public IsFlagOne As Boolean = False
-        Public IsFlagTwo As Boolean = False
-        Public IsFlagThree As Boolean = False
+        Public DeleteExports As Boolean = False
+        Public CleanUpTasks As Boolean = False
+        Public UninstallProduct As Boolean = False
 
         'Application Log Folder Path
         Public Shared AppDataFolder As String
