@@ -123,47 +123,45 @@ Module ScheduleJobs
     Public Structure ExportedReport
 
         Public ReportName As String
+        Public ReportUrl As String
         Public ReportScope As String
-        Public ReportCategory As String
         Public ListTemplate As String
         Public Criteria As String
         Public GroupByColumn As String
         Public DaysRange As Integer
         Public ExportPath As String
-        Public ExportFileName As String
+        Public ExportFormat As String
         Public PublishPath As String
-        Public PublishFileName As String
-        Public AttachmentPath As String
-        Public ReportFormat As String
-        Public ReportDateRange As String
+        Public PublishFormat As String
+        Public PublishOption As String
+        Public PrinterName As String
+        Public LogFilePath As String
         Public RunMessage As String
-        Public ReportOwner As String
-        Public ReportStatus As String
+        Public EmailRecipients As String
+        Public AttachmentFormat As String
 
         ''' <summary>
-        ''' Fields are filled by position, not by parameter name: the first argument goes to
-        ''' ReportName, the second to ReportScope, and so on down to ReportStatus. Any caller must
-        ''' pass values in field order, whatever the parameter names say.
+        ''' The arguments fill the fields in field order, from ReportName to AttachmentFormat.
         ''' </summary>
-        Public Sub New(ByVal reportName As String, ByVal fileName As String, ByVal eMailTo As String, ByVal publishURL As String, ByVal criteriaString As String, ByVal dateString As String, ByVal dates As Integer, ByVal taskName As String, ByVal URL As String, ByVal scope As String, ByVal siteListName As String, ByVal editUser As String, ByVal editDate As String, ByVal reportOutputFormat As String, ByVal errorDetails As String, ByVal reportTime As String, ByVal publishURLs As String)
+        Public Sub New(ByVal reportName As String, ByVal reportUrl As String, ByVal scope As String, ByVal listTemplate As String, ByVal criteriaString As String, ByVal groupByColumn As String, ByVal daysRange As Integer, ByVal exportPath As String, ByVal exportFormat As String, ByVal publishPath As String, ByVal publishFormat As String, ByVal publishOption As String, ByVal printerName As String, ByVal logFilePath As String, ByVal runMessage As String, ByVal emailRecipients As String, ByVal attachmentFormat As String)
 
             Me.ReportName = reportName
-            Me.ReportScope = fileName
-            Me.ReportCategory = eMailTo
-            Me.ListTemplate = publishURL
+            Me.ReportUrl = reportUrl
+            Me.ReportScope = scope
+            Me.ListTemplate = listTemplate
             Me.Criteria = criteriaString
-            Me.GroupByColumn = dateString
-            Me.DaysRange = dates
-            Me.ExportPath = taskName
-            Me.ExportFileName = URL
-            Me.PublishPath = scope
-            Me.PublishFileName = siteListName
-            Me.AttachmentPath = editUser
-            Me.ReportFormat = editDate
-            Me.ReportDateRange = reportOutputFormat
-            Me.RunMessage = errorDetails
-            Me.ReportOwner = reportTime
-            Me.ReportStatus = publishURLs
+            Me.GroupByColumn = groupByColumn
+            Me.DaysRange = daysRange
+            Me.ExportPath = exportPath
+            Me.ExportFormat = exportFormat
+            Me.PublishPath = publishPath
+            Me.PublishFormat = publishFormat
+            Me.PublishOption = publishOption
+            Me.PrinterName = printerName
+            Me.LogFilePath = logFilePath
+            Me.RunMessage = runMessage
+            Me.EmailRecipients = emailRecipients
+            Me.AttachmentFormat = attachmentFormat
         End Sub
 
     End Structure
@@ -208,7 +206,7 @@ Module ScheduleJobs
     Public AlternateSourceName As String
     Public ReportTitle As String
     Public SelectedFieldList As String
-    Public ReportScope As String
+    Public TaskStatus As String
     Private zipRootPath As String
     Public TaskName As String
     Public ServerName As String
@@ -590,15 +588,15 @@ Module ScheduleJobs
                                     Dim attachmentName As String = GetReportExportName(exportSequenceNumber, scopeText, mailReportFileName)
 
                                     mailStatus = General.RuntimeConfig.SendReportMail(True, Path.Combine(ErrorLog.ActiveErrorLogWriter.ErrorLogPath, ErrorLog.ActiveErrorLogWriter.ErrorLogFile), Not IsLicenseInvalid, EvaluationRecordLimit, System.Environment.MachineName, scopeText, CurrentSettings.ReportName, attachmentName, ScheduledTasks(exportSequenceNumber).ReportScope, ScheduledTasks(exportSequenceNumber).ReportUrl, mailCriteria, mailListTemplate, reportSource, ScheduledTasks(exportSequenceNumber).DaysRange, DateTime.MinValue, DateTime.MinValue, srcData, CurrentSettings.EmailTo, CurrentSettings.EmailCc, CurrentSettings.EmailRecipients, CurrentSettings.EmailSubject, CurrentSettings.EmailAttachmentName, attachmentFormat, fullexportpath, CurrentSettings.IsEmailEnabled, CurrentSettings.ReportHeaders)
-                                    ' In VB each Case stands alone. Statuses 1, -1 and 2 log
-                                    ' nothing; only 0 logs success and 3 logs the error.
+                                    ' In VB each Case stands alone. Cancelled, Saved and Scheduled
+                                    ' log nothing; only Sent logs success and Error logs the error.
                                     Select Case mailStatus
-                                        Case 0
+                                        Case General.RuntimeConfig.MailResult.Sent
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog("E-mailed Report Name : " & ScheduledTasks(exportSequenceNumber).ReportName + " , URL : " & ScheduledTasks(exportSequenceNumber).ReportUrl, "")
-                                        Case 1
-                                        Case -1
-                                        Case 2
-                                        Case 3
+                                        Case General.RuntimeConfig.MailResult.Cancelled
+                                        Case General.RuntimeConfig.MailResult.Saved
+                                        Case General.RuntimeConfig.MailResult.Scheduled
+                                        Case General.RuntimeConfig.MailResult.Error
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog("Report Name : " & ScheduledTasks(exportSequenceNumber).ReportName + " , URL : " & ScheduledTasks(exportSequenceNumber).ReportUrl, "Error in sending e-mail: " & mailStatus.ToString())
 
                                     End Select

@@ -249,9 +249,9 @@ Public Class TaskRunnerForm
             ' Provisional rows carry PlaceholderDate as End Time. They must go before final rows
             ' are added, or every report would appear twice.
             DeleteInitiallyAddedRecords()
-            ' ReportScope is used here as the task-status accumulator. It starts empty and ends as
-            ' "Completed Successfully." when no report left a message.
-            ScheduleJobs.ReportScope = ""
+            ' TaskStatus starts empty and ends as "Completed Successfully." when no report left a
+            ' message.
+            ScheduleJobs.TaskStatus = ""
             'Collect and format the current date.
             strTodaysDate = Now.Day & "/" & Format(Now, "MMM") & "/" & Now.Year & " " & _
                             Now.Hour & ":" & Now.Minute & ":" & Now.Second
@@ -283,17 +283,17 @@ Public Class TaskRunnerForm
                             objRow.Item("Report Name") = ScheduleJobs.ExportedReportRecords(CntRow).ReportName
                             objRow.Item("Start Time") = ScheduleJobs.RunStartTime
                             objRow.Item("Exported Path") = ScheduleJobs.ExportedReportRecords(CntRow).ExportPath
-                            objRow.Item("Exported Format") = ScheduleJobs.ExportedReportRecords(CntRow).ExportFileName
+                            objRow.Item("Exported Format") = ScheduleJobs.ExportedReportRecords(CntRow).ExportFormat
                             objRow.Item("End Time") = ScheduleJobs.RunEndTime
                             objRow.Item("Published Path") = ScheduleJobs.ExportedReportRecords(CntRow).PublishPath
-                            objRow.Item("Published Format") = ScheduleJobs.ExportedReportRecords(CntRow).PublishFileName
-                            objRow.Item("Published Option") = ScheduleJobs.ExportedReportRecords(CntRow).AttachmentPath
-                            objRow.Item("Email Outbound Address") = ScheduleJobs.ExportedReportRecords(CntRow).ReportOwner
-                            objRow.Item("Email Attachment Format") = ScheduleJobs.ExportedReportRecords(CntRow).ReportStatus
-                            objRow.Item("Log File Path") = ScheduleJobs.ExportedReportRecords(CntRow).ReportDateRange
-                            objRow.Item("URL") = ScheduleJobs.ExportedReportRecords(CntRow).ReportScope
-                            objRow.Item("Scope") = ScheduleJobs.ExportedReportRecords(CntRow).ReportCategory
-                            objRow.Item("Printer Name") = ScheduleJobs.ExportedReportRecords(CntRow).ReportFormat
+                            objRow.Item("Published Format") = ScheduleJobs.ExportedReportRecords(CntRow).PublishFormat
+                            objRow.Item("Published Option") = ScheduleJobs.ExportedReportRecords(CntRow).PublishOption
+                            objRow.Item("Email Outbound Address") = ScheduleJobs.ExportedReportRecords(CntRow).EmailRecipients
+                            objRow.Item("Email Attachment Format") = ScheduleJobs.ExportedReportRecords(CntRow).AttachmentFormat
+                            objRow.Item("Log File Path") = ScheduleJobs.ExportedReportRecords(CntRow).LogFilePath
+                            objRow.Item("URL") = ScheduleJobs.ExportedReportRecords(CntRow).ReportUrl
+                            objRow.Item("Scope") = ScheduleJobs.ExportedReportRecords(CntRow).ReportScope
+                            objRow.Item("Printer Name") = ScheduleJobs.ExportedReportRecords(CntRow).PrinterName
                             objRow.Item("List Template") = ScheduleJobs.ExportedReportRecords(CntRow).ListTemplate
                             objRow.Item("Criteria") = ScheduleJobs.ExportedReportRecords(CntRow).Criteria
                             objRow.Item("Group By") = ScheduleJobs.ExportedReportRecords(CntRow).GroupByColumn
@@ -302,14 +302,14 @@ Public Class TaskRunnerForm
                             objRow.Item("Database Name") = ScheduleJobs.SiteUrl
 
                             ' Any run message marks the task incomplete. Each row overwrites
-                            ' ReportScope, so the last report with a message decides between
+                            ' TaskStatus, so the last report with a message decides between
                             ' "Incomplete." and "Evaluation period expired.".
                             If ScheduleJobs.ExportedReportRecords(CntRow).RunMessage <> "" Then
                                 objRow.Item("Report Status") = ScheduleJobs.ExportedReportRecords(CntRow).RunMessage
                                 If ScheduleJobs.ExportedReportRecords(CntRow).RunMessage = "Evaluation period expired." Then
-                                    ScheduleJobs.ReportScope = "Evaluation period expired."
+                                    ScheduleJobs.TaskStatus = "Evaluation period expired."
                                 Else
-                                    ScheduleJobs.ReportScope = "Incomplete."
+                                    ScheduleJobs.TaskStatus = "Incomplete."
                                 End If
                             Else
                                 objRow.Item("Report Status") = "Completed Successfully."
@@ -341,9 +341,9 @@ Public Class TaskRunnerForm
 
                         ' A run with no export records and no status counts as terminated with
                         ' errors.
-                        If ScheduleJobs.ReportScope = "" Then
-                            ScheduleJobs.ReportScope = "Terminated with errors."
-                            objRow.Item("Task Status") = ScheduleJobs.ReportScope
+                        If ScheduleJobs.TaskStatus = "" Then
+                            ScheduleJobs.TaskStatus = "Terminated with errors."
+                            objRow.Item("Task Status") = ScheduleJobs.TaskStatus
                             UpdateTaskStatus2(breakDateTime)
                         End If
 
@@ -370,17 +370,17 @@ Public Class TaskRunnerForm
                         objRow.Item("Report Name") = ScheduleJobs.ExportedReportRecords(CntRow).ReportName
                         objRow.Item("Start Time") = ScheduleJobs.RunStartTime
                         objRow.Item("Exported Path") = ScheduleJobs.ExportedReportRecords(CntRow).ExportPath
-                        objRow.Item("Exported Format") = ScheduleJobs.ExportedReportRecords(CntRow).ExportFileName
+                        objRow.Item("Exported Format") = ScheduleJobs.ExportedReportRecords(CntRow).ExportFormat
                         objRow.Item("End Time") = ScheduleJobs.PlaceholderDate
                         objRow.Item("Published Path") = ScheduleJobs.ExportedReportRecords(CntRow).PublishPath
-                        objRow.Item("Published Format") = ScheduleJobs.ExportedReportRecords(CntRow).PublishFileName
-                        objRow.Item("Email Outbound Address") = ScheduleJobs.ExportedReportRecords(CntRow).ReportOwner
-                        objRow.Item("Email Attachment Format") = ScheduleJobs.ExportedReportRecords(CntRow).ReportStatus
-                        objRow.Item("Published Option") = ScheduleJobs.ExportedReportRecords(CntRow).AttachmentPath
-                        objRow.Item("Log File Path") = ScheduleJobs.ExportedReportRecords(CntRow).ReportDateRange
-                        objRow.Item("URL") = ScheduleJobs.ExportedReportRecords(CntRow).ReportScope
-                        objRow.Item("Scope") = ScheduleJobs.ExportedReportRecords(CntRow).ReportCategory
-                        objRow.Item("Printer Name") = ScheduleJobs.ExportedReportRecords(CntRow).ReportFormat
+                        objRow.Item("Published Format") = ScheduleJobs.ExportedReportRecords(CntRow).PublishFormat
+                        objRow.Item("Email Outbound Address") = ScheduleJobs.ExportedReportRecords(CntRow).EmailRecipients
+                        objRow.Item("Email Attachment Format") = ScheduleJobs.ExportedReportRecords(CntRow).AttachmentFormat
+                        objRow.Item("Published Option") = ScheduleJobs.ExportedReportRecords(CntRow).PublishOption
+                        objRow.Item("Log File Path") = ScheduleJobs.ExportedReportRecords(CntRow).LogFilePath
+                        objRow.Item("URL") = ScheduleJobs.ExportedReportRecords(CntRow).ReportUrl
+                        objRow.Item("Scope") = ScheduleJobs.ExportedReportRecords(CntRow).ReportScope
+                        objRow.Item("Printer Name") = ScheduleJobs.ExportedReportRecords(CntRow).PrinterName
                         objRow.Item("List Template") = ScheduleJobs.ExportedReportRecords(CntRow).ListTemplate
                         objRow.Item("Criteria") = ScheduleJobs.ExportedReportRecords(CntRow).Criteria
                         objRow.Item("Group By") = ScheduleJobs.ExportedReportRecords(CntRow).GroupByColumn
@@ -407,8 +407,8 @@ Public Class TaskRunnerForm
             End If
             ' Task status is written only for the final pass. Provisional rows keep "Running".
             If Not addTask Then
-                If ScheduleJobs.ReportScope = "" Then
-                    ScheduleJobs.ReportScope = "Completed Successfully."
+                If ScheduleJobs.TaskStatus = "" Then
+                    ScheduleJobs.TaskStatus = "Completed Successfully."
                 End If
                 UpdateTaskStatus2(breakDateTime)
             End If
@@ -430,7 +430,7 @@ Public Class TaskRunnerForm
                 ' An empty report name means no row is deleted or added, and the file is still
                 ' read and left as it was.
                 If ScheduleJobs.ExportedReportRecords(cnt).ReportName <> "" Then
-                    DeleteInitiallyAddedRecord(ScheduleJobs.ExportedReportRecords(cnt).ReportName, ScheduleJobs.ExportedReportRecords(cnt).ReportScope)
+                    DeleteInitiallyAddedRecord(ScheduleJobs.ExportedReportRecords(cnt).ReportName, ScheduleJobs.ExportedReportRecords(cnt).ReportUrl)
                 End If
             End If
 
@@ -457,15 +457,15 @@ Public Class TaskRunnerForm
                         objRow.Item("Report Name") = ScheduleJobs.ExportedReportRecords(cnt).ReportName
                         objRow.Item("Start Time") = ScheduleJobs.RunStartTime
                         objRow.Item("Exported Path") = ScheduleJobs.ExportedReportRecords(cnt).ExportPath
-                        objRow.Item("Exported Format") = ScheduleJobs.ExportedReportRecords(cnt).ExportFileName
+                        objRow.Item("Exported Format") = ScheduleJobs.ExportedReportRecords(cnt).ExportFormat
                         objRow.Item("End Time") = ScheduleJobs.PlaceholderDate
                         objRow.Item("Published Path") = ScheduleJobs.ExportedReportRecords(cnt).PublishPath
-                        objRow.Item("Published Format") = ScheduleJobs.ExportedReportRecords(cnt).PublishFileName
-                        objRow.Item("Published Option") = ScheduleJobs.ExportedReportRecords(cnt).AttachmentPath
-                        objRow.Item("Log File Path") = ScheduleJobs.ExportedReportRecords(cnt).ReportDateRange
-                        objRow.Item("URL") = ScheduleJobs.ExportedReportRecords(cnt).ReportScope
-                        objRow.Item("Scope") = ScheduleJobs.ExportedReportRecords(cnt).ReportCategory
-                        objRow.Item("Printer Name") = ScheduleJobs.ExportedReportRecords(cnt).ReportFormat
+                        objRow.Item("Published Format") = ScheduleJobs.ExportedReportRecords(cnt).PublishFormat
+                        objRow.Item("Published Option") = ScheduleJobs.ExportedReportRecords(cnt).PublishOption
+                        objRow.Item("Log File Path") = ScheduleJobs.ExportedReportRecords(cnt).LogFilePath
+                        objRow.Item("URL") = ScheduleJobs.ExportedReportRecords(cnt).ReportUrl
+                        objRow.Item("Scope") = ScheduleJobs.ExportedReportRecords(cnt).ReportScope
+                        objRow.Item("Printer Name") = ScheduleJobs.ExportedReportRecords(cnt).PrinterName
                         objRow.Item("List Template") = ScheduleJobs.ExportedReportRecords(cnt).ListTemplate
                         objRow.Item("Criteria") = ScheduleJobs.ExportedReportRecords(cnt).Criteria
                         objRow.Item("Group By") = ScheduleJobs.ExportedReportRecords(cnt).GroupByColumn
@@ -496,7 +496,7 @@ Public Class TaskRunnerForm
     End Sub
 
     ''' <summary>
-    ''' Sets Task Status to ReportScope on every row of this task whose Start Time and End Time
+    ''' Sets Task Status to TaskStatus on every row of this task whose Start Time and End Time
     ''' equal this run's values. The dates are compared as text, so the stored text must match CStr
     ''' of the same Date values.
     ''' </summary>
@@ -517,7 +517,7 @@ Public Class TaskRunnerForm
                     Dim jj As Int32 = 0
                     For Each row As DataRow In objTaskHistoryDataTable.Rows
                         If row.Item("Task Name") = ScheduleJobs.TaskName AndAlso row.Item("Start Time") = CStr(ScheduleJobs.RunStartTime) AndAlso row.Item("End Time") = CStr(sdate) Then
-                            objTaskHistoryDataTable.Rows.Item(jj).Item("Task Status") = ScheduleJobs.ReportScope
+                            objTaskHistoryDataTable.Rows.Item(jj).Item("Task Status") = ScheduleJobs.TaskStatus
                         End If
                         jj = jj + 1
                     Next
@@ -538,7 +538,7 @@ Public Class TaskRunnerForm
 
     ''' <summary>
     ''' Removes the provisional row of one report. The report is matched on task, run start time,
-    ''' placeholder end time, report name and URL. ExportedReport.ReportScope holds the report URL,
+    ''' placeholder end time, report name and URL. ExportedReport.ReportUrl holds the report URL,
     ''' as FillCanceledReports also assumes.
     ''' </summary>
     Private Sub DeleteInitiallyAddedRecord(ByVal strreportname As String, ByVal strreportUrl As String)
@@ -709,7 +709,7 @@ Public Class TaskRunnerForm
             For intCntCanceledReport = 0 To ScheduleJobs.ScheduledTasks.Count - 1
                 For intCntReport = 0 To ScheduleJobs.ExportedReportRecords.Count - 1
                     If ScheduleJobs.ExportedReportRecords(intCntReport).ReportName = ScheduleJobs.ScheduledTasks(intCntCanceledReport).ReportName And _
-                       ScheduleJobs.ExportedReportRecords(intCntReport).ReportScope = ScheduleJobs.ScheduledTasks(intCntCanceledReport).ReportUrl Then
+                       ScheduleJobs.ExportedReportRecords(intCntReport).ReportUrl = ScheduleJobs.ScheduledTasks(intCntCanceledReport).ReportUrl Then
                         flgTaskReportExists = True
                         Exit For
                     Else
@@ -754,7 +754,7 @@ Public Class TaskRunnerForm
                              ScheduleJobs.CurrentSettings.EmailRecipients, _
                              ScheduleJobs.CurrentSettings.AttachmentFormatName))
                 ' Assign Task Status as Evaluation period expired
-                ScheduleJobs.ReportScope = "Evaluation period expired."
+                ScheduleJobs.TaskStatus = "Evaluation period expired."
             ElseIf taskRunnerCancelStatus Then
                 ScheduleJobs.ExportedReportRecords.Add(New ScheduleJobs.ExportedReport _
                         (ScheduleJobs.ScheduledTasks(intCntCanceledReport).ReportName, _
@@ -794,7 +794,7 @@ Public Class TaskRunnerForm
                          ScheduleJobs.CurrentSettings.EmailRecipients, _
                          ScheduleJobs.CurrentSettings.AttachmentFormatName))
                 ' Assign Task Status as canceled by the user
-                ScheduleJobs.ReportScope = " -> Canceled by the user."
+                ScheduleJobs.TaskStatus = " -> Canceled by the user."
             End If
 
         Catch Ex As Exception
