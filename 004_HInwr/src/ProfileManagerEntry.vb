@@ -22,7 +22,7 @@ Module ProfileManagerEntry
     '''    and check whether there are 3 arguments
     '''    Then Check whether the profile is exists or not
     '''    if not exist create the profile
-    '''    else add the commands to ribbon
+    '''    else store the profile's new password
     ''' 4. Update the status and exit.
     ''' </remarks>
     '''-----------------------------------------------------------------------------
@@ -31,8 +31,8 @@ Module ProfileManagerEntry
         ' The exit code stays 0 unless a branch below sets it to 1, so a wrong argument count, a
         ' failed creation or any exception all end with exit code 0.
         Dim strStatus As Integer = 0
-        Dim propertyValue As String = ""
-        Dim commandsToBeAddedToRibbon As String = ""
+        Dim login As String = ""
+        Dim loginPassword As String = ""
 
         AppEnvironment.StartupPath = System.Windows.Forms.Application.StartupPath
         'DATA FOLDER
@@ -50,10 +50,10 @@ Module ProfileManagerEntry
             If (strArguments.Length = 3) Then
                 ' Index 0 holds the program path, so index 1 is the profile name and index 2 the
                 ' commands.
-                propertyValue = strArguments(1).ToString
-                commandsToBeAddedToRibbon = strArguments(2).ToString
-                If Not IsProfileExists(propertyValue) Then
-                    If (CreateProfile(propertyValue, commandsToBeAddedToRibbon)) Then
+                login = strArguments(1).ToString
+                loginPassword = strArguments(2).ToString
+                If Not IsProfileExists(login) Then
+                    If (CreateProfile(login, loginPassword)) Then
                         strStatus = 1
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("ARKSPProfileManager", "Main", "Profile created successfully", strArguments(1))
                     Else
@@ -62,7 +62,7 @@ Module ProfileManagerEntry
                 Else
                     ' An existing profile counts as success once this call returns; if it throws,
                     ' the Catch runs and the status stays 0.
-                    AddCommandsToRibbon(propertyValue, commandsToBeAddedToRibbon)
+                    UpdateProfile(login, loginPassword)
                     strStatus = 1
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ARKSPProfileManager", "Main", "Profile already exists", "End")
                 End If

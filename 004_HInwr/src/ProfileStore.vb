@@ -62,7 +62,7 @@ Public Module ProfileStore
     End Function
 
     ''' <summary>Stores the new password of an existing profile.</summary>
-    Public Sub AddCommandsToRibbon(ByVal login As String, ByVal password As String)
+    Public Sub UpdateProfile(ByVal login As String, ByVal password As String)
         WindowsProfileStore.UpdateCredential(login, password)
     End Sub
 
