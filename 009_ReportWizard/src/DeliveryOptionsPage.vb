@@ -876,16 +876,16 @@ Partial Public Class DeliveryOptionsPage
                                     ' OK without a selection adds nothing and sets
                                     ' AppEnvironment.IsCancelClass. OK with a selection adds the
                                     ' chosen entry as a resolved token.
-                                    If Not CIDObject.ClassNameSelected Then
+                                    If Not CIDObject.HasSelection Then
                                         was &= ""
 
                                         AppEnvironment.IsCancelClass = True
 
                                     Else
-                                        strDisName = CIDObject.ClassNameConfiguration
+                                        strDisName = CIDObject.SelectedEntry
                                         was &= strDisName & ";" : AddRecipientToken(strDisName, True)
                                     End If
-                                    CIDObject.ClassNameConfiguration = ""
+                                    CIDObject.SelectedEntry = ""
                                     strClassName = ""
                                     CIDObject.Dispose()
                                     CIDObject = Nothing

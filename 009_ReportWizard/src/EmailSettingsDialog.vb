@@ -231,15 +231,15 @@ Public Class EmailSettingsDialog
                                 ' adds nothing and sets ErrorMessageMailAddress, and any other
                                 ' result adds the typed text in red.
                                 If showemailaddress.DialogResult = Windows.Forms.DialogResult.OK Then
-                                    If showemailaddress.assign_MailBoxName Then
-                                        displayname1 = showemailaddress.displayname
+                                    If showemailaddress.HasSelection Then
+                                        displayname1 = showemailaddress.SelectedEntry
                                         DisplainNames = DisplainNames & displayname1 & ";"
                                         AddRecipient(displayname1, True)
                                     Else
 
                                         AppEnvironment.ErrorMessageMailAddress = True
                                     End If
-                                    showemailaddress.displayname = ""
+                                    showemailaddress.SelectedEntry = ""
                                     ' Clearing the candidate list keeps one entry's matches out of
                                     ' the next entry's chooser.
                                     UserEmails = ""

@@ -50,8 +50,8 @@ namespace Pelvera.DirectoryServices
                     using (AddressSelectionDialog dialog = new AddressSelectionDialog(string.Join(";", found.ToArray()), name))
                     {
                         dialog.Text = productTitle;
-                        if (dialog.ShowDialog() == DialogResult.OK && dialog.ClassNameSelected)
-                            resolved = dialog.ClassNameConfiguration;
+                        if (dialog.ShowDialog() == DialogResult.OK && dialog.HasSelection)
+                            resolved = dialog.SelectedEntry;
                     }
                 box.SelectionFont = new Font(box.Font, resolved != null ? FontStyle.Underline : FontStyle.Regular);
                 box.SelectionColor = resolved != null ? Color.Black : Color.Red;

@@ -4,9 +4,7 @@ using System.Windows.Forms;
 namespace Pelvera.DirectoryServices
 {
     /// <summary>
-    /// Lets the user pick one of the directory entries that a typed name matched. The choice
-    /// is read through either pair of names: ClassNameSelected with ClassNameConfiguration, or
-    /// assign_MailBoxName with displayname.
+    /// Lets the user pick one of the directory entries that a typed name matched.
     /// </summary>
     public class AddressSelectionDialog : Form
     {
@@ -33,24 +31,13 @@ namespace Pelvera.DirectoryServices
         }
 
         /// <summary>The entry picked, or "".</summary>
-        public string ClassNameConfiguration
+        public string SelectedEntry
         {
             get { return selection; }
             set { selection = value; }
         }
 
-        public string displayname
-        {
-            get { return selection; }
-            set { selection = value; }
-        }
-
-        public bool ClassNameSelected
-        {
-            get { return selection.Length > 0; }
-        }
-
-        public bool assign_MailBoxName
+        public bool HasSelection
         {
             get { return selection.Length > 0; }
         }
