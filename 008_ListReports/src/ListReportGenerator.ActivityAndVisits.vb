@@ -100,8 +100,8 @@ ErrorHandler:
             ReportProgress("Retrieving " & _reportName & " information for '" & objList.ParentWeb.Title & "'", Progress)
         End If
 
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            Session.Initialize(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
 
         ' Fills the start token, end token and query through ByRef, and must run before
@@ -231,7 +231,7 @@ ErrorHandler:
         End If
         Dim bIsSite As Boolean = False
 
-        ReportSettings.DatabaseHelper.GetSiteCreationDate(objWeb.Url, dtFirstSevenDaysSiteActivityDate, bIsSite, True, spFirstDateTime)
+        ReportSettings.DatabaseHelper.GetLastRunTimeOfChangeLogJob(objWeb.Url, dtFirstSevenDaysSiteActivityDate, bIsSite, True, spFirstDateTime)
 
         Dim dTimeDiff As Integer = 0
         dTimeDiff = (Now.Subtract(spFirstDateTime)).Days()
@@ -360,7 +360,7 @@ ErrorHandler:
         End If
         Dim bIsSite As Boolean = False
 
-        ReportSettings.DatabaseHelper.GetSiteCreationDate(objWeb.Url, dtFirstSevenDaysSiteActivityDate, bIsSite, True, spFirstDateTime)
+        ReportSettings.DatabaseHelper.GetLastRunTimeOfChangeLogJob(objWeb.Url, dtFirstSevenDaysSiteActivityDate, bIsSite, True, spFirstDateTime)
 
         Dim dTimeDiff As Integer = 0
         dTimeDiff = (Now.Subtract(spFirstDateTime)).Days()

@@ -71,7 +71,7 @@ Partial Public Class ListReportGenerator
                     ' _daysBack is taken from the settings only when there is no licence key
                     ' and a value was specified. Otherwise it keeps its current value, which
                     ' is 0 for a new instance, and then the range runs from now to now.
-                    If String.IsNullOrEmpty(LicenseKey) Then
+                    If String.IsNullOrEmpty(_taskName) Then
                         If ReportSettings.ReportGlobals.IsDaysBackSpecified Then
                             _daysBack = ReportSettings.ReportGlobals.DaysBack
                         End If
@@ -127,10 +127,10 @@ Partial Public Class ListReportGenerator
                                             'gets the total audit count in the list
                                             _totalCount = objAuditEntryCollection.Count
                                             'iterating number of audit count
-                                            If Not String.IsNullOrEmpty(LicenseKey) Then
+                                            If Not String.IsNullOrEmpty(_taskName) Then
                                                 ' This is switched off before any rows are
                                                 ' collected, and only when a licence key is present.
-                                                Session.SetEvaluationMode(False)
+                                                Session.SetWorking(False)
                                             End If
                                             For Each objAuditEntry In objAuditEntryCollection
 

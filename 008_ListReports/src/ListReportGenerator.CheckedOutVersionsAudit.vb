@@ -35,8 +35,8 @@ Partial Public Class ListReportGenerator
      End If
      ' Percentage is processed over total, e.g. 5 of 20 gives 25.
      ReportProgress("Retrieving " + _reportName + " information for '" & file.Url & "' in '" + web.Title + "'", _processedCount / _totalCount * 100)
-     If Not String.IsNullOrEmpty(LicenseKey) Then
-       Session.VerifyLicense(False)
+     If Not String.IsNullOrEmpty(_taskName) Then
+       Session.SetWorking(False)
      End If
      If Not file.CheckOutStatus = SPFile.SPCheckOutStatus.None Then
        row = _reportTable.NewRow()
@@ -107,8 +107,8 @@ ErrorHandler:
    Dim version As SPFileVersion
    Dim versions As SPFileVersionCollection
    If folder.Exists Then
-     If Not String.IsNullOrEmpty(LicenseKey) Then
-       Session.VerifyLicense(False)
+     If Not String.IsNullOrEmpty(_taskName) Then
+       Session.SetWorking(False)
      End If
      For Each file In folder.Files
        If NeedToCancelReportDataCollection2() Then

@@ -231,8 +231,8 @@ ErrHandler:
 
             WebUrl = objSPWeb.Url
             WebTitle = objSPWeb.Title
-            If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-                Session.CreateWebUserCollection(False)
+            If Not String.IsNullOrEmpty(Me._taskName) Then
+                Session.SetWorking(False)
             End If
             ' Reads the changes in pages. A batch of 1000 or more is treated as full, and the
             ' query restarts after that batch's last change token.
@@ -476,8 +476,8 @@ ErrHandler:
 
             WebUrl = objSPWeb.Url
             WebTitle = objSPWeb.Title
-            If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-                Session.CreateWebUserCollection(False)
+            If Not String.IsNullOrEmpty(Me._taskName) Then
+                Session.SetWorking(False)
             End If
             While (True)
                 If NeedToCancelReportDataCollection2() = True Then

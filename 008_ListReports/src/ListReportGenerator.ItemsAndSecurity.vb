@@ -34,9 +34,9 @@ Partial Public Class ListReportGenerator
         listItemCollection = targetList.Items
         _totalCount = listItemCollection.Count
         result = IsLibrary2(targetList)
-        ' The progress status is updated only when LicenseKey is set.
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            ProgressIndicator.UpdateStatus(False)
+        ' The progress status is updated only when _taskName is set.
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
         For Each listItem In listItemCollection
 
@@ -146,8 +146,8 @@ ErrHandler:
         ' Retrieve the list items information.
         Me._totalCount = listItemCollection.Count()
 
-        If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-            ProgressIndicator.UpdateStatus(False)
+        If Not String.IsNullOrEmpty(Me._taskName) Then
+            Session.SetWorking(False)
         End If
 
         For Each listItem In listItemCollection
@@ -207,8 +207,8 @@ ErrHandler:
         ' Retrieve the list items information.
         Me._totalCount = listItemCollection.Count()
 
-        If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-            ProgressIndicator.UpdateStatus(False)
+        If Not String.IsNullOrEmpty(Me._taskName) Then
+            Session.SetWorking(False)
         End If
 
         Dim rows As DataRow
@@ -316,8 +316,8 @@ ErrHandler:
         ' Retrieve the list items information.
         Me._totalCount = listItemCollection.Count()
 
-        If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-            ProgressIndicator.UpdateStatus(False)
+        If Not String.IsNullOrEmpty(Me._taskName) Then
+            Session.SetWorking(False)
         End If
 
         Dim webURL As String
@@ -451,8 +451,8 @@ ErrHandler:
             Me._processedCount += 1
             Me.ReportProgress("Retrieving " & Me._reportName & " information for '" & folder.Name & "' in '" & targetList.Title & "'", CInt((Me._processedCount / Me._totalCount) * 100))
 
-            If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-                ProgressIndicator.UpdateStatus(False)
+            If Not String.IsNullOrEmpty(Me._taskName) Then
+                Session.SetWorking(False)
             End If
 
             ' When folder.Item is Nothing, as for a list's root folder, roleAssignmentCollection

@@ -51,8 +51,8 @@ Partial Public Class ListReportGenerator
         ' last shows 100. _totalCount must be nonzero before any Save routine runs, because /
         ' yields a Double that CInt then converts.
         ReportProgress("Retrieving " & _reportName & " information for '" & objCurrentList.Title & "' in '" & objCurrentWeb.Title & "'", CInt(_processedCount / _totalCount * 100))
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            Session.m_ListReportSearch(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
         objSPViews = objCurrentList.Views
         'Iterate through each view belongs to the particular list
@@ -118,8 +118,8 @@ ErrorHandler:
 
         _processedCount += 1
         ReportProgress("Retrieving " & _reportName & " information for '" & objCurrentList.Title & "' in '" & objCurrentWeb.Title & "'", CInt(_processedCount / _totalCount * 100))
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            Session.m_ListReportSearch(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
         'Iterate through each column belongs to the particular list
         For Each objField In objSPFields
@@ -195,8 +195,8 @@ ErrorHandler:
         ' CollectFileTypes fills the three collections under the same extension key, so each key
         ' in colFileTypes also finds its count and size below.
         CollectFileTypes(objFolder, colFileTypes, colFileCounts, colFileSizes, blnIsSize)
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            Session.m_ListReportSearch(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
         For Each strFileType In colFileTypes
             ' Cancellation is checked before each row as well as on entry, so a stop request takes
@@ -336,8 +336,8 @@ ErrorHandler:
         objSPRoleAssignments = objCurrentList.RoleAssignments
         _processedCount += 1
         ReportProgress("Retrieving " & _reportName & " information for '" & objCurrentList.Title & "' in '" & objCurrentWeb.Title & "'", CInt(_processedCount / _totalCount * 100))
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            Session.m_ListReportSearch(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
         'Iterate through each value in the particular weblist
         Dim objRoleAssignment As SPRoleAssignment
@@ -560,8 +560,8 @@ ErrorHandler:
         Dim objSPWorkflowAssociations As SPWorkflowAssociationCollection
         ' Every workflow association gives one row, whether or not it is enabled.
         objSPWorkflowAssociations = objCurrentList.WorkflowAssociations
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            Session.m_ListReportSearch(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
         'Iterate through each workflow association belongs to the particular list
         For Each objWorkFlowAssociation In objSPWorkflowAssociations

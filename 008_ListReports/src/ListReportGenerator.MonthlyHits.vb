@@ -421,7 +421,7 @@ TryNext:
                     reader = New SharePointHelper.UsageHitsProcessor(web.Url, dayId, "Old", _reportScope, _connection, isProductionOn)
                 End If
                 htable = reader.GetHitsData()
-                ReportSettings.DataUtilities.CheckTableExistence(_connection, "SiteDailyHitsTable")
+                ReportSettings.DataUtilities.DropTable(_connection, "SiteDailyHitsTable")
 
                 If _reportScope <> 3 Then
                     If Not String.IsNullOrEmpty(htable) Then

@@ -438,9 +438,9 @@ L0:
             intListCount = intListCount + objWeb.Lists.Count
             If _reportScope = 1 Then
                 If objWeb.Webs.Count > 0 Then
-                    For Each o_O_Web As SPWeb In objWeb.Webs
-                        CountLists(o_O_Web, intListCount)
-                        o_O_Web.Dispose()
+                    For Each subWeb As SPWeb In objWeb.Webs
+                        CountLists(subWeb, intListCount)
+                        subWeb.Dispose()
                     Next
                 End If
             End If

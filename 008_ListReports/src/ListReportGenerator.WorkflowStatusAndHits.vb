@@ -21,8 +21,8 @@ Partial Public Class ListReportGenerator
         Dim workFlowColumns As Hashtable
         ' Progress is processed lists over total lists, so 3 of 12 shows 25.
         Me.ReportProgress("Retrieving " & Me._reportName & " information for '" & Me._currentList.Title & "' in '" & currentWeb.Title & "'", CInt((Me._processedCount / Me._totalCount) * 100))
-        If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-            Session.BackupSettingProperty(False)
+        If Not String.IsNullOrEmpty(Me._taskName) Then
+            Session.SetWorking(False)
         End If
         ' Lists with no workflow association, or with associations but no WorkflowStatus field,
         ' are logged and skipped without writing rows.
@@ -291,8 +291,8 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Me._processedCount += 1
         Me.ReportProgress("Retrieving " & Me._reportName & " information for '" & currentList.Title & "' in '" & currentWeb.Title & "'", CInt((Me._processedCount / Me._totalCount) * 100))
-        If Not String.IsNullOrEmpty(Me.LicenseKey) Then
-            Session.BackupSettingProperty(False)
+        If Not String.IsNullOrEmpty(Me._taskName) Then
+            Session.SetWorking(False)
         End If
         Dim webTitle As String = ""
         Dim isItemInHitsInfo As Boolean = False
@@ -423,7 +423,7 @@ ErrorHandler:
             If Me._reportScope = 1 Then
                 'Loop to populate site url and item title
                 For Each stringIndex In Me._resultsByUrl.Keys
-                    ReportSettings.DataUtilities.PopulateSiteDetails(Me._connection, CStr(Me._resultsByUrl.Item(stringIndex)))
+                    ReportSettings.DataUtilities.DropTable(Me._connection, CStr(Me._resultsByUrl.Item(stringIndex)))
                 Next
                 ' List-type hits are saved only when a specific list type is filtered. Outside
                 ' scope 1 this also needs no single list to be chosen.
@@ -439,7 +439,7 @@ ErrorHandler:
                 Me.ReportProgress("Retrieving " & Me._reportName & " information for '" & Me._currentWeb.Title & "'", 100)
             End If
             ' The Web Title column is added and filled only when this check returns True.
-            If ReportSettings.DatabaseHelper.IsColumnExistsInTable(Me._connection, "SiteMonthlyHitsTable", "WriteListHitsMonthlyInfoIntoDB()") Then
+            If ReportSettings.DatabaseHelper.CheckTableExistence(Me._connection, "SiteMonthlyHitsTable", "WriteListHitsMonthlyInfoIntoDB()") Then
                 'Adding Web Title column
                 ReportSettings.DatabaseHelper.ExecuteNonQuery("alter table SiteMonthlyHitsTable add [Web Title] nVarchar(1000)", Me._connection, "WriteListHitsMonthlyInfoIntoDB()-create Web Title column")
                 If Me._reportScope = 1 Then

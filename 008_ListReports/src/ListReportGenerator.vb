@@ -25,9 +25,9 @@ Partial Public Class ListReportGenerator
     Private _reportName As String
     Private _currentListTitle As String
     Private _serverName As String
-    Private LicenseKey As String
+    Private _taskName As String
     Private _rootFolderUrl As String
-    Private _isActive As Boolean = False
+    Private _isRunNow As Boolean = False
     Private _currentWeb As SPWeb
     Private _currentList As SPList
     Private _connection As System.Data.SqlClient.SqlConnection = Nothing
@@ -61,18 +61,18 @@ Partial Public Class ListReportGenerator
 
 #End Region
 
-#Region " New(ByVal connectionString As String, ByVal reportsDatabaseName As String, ByVal NoOfItemsPerPage As Integer, ByVal website As String)..."
-    Friend Sub New(ByVal connectionString As String, ByVal reportsDatabaseName As String, ByVal NoOfItemsPerPage As Integer, ByVal website As String, ByVal listName As String, ByVal collectedElementsCount As Integer, Optional ByVal byPassListCheck As Boolean = False, Optional ByVal isCanceled As Boolean = False, Optional ByVal NoSuccessFlag As String = "")
+#Region " New(ByVal connectionString As String, ByVal category As String, ByVal scope As Integer, ByVal website As String)..."
+    Friend Sub New(ByVal connectionString As String, ByVal category As String, ByVal scope As Integer, ByVal website As String, ByVal listTemplate As String, ByVal days As Integer, Optional ByVal byPassListCheck As Boolean = False, Optional ByVal isRunNow As Boolean = False, Optional ByVal taskName As String = "")
 
         _serverName = connectionString
-        _sourceName = reportsDatabaseName
-        _reportScope = NoOfItemsPerPage
+        _sourceName = category
+        _reportScope = scope
         _siteUrl = website
-        _daysBack = collectedElementsCount
-        _listFilter = listName
+        _daysBack = days
+        _listFilter = listTemplate
         SettingsLoaded = byPassListCheck
-        _isActive = isCanceled
-        LicenseKey = NoSuccessFlag
+        _isRunNow = isRunNow
+        _taskName = taskName
         ' Any failing step is logged and execution continues with the next line, so the
         ' constructor never throws. _currentWeb, _currentList and _rootFolderUrl may stay
         ' Nothing.
@@ -132,15 +132,15 @@ ErrorHandler:
 
     Public Sub StartCollection(Optional ByRef cancel As Boolean = False, Optional ByVal ShowSpList As Boolean = False)
 
-        ' Whether LicenseKey is empty selects the mode throughout this class. When it is
+        ' Whether _taskName is empty selects the mode throughout this class. When it is
         ' empty, ProcessStatus drives progress and cancellation. Otherwise Session and
         ' ReportGlobals are used.
-        If String.IsNullOrEmpty(LicenseKey) Then
+        If String.IsNullOrEmpty(_taskName) Then
             ProcessStatus.StartProcess(Nothing, "", Nothing)
             ' The caller's cancel flag is read back only after StartProcess returns.
             cancel = ProcessStatus.IsCancelRequested
         Else
-            Session.SetDBCancelFlag(True)
+            Session.SetWorking(True)
             ' The caller's cancel value is kept so that NeedToCancelReportDataCollection2
             ' honours it in either mode.
             _cancelRequested = cancel
@@ -195,7 +195,7 @@ ErrorHandler:
     Private Function NeedToCancelReportDataCollection2() As Boolean
         Dim cancel As Boolean = False
         Try
-            If String.IsNullOrEmpty(LicenseKey) Then
+            If String.IsNullOrEmpty(_taskName) Then
                 ProcessStatus.CanCancel = True
                 ' In interactive mode, a request from either source also cancels the
                 ' ProcessStatus process itself.
@@ -219,7 +219,7 @@ ErrorHandler:
 #Region " ReportProgress() ..."
 
     Private Sub ReportProgress(ByVal message As String, Optional ByVal percent As Integer = 0)
-        If String.IsNullOrEmpty(LicenseKey) Then
+        If String.IsNullOrEmpty(_taskName) Then
             ' A percent of 0 or less switches the bar to marquee style, because no total is
             ' known yet. The database path passes the value through unchanged.
             If percent > 0 Then
@@ -230,7 +230,7 @@ ErrorHandler:
                 ProcessStatus.OnProcessStatusUpdate(message)
             End If
         Else
-            Session.UpdateProcessState(message, percent)
+            Session.ReportProgress(message, percent)
         End If
     End Sub
 
@@ -243,7 +243,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         ReportSettings.ReportGlobals.Bracket = False
-        _connection = ReportSettings.DatabaseHelper.OpenConnection(_serverName, _isActive, LicenseKey, "")
+        _connection = ReportSettings.DatabaseHelper.OpenConnection(_serverName, _isRunNow, _taskName, "")
         ' Permission errors left over from a previous run are removed before
         ' CheckListPermission2 records new ones.
         ReportSettings.DatabaseHelper.ExecuteNonQuery("Delete from UserPermErrorTable", _connection, "CollectListReportData()-Delete UserPermErrorTable records")
@@ -422,10 +422,10 @@ ErrorHandler:
         ' percent.
         _processedCount = _processedCount + 1
 
-        If Not String.IsNullOrEmpty(LicenseKey) Then
+        If Not String.IsNullOrEmpty(_taskName) Then
             ' This flag is reset for each list in database mode after StartCollection set it
             ' to True.
-            Session.SetDBCancelFlag(False)
+            Session.SetWorking(False)
         End If
 
         If _reportScope <> 3 Then
@@ -588,8 +588,8 @@ ErrorHandler:
 
         ReportProgress("Retrieving " & _reportName & " information for '" & list.Title & "' in '" & web.Title & "'", CInt((_processedCount / _totalCount) * 100))
 
-        If Not String.IsNullOrEmpty(LicenseKey) Then
-            Session.SetDBCancelFlag(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Session.SetWorking(False)
         End If
 
         drSPGeneric = _reportTable.NewRow()

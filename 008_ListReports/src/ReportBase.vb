@@ -11,18 +11,6 @@ Public MustInherit Class ReportBase
     Protected _context As ReportSettings.ReportContext
     Protected _progress As New ReportSettings.ReportContext
 
-    Protected ReadOnly Property ProgressIndicator() As ReportSettings.ReportContext
-        Get
-            Return GetReportCollectionProcess()
-        End Get
-    End Property
-
-    Protected ReadOnly Property ReportHelper() As ReportSettings.ReportContext
-        Get
-            Return GetReportCollectionProcess()
-        End Get
-    End Property
-
     Public MustOverride Sub SetTabName(ByVal name As String)
     Public MustOverride Sub GetReportDetails(Optional ByRef cancel As Boolean = False, Optional ByVal scheduled As Boolean = False)
     Public MustOverride Function GetReportCollectionProcess() As ReportSettings.ReportContext
@@ -45,8 +33,8 @@ End Enum
 Public Class ListReport
     Inherits ListReportGenerator
 
-    Friend Sub New(ByVal connectionString As String, ByVal reportsDatabaseName As String, ByVal NoOfItemsPerPage As Integer, ByVal website As String, ByVal listName As String, ByVal collectedElementsCount As Integer, Optional ByVal byPassListCheck As Boolean = False, Optional ByVal isCanceled As Boolean = False, Optional ByVal NoSuccessFlag As String = "")
-        MyBase.New(connectionString, reportsDatabaseName, NoOfItemsPerPage, website, listName, collectedElementsCount, byPassListCheck, isCanceled, NoSuccessFlag)
+    Friend Sub New(ByVal connectionString As String, ByVal category As String, ByVal scope As Integer, ByVal website As String, ByVal listTemplate As String, ByVal days As Integer, Optional ByVal byPassListCheck As Boolean = False, Optional ByVal isRunNow As Boolean = False, Optional ByVal taskName As String = "")
+        MyBase.New(connectionString, category, scope, website, listTemplate, days, byPassListCheck, isRunNow, taskName)
     End Sub
 End Class
 
@@ -54,8 +42,8 @@ End Class
 Public Class SiteReport
     Inherits SiteReportGenerator
 
-    Friend Sub New(ByVal connectionString As String, ByVal reportTemplate As String, ByVal reportScope As Integer, ByVal siteUrl As String, ByVal retentionDays As Integer, Optional ByVal includeSubsites As Boolean = False, Optional ByVal useSecureConnection As Boolean = False, Optional ByVal catalog As String = "")
-        MyBase.New(connectionString, reportTemplate, reportScope, siteUrl, retentionDays, includeSubsites, useSecureConnection, catalog)
+    Friend Sub New(ByVal connectionString As String, ByVal category As String, ByVal reportScope As Integer, ByVal siteUrl As String, ByVal retentionDays As Integer, Optional ByVal includeSubsites As Boolean = False, Optional ByVal isRunNow As Boolean = False, Optional ByVal taskName As String = "")
+        MyBase.New(connectionString, category, reportScope, siteUrl, retentionDays, includeSubsites, isRunNow, taskName)
     End Sub
 End Class
 

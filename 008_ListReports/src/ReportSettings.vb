@@ -5,8 +5,7 @@ Namespace ReportSettings
 
     ''' <summary>
     ''' Progress of a scheduled collection, raised to the task runner through the events of
-    ''' ProgressNotifier. The collectors call its marquee switch and its status report under
-    ''' several names.
+    ''' ProgressNotifier.
     ''' </summary>
     Public Class ReportContext
         Inherits ProgressNotifier
@@ -16,48 +15,6 @@ Namespace ReportSettings
             RaiseMarquee(marquee)
 
         End Sub
-        Public Sub MarkProgress(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub SetDBCancelFlag(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub m_ListReportSearch(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub BackupSettingProperty(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub CreateWebUserCollection(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub Initialize(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub VerifyLicense(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub SetEvaluationMode(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub Refresh(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub OpenFinalSummaryLogfile(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub UpdateStsMessageForWebAppReporting(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub SetBusy(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub UpdateStatus(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
-        Public Sub GetModuleAuditData(ByVal marquee As Boolean)
-            RaiseMarquee(marquee)
-        End Sub
         Public Sub SetCancelEnabled(ByVal canAllowCancel As Boolean)
             RaiseCancelState(canAllowCancel)
         End Sub
@@ -66,12 +23,6 @@ Namespace ReportSettings
 
             RaiseStatus(message, percent)
 
-        End Sub
-        Public Sub UpdateProcessState(ByVal message As String, ByVal percent As Integer)
-            RaiseStatus(message, percent)
-        End Sub
-        Public Sub UpdateProgressStatus(ByVal message As String, ByVal percent As Integer)
-            RaiseStatus(message, percent)
         End Sub
     End Class
 
@@ -99,19 +50,12 @@ Namespace ReportSettings
         Public Shared Function CheckTableExistence(ByVal connection As SqlConnection, ByVal tableName As String, ByVal caller As String) As Boolean
             Return DatabaseUtilities.TableExists(connection, tableName, caller)
         End Function
-        ''' <summary>Whether the table exists; its caller then adds the column.</summary>
-        Public Shared Function IsColumnExistsInTable(ByVal connection As SqlConnection, ByVal tableName As String, ByVal caller As String) As Boolean
-            Return DatabaseUtilities.TableExists(connection, tableName, caller)
-        End Function
 
         Public Shared Sub DropTables(ByVal connection As SqlConnection, ByVal pattern As String, ByVal caller As String)
             DatabaseUtilities.DeleteSqlTablesByPattern(connection, pattern, caller)
         End Sub
 
-        Public Shared Sub GetSiteCreationDate(ByVal webApplicationUrl As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
-            DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(webApplicationUrl, lastRun, neverRun, useExpirationTime, expirationTime)
-        End Sub
-        Public Shared Sub GetLogStartInfo(ByVal webApplicationUrl As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
+        Public Shared Sub GetLastRunTimeOfChangeLogJob(ByVal webApplicationUrl As String, ByRef lastRun As Date, ByRef neverRun As Boolean, Optional ByVal useExpirationTime As Boolean = False, Optional ByRef expirationTime As Date = Nothing)
             DatabaseUtilities.GetLastRunTimeOfChangeLogJob2(webApplicationUrl, lastRun, neverRun, useExpirationTime, expirationTime)
         End Sub
     End Class
@@ -124,30 +68,12 @@ Namespace ReportSettings
         End Function
 
         ''' <summary>Empties the report table before a collection.</summary>
-        Public Shared Sub PrepareTable(ByVal connection As SqlConnection, ByVal tableName As String)
-            ReportTableManager.ClearRequestedTable2(connection, tableName)
-        End Sub
-        Public Shared Sub CreateReportTable(ByVal connection As SqlConnection, ByVal tableName As String)
-            ReportTableManager.ClearRequestedTable2(connection, tableName)
-        End Sub
         Public Shared Sub DeleteIfExists(ByVal connection As SqlConnection, ByVal tableName As String)
             ReportTableManager.ClearRequestedTable2(connection, tableName)
         End Sub
 
         ''' <summary>Drops a hits work table when it exists.</summary>
         Public Shared Sub DropTable(ByVal connection As SqlConnection, ByVal tableName As String)
-            ReportTableManager.DropRequestedTable2(connection, tableName)
-        End Sub
-        Public Shared Sub CreateHitsTable(ByVal connection As SqlConnection, ByVal tableName As String)
-            ReportTableManager.DropRequestedTable2(connection, tableName)
-        End Sub
-        Public Shared Sub DeleteTableObjects(ByVal connection As SqlConnection, ByVal tableName As String)
-            ReportTableManager.DropRequestedTable2(connection, tableName)
-        End Sub
-        Public Shared Sub PopulateSiteDetails(ByVal connection As SqlConnection, ByVal tableName As String)
-            ReportTableManager.DropRequestedTable2(connection, tableName)
-        End Sub
-        Public Shared Sub CheckTableExistence(ByVal connection As SqlConnection, ByVal tableName As String)
             ReportTableManager.DropRequestedTable2(connection, tableName)
         End Sub
     End Class
@@ -250,13 +176,8 @@ Namespace ReportSettings
             AppCommon.GetAdUserProperties(domain, user, password, name, sid, fullName, userName, title, company, failed)
         End Sub
 
-        ''' <summary>The server settings with the directory server, its connect option, user and password, as GetDomainSettings reads them.</summary>
-        Public Shared Sub TOXUzZ(ByVal path As String, ByRef server As String, ByRef authentication As String, ByRef sqlUser As String, ByRef sqlPassword As String, ByRef smtpServer As String, ByRef email As String, ByRef directoryServer As String, ByRef directoryOption As String, ByRef directoryUser As String, ByRef directoryPassword As String, ByRef truncationDays As Integer, ByRef lastTruncation As Date, ByRef truncationDisabled As Boolean)
-            GetDomainSettings(path, server, authentication, sqlUser, sqlPassword, smtpServer, email, directoryServer, directoryOption, directoryUser, directoryPassword, truncationDays, lastTruncation, truncationDisabled)
-        End Sub
-
         ''' <summary>Adds the display names of the members of the directory group with that SID to members.</summary>
-        Public Shared Sub c2BWL(ByVal directoryServer As String, ByVal user As String, ByVal password As String, ByVal groupName As String, ByVal sid As String, ByRef members As List(Of String))
+        Public Shared Sub GetADGroupMembers(ByVal directoryServer As String, ByVal user As String, ByVal password As String, ByVal groupName As String, ByVal sid As String, ByRef members As List(Of String))
             AppCommon.GetAdGroupMembers(directoryServer, user, password, groupName, sid, members)
         End Sub
     End Class

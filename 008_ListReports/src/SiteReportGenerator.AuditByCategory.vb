@@ -137,7 +137,7 @@ Partial Public Class SiteReportGenerator
     Public Sub WriteAuditByCategory(ByVal web As SPWeb, ByVal auditEntries As SPAuditEntryCollection)
 
         ' Cancelling is switched off whenever a catalog name is set.
-        If Not String.IsNullOrEmpty(CatalogName) Then
+        If Not String.IsNullOrEmpty(_taskName) Then
             Progress.SetCancelEnabled(False)
         End If
 

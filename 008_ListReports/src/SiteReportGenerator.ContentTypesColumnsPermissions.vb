@@ -738,7 +738,7 @@ ErrMsg:
                 Dim dtLastFetched As DateTime = #1/1/1111#
                 Dim bIsEnabled As Boolean = False
 
-                ReportSettings.ReportGlobals.TOXUzZ(Group, ConnectionName, ConnectionType, Server, Path, LDAPQuery, LDAPAttributes, ID, Domain, UserName, Password, FetchType, dtLastFetched, bIsEnabled)
+                ReportSettings.ReportGlobals.GetDomainSettings(Group, ConnectionName, ConnectionType, Server, Path, LDAPQuery, LDAPAttributes, ID, Domain, UserName, Password, FetchType, dtLastFetched, bIsEnabled)
 
                 ' With this setting the lookup below gets an empty user name and password
                 ' instead of the stored ones.
@@ -766,7 +766,7 @@ ErrMsg:
                         Dim sSID As String = xmlDoc.FirstChild.Attributes("Sid").Value.ToString()
                         ' lstUser is the caller's list. The caller reads its Count after this
                         ' returns to choose between per-member rows and a single row.
-                        ReportSettings.ReportGlobals.c2BWL(ID, UserName, Password, user.Name, sSID, lstUser)
+                        ReportSettings.ReportGlobals.GetADGroupMembers(ID, UserName, Password, user.Name, sSID, lstUser)
                     End If
 
                     xmlDoc = Nothing

@@ -355,8 +355,8 @@ Partial Public Class SiteReportGenerator
         If Not pobjSite Is Nothing Then
 
             ' This runs once per call, before any entry is read.
-            If Not String.IsNullOrEmpty(CatalogName) Then
-                ReportHelper.GetModuleAuditData(False)
+            If Not String.IsNullOrEmpty(_taskName) Then
+                Progress.SetWorking(False)
             End If
 
             For Each objAuditEntryValue In AuditEntryValues

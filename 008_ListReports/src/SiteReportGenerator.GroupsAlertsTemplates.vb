@@ -409,7 +409,7 @@ ErrorHandler:
                 Else
                     _processedCount += 0
                 End If
-                If Not String.IsNullOrEmpty(CatalogName) Then Progress.Refresh(False)
+                If Not String.IsNullOrEmpty(_taskName) Then Progress.SetWorking(False)
                 UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(web.Title.ToString <> "", web.Title, web.Url) & "'", CInt(_processedCount / _totalCount * 100))
                 WriteListTemplatesInfoIntoDB(web)
                 web.Dispose()

@@ -162,8 +162,8 @@ ErrorHandler:
                             _processedCount = _processedCount + 0
                             iPercentageCompleted = 0
                         End If
-                        If Not String.IsNullOrEmpty(CatalogName) Then
-                            Progress.SetBusy(False)
+                        If Not String.IsNullOrEmpty(_taskName) Then
+                            Progress.SetWorking(False)
                         End If
                         ' Sites with an empty title are shown by URL.
                         Call UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(CStr(subWeb.Title.ToString()) <> "", subWeb.Title, subWeb.Url) & "'", iPercentageCompleted)
@@ -339,7 +339,7 @@ ErrorHandler:
         Dim iDateTimeStart As DateTime
         Dim sServer As DateTime
         Dim bInherit As Boolean = False
-        Call ReportSettings.DatabaseHelper.GetLogStartInfo(web.Url, iDateTimeStart, bInherit, True, sServer)
+        Call ReportSettings.DatabaseHelper.GetLastRunTimeOfChangeLogJob(web.Url, iDateTimeStart, bInherit, True, sServer)
 
         Dim subTract As Integer = 0
         ' This is the number of whole days between the log start on the server and now. For

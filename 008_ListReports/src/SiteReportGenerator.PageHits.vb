@@ -168,7 +168,7 @@ Err_WritePageHitsInfoIntoDB:
                 For Each siteKey As String In _siteCache.Keys
                     ' Runs only after the merge loop, because every cached table is a source for
                     ' SiteMonthlyHitsTable until then.
-                    ReportSettings.DataUtilities.DeleteTableObjects(Connection, CStr(_siteCache(siteKey)))
+                    ReportSettings.DataUtilities.DropTable(Connection, CStr(_siteCache(siteKey)))
                 Next
                 If ReportSettings.DatabaseHelper.CheckTableExistence(Connection, "SiteMonthlyHitsTable", "PopulateAllMonthlyHitsTableEntries()") Then
 
@@ -425,7 +425,7 @@ Err_WritePageHitsInfoIntoDB:
 
 
         ' The daily hits table is dropped after every site, including each recursive call.
-        ReportSettings.DataUtilities.DeleteTableObjects(Connection, "SiteDailyHitsTable")
+        ReportSettings.DataUtilities.DropTable(Connection, "SiteDailyHitsTable")
 
         If _reportScope <> 3 Then
             If Not String.IsNullOrEmpty(strSQL) Then
@@ -519,8 +519,8 @@ Err_WriteMonthlyPageHitsInfoIntoDB:
 
                         ' When a catalog name is set, the summary log is opened for each web
                         ' before it is written.
-                        If Not String.IsNullOrEmpty(CatalogName) Then
-                            Progress.OpenFinalSummaryLogfile(False)
+                        If Not String.IsNullOrEmpty(_taskName) Then
+                            Progress.SetWorking(False)
                         End If
 
                         UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(oSite.Title.ToString() <> "", oSite.Title, oSite.Url) & "'", _percentCompleted)
@@ -554,8 +554,8 @@ Err_WriteMonthlyPageHitsInfoIntoDB:
                 _percentCompleted = 0
             End If
 
-            If Not String.IsNullOrEmpty(CatalogName) Then
-                Progress.OpenFinalSummaryLogfile(False)
+            If Not String.IsNullOrEmpty(_taskName) Then
+                Progress.SetWorking(False)
             End If
 
             UpdateProgressStatus2("Retrieving " & ReportName & " information for '" & IIf(oSite.Title.ToString() <> "", oSite.Title, oSite.Url) & "'", _percentCompleted)

@@ -340,8 +340,8 @@ L0:
                 End If
 
 
-                If Not String.IsNullOrEmpty(CatalogName) Then
-                    Progress.MarkProgress(False)
+                If Not String.IsNullOrEmpty(_taskName) Then
+                    Progress.SetWorking(False)
                 End If
 
                 UpdateProgressStatus2("Retrieving Web Parts information for '" & IIf(objWeb.Title.ToString <> "", objWeb.Title, objWeb.Url) & "'", _percentage)
@@ -490,9 +490,7 @@ L0:
 
         Exit Sub
 L0:
-        Dim strErrUrl As String = _siteUrl
-        If Not objSPWeb Is Nothing Then strErrUrl = objSPWeb.Url
-        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetWebPagesInformation()", Err.Number & vbTab & Err.Description & vbTab & strErrUrl)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteReportCategory", "GetWebPagesInformation()", Err.Number & vbTab & Err.Description & vbTab & If(objSPWeb Is Nothing, _siteUrl, objSPWeb.Url))
         Resume Next
     End Sub
     ''' <summary>

@@ -39,8 +39,8 @@ Partial Public Class SiteReportGenerator
             _percentComplete = 0
         End If
 
-        If Not String.IsNullOrEmpty(CatalogName) Then
-            Progress.UpdateStsMessageForWebAppReporting(False)
+        If Not String.IsNullOrEmpty(_taskName) Then
+            Progress.SetWorking(False)
         End If
 
         ' Shows the web title, or the URL when the title is empty.
@@ -356,8 +356,8 @@ LogToErrorLog:
                             _processedCount = _processedCount + 0
                             _percentComplete = 0
                         End If
-                        If Not String.IsNullOrEmpty(CatalogName) Then
-                            Progress.UpdateStsMessageForWebAppReporting(False)
+                        If Not String.IsNullOrEmpty(_taskName) Then
+                            Progress.SetWorking(False)
                         End If
                         WriteRecycleBinSummary(oWeb)
                         UpdateProgressStatus2("Retrieving Recycle Bin Summary information for '" & IIf(oWeb.Title.ToString <> "", oWeb.Title, oWeb.Url) & "'", _percentComplete)
@@ -386,8 +386,8 @@ LogToErrorLog:
                 _processedCount = _processedCount + 0
                 _percentComplete = 0
             End If
-            If Not String.IsNullOrEmpty(CatalogName) Then
-                Progress.UpdateStsMessageForWebAppReporting(False)
+            If Not String.IsNullOrEmpty(_taskName) Then
+                Progress.SetWorking(False)
             End If
             WriteRecycleBinSummary(oWeb)
             UpdateProgressStatus2("Retrieving Recycle Bin Summary information for '" & IIf(oWeb.Title.ToString <> "", oWeb.Title, oWeb.Url) & "'", _percentComplete)

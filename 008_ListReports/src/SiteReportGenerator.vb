@@ -26,7 +26,7 @@ Partial Public Class SiteReportGenerator
 
     ' Name of the selected report to be generated
     Private ReportName As String
-    Private _reportTemplate As String
+    Private _category As String
     Private _tableName As String
 
     ' Site Collection URL for the report to be generated
@@ -34,11 +34,11 @@ Partial Public Class SiteReportGenerator
 
     ' Connection string used to connect to the User Configured Database
     Private _connectionString As String
-    Private _useSecureConnection As Boolean = False
+    Private _isRunNow As Boolean = False
     ''' <summary>
     ''' Empty marks an interactive run, and any other value marks a scheduled run.
     ''' </summary>
-    Private CatalogName As String = ""
+    Private _taskName As String = ""
 
     ' Connection to the User Configured Database
     Private Connection As SqlConnection = Nothing
@@ -85,30 +85,30 @@ Partial Public Class SiteReportGenerator
     ''' Scope 1 covers the whole web application, and scope 2 also recurses into subwebs for the
     ''' site summary. A non-empty catalog selects a scheduled run.
     ''' </summary>
-    Friend Sub New(ByVal connectionString As String, ByVal reportTemplate As String, ByVal reportScope As Integer, ByVal siteUrl As String, ByVal retentionDays As Integer, Optional ByVal includeSubsites As Boolean = False, Optional ByVal useSecureConnection As Boolean = False, Optional ByVal catalog As String = "")
+    Friend Sub New(ByVal connectionString As String, ByVal category As String, ByVal reportScope As Integer, ByVal siteUrl As String, ByVal retentionDays As Integer, Optional ByVal includeSubsites As Boolean = False, Optional ByVal isRunNow As Boolean = False, Optional ByVal taskName As String = "")
         _connectionString = connectionString
-        _reportTemplate = reportTemplate
+        _category = category
         _reportScope = reportScope
         _siteUrl = siteUrl
         LogRetentionDays = retentionDays
         _includeSubsites = includeSubsites
-        _useSecureConnection = useSecureConnection
-        CatalogName = catalog
+        _isRunNow = isRunNow
+        _taskName = taskName
     End Sub
 
     ' Starts the process status dialog or collects the data directly for a scheduled report
     Public Sub StartStatusProcess(Optional ByRef cancelRequested As Boolean = False, Optional ByVal scheduled As Boolean = False)
-        ' An empty CatalogName means an interactive run driven by the status dialog. Any other
+        ' An empty _taskName means an interactive run driven by the status dialog. Any other
         ' value means a scheduled run that collects the data directly in this call and reports
         ' through Progress.
-        If String.IsNullOrEmpty(CatalogName) Then
+        If String.IsNullOrEmpty(_taskName) Then
             ProcessStatusUpdater.CanCancel = True
             ProcessStatusUpdater.StartProcess(Nothing, "", Nothing)
             ' This is read after StartProcess returns, so the caller learns whether the user
             ' cancelled.
             cancelRequested = ProcessStatusUpdater.IsCancelRequested
         Else
-            Progress.MarkProgress(True)
+            Progress.SetWorking(True)
             ' In a scheduled run the cancel flag is copied once here, and ShouldCancel reads
             ' only this copy.
             IsCanceled = cancelRequested
@@ -122,7 +122,7 @@ Partial Public Class SiteReportGenerator
     ''' </summary>
     Public Sub SetReportName(ByVal name As String)
         ReportName = name
-        _tableName = CStr(ReportSettings.DataUtilities.GetTableName(_reportTemplate, ReportName))
+        _tableName = CStr(ReportSettings.DataUtilities.GetTableName(_category, ReportName))
     End Sub
 
     Public Function GetResults() As ArrayList
@@ -157,7 +157,7 @@ Partial Public Class SiteReportGenerator
         Dim blnStatus As Boolean = False
         Try
             'Status message for cancel operation invoked through interface 
-            If (String.IsNullOrEmpty(CatalogName)) Then
+            If (String.IsNullOrEmpty(_taskName)) Then
                 ' In an interactive run, cancel applies when the dialog requested it or
                 ' IsCanceled is set, and the dialog is told to cancel before True is returned.
                 Me.ProcessStatusUpdater.CanCancel = True
@@ -185,7 +185,7 @@ Partial Public Class SiteReportGenerator
         ' Handles exception
 
         Try
-            If String.IsNullOrEmpty(CatalogName) Then
+            If String.IsNullOrEmpty(_taskName) Then
                 ' A percentage of 0 or less switches the dialog to marquee style and shows the
                 ' message alone. An empty total and the opening "Retrieving details..." step
                 ' both produce this.
@@ -197,7 +197,7 @@ Partial Public Class SiteReportGenerator
                     Me.ProcessStatusUpdater.OnProcessStatusUpdate(statusMessage)
                 End If
             Else
-                Progress.UpdateProgressStatus(statusMessage, progressPercentage)
+                Progress.ReportProgress(statusMessage, progressPercentage)
             End If
 
         Catch localException As Exception
@@ -223,7 +223,7 @@ Partial Public Class SiteReportGenerator
         UpdateProgressStatus2("Retrieving details...", 0)
 
         'Opens Connection with the User Configured Database
-        Connection = ReportSettings.DatabaseHelper.OpenConnection(_connectionString, _useSecureConnection, CatalogName, "")
+        Connection = ReportSettings.DatabaseHelper.OpenConnection(_connectionString, _isRunNow, _taskName, "")
 
         'Deletes the records of the permission error table in the User Configured Database
         ReportSettings.DatabaseHelper.ExecuteNonQuery("Delete from UserPermErrorTable", Connection, "CollectSiteReportData()-Delete UserPermErrorTable records")
@@ -254,8 +254,8 @@ Partial Public Class SiteReportGenerator
                     ' and daily hits tables are created.
                     ReportSettings.DatabaseHelper.DropTables(Connection, "SiteMonthlyHitsTable%", "CollectSiteReportData()")
 
-                    ReportSettings.DataUtilities.CreateHitsTable(Connection, "SiteMonthlyHitsTable")
-                    ReportSettings.DataUtilities.CreateHitsTable(Connection, "SiteDailyHitsTable")
+                    ReportSettings.DataUtilities.DropTable(Connection, "SiteMonthlyHitsTable")
+                    ReportSettings.DataUtilities.DropTable(Connection, "SiteDailyHitsTable")
 
                     ' A fresh list replaces any column names left from an earlier run.
                     SharePointHelper.KnownColumnNames = Nothing  'Intializes the array list
@@ -281,7 +281,7 @@ Partial Public Class SiteReportGenerator
 
                 Else
                     'Creates the specified table for the report
-                    ReportSettings.DataUtilities.CreateReportTable(Connection, _tableName)
+                    ReportSettings.DataUtilities.DeleteIfExists(Connection, _tableName)
 
                     ' The condition 1=2 matches no rows, so Fill loads only the column schema.
                     ' The command builder needs that schema to generate the insert command
@@ -443,8 +443,8 @@ ErrorHandler:
                                             _progressPercent = 0
                                         End If
 
-                                        If Not String.IsNullOrEmpty(CatalogName) Then
-                                            Progress.MarkProgress(False)
+                                        If Not String.IsNullOrEmpty(_taskName) Then
+                                            Progress.SetWorking(False)
                                         End If
 
                                         ' The URL is shown when the web has no title.
@@ -502,8 +502,8 @@ ErrorHandler:
                     _progressPercent = 0
                 End If
 
-                If Not String.IsNullOrEmpty(CatalogName) Then
-                    Progress.MarkProgress(False)
+                If Not String.IsNullOrEmpty(_taskName) Then
+                    Progress.SetWorking(False)
                 End If
 
                 'Process Status Text
@@ -785,8 +785,8 @@ ErrorHandler:
                             _progressPercent = 0
                         End If
 
-                        If Not String.IsNullOrEmpty(CatalogName) Then
-                            Progress.MarkProgress(False)
+                        If Not String.IsNullOrEmpty(_taskName) Then
+                            Progress.SetWorking(False)
                         End If
 
                         ' Displaying Process Status Text

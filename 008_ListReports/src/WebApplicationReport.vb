@@ -20,7 +20,7 @@ Public Class WebApplicationReport
     ''' <summary>
     ''' Execution Path.
     ''' </summary>
-    Private _executionPath As String
+    Private _category As String
 
     Private _tableName As String
 
@@ -34,7 +34,7 @@ Public Class WebApplicationReport
     ''' <summary>
     ''' Current site url.
     ''' </summary>
-    Private _currentSiteUrl As String = ""
+    Private _taskName As String = ""
 
     Private _currentFileName As String
 
@@ -62,7 +62,7 @@ Public Class WebApplicationReport
 
     Private _continueProcessing As Boolean = True
 
-    Private _showExceptionInfo As Boolean = False
+    Private _isRunNow As Boolean = False
 
     ''' <summary>
     ''' True once the user cancels, or when Run starts with isCancelPressed already True. Every
@@ -125,15 +125,15 @@ Public Class WebApplicationReport
     ''' currentSiteUrl selects the status dialog, and a non-empty one selects progress reporting
     ''' through the context.
     ''' </summary>
-    Friend Sub New(ByVal connectionString As String, ByVal executionPath As String, ByVal isadmin As Integer, ByVal webApplicationUrl As String, ByVal logdate As Integer, Optional ByVal collectUserPermissions As Boolean = False, Optional ByVal showExceptionInfo As Boolean = False, Optional ByVal currentSiteUrl As String = "")
+    Friend Sub New(ByVal connectionString As String, ByVal category As String, ByVal isadmin As Integer, ByVal webApplicationUrl As String, ByVal logdate As Integer, Optional ByVal collectUserPermissions As Boolean = False, Optional ByVal isRunNow As Boolean = False, Optional ByVal taskName As String = "")
         _context = New ReportSettings.ReportContext()
         _connString = connectionString
-        _executionPath = executionPath
+        _category = category
         _isAdmin = isadmin
         _webApplicationUrl = webApplicationUrl
         _collectUserPermissions = collectUserPermissions
-        _showExceptionInfo = showExceptionInfo
-        _currentSiteUrl = currentSiteUrl
+        _isRunNow = isRunNow
+        _taskName = taskName
         _logDate = logdate
     End Sub
 
@@ -148,7 +148,7 @@ Public Class WebApplicationReport
         Try
 
             'get current site url details.
-            If String.IsNullOrEmpty(_currentSiteUrl) Then
+            If String.IsNullOrEmpty(_taskName) Then
                 Me.processStatusUpdater.CanCancel = True
                 Me.processStatusUpdater.StartProcess(Nothing, "", Nothing)
                 'cancel button clicked
@@ -181,7 +181,7 @@ Public Class WebApplicationReport
     ''' </summary>
     Public Sub SetReportName(ByVal reportName As String)
         _reportTypeSelected = reportName
-        _tableName = CStr(ReportSettings.DataUtilities.GetTableName(_executionPath, _reportTypeSelected))
+        _tableName = CStr(ReportSettings.DataUtilities.GetTableName(_category, _reportTypeSelected))
     End Sub
 
     Public Property PendingItems() As ArrayList
@@ -221,7 +221,7 @@ Public Class WebApplicationReport
 
         Try
 
-            If String.IsNullOrEmpty(_currentSiteUrl) Then
+            If String.IsNullOrEmpty(_taskName) Then
                 Me.processStatusUpdater.CanCancel = True
                 If Me.processStatusUpdater.IsCancelRequested Or _errorOccurred Then
                     'cancel button clicked
@@ -248,7 +248,7 @@ Public Class WebApplicationReport
     Private Sub UpdateProgressStatus(ByVal info As String, ByVal percentageComplete As Integer)
 
         Try
-            If String.IsNullOrEmpty(_currentSiteUrl) Then
+            If String.IsNullOrEmpty(_taskName) Then
                 If (percentageComplete > 0) Then
                     Me.processStatusUpdater.MarqueeStyle = False
                     Me.processStatusUpdater.OnProcessStatusUpdate(info, percentageComplete)
@@ -280,12 +280,12 @@ Public Class WebApplicationReport
         'Display Status
         UpdateProgressStatus("Retrieving details...", 0)
         'connect to DB
-        conn = ReportSettings.DatabaseHelper.OpenConnection(_connString, _showExceptionInfo, _currentSiteUrl, "CollectWebApplicationReportData()")
+        conn = ReportSettings.DatabaseHelper.OpenConnection(_connString, _isRunNow, _taskName, "CollectWebApplicationReportData()")
         'delete permission error records
         ReportSettings.DatabaseHelper.ExecuteNonQuery("Delete from UserPermErrorTable", conn, "CollectWebApplicationReportData()-Delete UserPermErrorTable records")
         If Not (conn Is Nothing) AndAlso conn.State = ConnectionState.Open Then
             'Get dataTable object
-            ReportSettings.DataUtilities.PrepareTable(conn, _tableName)
+            ReportSettings.DataUtilities.DeleteIfExists(conn, _tableName)
 
             'get sqlCommandBuilder object
             sharedSqlDataAdapter.SelectCommand = New SqlCommand("SELECT * FROM " & _tableName & " WHERE 1=2", conn)
@@ -392,7 +392,7 @@ StopExecution:
                 WriteWebApplicationSummaryInfoIntoDB(objWebApplication)
                 ' The context's working state is turned off after each write when reporting
                 ' through the context.
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
 
@@ -609,7 +609,7 @@ StopExecution:
                                 CheckUserPermissions(objsharedSPSite.OpenWeb, objWebApplication)
                                 WriteWebApplicationSiteCollectionSummaryInfoIntoDB(objWebApplication, objsharedSPSite)
 
-                                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                                If Not (String.IsNullOrEmpty(_taskName)) Then
                                     Context.SetWorking(False)
                                 End If
 
@@ -637,7 +637,7 @@ StopExecution:
 
                         WriteWebApplicationSiteCollectionSummaryInfoIntoDB(objWebApplication, objsharedSPSite)
 
-                        If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                        If Not (String.IsNullOrEmpty(_taskName)) Then
                             Context.SetWorking(False)
                         End If
                         UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in 'Central Administration'", noOfRows)
@@ -668,7 +668,7 @@ StopExecution:
                 'get user permissions
                 CheckUserPermissions(objsharedSPSite.OpenWeb, objWebApplication)
 
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 WriteWebApplicationSiteCollectionSummaryInfoIntoDB(objWebApplication, objsharedSPSite)
@@ -819,7 +819,7 @@ StopExecution:
                                 objSPWeb.Dispose()
 
                                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in ' " & objWebApplication.Name & "'", noOfRows)
-                                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                                If Not (String.IsNullOrEmpty(_taskName)) Then
                                     Context.SetWorking(False)
                                 End If
                             End If
@@ -847,7 +847,7 @@ StopExecution:
                         objSPWeb.Dispose()
 
                         UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in 'Central Administration'", noOfRows)
-                        If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                        If Not (String.IsNullOrEmpty(_taskName)) Then
                             Context.SetWorking(False)
                         End If
                     End If
@@ -878,7 +878,7 @@ StopExecution:
                 End If
 
                 WriteWebApplicationSiteCollectionAdministratorsInfoIntoDB(objWebApplication, objsharedSPSite, flag)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
 
@@ -1028,7 +1028,7 @@ StopExecution:
 
                                 WriteWebApplicationSiteCollectionQuotasAndLocksInfoIntoDB(objWebApplication, objsharedSPSite)
 
-                                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                                If Not (String.IsNullOrEmpty(_taskName)) Then
                                     Context.SetWorking(False)
                                 End If
                             End If
@@ -1050,7 +1050,7 @@ StopExecution:
                         CheckUserPermissions(objsharedSPSite.OpenWeb, objWebApplication)
                         WriteWebApplicationSiteCollectionQuotasAndLocksInfoIntoDB(objWebApplication, objsharedSPSite)
 
-                        If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                        If Not (String.IsNullOrEmpty(_taskName)) Then
                             Context.SetWorking(False)
                         End If
                         UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "' in 'Central Administration'", noOfRows)
@@ -1080,7 +1080,7 @@ StopExecution:
 
                 WriteWebApplicationSiteCollectionQuotasAndLocksInfoIntoDB(objWebApplication, objsharedSPSite)
 
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 If _totalNoOfWebApplication = 0 Then
@@ -1207,7 +1207,7 @@ StopExecution:
                             _totalNoOfWebApplication = 1
                         End If
                         sharedSiteCollection = objWebApplication.Sites
-                        If Not String.IsNullOrEmpty(_currentSiteUrl) Then
+                        If Not String.IsNullOrEmpty(_taskName) Then
                             Context.SetWorking(False)
                         End If
                         noOfRows = ((_webApplicationCounter / _totalNoOfWebApplication) * 100)
@@ -1277,7 +1277,7 @@ StopExecution:
                 CheckUserPermissions(objSPWeb, objWebApplication)
                 WriteWebApplicationSiteCollectionWorkflowTemplatesInfoIntoDB(objWebApplication, objsharedSPSite)
                 objSPWeb.Dispose()
-                If Not String.IsNullOrEmpty(_currentSiteUrl) Then
+                If Not String.IsNullOrEmpty(_taskName) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objsharedSPSite.OpenWeb.Title & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -1384,7 +1384,7 @@ StopExecution:
 
                 'insert web application info in to table
                 WriteWebApplicationUseConfirmationAndDeletionInfoIntoDB(objWebApplication)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", noOfRows)
@@ -1478,7 +1478,7 @@ StopExecution:
 
                 'insert web application info in to table
                 WriteWebApplicationSelfServiceSiteManagementInfoIntoDB(objWebApplication)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -1573,7 +1573,7 @@ StopExecution:
 
                 'insert web application info in to table
                 WriteWebApplicationGeneralSettingsInfoIntoDB(objWebApplication, shredpointInstallpath)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -1748,7 +1748,7 @@ StopExecution:
 
                 'insert web application info in to table
                 WriteWebApplicationEmailSettingsInfoIntoDB(objWebApplication)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -1859,7 +1859,7 @@ StopExecution:
                 'insert web application info in to table
                 WriteWebApplicationContentDatabaseInfoIntoDB(objWebApplication)
                 noOfRows = ((_webApplicationCounter / _totalNoOfWebApplication) * 100)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", noOfRows)
@@ -1974,7 +1974,7 @@ StopExecution:
 
                 'insert web application info in to table
                 WriteWebApplicationDataRetrievalSettingsInfoIntoDB(objWebApplication)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -2082,7 +2082,7 @@ StopExecution:
 
                 'insert web application info in to table
                 WriteWebApplicationUserPermissionInfoIntoDB(objWebApplication)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -2173,7 +2173,7 @@ StopExecution:
 
                 'insert web application info in to table
                 WriteWebApplicationWebPartPagesSecurityInfoIntoDB(objWebApplication)
-                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                If Not (String.IsNullOrEmpty(_taskName)) Then
                     Context.SetWorking(False)
                 End If
                 UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objWebApplication.Name & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -2268,7 +2268,7 @@ StopExecution:
                             _totalNoOfWebApplication = 1
                         End If
 
-                        If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                        If Not (String.IsNullOrEmpty(_taskName)) Then
                             Context.SetWorking(False)
                         End If
                         noOfRows = ((_webApplicationCounter / _totalNoOfWebApplication) * 100)
@@ -2710,7 +2710,7 @@ StopExecution:
                         End If
                         _webApplicationCounter = _webApplicationCounter + 1
                         If _totalNoOfWebApplication = 0 Then _totalNoOfWebApplication = 1
-                        If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                        If Not (String.IsNullOrEmpty(_taskName)) Then
                             Context.SetWorking(False)
                         End If
                         UpdateProgressStatus("Retrieving " & _reportTypeSelected & " information for '" & objwebApp.Name & "'", ((_webApplicationCounter / _totalNoOfWebApplication) * 100))
@@ -2782,7 +2782,7 @@ StopExecution:
                                     _totalNoOfWebApplication = 1
                                 End If
                                 objSiteColl = objWebApp.Sites
-                                If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                                If Not (String.IsNullOrEmpty(_taskName)) Then
                                     Context.SetWorking(False)
                                 End If
                                 percentageValue = ((_webApplicationCounter / _totalNoOfWebApplication) * 100)
@@ -3053,7 +3053,7 @@ StopExecution:
                         If _totalNoOfWebApplication = 0 Then
                             _totalNoOfWebApplication = 1
                         End If
-                        If Not (String.IsNullOrEmpty(_currentSiteUrl)) Then
+                        If Not (String.IsNullOrEmpty(_taskName)) Then
                             Context.SetWorking(False)
                         End If
                         i = ((_webApplicationCounter / _totalNoOfWebApplication) * 100)
