@@ -179,7 +179,7 @@ Public Class TaskManagerTests
         Using manager As TaskManagerForm = OpenManager("Source")
             handlers(GetType(CopyTaskForm)) = CopyAs("Source copy", "CONTOSO\copier")
             ' The button that shows "Copy".
-            manager.DeleteTaskButton.PerformClick()
+            manager.CopyTaskButton.PerformClick()
             Assert.Contains(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source copy")
             Assert.Equal(2, Rows("Source copy"))
             Assert.Contains("Source copy.job", Jobs())
@@ -188,7 +188,7 @@ Public Class TaskManagerTests
             ' The button that shows "Delete", on the selected task.
             manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Source")
             Pump()
-            manager.CopyTaskButton.PerformClick()
+            manager.DeleteTaskButton.PerformClick()
             Assert.DoesNotContain(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source")
         End Using
         Assert.DoesNotContain("Source.job", Jobs())
@@ -229,7 +229,7 @@ Public Class TaskManagerTests
             NewTask("Nightly", "Site Summary").Dispose()
             Using manager As TaskManagerForm = OpenManager("Nightly")
                 handlers(GetType(RunAsForm)) = RunAs("CONTOSO\svc", SqlStandIn.Login, "secret")
-                manager.ExportButton.PerformClick()
+                manager.RunNowButton.PerformClick()
             End Using
             Dim runNow As Object = Job("Nightly-ARKSP-RUNNOW")
             Assert.Equal("""Nightly"" ""1""", CStr(runNow.Parameters))
@@ -315,7 +315,7 @@ Public Class TaskManagerTests
         ' Clean up history deletes the task's run history, read-only files too.
         File.SetAttributes(Path.Combine(folder, "TaskHistory.xml"), FileAttributes.ReadOnly)
         Using manager As TaskManagerForm = OpenManager("Audited")
-            manager.ImportButton.PerformClick()
+            manager.CleanUpHistoryButton.PerformClick()
             Assert.Empty(manager.HistoryGrid.Rows)
         End Using
         Assert.False(Directory.Exists(Path.GetDirectoryName(folder)))
@@ -372,10 +372,10 @@ Public Class TaskManagerTests
         handlers(GetType(RunAsForm)) = RunAs(Environment.UserName, "runas-login", "runas-secret")
         Using manager As TaskManagerForm = OpenManager("Origin")
             manager.EditTaskButton.PerformClick()
-            manager.DeleteTaskButton.PerformClick()
+            manager.CopyTaskButton.PerformClick()
             manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Origin copy")
             Pump()
-            manager.ExportButton.PerformClick()
+            manager.RunNowButton.PerformClick()
         End Using
         Assert.DoesNotContain(messages, Function(m) m.Contains("does not exist"))
         Assert.NotEqual("Never", CStr(Job("Origin copy-ARKSP-RUNNOW").LastRunTime))
@@ -397,7 +397,7 @@ Public Class TaskManagerTests
             manager.HistoryGrid.ClearSelection()
             manager.HistoryGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells("StartTimeColumn").Value).Hour = 9).Selected = True
             ' The button that shows "Delete" in the history.
-            manager.PrintButton.PerformClick()
+            manager.RemoveButton.PerformClick()
             Assert.Equal(2, manager.HistoryGrid.RowCount)
         End Using
         Assert.True(gone(0))
@@ -436,7 +436,7 @@ Public Class TaskManagerTests
         Using manager = CType(forms.GetType().GetProperty("TaskRunState").GetValue(forms), TaskManagerForm)
             manager.Show()
             Pump()
-            manager.RefreshButton.PerformClick()
+            manager.CloseButton.PerformClick()
             Assert.False(manager.SearchPanel.Visible)
             Assert.True(main.ShowActionsPaneStripItem.Enabled)
             GetType(MainForm2).GetMethod("ShowActionsPane_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})

@@ -28,13 +28,8 @@ Partial Public Class TaskManagerForm
     Friend WithEvents RightToolPanel As System.Windows.Forms.ToolStripPanel
     Friend WithEvents BottomToolPanel As System.Windows.Forms.ToolStripPanel
     Friend WithEvents ContentToolPanel As System.Windows.Forms.ToolStripContentPanel
-    Friend WithEvents ExportButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ImportButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents HistoryActionsLabel As System.Windows.Forms.Label
     Friend WithEvents SecondaryToolStrip As System.Windows.Forms.ToolStrip
-    Friend WithEvents SearchButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ClearButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents PrintButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents SearchPanel As System.Windows.Forms.Panel
     Friend WithEvents StatusPanel As System.Windows.Forms.Panel
     Friend WithEvents FooterPanel As System.Windows.Forms.Panel
@@ -48,7 +43,6 @@ Partial Public Class TaskManagerForm
     Friend WithEvents ProgressPanel As System.Windows.Forms.Panel
     Friend WithEvents FilterPanel As System.Windows.Forms.Panel
     Friend WithEvents FilterLabel As System.Windows.Forms.Label
-    Friend WithEvents HelpButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents SecondSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents NameColumn As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents ModifiedColumn As System.Windows.Forms.DataGridViewTextBoxColumn

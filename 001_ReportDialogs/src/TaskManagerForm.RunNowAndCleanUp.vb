@@ -11,7 +11,7 @@ Partial Public Class TaskManagerForm
     ''' Auto refresh is switched off before the prompt. No is the default button, so pressing Enter
     ''' keeps the history.
     ''' </summary>
-    Private Sub OnCleanupHistoryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImportButton.Click
+    Private Sub OnCleanupHistoryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CleanUpHistoryButton.Click
         AppGlobals.AppState.AutoRefreshEnabled = False
         Dim bCleanUp As Boolean
         If MessageBox.Show("Are you sure you want to clean up the history details?", _
@@ -93,7 +93,7 @@ Partial Public Class TaskManagerForm
 
     End Sub
 
-    Private Sub OnRunNowClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportButton.Click
+    Private Sub OnRunNowClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RunNowButton.Click
         Dim bCreated As Boolean = True
         AppGlobals.AppState.AutoRefreshEnabled = False
         ' If the task itself is already running, nothing is created or started. Otherwise any
@@ -206,9 +206,9 @@ Partial Public Class TaskManagerForm
     Private Sub UpdateRunButtonState(ByVal rowIndex As Integer)
         Try
             If HistoryGrid("StatusColumn", rowIndex).Value = "Evaluation period expired." Then
-                SearchButton.Enabled = False
+                TaskActivityViewButton.Enabled = False
             Else
-                SearchButton.Enabled = True
+                TaskActivityViewButton.Enabled = True
             End If
         Catch ex As Exception
         End Try
@@ -394,12 +394,12 @@ Partial Public Class TaskManagerForm
     End Sub
 
     ''' <summary>
-    ''' Any added row re-enables SearchButton and records that the history has rows.
+    ''' Any added row re-enables TaskActivityViewButton and records that the history has rows.
     ''' </summary>
     Private Sub OnHistoryRowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles HistoryGrid.RowsAdded
         Dim RowOrCount As Integer
-        If SearchButton.Enabled = False Then
-            SearchButton.Enabled = True
+        If TaskActivityViewButton.Enabled = False Then
+            TaskActivityViewButton.Enabled = True
         End If
         RowOrCount = 0
         _historyHasRows = True
@@ -466,11 +466,11 @@ Partial Public Class TaskManagerForm
         SelectTask(e.Node.Text)
         GridDisplayFunctions2.LockWindowUpdate(0)
         TaskGrid.ClearSelection()
-        ExportButton.Enabled = True
+        RunNowButton.Enabled = True
 
     End Sub
 #Region "   Dropdown menu handle events"
-    Private Sub OnShowMainPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
+    Private Sub OnShowMainPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
         SearchPanel.Visible = False
         OuterSplitter.Dock = DockStyle.Fill
         AppLauncher.AppServices.Forms.MainForm2.ShowActionsPaneMenuItem.Enabled = True
@@ -514,7 +514,7 @@ Partial Public Class TaskManagerForm
 #End Region
 
 
-    Private Sub OnShowAboutDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpButton.Click
+    Private Sub OnShowAboutDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRecentTasks.Click
         Dim tg As New TaskStatusForm
         ' The status form is disposed as soon as ShowRecentTasks returns.
         tg.ShowRecentTasks(True)
@@ -524,7 +524,7 @@ Partial Public Class TaskManagerForm
 
     End Sub
 
-    Private Sub OnRunTaskAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
+    Private Sub OnRunTaskAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles CreateWindowsTaskButton.Click
         ' The task is reselected after recreation so the grids reload its new details.
         ScheduleTaskManager.RecreateWindowsTask2(AppGlobals.AppInfo.CurrentTaskName, True, False, "")
         SelectTask(AppGlobals.AppInfo.CurrentTaskName)

@@ -36,7 +36,7 @@ Partial Public Class TaskManagerForm
     End Sub
 
 
-    Private Sub OnCopyTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteTaskButton.Click
+    Private Sub OnCopyTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyTaskButton.Click
 
         Dim treeNewNode As New TreeNode
 
@@ -58,7 +58,7 @@ Partial Public Class TaskManagerForm
 
     End Sub
 
-    Private Sub OnDeleteTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyTaskButton.Click
+    Private Sub OnDeleteTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteTaskButton.Click
         AppGlobals.AppState.boolIsNotCreateTaskDialog = False
         If Me.TaskTree.Nodes.Count > 0 Then
             Me.DeleteTask()
@@ -158,17 +158,17 @@ Partial Public Class TaskManagerForm
         SelectTask(e.Node.Text)
         GridDisplayFunctions2.LockWindowUpdate(0)
         TaskGrid.ClearSelection()
-        ExportButton.Enabled = True
+        RunNowButton.Enabled = True
     End Sub
 
-    Private Sub OnTaskRowSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchButton.Click
+    Private Sub OnTaskRowSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles TaskActivityViewButton.Click
         ' Rows whose status is the evaluation-expired text never open the activity viewer.
         If HistoryGrid.SelectedRows.Count > 0 AndAlso CStr(HistoryGrid.SelectedRows(0).Cells("StatusColumn").Value) <> "Evaluation period expired." Then
             ShowActivityViewer2()
         End If
     End Sub
 
-    Private Sub OnDeleteRecordClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintButton.Click
+    Private Sub OnDeleteRecordClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveButton.Click
         If MessageBox.Show("Are you sure you want to delete the selected record from the database?", AppGlobals.AppInfo.MessageBoxTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
             If HistoryGrid.RowCount > 0 AndAlso HistoryGrid.SelectedRows.Count > 0 Then
                 ' The grid row and its log folder are removed only after the database delete
@@ -187,8 +187,8 @@ Partial Public Class TaskManagerForm
                     End If
                     HistoryGrid.Rows.Remove(HistoryGrid.SelectedRows(0))
                     If HistoryGrid.RowCount = 0 Then
-                        PrintButton.Enabled = False
-                        SearchButton.Enabled = False
+                        RemoveButton.Enabled = False
+                        TaskActivityViewButton.Enabled = False
                     ElseIf HistoryGrid.SelectedRows.Count > 0 Then
                         ' UpdateRunButtonState receives the index of whichever row is selected
                         ' after the removal.
@@ -372,15 +372,15 @@ Partial Public Class TaskManagerForm
                         HistoryGrid.Rows.Clear()
                         DetailsBox.Clear()
                         SetControlsEnabled(False)
-                        ExportButton.Enabled = False
-                        SearchButton.Enabled = False
-                        PrintButton.Enabled = False
+                        RunNowButton.Enabled = False
+                        TaskActivityViewButton.Enabled = False
+                        RemoveButton.Enabled = False
                         MessageBox.Show("There is no Power Report Task found. Click New to create New Task.", AppPaths.AppPaths.GetAppIdentity().InfoMessageText, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
 
                     End If
                     If HistoryGrid.Rows.Count = 0 Then
-                        ImportButton.Enabled = False
+                        CleanUpHistoryButton.Enabled = False
                     End If
 
                 End If

@@ -460,9 +460,9 @@ Partial Public Class TaskManagerForm
             ' Close is disabled while a job with this name exists and enabled otherwise, including
             ' after a logged lookup failure leaves it unchanged.
             If TaskScheduleForm.JobExists(AppGlobals.AppInfo.interim_report_name) Then
-                CloseButton.Enabled = False
+                CreateWindowsTaskButton.Enabled = False
             Else
-                CloseButton.Enabled = True
+                CreateWindowsTaskButton.Enabled = True
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "CreateUnavailableWindowsTask()", ex.Message)

@@ -138,13 +138,13 @@ Partial Public Class TaskManagerForm
                     HistoryGrid.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                     HistoryGrid.Columns(2).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                     HistoryGrid.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-                    ImportButton.Enabled = True
-                    ClearButton.Enabled = True
-                    PrintButton.Enabled = True
+                    CleanUpHistoryButton.Enabled = True
+                    RefreshButton.Enabled = True
+                    RemoveButton.Enabled = True
                 Else
-                    SearchButton.Enabled = False
-                    PrintButton.Enabled = False
-                    ImportButton.Enabled = False
+                    TaskActivityViewButton.Enabled = False
+                    RemoveButton.Enabled = False
+                    CleanUpHistoryButton.Enabled = False
                 End If
             End If
         Catch ex As Exception
@@ -195,10 +195,10 @@ Partial Public Class TaskManagerForm
     End Sub
 
     ''' <summary>
-    ''' This handler runs on ClearButton.Click. It reloads the history and then removes a leftover
+    ''' This handler runs on RefreshButton.Click. It reloads the history and then removes a leftover
     ''' run-now job, but only if the scheduler does not report the task as running.
     ''' </summary>
-    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearButton.Click
+    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
         Me.Cursor = Cursors.WaitCursor
         LoadTaskHistoryDetails2()
         If TaskScheduleForm.JobExists(AppGlobals.AppInfo.TaskName & RunNowSuffix) = True Then
@@ -380,10 +380,10 @@ Partial Public Class TaskManagerForm
                 ' The "no tasks" prompt only appears when the tree is also already empty.
                 If TaskTree.Nodes.Count = 0 Then
                     SetControlsEnabled(False)
-                    ImportButton.Enabled = False
-                    SearchButton.Enabled = False
-                    PrintButton.Enabled = False
-                    ExportButton.Enabled = False
+                    CleanUpHistoryButton.Enabled = False
+                    TaskActivityViewButton.Enabled = False
+                    RemoveButton.Enabled = False
+                    RunNowButton.Enabled = False
                     MessageBox.Show("There is no Power Report task found. Click New button to Create task.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
@@ -399,8 +399,8 @@ Partial Public Class TaskManagerForm
     End Sub
 
     Private Sub SetButtonImages()
-        SearchButton.Image = IconList.Images.Item(15)
-        ClearButton.Image = App.AppServices.Forms.MainForm2.ImageList1.Images(4)
+        TaskActivityViewButton.Image = IconList.Images.Item(15)
+        RefreshButton.Image = App.AppServices.Forms.MainForm2.ImageList1.Images(4)
         FooterPanel.BackgroundImage = IconList.Images.Item(16)
         DetailPanel.BackgroundImage = IconList.Images.Item(16)
         StatusPanel.BackgroundImage = IconList.Images.Item(16)
@@ -414,8 +414,8 @@ Partial Public Class TaskManagerForm
 
     Private Sub SetControlsEnabled(ByVal Flag As Boolean)
         EditTaskButton.Enabled = Flag
-        CopyTaskButton.Enabled = Flag
         DeleteTaskButton.Enabled = Flag
+        CopyTaskButton.Enabled = Flag
     End Sub
 
     Private Function IsAlreadyExistingRecord2(ByVal dStartDate As String, ByVal dEndDate As String) As Boolean
@@ -462,10 +462,10 @@ Partial Public Class TaskManagerForm
 
             NewTaskButton.Image = IconList.Images.Item(0)
             EditTaskButton.Image = IconList.Images.Item(1)
-            ExportButton.Image = IconList.Images.Item(6)
-            CopyTaskButton.Image = IconList.Images.Item(3)
-            DeleteTaskButton.Image = IconList.Images.Item(2)
-            ImportButton.Image = IconList.Images.Item(7)
+            RunNowButton.Image = IconList.Images.Item(6)
+            DeleteTaskButton.Image = IconList.Images.Item(3)
+            CopyTaskButton.Image = IconList.Images.Item(2)
+            CleanUpHistoryButton.Image = IconList.Images.Item(7)
         Catch ex As Exception
             Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "SetToolBarButtonsImage()", ex.Message)
         End Try

@@ -12,7 +12,7 @@ Partial Class TaskManagerForm
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.ToolbarLabel = New System.Windows.Forms.ToolStripLabel()
-        Me.RefreshButton = New System.Windows.Forms.ToolStripButton()
+        Me.CloseButton = New System.Windows.Forms.ToolStripButton()
         Me.IconList = New System.Windows.Forms.ImageList(Me._components)
         Me.MainPanel = New System.Windows.Forms.Panel()
         Me.SearchPanel = New System.Windows.Forms.Panel()
@@ -21,21 +21,21 @@ Partial Class TaskManagerForm
         Me.FilterPanel = New System.Windows.Forms.Panel()
         Me.FilterLabel = New System.Windows.Forms.Label()
         Me.SecondaryToolStrip = New System.Windows.Forms.ToolStrip()
-        Me.SearchButton = New System.Windows.Forms.ToolStripButton()
-        Me.ClearButton = New System.Windows.Forms.ToolStripButton()
-        Me.PrintButton = New System.Windows.Forms.ToolStripButton()
+        Me.TaskActivityViewButton = New System.Windows.Forms.ToolStripButton()
+        Me.RefreshButton = New System.Windows.Forms.ToolStripButton()
+        Me.RemoveButton = New System.Windows.Forms.ToolStripButton()
         Me.SecondSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.HelpButton = New System.Windows.Forms.ToolStripButton()
+        Me.cmdRecentTasks = New System.Windows.Forms.ToolStripButton()
         Me.MainToolStrip = New System.Windows.Forms.ToolStrip()
         Me.NewTaskButton = New System.Windows.Forms.ToolStripButton()
         Me.EditTaskButton = New System.Windows.Forms.ToolStripButton()
-        Me.DeleteTaskButton = New System.Windows.Forms.ToolStripButton()
         Me.CopyTaskButton = New System.Windows.Forms.ToolStripButton()
-        Me.ImportButton = New System.Windows.Forms.ToolStripButton()
+        Me.DeleteTaskButton = New System.Windows.Forms.ToolStripButton()
+        Me.CleanUpHistoryButton = New System.Windows.Forms.ToolStripButton()
         Me.ThirdSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.ExportButton = New System.Windows.Forms.ToolStripButton()
+        Me.RunNowButton = New System.Windows.Forms.ToolStripButton()
         Me.FirstSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.CloseButton = New System.Windows.Forms.ToolStripButton()
+        Me.CreateWindowsTaskButton = New System.Windows.Forms.ToolStripButton()
         Me.MainMenu = New System.Windows.Forms.MenuStrip()
         Me.FileMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EditMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -100,7 +100,7 @@ Partial Class TaskManagerForm
         ToolStrip1.BackColor = System.Drawing.SystemColors.MenuBar
         ToolStrip1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         ToolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolbarLabel, Me.RefreshButton})
+        ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolbarLabel, Me.CloseButton})
         ToolStrip1.Location = New System.Drawing.Point(0, 0)
         ToolStrip1.Name = "ToolStrip1"
         ToolStrip1.Size = New System.Drawing.Size(149, 22)
@@ -115,18 +115,18 @@ Partial Class TaskManagerForm
         Me.ToolbarLabel.Size = New System.Drawing.Size(123, 19)
         Me.ToolbarLabel.Text = "Actions Pane         "
         '
-        'RefreshButton
+        'CloseButton
         '
-        Me.RefreshButton.BackColor = System.Drawing.SystemColors.MenuBar
-        Me.RefreshButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        Me.RefreshButton.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
-        Me.RefreshButton.ForeColor = System.Drawing.SystemColors.MenuText
-        Me.RefreshButton.Image = CType(resources.GetObject("CloseButton.Image"), System.Drawing.Image)
-        Me.RefreshButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.RefreshButton.Name = "CloseButton"
-        Me.RefreshButton.Size = New System.Drawing.Size(23, 19)
-        Me.RefreshButton.Text = "X"
-        Me.RefreshButton.ToolTipText = "Close "
+        Me.CloseButton.BackColor = System.Drawing.SystemColors.MenuBar
+        Me.CloseButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.CloseButton.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.CloseButton.ForeColor = System.Drawing.SystemColors.MenuText
+        Me.CloseButton.Image = CType(resources.GetObject("CloseButton.Image"), System.Drawing.Image)
+        Me.CloseButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.CloseButton.Name = "CloseButton"
+        Me.CloseButton.Size = New System.Drawing.Size(23, 19)
+        Me.CloseButton.Text = "X"
+        Me.CloseButton.ToolTipText = "Close "
         '
         'IconList
         '
@@ -222,52 +222,52 @@ Partial Class TaskManagerForm
         Me.SecondaryToolStrip.BackColor = System.Drawing.SystemColors.Window
         Me.SecondaryToolStrip.Dock = System.Windows.Forms.DockStyle.None
         Me.SecondaryToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.SecondaryToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SearchButton, Me.ClearButton, Me.PrintButton, Me.SecondSeparator, Me.HelpButton})
+        Me.SecondaryToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TaskActivityViewButton, Me.RefreshButton, Me.RemoveButton, Me.SecondSeparator, Me.cmdRecentTasks})
         Me.SecondaryToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
         Me.SecondaryToolStrip.Location = New System.Drawing.Point(7, 272)
         Me.SecondaryToolStrip.Name = "HistoryActionsToolStrip"
         Me.SecondaryToolStrip.Size = New System.Drawing.Size(142, 123)
         Me.SecondaryToolStrip.TabIndex = 4
         '
-        'SearchButton
+        'TaskActivityViewButton
         '
-        Me.SearchButton.Image = CType(resources.GetObject("TaskActivityViewButton.Image"), System.Drawing.Image)
-        Me.SearchButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.SearchButton.Name = "TaskActivityViewButton"
-        Me.SearchButton.Size = New System.Drawing.Size(140, 20)
-        Me.SearchButton.Text = "Task &Activity View "
-        Me.SearchButton.ToolTipText = "Task Activity View"
+        Me.TaskActivityViewButton.Image = CType(resources.GetObject("TaskActivityViewButton.Image"), System.Drawing.Image)
+        Me.TaskActivityViewButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.TaskActivityViewButton.Name = "TaskActivityViewButton"
+        Me.TaskActivityViewButton.Size = New System.Drawing.Size(140, 20)
+        Me.TaskActivityViewButton.Text = "Task &Activity View "
+        Me.TaskActivityViewButton.ToolTipText = "Task Activity View"
         '
-        'ClearButton
+        'RefreshButton
         '
-        Me.ClearButton.Image = CType(resources.GetObject("RefreshButton.Image"), System.Drawing.Image)
-        Me.ClearButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ClearButton.Name = "RefreshButton"
-        Me.ClearButton.Size = New System.Drawing.Size(140, 20)
-        Me.ClearButton.Text = "Refre&sh                "
-        Me.ClearButton.ToolTipText = "Refresh "
+        Me.RefreshButton.Image = CType(resources.GetObject("RefreshButton.Image"), System.Drawing.Image)
+        Me.RefreshButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.RefreshButton.Name = "RefreshButton"
+        Me.RefreshButton.Size = New System.Drawing.Size(140, 20)
+        Me.RefreshButton.Text = "Refre&sh                "
+        Me.RefreshButton.ToolTipText = "Refresh "
         '
-        'PrintButton
+        'RemoveButton
         '
-        Me.PrintButton.Image = CType(resources.GetObject("RemoveButton.Image"), System.Drawing.Image)
-        Me.PrintButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.PrintButton.Name = "RemoveButton"
-        Me.PrintButton.Size = New System.Drawing.Size(140, 20)
-        Me.PrintButton.Text = "Re&move               "
-        Me.PrintButton.ToolTipText = "Remove"
+        Me.RemoveButton.Image = CType(resources.GetObject("RemoveButton.Image"), System.Drawing.Image)
+        Me.RemoveButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.RemoveButton.Name = "RemoveButton"
+        Me.RemoveButton.Size = New System.Drawing.Size(140, 20)
+        Me.RemoveButton.Text = "Re&move               "
+        Me.RemoveButton.ToolTipText = "Remove"
         '
         'SecondSeparator
         '
         Me.SecondSeparator.Name = "ToolStripSeparator2"
         Me.SecondSeparator.Size = New System.Drawing.Size(140, 6)
         '
-        'HelpButton
+        'cmdRecentTasks
         '
-        Me.HelpButton.Image = CType(resources.GetObject("cmdRecentTasks.Image"), System.Drawing.Image)
-        Me.HelpButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.HelpButton.Name = "cmdRecentTasks"
-        Me.HelpButton.Size = New System.Drawing.Size(140, 20)
-        Me.HelpButton.Text = "Tas&k Status         "
+        Me.cmdRecentTasks.Image = CType(resources.GetObject("cmdRecentTasks.Image"), System.Drawing.Image)
+        Me.cmdRecentTasks.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.cmdRecentTasks.Name = "cmdRecentTasks"
+        Me.cmdRecentTasks.Size = New System.Drawing.Size(140, 20)
+        Me.cmdRecentTasks.Text = "Tas&k Status         "
         '
         'MainToolStrip
         '
@@ -276,7 +276,7 @@ Partial Class TaskManagerForm
         Me.MainToolStrip.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.MainToolStrip.Dock = System.Windows.Forms.DockStyle.None
         Me.MainToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.MainToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewTaskButton, Me.EditTaskButton, Me.DeleteTaskButton, Me.CopyTaskButton, Me.ImportButton, Me.ThirdSeparator, Me.ExportButton, Me.FirstSeparator, Me.CloseButton})
+        Me.MainToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewTaskButton, Me.EditTaskButton, Me.CopyTaskButton, Me.DeleteTaskButton, Me.CleanUpHistoryButton, Me.ThirdSeparator, Me.RunNowButton, Me.FirstSeparator, Me.CreateWindowsTaskButton})
         Me.MainToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
         Me.MainToolStrip.Location = New System.Drawing.Point(7, 48)
         Me.MainToolStrip.Name = "TaskActionsToolStrip"
@@ -302,60 +302,60 @@ Partial Class TaskManagerForm
         Me.EditTaskButton.Text = "Ed&it                  "
         Me.EditTaskButton.ToolTipText = "Edit Task"
         '
-        'DeleteTaskButton
-        '
-        Me.DeleteTaskButton.Image = CType(resources.GetObject("CopyTaskButton.Image"), System.Drawing.Image)
-        Me.DeleteTaskButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.DeleteTaskButton.Name = "CopyTaskButton"
-        Me.DeleteTaskButton.Size = New System.Drawing.Size(141, 20)
-        Me.DeleteTaskButton.Text = "&Copy                "
-        Me.DeleteTaskButton.ToolTipText = "Copy Task"
-        '
         'CopyTaskButton
         '
-        Me.CopyTaskButton.Image = CType(resources.GetObject("DeleteTaskButton.Image"), System.Drawing.Image)
+        Me.CopyTaskButton.Image = CType(resources.GetObject("CopyTaskButton.Image"), System.Drawing.Image)
         Me.CopyTaskButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.CopyTaskButton.Name = "DeleteTaskButton"
+        Me.CopyTaskButton.Name = "CopyTaskButton"
         Me.CopyTaskButton.Size = New System.Drawing.Size(141, 20)
-        Me.CopyTaskButton.Text = "&Delete               "
-        Me.CopyTaskButton.ToolTipText = "Delete Task"
+        Me.CopyTaskButton.Text = "&Copy                "
+        Me.CopyTaskButton.ToolTipText = "Copy Task"
         '
-        'ImportButton
+        'DeleteTaskButton
         '
-        Me.ImportButton.Image = CType(resources.GetObject("CleanUpHistoryButton.Image"), System.Drawing.Image)
-        Me.ImportButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ImportButton.Name = "CleanUpHistoryButton"
-        Me.ImportButton.Size = New System.Drawing.Size(141, 20)
-        Me.ImportButton.Text = "Clean&Up History"
-        Me.ImportButton.ToolTipText = "CleanUp The Task History"
+        Me.DeleteTaskButton.Image = CType(resources.GetObject("DeleteTaskButton.Image"), System.Drawing.Image)
+        Me.DeleteTaskButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.DeleteTaskButton.Name = "DeleteTaskButton"
+        Me.DeleteTaskButton.Size = New System.Drawing.Size(141, 20)
+        Me.DeleteTaskButton.Text = "&Delete               "
+        Me.DeleteTaskButton.ToolTipText = "Delete Task"
+        '
+        'CleanUpHistoryButton
+        '
+        Me.CleanUpHistoryButton.Image = CType(resources.GetObject("CleanUpHistoryButton.Image"), System.Drawing.Image)
+        Me.CleanUpHistoryButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.CleanUpHistoryButton.Name = "CleanUpHistoryButton"
+        Me.CleanUpHistoryButton.Size = New System.Drawing.Size(141, 20)
+        Me.CleanUpHistoryButton.Text = "Clean&Up History"
+        Me.CleanUpHistoryButton.ToolTipText = "CleanUp The Task History"
         '
         'ThirdSeparator
         '
         Me.ThirdSeparator.Name = "ToolStripSeparator4"
         Me.ThirdSeparator.Size = New System.Drawing.Size(141, 6)
         '
-        'ExportButton
+        'RunNowButton
         '
-        Me.ExportButton.Image = CType(resources.GetObject("RunNowButton.Image"), System.Drawing.Image)
-        Me.ExportButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ExportButton.Name = "RunNowButton"
-        Me.ExportButton.Size = New System.Drawing.Size(141, 20)
-        Me.ExportButton.Text = "&Run Now             "
+        Me.RunNowButton.Image = CType(resources.GetObject("RunNowButton.Image"), System.Drawing.Image)
+        Me.RunNowButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.RunNowButton.Name = "RunNowButton"
+        Me.RunNowButton.Size = New System.Drawing.Size(141, 20)
+        Me.RunNowButton.Text = "&Run Now             "
         '
         'FirstSeparator
         '
         Me.FirstSeparator.Name = "ToolStripSeparator1"
         Me.FirstSeparator.Size = New System.Drawing.Size(141, 6)
         '
-        'CloseButton
+        'CreateWindowsTaskButton
         '
-        Me.CloseButton.AutoSize = False
-        Me.CloseButton.Image = CType(resources.GetObject("CreateWindowsTaskButton.Image"), System.Drawing.Image)
-        Me.CloseButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.CloseButton.Name = "CreateWindowsTaskButton"
-        Me.CloseButton.Size = New System.Drawing.Size(145, 20)
-        Me.CloseButton.Text = "Create &Windows Task..."
-        Me.CloseButton.ToolTipText = "Create Windows Task"
+        Me.CreateWindowsTaskButton.AutoSize = False
+        Me.CreateWindowsTaskButton.Image = CType(resources.GetObject("CreateWindowsTaskButton.Image"), System.Drawing.Image)
+        Me.CreateWindowsTaskButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.CreateWindowsTaskButton.Name = "CreateWindowsTaskButton"
+        Me.CreateWindowsTaskButton.Size = New System.Drawing.Size(145, 20)
+        Me.CreateWindowsTaskButton.Text = "Create &Windows Task..."
+        Me.CreateWindowsTaskButton.ToolTipText = "Create Windows Task"
         '
         'MainMenu
         '
