@@ -10,7 +10,7 @@ Public Class CustomReportWizard
 
     Private isEditMode As Boolean
     Private dtGrid As DataGridView
-    Private Const sPACE As String = "CRCustomReport"
+    Private Const ModuleName As String = "CRCustomReport"
 #Region "Main Form"
     Private WithEvents currentPage As AppGlobals.WizardPageHost
 #End Region
@@ -223,7 +223,7 @@ Public Class CustomReportWizard
             ' Any failure is logged under this form's name and returns False, so the dialog stays
             ' open.
             blnUpdTemplate = False
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(sPACE, "UpdateTemplateData()", ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName, "UpdateTemplateData()", ex.Message)
         Finally
             dtCusRptSettings = Nothing
             objDataSet = Nothing
