@@ -149,7 +149,7 @@ Friend Module GridDisplayFunctions2
             Try
                 iRowCount = dDataGrid.Rows.Count
                 RowTotal = dDataGrid.RowCount
-                MainForm2.NumberofRows.Text = "Number of rows: " & RowTotal
+                MainForm2.RowCountLabel.Text = "Number of rows: " & RowTotal
                 If iRowCount = 0 Then
                     dDataGrid.AllowUserToAddRows = True
                     iRowCount = dDataGrid.Rows.Count
@@ -201,8 +201,8 @@ Friend Module GridDisplayFunctions2
                 dDataGrid.Refresh()
                 IsGridFilled = True
                 If AppPaths.AppPaths.ReportWithDateRange Then
-                    MainForm2.DateRange.Visible = True
-                    If MainForm2.ReportWithDate.Checked = True Then
+                    MainForm2.ErrorButton.Visible = True
+                    If MainForm2.ShowErrorAlertMenuItem.Checked = True Then
                         Dim frmDate As ErrorMessageForm
                         frmDate = New ErrorMessageForm
                         frmDate.ShowDialog()
@@ -214,7 +214,7 @@ Friend Module GridDisplayFunctions2
                         If frmDate IsNot Nothing Then frmDate.Dispose()
                     End If
                 Else
-                    MainForm2.DateRange.Visible = False
+                    MainForm2.ErrorButton.Visible = False
                 End If
 
                 If AppPaths.AppPaths.IsEditField Then
@@ -520,7 +520,7 @@ ErrorHandler:
         MainForm2.PrintExcel.Enabled = bEnable
         MainForm2.UseInScope.Enabled = bEnable
         MainForm2.fieldCustomise.Enabled = bEnable
-        MainForm2.DateRange.Visible = False
+        MainForm2.ErrorButton.Visible = False
         MainForm2.lblFilter.Visible = False
         MainForm2.UseInScope.Visible = False
 

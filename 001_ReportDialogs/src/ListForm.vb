@@ -45,26 +45,26 @@ Public Class ListForm
     ''' turns them off again.
     ''' </summary>
     Private Sub ListForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        AppServices.Forms.MainForm2.MenuReport.Enabled = True
-        AppServices.Forms.MainForm2.ToolStripMenuItemReports.Enabled = True
-        AppServices.Forms.MainForm2.cmdPreviewReport.Enabled = True
-        AppServices.Forms.MainForm2.cmdPrintReport.Enabled = True
-        AppServices.Forms.MainForm2.ToolStripMenuItemReportDesign.Enabled = True
-        AppServices.Forms.MainForm2.cmdSaveDataToExcel.Enabled = True
-        AppServices.Forms.MainForm2.cmdEmailToolStrip.Enabled = True
-        AppServices.Forms.MainForm2.ToolButtonReportSettings.Enabled = True
-        AppServices.Forms.MainForm2.LblRowCount.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
+        AppServices.Forms.MainForm2.FilterButton.Enabled = True
+        AppServices.Forms.MainForm2.CustomizeButton.Enabled = True
+        AppServices.Forms.MainForm2.ReportViewerButton.Enabled = True
+        AppServices.Forms.MainForm2.RefreshButton.Enabled = True
+        AppServices.Forms.MainForm2.FindButton.Enabled = True
+        AppServices.Forms.MainForm2.ExportButton.Enabled = True
+        AppServices.Forms.MainForm2.EmailButton.Enabled = True
+        AppServices.Forms.MainForm2.PublishButton.Enabled = True
+        AppServices.Forms.MainForm2.RowCountLabel.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
     End Sub
     Private Sub ListForm_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        AppServices.Forms.MainForm2.MenuReport.Enabled = False
-        AppServices.Forms.MainForm2.ToolStripMenuItemReports.Enabled = False
-        AppServices.Forms.MainForm2.cmdPreviewReport.Enabled = False
-        AppServices.Forms.MainForm2.cmdPrintReport.Enabled = False
-        AppServices.Forms.MainForm2.ToolStripMenuItemReportDesign.Enabled = False
-        AppServices.Forms.MainForm2.cmdSaveDataToExcel.Enabled = False
-        AppServices.Forms.MainForm2.cmdEmailToolStrip.Enabled = False
-        AppServices.Forms.MainForm2.ToolButtonReportSettings.Enabled = False
-        AppServices.Forms.MainForm2.LblRowCount.Text = ""
+        AppServices.Forms.MainForm2.FilterButton.Enabled = False
+        AppServices.Forms.MainForm2.CustomizeButton.Enabled = False
+        AppServices.Forms.MainForm2.ReportViewerButton.Enabled = False
+        AppServices.Forms.MainForm2.RefreshButton.Enabled = False
+        AppServices.Forms.MainForm2.FindButton.Enabled = False
+        AppServices.Forms.MainForm2.ExportButton.Enabled = False
+        AppServices.Forms.MainForm2.EmailButton.Enabled = False
+        AppServices.Forms.MainForm2.PublishButton.Enabled = False
+        AppServices.Forms.MainForm2.RowCountLabel.Text = ""
     End Sub
 
     Private Sub ListForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -73,7 +73,7 @@ Public Class ListForm
     Private Sub ListForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         AppPaths.AppPaths.ToStopConfigTable = False
         Me.WindowState = FormWindowState.Maximized
-        AppServices.Forms.MainForm2.LblRowCount.Text = ""
+        AppServices.Forms.MainForm2.RowCountLabel.Text = ""
     End Sub
 
     Private Sub ListForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown

@@ -16,16 +16,4 @@ Partial Public Class MainForm2
         End Get
     End Property
     Friend Addbtn, CancelRunMenuItem, ClearFilter, ClearFilterToolStripButton, CopyMenuItem, DeleteTaskMenuItem, EventViewer, ExportAll, ExportToBtn, FindNext, NextStepBtn, POLeftNavigator, PreviousStepBtn, PrintAll, PrintExcel, PrintGrid, PrintHTML, PrintMenuItem, PropertiesMenuItem, ReportTaskSummaryButton, RunNowMenuItem, SaveMenuItem, SendMailBtn, StopLoadingMenuItem, UseInScope, ViewHistoryMenuItem, btnCompilePR, btnDeleteHistory, btnNewPR, btnShowActivity, btnTMHelp, btnTMLogOff, btnTMLogOn, btnTMNew, btnTMOptions, cmdGo, editbtn, fieldCustomise, lblFilter, qtbTaskMgr, staticLaunchTaskManager, tbStatusLabel As New ToolStripButton
-    ' The report windows show the status bar's error button and ask whether the error alert is on
-    ' under these names.
-    Friend ReadOnly Property DateRange() As ToolStripButton
-        Get
-            Return ErrorButton
-        End Get
-    End Property
-    Friend ReadOnly Property ReportWithDate() As MenuItem
-        Get
-            Return ShowErrorAlertMenuItem
-        End Get
-    End Property
 End Class

@@ -36,27 +36,27 @@ Public Class WebApplicationForm
     ''' enabled here must also be disabled in Deactivate.
     ''' </summary>
     Private Sub WebApplicationForm_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated
-        My.Forms.MainForm2.CollapseToolStripButton.Enabled = True
-        My.Forms.MainForm2.ExpandToolStripButton.Enabled = True
-        My.Forms.MainForm2.PrintToolStripButton.Enabled = True
-        My.Forms.MainForm2.ZoomInToolStripButton.Enabled = True
-        My.Forms.MainForm2.ZoomOutToolStripButton.Enabled = True
-        My.Forms.MainForm2.FindToolStripButton.Enabled = True
-        My.Forms.MainForm2.ExportExcelToolStripButton.Enabled = True
-        My.Forms.MainForm2.SaveTreeToolStripButton.Enabled = True
-        My.Forms.MainForm2.lblrowcount.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
+        My.Forms.MainForm2.FilterButton.Enabled = True
+        My.Forms.MainForm2.CustomizeButton.Enabled = True
+        My.Forms.MainForm2.ReportViewerButton.Enabled = True
+        My.Forms.MainForm2.RefreshButton.Enabled = True
+        My.Forms.MainForm2.EmailButton.Enabled = True
+        My.Forms.MainForm2.FindButton.Enabled = True
+        My.Forms.MainForm2.ExportButton.Enabled = True
+        My.Forms.MainForm2.PublishButton.Enabled = True
+        My.Forms.MainForm2.RowCountLabel.Text = "Number of rows: " & GridDisplayFunctions2.RowTotal
     End Sub
 
     Private Sub WebApplicationForm_Deactivate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        My.Forms.MainForm2.CollapseToolStripButton.Enabled = False
-        My.Forms.MainForm2.ExpandToolStripButton.Enabled = False
-        My.Forms.MainForm2.PrintToolStripButton.Enabled = False
-        My.Forms.MainForm2.ZoomInToolStripButton.Enabled = False
-        My.Forms.MainForm2.ZoomOutToolStripButton.Enabled = False
-        My.Forms.MainForm2.FindToolStripButton.Enabled = False
-        My.Forms.MainForm2.ExportExcelToolStripButton.Enabled = False
-        My.Forms.MainForm2.SaveTreeToolStripButton.Enabled = False
-        My.Forms.MainForm2.lblrowcount.Text = ""
+        My.Forms.MainForm2.FilterButton.Enabled = False
+        My.Forms.MainForm2.CustomizeButton.Enabled = False
+        My.Forms.MainForm2.ReportViewerButton.Enabled = False
+        My.Forms.MainForm2.RefreshButton.Enabled = False
+        My.Forms.MainForm2.EmailButton.Enabled = False
+        My.Forms.MainForm2.FindButton.Enabled = False
+        My.Forms.MainForm2.ExportButton.Enabled = False
+        My.Forms.MainForm2.PublishButton.Enabled = False
+        My.Forms.MainForm2.RowCountLabel.Text = ""
     End Sub
 
     Private Sub WebApplicationForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -66,7 +66,7 @@ Public Class WebApplicationForm
     Private Sub WebApplicationForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         AppPaths.bWindowChildInstances = False
         Me.WindowState = FormWindowState.Maximized
-        My.Forms.MainForm2.lblrowcount.Text = ""
+        My.Forms.MainForm2.RowCountLabel.Text = ""
     End Sub
 
     ''Shown event Describes the contents of WebApplicationForm.
