@@ -119,7 +119,7 @@ Public Class TaskManagerTests
         Dim manager As New TaskManagerForm()
         manager.Show()
         Pump()
-        manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = selected)
+        manager.TasksTree.SelectedNode = manager.TasksTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = selected)
         Pump()
         Return manager
     End Function
@@ -141,9 +141,9 @@ Public Class TaskManagerTests
         Assert.Equal("""Weekly"" ""0""", saved.ScheduleParameter)
 
         Using manager As TaskManagerForm = OpenManager("Weekly")
-            Assert.Equal({"List Summary", "Site Summary"}, manager.TaskGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells(0).Value) = "Report Name").Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
+            Assert.Equal({"List Summary", "Site Summary"}, manager.SettingsGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells(0).Value) = "Report Name").Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
             ' Only the list report has a list template.
-            Assert.Equal(1, manager.TaskGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(0).Value) = "List Template"))
+            Assert.Equal(1, manager.SettingsGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(0).Value) = "List Template"))
             Assert.Contains("Weekly", AppGlobals.AppInfo.GetTaskNames())
         End Using
     End Sub
@@ -180,16 +180,16 @@ Public Class TaskManagerTests
             handlers(GetType(CopyTaskForm)) = CopyAs("Source copy", "CONTOSO\copier")
             ' The button that shows "Copy".
             manager.CopyTaskButton.PerformClick()
-            Assert.Contains(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source copy")
+            Assert.Contains(manager.TasksTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source copy")
             Assert.Equal(2, Rows("Source copy"))
             Assert.Contains("Source copy.job", Jobs())
             Assert.Equal("CONTOSO\copier", CStr(Job("Source copy").Account))
 
             ' The button that shows "Delete", on the selected task.
-            manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Source")
+            manager.TasksTree.SelectedNode = manager.TasksTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Source")
             Pump()
             manager.DeleteTaskButton.PerformClick()
-            Assert.DoesNotContain(manager.TaskTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source")
+            Assert.DoesNotContain(manager.TasksTree.Nodes.Cast(Of TreeNode), Function(n) n.Text = "Source")
         End Using
         Assert.DoesNotContain("Source.job", Jobs())
         Assert.Contains("Source copy.job", Jobs())
@@ -373,7 +373,7 @@ Public Class TaskManagerTests
         Using manager As TaskManagerForm = OpenManager("Origin")
             manager.EditTaskButton.PerformClick()
             manager.CopyTaskButton.PerformClick()
-            manager.TaskTree.SelectedNode = manager.TaskTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Origin copy")
+            manager.TasksTree.SelectedNode = manager.TasksTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Origin copy")
             Pump()
             manager.RunNowButton.PerformClick()
         End Using
@@ -437,10 +437,10 @@ Public Class TaskManagerTests
             manager.Show()
             Pump()
             manager.CloseButton.PerformClick()
-            Assert.False(manager.SearchPanel.Visible)
+            Assert.False(manager.ActionsPanel.Visible)
             Assert.True(main.ShowActionsPaneStripItem.Enabled)
             GetType(MainForm2).GetMethod("ShowActionsPane_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
-            Assert.True(manager.SearchPanel.Visible)
+            Assert.True(manager.ActionsPanel.Visible)
             Assert.False(main.ShowActionsPaneStripItem.Enabled)
         End Using
     End Sub

@@ -70,7 +70,7 @@ Partial Public Class TaskManagerTests
     Public Sub PropertiesPanelShowsWhenTheTaskWasCreatedAndModified()
         NewTask("Dated", "Site Summary").Dispose()
         Using manager As TaskManagerForm = OpenManager("Dated")
-            Dim lines As String() = manager.DetailsBox.Text.Replace(vbCr, "").Split(CChar(vbLf))
+            Dim lines As String() = manager.RTextBox.Text.Replace(vbCr, "").Split(CChar(vbLf))
             Assert.Equal(Date.Today, CDate(lines(Array.IndexOf(lines, "Created Date:") + 1)).Date)
             Assert.Equal(Date.Today, CDate(lines(Array.IndexOf(lines, "Last Modified date:") + 1)).Date)
         End Using

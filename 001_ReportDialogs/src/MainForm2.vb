@@ -784,9 +784,9 @@ L0:
     Private Sub ShowActionsPane_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowActionsPaneMenuItem.Click, ShowActionsPaneStripItem.Click
         Try
             If My.Forms.TaskRunState.Visible = True Then
-                If My.Forms.TaskRunState.SearchPanel.Visible = False Then
-                    My.Forms.TaskRunState.FooterPanel.Dock = DockStyle.Left
-                    My.Forms.TaskRunState.SearchPanel.Visible = True
+                If My.Forms.TaskRunState.ActionsPanel.Visible = False Then
+                    My.Forms.TaskRunState.TasksPanel.Dock = DockStyle.Left
+                    My.Forms.TaskRunState.ActionsPanel.Visible = True
                     ShowActionsPaneMenuItem.Enabled = False
                     ShowActionsPaneStripItem.Enabled = False
                 End If

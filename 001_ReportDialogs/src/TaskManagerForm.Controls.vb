@@ -5,49 +5,9 @@ Partial Public Class TaskManagerForm
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents IconList As System.Windows.Forms.ImageList
-    Friend WithEvents MainPanel As System.Windows.Forms.Panel
-    Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
-    Friend WithEvents FileMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EditMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ViewMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents HelpMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolsMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OuterSplitter As System.Windows.Forms.SplitContainer
-    Friend WithEvents InnerSplitter As System.Windows.Forms.SplitContainer
-    Friend WithEvents TitleLabel As System.Windows.Forms.Label
-    Friend WithEvents ListSplitter As System.Windows.Forms.SplitContainer
-    Friend WithEvents TaskTree As System.Windows.Forms.TreeView
-    Friend WithEvents DetailsBox As System.Windows.Forms.RichTextBox
-    Friend WithEvents TaskGrid As System.Windows.Forms.DataGridView
-    Friend WithEvents TitleColumn As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents DateColumn As System.Windows.Forms.DataGridViewTextBoxColumn
     Public WithEvents HistoryGrid As System.Windows.Forms.DataGridView
-    Friend WithEvents MainToolStrip As System.Windows.Forms.ToolStrip
-    Friend WithEvents TopToolPanel As System.Windows.Forms.ToolStripPanel
-    Friend WithEvents LeftToolPanel As System.Windows.Forms.ToolStripPanel
-    Friend WithEvents RightToolPanel As System.Windows.Forms.ToolStripPanel
-    Friend WithEvents BottomToolPanel As System.Windows.Forms.ToolStripPanel
     Friend WithEvents ContentToolPanel As System.Windows.Forms.ToolStripContentPanel
     Friend WithEvents HistoryActionsLabel As System.Windows.Forms.Label
-    Friend WithEvents SecondaryToolStrip As System.Windows.Forms.ToolStrip
-    Friend WithEvents SearchPanel As System.Windows.Forms.Panel
-    Friend WithEvents StatusPanel As System.Windows.Forms.Panel
-    Friend WithEvents FooterPanel As System.Windows.Forms.Panel
-    Friend WithEvents StatusLabel As System.Windows.Forms.Label
-    Friend WithEvents DetailPanel As System.Windows.Forms.Panel
-    Friend WithEvents DetailLabel As System.Windows.Forms.Label
-    Friend WithEvents ListPanel As System.Windows.Forms.Panel
-    Friend WithEvents CountLabel As System.Windows.Forms.Label
-    Friend WithEvents FirstSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ToolbarLabel As System.Windows.Forms.ToolStripLabel
-    Friend WithEvents ProgressPanel As System.Windows.Forms.Panel
-    Friend WithEvents FilterPanel As System.Windows.Forms.Panel
-    Friend WithEvents FilterLabel As System.Windows.Forms.Label
-    Friend WithEvents SecondSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents NameColumn As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents ModifiedColumn As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents LinkColumn As System.Windows.Forms.DataGridViewLinkColumn
-    Friend WithEvents ThirdSeparator As System.Windows.Forms.ToolStripSeparator
     Public WithEvents ProgressUpdater As Pelvera.Office.Application.UI.ProcessStatusUpdater
 
     ''' <summary>

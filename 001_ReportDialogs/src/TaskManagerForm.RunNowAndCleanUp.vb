@@ -30,8 +30,8 @@ Partial Public Class TaskManagerForm
 
                 ' Reselecting the task reloads the now-empty history. If no node is selected, the
                 ' exception is caught and logged, and the success message is skipped.
-                If TaskTree.Nodes.Count > 0 Then
-                    SelectTask(TaskTree.SelectedNode.Text)
+                If TasksTree.Nodes.Count > 0 Then
+                    SelectTask(TasksTree.SelectedNode.Text)
                 End If
                 ' The message appears only when the history folder existed and was deleted.
                 If bCleanUp Then
@@ -421,38 +421,38 @@ Partial Public Class TaskManagerForm
 
 #Region "   Splitcontainer  "
 
-    Private Sub OnTopSplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles ListSplitter.SplitterMoved
+    Private Sub OnTopSplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles VSplitter2.SplitterMoved
 
         ' Grids sit 3 pixels below their header panels. For example, Panel2 height 400 with
-        ' ListPanel height 30 gives the history grid a height of 367.
-        HistoryGrid.Top = ListPanel.Bottom + 3
-        HistoryGrid.Height = ListSplitter.Panel2.Height - (ListPanel.Height + 3)
+        ' HistoryPanel height 30 gives the history grid a height of 367.
+        HistoryGrid.Top = HistoryPanel.Bottom + 3
+        HistoryGrid.Height = VSplitter2.Panel2.Height - (HistoryPanel.Height + 3)
 
-        TaskGrid.Top = DetailPanel.Bottom + 3
-        TaskGrid.Height = ListSplitter.Panel1.Height - (DetailPanel.Height + 3)
+        SettingsGrid.Top = ReportsPanel.Bottom + 3
+        SettingsGrid.Height = VSplitter2.Panel1.Height - (ReportsPanel.Height + 3)
     End Sub
 
-    Private Sub OnBottomSplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles InnerSplitter.SplitterMoved
-        ' For example, Panel2 height 300 with StatusPanel height 40 gives DetailsBox a height of
+    Private Sub OnBottomSplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles VSplitter1.SplitterMoved
+        ' For example, Panel2 height 300 with SchedulePanel height 40 gives RTextBox a height of
         ' 257.
-        DetailsBox.Top = StatusPanel.Bottom + 5
-        DetailsBox.Height = InnerSplitter.Panel2.Height - (StatusPanel.Height + 3)
-        TaskTree.Top = FooterPanel.Bottom + 3
+        RTextBox.Top = SchedulePanel.Bottom + 5
+        RTextBox.Height = VSplitter1.Panel2.Height - (SchedulePanel.Height + 3)
+        TasksTree.Top = TasksPanel.Bottom + 3
 
-        TaskTree.Height = InnerSplitter.Panel1.Height - (FooterPanel.Height + 3)
+        TasksTree.Height = VSplitter1.Panel1.Height - (TasksPanel.Height + 3)
 
     End Sub
 #End Region
 
 
-    Private Sub OnMiddleSplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles OuterSplitter.SplitterMoved
+    Private Sub OnMiddleSplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles HSplitter.SplitterMoved
 
     End Sub
 
-    Private Sub OnTaskTreeNodeClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TaskTree.NodeMouseClick
+    Private Sub OnTaskTreeNodeClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TasksTree.NodeMouseClick
 
 
-        TaskGrid.ClearSelection()
+        SettingsGrid.ClearSelection()
         ' Screen redraw is frozen while the task reloads and released with 0 afterwards, so the
         ' two calls must stay paired.
         GridDisplayFunctions2.LockWindowUpdate(Me.Handle.ToInt32)
@@ -465,14 +465,14 @@ Partial Public Class TaskManagerForm
         End If
         SelectTask(e.Node.Text)
         GridDisplayFunctions2.LockWindowUpdate(0)
-        TaskGrid.ClearSelection()
+        SettingsGrid.ClearSelection()
         RunNowButton.Enabled = True
 
     End Sub
 #Region "   Dropdown menu handle events"
     Private Sub OnShowMainPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
-        SearchPanel.Visible = False
-        OuterSplitter.Dock = DockStyle.Fill
+        ActionsPanel.Visible = False
+        HSplitter.Dock = DockStyle.Fill
         AppLauncher.AppServices.Forms.MainForm2.ShowActionsPaneMenuItem.Enabled = True
         AppLauncher.AppServices.Forms.MainForm2.ShowActionsPaneStripItem.Enabled = True
 
@@ -530,7 +530,7 @@ Partial Public Class TaskManagerForm
         SelectTask(AppGlobals.AppInfo.CurrentTaskName)
     End Sub
 
-    Private Sub OnGridCellClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles TaskGrid.CellContentClick
+    Private Sub OnGridCellClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles SettingsGrid.CellContentClick
 
     End Sub
 

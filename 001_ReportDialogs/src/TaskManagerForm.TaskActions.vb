@@ -60,7 +60,7 @@ Partial Public Class TaskManagerForm
 
     Private Sub OnDeleteTaskClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteTaskButton.Click
         AppGlobals.AppState.boolIsNotCreateTaskDialog = False
-        If Me.TaskTree.Nodes.Count > 0 Then
+        If Me.TasksTree.Nodes.Count > 0 Then
             Me.DeleteTask()
         End If
     End Sub
@@ -147,7 +147,7 @@ Partial Public Class TaskManagerForm
         LayoutControls()
     End Sub
 
-    Private Sub OnTaskNodeSelected(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TaskTree.AfterSelect
+    Private Sub OnTaskNodeSelected(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TasksTree.AfterSelect
         GridDisplayFunctions2.LockWindowUpdate(Me.Handle.ToInt32)
         AppGlobals.AppInfo.IsTreeViewClicked = False
         ' Before switching, the run-now copy of the task named in AppInfo.TaskName is removed, but
@@ -157,7 +157,7 @@ Partial Public Class TaskManagerForm
         End If
         SelectTask(e.Node.Text)
         GridDisplayFunctions2.LockWindowUpdate(0)
-        TaskGrid.ClearSelection()
+        SettingsGrid.ClearSelection()
         RunNowButton.Enabled = True
     End Sub
 
@@ -324,7 +324,7 @@ Partial Public Class TaskManagerForm
         Dim isDeleted As Boolean = False
 
         Try
-            If TaskTree.SelectedNode.Text <> "" Then
+            If TasksTree.SelectedNode.Text <> "" Then
                 ' A running task is never deleted; the method returns before any file or scheduler
                 ' change.
                 If IsTaskRunning(True) Then
@@ -364,13 +364,13 @@ Partial Public Class TaskManagerForm
                     DeleteTaskFolders(AppGlobals.AppInfo.TaskName)
 
                     'Remove nodes from tree
-                    TaskTree.Nodes.Remove(TaskTree.SelectedNode)
+                    TasksTree.Nodes.Remove(TasksTree.SelectedNode)
                     ' After the last task is removed, the grids and details are cleared and the
                     ' task controls are disabled, so nothing acts on a task that no longer exists.
-                    If TaskTree.Nodes.Count = 0 Then
-                        TaskGrid.Rows.Clear()
+                    If TasksTree.Nodes.Count = 0 Then
+                        SettingsGrid.Rows.Clear()
                         HistoryGrid.Rows.Clear()
-                        DetailsBox.Clear()
+                        RTextBox.Clear()
                         SetControlsEnabled(False)
                         RunNowButton.Enabled = False
                         TaskActivityViewButton.Enabled = False

@@ -8,59 +8,59 @@ Partial Public Class TaskManagerForm
 #Region " Windows tasks related"
 
     ''' <summary>
-    ''' Appends label and value pairs to TaskGrid. Each pair grows RowCount by one and then writes
+    ''' Appends label and value pairs to SettingsGrid. Each pair grows RowCount by one and then writes
     ''' to the new last row. Export, publish, email and printer rows appear only when their value is
     ''' non-empty. File Settings is always added.
     ''' </summary>
     Public Sub AddReportOptionRows(ByVal row As System.Windows.Forms.DataGridViewRow)
         Try
             If Len(row.Cells("ExportPath").Value) > 0 Then
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Export Path"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("ExportPath").Value
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Export Type"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("ExportFormat").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Export Path"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("ExportPath").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Export Type"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("ExportFormat").Value
             End If
             If Len(row.Cells("PublishPath").Value) > 0 Then
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Publish Path"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("PublishPath").Value
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Publish Type"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("PublishFormat").Value
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Publish Option"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("PublishOption").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Publish Path"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("PublishPath").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Publish Type"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("PublishFormat").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Publish Option"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("PublishOption").Value
             End If
-            TaskGrid.RowCount = TaskGrid.RowCount + 1
-            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "File Settings"
+            SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+            SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "File Settings"
             Dim fileSettings As String = row.Cells("FileSettings").Value.ToString()
-            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = fileSettings
+            SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = fileSettings
             ' The mask rows are shown only for the exact text "Separate File".
             If fileSettings = "Separate File" Then
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "File Name Mask"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("FileNameMask").Value
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Header Name Masks"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("HeaderNameMasks").Value
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Style.WrapMode = DataGridViewTriState.True
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "File Name Mask"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("FileNameMask").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Header Name Masks"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("HeaderNameMasks").Value
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Style.WrapMode = DataGridViewTriState.True
             End If
             If Len(row.Cells("EmailOutboundAddress").Value) > 0 Then
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Email Outbound Address"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("EmailOutboundAddress").Value
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Email Attachment Format"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("EmailAttachmentFormat").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Email Outbound Address"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("EmailOutboundAddress").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Email Attachment Format"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("EmailAttachmentFormat").Value
             End If
             ' With late-bound comparison an empty cell equals "", so no printer row is added for
             ' it.
             If row.Cells("Print").Value <> "" Then
-                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Printer Name"
-                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = row.Cells("Print").Value
+                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Printer Name"
+                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = row.Cells("Print").Value
             End If
 
         Catch ex As Exception
@@ -81,37 +81,37 @@ Partial Public Class TaskManagerForm
         ' below adds one header per report. This also reorders the caller's grid.
         reportsGrid.Sort(reportsGrid.Columns(0), ListSortDirection.Ascending)
         ' Cleared first so that reloading a task does not add to the rows already shown.
-        TaskGrid.Rows.Clear()
+        SettingsGrid.Rows.Clear()
 
         Try
             For rowIndex As Integer = 0 To reportsGrid.RowCount - 1
                 If reportsGrid.Item(0, rowIndex).Value <> reportName Then
                     reportName = reportsGrid.Item(0, rowIndex).Value
-                    TaskGrid.RowCount = TaskGrid.RowCount + 1
-                    TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Report Name"
-                    TaskGrid.Item(0, TaskGrid.RowCount - 1).Style.Font = New Font(TaskGrid.Font, FontStyle.Bold)
-                    TaskGrid.Item(0, TaskGrid.RowCount - 1).Style.BackColor = Color.Silver
-                    TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportName
-                    TaskGrid.Item(1, TaskGrid.RowCount - 1).Style.Font = New Font(TaskGrid.Font, FontStyle.Bold)
-                    TaskGrid.Item(1, TaskGrid.RowCount - 1).Style.BackColor = Color.Silver
+                    SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                    SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Report Name"
+                    SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Style.Font = New Font(SettingsGrid.Font, FontStyle.Bold)
+                    SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Style.BackColor = Color.Silver
+                    SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = reportName
+                    SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Style.Font = New Font(SettingsGrid.Font, FontStyle.Bold)
+                    SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Style.BackColor = Color.Silver
                     ' Lists every scope row of this report from the whole grid. The option rows
                     ' further down come only from the report's first row after sorting.
                     For Each reportRow As DataGridViewRow In reportsGrid.Rows
                         If reportRow.Cells(0).Value = reportName Then
-                            TaskGrid.RowCount = TaskGrid.RowCount + 1
-                            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Scope"
-                            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("Scope").Value
-                            TaskGrid.RowCount = TaskGrid.RowCount + 1
-                            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "URL"
-                            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("URL").Value
-                            TaskGrid.RowCount = TaskGrid.RowCount + 1
-                            TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "Criteria"
-                            TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("Criteria").Value
-                            TaskGrid.Rows(TaskGrid.RowCount - 1).Cells(1).Style.WrapMode = DataGridViewTriState.True
+                            SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                            SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Scope"
+                            SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = reportRow.Cells("Scope").Value
+                            SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                            SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "URL"
+                            SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = reportRow.Cells("URL").Value
+                            SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                            SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "Criteria"
+                            SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = reportRow.Cells("Criteria").Value
+                            SettingsGrid.Rows(SettingsGrid.RowCount - 1).Cells(1).Style.WrapMode = DataGridViewTriState.True
                             If AppGlobals.AppState.GetReportType(reportName) = "List" Then
-                                TaskGrid.RowCount = TaskGrid.RowCount + 1
-                                TaskGrid.Item(0, TaskGrid.RowCount - 1).Value = "List Template"
-                                TaskGrid.Item(1, TaskGrid.RowCount - 1).Value = reportRow.Cells("ListTemplate").Value
+                                SettingsGrid.RowCount = SettingsGrid.RowCount + 1
+                                SettingsGrid.Item(0, SettingsGrid.RowCount - 1).Value = "List Template"
+                                SettingsGrid.Item(1, SettingsGrid.RowCount - 1).Value = reportRow.Cells("ListTemplate").Value
                             End If
                         End If
                     Next
@@ -119,13 +119,13 @@ Partial Public Class TaskManagerForm
                     AddReportOptionRows(reportsGrid.Rows(rowIndex))
                 End If
             Next
-            TaskGrid.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-            TaskGrid.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-            TaskGrid.ClearSelection()
+            SettingsGrid.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+            SettingsGrid.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            SettingsGrid.ClearSelection()
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskManager", "LoadTaskReportsInTaskManager()", ex.Message)
         End Try
-        TaskGrid.Refresh()
+        SettingsGrid.Refresh()
     End Sub
 #End Region
 
@@ -285,7 +285,7 @@ Partial Public Class TaskManagerForm
         ' the account could not be read.
         _runAsAccount = Trim(details.TaskName)
 
-        ' Leading spaces indent the placeholder under its bold label in DetailsBox.
+        ' Leading spaces indent the placeholder under its bold label in RTextBox.
         If _isSchedulerAvailable = False Then
             details.StartTime = "   [Not available]"
             details.EndTime = "   [Not available]"
@@ -358,74 +358,74 @@ Partial Public Class TaskManagerForm
     ''' selecting the text just appended and setting SelectionFont.
     ''' </summary>
     Public Sub ShowTaskProperties(ByRef details As TaskInfo)
-        Dim boldFont As New Font(DetailsBox.Font, FontStyle.Bold)
-        Dim regularFont As New Font(DetailsBox.Font, FontStyle.Regular)
+        Dim boldFont As New Font(RTextBox.Font, FontStyle.Bold)
+        Dim regularFont As New Font(RTextBox.Font, FontStyle.Regular)
 
         Try
             ' Setting Text replaces earlier content, so the panel is rebuilt in full on every
             ' call.
-            DetailsBox.Text = "Task Name:"
-            DetailsBox.SelectAll()
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.Command)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Command), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.Text = "Task Name:"
+            RTextBox.SelectAll()
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.Command)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.Command), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Run As:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Run As:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.TaskName)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.TaskName), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Run As:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Run As:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.TaskName)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.TaskName), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Source:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Source:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.Description)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Description), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Source:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Source:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.Description)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.Description), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Created Date:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Created Date:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.Schedule2)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Schedule2), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Created Date:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Created Date:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.Schedule2)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.Schedule2), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Last Modified date:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Last Modified date:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.Account)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Account), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Last Modified date:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Last Modified date:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.Account)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.Account), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Schedule:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Schedule:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.TaskPath)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.TaskPath), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Schedule:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Schedule:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.TaskPath)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.TaskPath), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Last Run:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Last Run:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.StartTime)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.StartTime), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Last Run:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Last Run:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.StartTime)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.StartTime), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Next Run:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Next Run:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.EndTime)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.EndTime), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Next Run:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Next Run:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.EndTime)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.EndTime), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
-            DetailsBox.AppendText(vbCrLf & vbCrLf & "Status:")
-            DetailsBox.Select(DetailsBox.SelectionStart - Len("Status:"), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = boldFont
-            DetailsBox.AppendText(vbCrLf & details.Arguments)
-            DetailsBox.Select(DetailsBox.SelectionStart - Len(details.Arguments), DetailsBox.SelectionStart)
-            DetailsBox.SelectionFont = regularFont
+            RTextBox.AppendText(vbCrLf & vbCrLf & "Status:")
+            RTextBox.Select(RTextBox.SelectionStart - Len("Status:"), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = boldFont
+            RTextBox.AppendText(vbCrLf & details.Arguments)
+            RTextBox.Select(RTextBox.SelectionStart - Len(details.Arguments), RTextBox.SelectionStart)
+            RTextBox.SelectionFont = regularFont
 
 
         Catch ex As Exception

@@ -305,16 +305,16 @@ Partial Public Class TaskManagerForm
         Try
             Select Case e.ProcessName
                 Case "Load Reports"
-                    ' Invoke runs LoadTaskDetails on TaskGrid's UI thread and returns when it has finished.
+                    ' Invoke runs LoadTaskDetails on SettingsGrid's UI thread and returns when it has finished.
                     Dim del As New LoadReportsCallback(AddressOf LoadTaskDetails)
-                    TaskGrid.Invoke(del)
+                    SettingsGrid.Invoke(del)
                     del = Nothing
                 Case "Load Task Properties"
                     Dim propertiesCallback As LoadTaskPropertiesCallback = New LoadTaskPropertiesCallback(AddressOf ShowTaskProperties)
                     ' The properties are read on the calling thread, and only the display call is
-                    ' posted to DetailsBox. Nothing waits for that display to finish.
+                    ' posted to RTextBox. Nothing waits for that display to finish.
                     Dim taskProperties As TaskInfo = RetrieveScheduleProperties(False)
-                    DetailsBox.BeginInvoke(propertiesCallback, taskProperties)
+                    RTextBox.BeginInvoke(propertiesCallback, taskProperties)
                     propertiesCallback = Nothing
                 Case "GetTaskList"
                     ' This is a pipe-separated list that LoadTaskList splits into tree nodes.
@@ -372,13 +372,13 @@ Partial Public Class TaskManagerForm
                         ' AddTaskNode.
                         tree.ImageIndex = 9
                         tree.SelectedImageIndex = 10
-                        TaskTree.Nodes.Add(tree)
+                        TasksTree.Nodes.Add(tree)
                         tree = Nothing
                     End If
                 Next
             Else
                 ' The "no tasks" prompt only appears when the tree is also already empty.
-                If TaskTree.Nodes.Count = 0 Then
+                If TasksTree.Nodes.Count = 0 Then
                     SetControlsEnabled(False)
                     CleanUpHistoryButton.Enabled = False
                     TaskActivityViewButton.Enabled = False
@@ -392,8 +392,8 @@ Partial Public Class TaskManagerForm
         End Try
         ' The first node is selected whenever the tree has any nodes, including nodes added before
         ' this call.
-        If TaskTree.Nodes.Count > 0 Then
-            TaskTree.SelectedNode = TaskTree.Nodes(0)
+        If TasksTree.Nodes.Count > 0 Then
+            TasksTree.SelectedNode = TasksTree.Nodes(0)
             SetControlsEnabled(True)
         End If
     End Sub
@@ -401,15 +401,15 @@ Partial Public Class TaskManagerForm
     Private Sub SetButtonImages()
         TaskActivityViewButton.Image = IconList.Images.Item(15)
         RefreshButton.Image = App.AppServices.Forms.MainForm2.ImageList1.Images(4)
-        FooterPanel.BackgroundImage = IconList.Images.Item(16)
-        DetailPanel.BackgroundImage = IconList.Images.Item(16)
-        StatusPanel.BackgroundImage = IconList.Images.Item(16)
-        ListPanel.BackgroundImage = IconList.Images.Item(16)
-        SearchPanel.BackgroundImage = IconList.Images.Item(16)
-        FilterPanel.BackgroundImage = IconList.Images.Item(16)
-        ProgressPanel.BackgroundImage = IconList.Images.Item(16)
-        FilterLabel.BackColor = StatusLabel.BackColor
-        TitleLabel.BackColor = StatusLabel.BackColor
+        TasksPanel.BackgroundImage = IconList.Images.Item(16)
+        ReportsPanel.BackgroundImage = IconList.Images.Item(16)
+        SchedulePanel.BackgroundImage = IconList.Images.Item(16)
+        HistoryPanel.BackgroundImage = IconList.Images.Item(16)
+        ActionsPanel.BackgroundImage = IconList.Images.Item(16)
+        TaskActionsPanel.BackgroundImage = IconList.Images.Item(16)
+        HistoryActionsPanel.BackgroundImage = IconList.Images.Item(16)
+        lblTaskActions.BackColor = lblTasks.BackColor
+        lblTaskProperties.BackColor = lblTasks.BackColor
     End Sub
 
     Private Sub SetControlsEnabled(ByVal Flag As Boolean)
@@ -452,8 +452,8 @@ Partial Public Class TaskManagerForm
         Dim tree As New TreeNode(Tasknm)
         tree.ImageIndex = 9
         tree.SelectedImageIndex = 10
-        TaskTree.Nodes.Add(tree)
-        TaskTree.SelectedNode = tree
+        TasksTree.Nodes.Add(tree)
+        TasksTree.SelectedNode = tree
         tree = Nothing
     End Sub
 
@@ -473,17 +473,17 @@ Partial Public Class TaskManagerForm
 
     Public Sub LayoutControls()
         ' Each list sits 3 pixels below its header panel and fills the rest of its splitter panel.
-        ' For example, a Panel2 height of 400 with a 30-pixel ListPanel gives HistoryGrid a height
+        ' For example, a Panel2 height of 400 with a 30-pixel HistoryPanel gives HistoryGrid a height
         ' of 367.
-        OuterSplitter.Height = MainPanel.Height
-        HistoryGrid.Top = ListPanel.Bottom + 3
-        HistoryGrid.Height = ListSplitter.Panel2.Height - (ListPanel.Height + 3)
-        TaskGrid.Top = DetailPanel.Bottom + 3
-        TaskGrid.Height = ListSplitter.Panel1.Height - (DetailPanel.Height + 3)
-        DetailsBox.Top = StatusPanel.Bottom + 3
-        DetailsBox.Height = InnerSplitter.Panel2.Height - (StatusPanel.Height + 3)
-        TaskTree.Top = DetailPanel.Bottom + 3
-        TaskTree.Height = InnerSplitter.Panel1.Height - (DetailPanel.Height + 3)
-        OuterSplitter.Width = MainPanel.Width - SearchPanel.Width - OuterSplitter.SplitterWidth
+        HSplitter.Height = BottomPanel.Height
+        HistoryGrid.Top = HistoryPanel.Bottom + 3
+        HistoryGrid.Height = VSplitter2.Panel2.Height - (HistoryPanel.Height + 3)
+        SettingsGrid.Top = ReportsPanel.Bottom + 3
+        SettingsGrid.Height = VSplitter2.Panel1.Height - (ReportsPanel.Height + 3)
+        RTextBox.Top = SchedulePanel.Bottom + 3
+        RTextBox.Height = VSplitter1.Panel2.Height - (SchedulePanel.Height + 3)
+        TasksTree.Top = ReportsPanel.Bottom + 3
+        TasksTree.Height = VSplitter1.Panel1.Height - (ReportsPanel.Height + 3)
+        HSplitter.Width = BottomPanel.Width - ActionsPanel.Width - HSplitter.SplitterWidth
     End Sub
 End Class

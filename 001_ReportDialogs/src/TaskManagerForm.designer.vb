@@ -11,86 +11,86 @@ Partial Class TaskManagerForm
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(TaskManagerForm))
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
-        Me.ToolbarLabel = New System.Windows.Forms.ToolStripLabel()
+        Me.ActionsPaneLabel = New System.Windows.Forms.ToolStripLabel()
         Me.CloseButton = New System.Windows.Forms.ToolStripButton()
         Me.IconList = New System.Windows.Forms.ImageList(Me._components)
-        Me.MainPanel = New System.Windows.Forms.Panel()
-        Me.SearchPanel = New System.Windows.Forms.Panel()
-        Me.ProgressPanel = New System.Windows.Forms.Panel()
+        Me.BottomPanel = New System.Windows.Forms.Panel()
+        Me.ActionsPanel = New System.Windows.Forms.Panel()
+        Me.HistoryActionsPanel = New System.Windows.Forms.Panel()
         Me.lblHistoryActions = New System.Windows.Forms.Label()
-        Me.FilterPanel = New System.Windows.Forms.Panel()
-        Me.FilterLabel = New System.Windows.Forms.Label()
-        Me.SecondaryToolStrip = New System.Windows.Forms.ToolStrip()
+        Me.TaskActionsPanel = New System.Windows.Forms.Panel()
+        Me.lblTaskActions = New System.Windows.Forms.Label()
+        Me.HistoryActionsToolStrip = New System.Windows.Forms.ToolStrip()
         Me.TaskActivityViewButton = New System.Windows.Forms.ToolStripButton()
         Me.RefreshButton = New System.Windows.Forms.ToolStripButton()
         Me.RemoveButton = New System.Windows.Forms.ToolStripButton()
-        Me.SecondSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.cmdRecentTasks = New System.Windows.Forms.ToolStripButton()
-        Me.MainToolStrip = New System.Windows.Forms.ToolStrip()
+        Me.TaskActionsToolStrip = New System.Windows.Forms.ToolStrip()
         Me.NewTaskButton = New System.Windows.Forms.ToolStripButton()
         Me.EditTaskButton = New System.Windows.Forms.ToolStripButton()
         Me.CopyTaskButton = New System.Windows.Forms.ToolStripButton()
         Me.DeleteTaskButton = New System.Windows.Forms.ToolStripButton()
         Me.CleanUpHistoryButton = New System.Windows.Forms.ToolStripButton()
-        Me.ThirdSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.ToolStripSeparator4 = New System.Windows.Forms.ToolStripSeparator()
         Me.RunNowButton = New System.Windows.Forms.ToolStripButton()
-        Me.FirstSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.CreateWindowsTaskButton = New System.Windows.Forms.ToolStripButton()
-        Me.MainMenu = New System.Windows.Forms.MenuStrip()
-        Me.FileMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.EditMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ViewMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.HelpMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.OuterSplitter = New System.Windows.Forms.SplitContainer()
-        Me.InnerSplitter = New System.Windows.Forms.SplitContainer()
-        Me.FooterPanel = New System.Windows.Forms.Panel()
-        Me.StatusLabel = New System.Windows.Forms.Label()
-        Me.TaskTree = New System.Windows.Forms.TreeView()
-        Me.DetailsBox = New System.Windows.Forms.RichTextBox()
-        Me.StatusPanel = New System.Windows.Forms.Panel()
-        Me.TitleLabel = New System.Windows.Forms.Label()
-        Me.ListSplitter = New System.Windows.Forms.SplitContainer()
-        Me.DetailPanel = New System.Windows.Forms.Panel()
-        Me.DetailLabel = New System.Windows.Forms.Label()
-        Me.TaskGrid = New System.Windows.Forms.DataGridView()
-        Me.TitleColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.DateColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.ListPanel = New System.Windows.Forms.Panel()
-        Me.CountLabel = New System.Windows.Forms.Label()
+        Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
+        Me.TasksMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AddToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.EditToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeleteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RunNowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HSplitter = New System.Windows.Forms.SplitContainer()
+        Me.VSplitter1 = New System.Windows.Forms.SplitContainer()
+        Me.TasksPanel = New System.Windows.Forms.Panel()
+        Me.lblTasks = New System.Windows.Forms.Label()
+        Me.TasksTree = New System.Windows.Forms.TreeView()
+        Me.RTextBox = New System.Windows.Forms.RichTextBox()
+        Me.SchedulePanel = New System.Windows.Forms.Panel()
+        Me.lblTaskProperties = New System.Windows.Forms.Label()
+        Me.VSplitter2 = New System.Windows.Forms.SplitContainer()
+        Me.ReportsPanel = New System.Windows.Forms.Panel()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.SettingsGrid = New System.Windows.Forms.DataGridView()
+        Me.Column5 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column6 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.HistoryPanel = New System.Windows.Forms.Panel()
+        Me.Label2 = New System.Windows.Forms.Label()
         Me.HistoryGrid = New System.Windows.Forms.DataGridView()
-        Me.NameColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.StartTimeColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.EndTimeColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.StatusColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.ModifiedColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.LinkColumn = New System.Windows.Forms.DataGridViewLinkColumn()
-        Me.TopToolPanel = New System.Windows.Forms.ToolStripPanel()
-        Me.LeftToolPanel = New System.Windows.Forms.ToolStripPanel()
-        Me.RightToolPanel = New System.Windows.Forms.ToolStripPanel()
-        Me.BottomToolPanel = New System.Windows.Forms.ToolStripPanel()
+        Me.Column3 = New System.Windows.Forms.DataGridViewLinkColumn()
+        Me.BottomToolStripPanel = New System.Windows.Forms.ToolStripPanel()
+        Me.TopToolStripPanel = New System.Windows.Forms.ToolStripPanel()
+        Me.RightToolStripPanel = New System.Windows.Forms.ToolStripPanel()
+        Me.LeftToolStripPanel = New System.Windows.Forms.ToolStripPanel()
         Me.ContentToolPanel = New System.Windows.Forms.ToolStripContentPanel()
         Dim ToolStrip1 As System.Windows.Forms.ToolStrip = New System.Windows.Forms.ToolStrip()
         ToolStrip1.SuspendLayout()
-        Me.MainPanel.SuspendLayout()
-        Me.SearchPanel.SuspendLayout()
-        Me.ProgressPanel.SuspendLayout()
-        Me.FilterPanel.SuspendLayout()
-        Me.SecondaryToolStrip.SuspendLayout()
-        Me.MainToolStrip.SuspendLayout()
-        Me.MainMenu.SuspendLayout()
-        Me.OuterSplitter.Panel1.SuspendLayout()
-        Me.OuterSplitter.Panel2.SuspendLayout()
-        Me.OuterSplitter.SuspendLayout()
-        Me.InnerSplitter.Panel1.SuspendLayout()
-        Me.InnerSplitter.Panel2.SuspendLayout()
-        Me.InnerSplitter.SuspendLayout()
-        Me.FooterPanel.SuspendLayout()
-        Me.StatusPanel.SuspendLayout()
-        Me.ListSplitter.Panel1.SuspendLayout()
-        Me.ListSplitter.Panel2.SuspendLayout()
-        Me.ListSplitter.SuspendLayout()
-        Me.DetailPanel.SuspendLayout()
-        CType(Me.TaskGrid, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.ListPanel.SuspendLayout()
+        Me.BottomPanel.SuspendLayout()
+        Me.ActionsPanel.SuspendLayout()
+        Me.HistoryActionsPanel.SuspendLayout()
+        Me.TaskActionsPanel.SuspendLayout()
+        Me.HistoryActionsToolStrip.SuspendLayout()
+        Me.TaskActionsToolStrip.SuspendLayout()
+        Me.MenuStrip1.SuspendLayout()
+        Me.HSplitter.Panel1.SuspendLayout()
+        Me.HSplitter.Panel2.SuspendLayout()
+        Me.HSplitter.SuspendLayout()
+        Me.VSplitter1.Panel1.SuspendLayout()
+        Me.VSplitter1.Panel2.SuspendLayout()
+        Me.VSplitter1.SuspendLayout()
+        Me.TasksPanel.SuspendLayout()
+        Me.SchedulePanel.SuspendLayout()
+        Me.VSplitter2.Panel1.SuspendLayout()
+        Me.VSplitter2.Panel2.SuspendLayout()
+        Me.VSplitter2.SuspendLayout()
+        Me.ReportsPanel.SuspendLayout()
+        CType(Me.SettingsGrid, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.HistoryPanel.SuspendLayout()
         CType(Me.HistoryGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -100,20 +100,20 @@ Partial Class TaskManagerForm
         ToolStrip1.BackColor = System.Drawing.SystemColors.MenuBar
         ToolStrip1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         ToolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolbarLabel, Me.CloseButton})
+        ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ActionsPaneLabel, Me.CloseButton})
         ToolStrip1.Location = New System.Drawing.Point(0, 0)
         ToolStrip1.Name = "ToolStrip1"
         ToolStrip1.Size = New System.Drawing.Size(149, 22)
         ToolStrip1.TabIndex = 0
         '
-        'ToolbarLabel
+        'ActionsPaneLabel
         '
-        Me.ToolbarLabel.BackColor = System.Drawing.SystemColors.Menu
-        Me.ToolbarLabel.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.ToolbarLabel.ForeColor = System.Drawing.SystemColors.MenuText
-        Me.ToolbarLabel.Name = "ActionsPaneLabel"
-        Me.ToolbarLabel.Size = New System.Drawing.Size(123, 19)
-        Me.ToolbarLabel.Text = "Actions Pane         "
+        Me.ActionsPaneLabel.BackColor = System.Drawing.SystemColors.Menu
+        Me.ActionsPaneLabel.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.ActionsPaneLabel.ForeColor = System.Drawing.SystemColors.MenuText
+        Me.ActionsPaneLabel.Name = "ActionsPaneLabel"
+        Me.ActionsPaneLabel.Size = New System.Drawing.Size(123, 19)
+        Me.ActionsPaneLabel.Text = "Actions Pane         "
         '
         'CloseButton
         '
@@ -150,41 +150,41 @@ Partial Class TaskManagerForm
         Me.IconList.Images.SetKeyName(15, "insight.ico")
         Me.IconList.Images.SetKeyName(16, "TitleImage.bmp")
         '
-        'MainPanel
+        'BottomPanel
         '
-        Me.MainPanel.Controls.Add(Me.SearchPanel)
-        Me.MainPanel.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.MainPanel.Location = New System.Drawing.Point(0, 0)
-        Me.MainPanel.Name = "BottomPanel"
-        Me.MainPanel.Size = New System.Drawing.Size(1046, 721)
-        Me.MainPanel.TabIndex = 15
+        Me.BottomPanel.Controls.Add(Me.ActionsPanel)
+        Me.BottomPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.BottomPanel.Location = New System.Drawing.Point(0, 0)
+        Me.BottomPanel.Name = "BottomPanel"
+        Me.BottomPanel.Size = New System.Drawing.Size(1046, 721)
+        Me.BottomPanel.TabIndex = 15
         '
-        'SearchPanel
+        'ActionsPanel
         '
-        Me.SearchPanel.BackColor = System.Drawing.SystemColors.Window
-        Me.SearchPanel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.SearchPanel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.SearchPanel.Controls.Add(Me.ProgressPanel)
-        Me.SearchPanel.Controls.Add(Me.FilterPanel)
-        Me.SearchPanel.Controls.Add(ToolStrip1)
-        Me.SearchPanel.Controls.Add(Me.SecondaryToolStrip)
-        Me.SearchPanel.Controls.Add(Me.MainToolStrip)
-        Me.SearchPanel.Dock = System.Windows.Forms.DockStyle.Right
-        Me.SearchPanel.Location = New System.Drawing.Point(893, 0)
-        Me.SearchPanel.Name = "ActionsPanel"
-        Me.SearchPanel.Size = New System.Drawing.Size(153, 721)
-        Me.SearchPanel.TabIndex = 3
-        Me.SearchPanel.TabStop = True
+        Me.ActionsPanel.BackColor = System.Drawing.SystemColors.Window
+        Me.ActionsPanel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
+        Me.ActionsPanel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.ActionsPanel.Controls.Add(Me.HistoryActionsPanel)
+        Me.ActionsPanel.Controls.Add(Me.TaskActionsPanel)
+        Me.ActionsPanel.Controls.Add(ToolStrip1)
+        Me.ActionsPanel.Controls.Add(Me.HistoryActionsToolStrip)
+        Me.ActionsPanel.Controls.Add(Me.TaskActionsToolStrip)
+        Me.ActionsPanel.Dock = System.Windows.Forms.DockStyle.Right
+        Me.ActionsPanel.Location = New System.Drawing.Point(893, 0)
+        Me.ActionsPanel.Name = "ActionsPanel"
+        Me.ActionsPanel.Size = New System.Drawing.Size(153, 721)
+        Me.ActionsPanel.TabIndex = 3
+        Me.ActionsPanel.TabStop = True
         '
-        'ProgressPanel
+        'HistoryActionsPanel
         '
-        Me.ProgressPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.ProgressPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.ProgressPanel.Controls.Add(Me.lblHistoryActions)
-        Me.ProgressPanel.Location = New System.Drawing.Point(0, 239)
-        Me.ProgressPanel.Name = "HistoryActionsPanel"
-        Me.ProgressPanel.Size = New System.Drawing.Size(155, 22)
-        Me.ProgressPanel.TabIndex = 7
+        Me.HistoryActionsPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.HistoryActionsPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.HistoryActionsPanel.Controls.Add(Me.lblHistoryActions)
+        Me.HistoryActionsPanel.Location = New System.Drawing.Point(0, 239)
+        Me.HistoryActionsPanel.Name = "HistoryActionsPanel"
+        Me.HistoryActionsPanel.Size = New System.Drawing.Size(155, 22)
+        Me.HistoryActionsPanel.TabIndex = 7
         '
         'lblHistoryActions
         '
@@ -196,38 +196,38 @@ Partial Class TaskManagerForm
         Me.lblHistoryActions.TabIndex = 2
         Me.lblHistoryActions.Text = "History Actions"
         '
-        'FilterPanel
+        'TaskActionsPanel
         '
-        Me.FilterPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.FilterPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.FilterPanel.Controls.Add(Me.FilterLabel)
-        Me.FilterPanel.Location = New System.Drawing.Point(0, 23)
-        Me.FilterPanel.Name = "TaskActionsPanel"
-        Me.FilterPanel.Size = New System.Drawing.Size(155, 22)
-        Me.FilterPanel.TabIndex = 6
+        Me.TaskActionsPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.TaskActionsPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TaskActionsPanel.Controls.Add(Me.lblTaskActions)
+        Me.TaskActionsPanel.Location = New System.Drawing.Point(0, 23)
+        Me.TaskActionsPanel.Name = "TaskActionsPanel"
+        Me.TaskActionsPanel.Size = New System.Drawing.Size(155, 22)
+        Me.TaskActionsPanel.TabIndex = 6
         '
-        'FilterLabel
+        'lblTaskActions
         '
-        Me.FilterLabel.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.FilterLabel.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.FilterLabel.Location = New System.Drawing.Point(-2, 0)
-        Me.FilterLabel.Name = "lblTaskActions"
-        Me.FilterLabel.Size = New System.Drawing.Size(84, 14)
-        Me.FilterLabel.TabIndex = 5
-        Me.FilterLabel.Text = "Task Actions"
+        Me.lblTaskActions.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.lblTaskActions.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTaskActions.Location = New System.Drawing.Point(-2, 0)
+        Me.lblTaskActions.Name = "lblTaskActions"
+        Me.lblTaskActions.Size = New System.Drawing.Size(84, 14)
+        Me.lblTaskActions.TabIndex = 5
+        Me.lblTaskActions.Text = "Task Actions"
         '
-        'SecondaryToolStrip
+        'HistoryActionsToolStrip
         '
-        Me.SecondaryToolStrip.AutoSize = False
-        Me.SecondaryToolStrip.BackColor = System.Drawing.SystemColors.Window
-        Me.SecondaryToolStrip.Dock = System.Windows.Forms.DockStyle.None
-        Me.SecondaryToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.SecondaryToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TaskActivityViewButton, Me.RefreshButton, Me.RemoveButton, Me.SecondSeparator, Me.cmdRecentTasks})
-        Me.SecondaryToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
-        Me.SecondaryToolStrip.Location = New System.Drawing.Point(7, 272)
-        Me.SecondaryToolStrip.Name = "HistoryActionsToolStrip"
-        Me.SecondaryToolStrip.Size = New System.Drawing.Size(142, 123)
-        Me.SecondaryToolStrip.TabIndex = 4
+        Me.HistoryActionsToolStrip.AutoSize = False
+        Me.HistoryActionsToolStrip.BackColor = System.Drawing.SystemColors.Window
+        Me.HistoryActionsToolStrip.Dock = System.Windows.Forms.DockStyle.None
+        Me.HistoryActionsToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.HistoryActionsToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TaskActivityViewButton, Me.RefreshButton, Me.RemoveButton, Me.ToolStripSeparator2, Me.cmdRecentTasks})
+        Me.HistoryActionsToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
+        Me.HistoryActionsToolStrip.Location = New System.Drawing.Point(7, 272)
+        Me.HistoryActionsToolStrip.Name = "HistoryActionsToolStrip"
+        Me.HistoryActionsToolStrip.Size = New System.Drawing.Size(142, 123)
+        Me.HistoryActionsToolStrip.TabIndex = 4
         '
         'TaskActivityViewButton
         '
@@ -256,10 +256,10 @@ Partial Class TaskManagerForm
         Me.RemoveButton.Text = "Re&move               "
         Me.RemoveButton.ToolTipText = "Remove"
         '
-        'SecondSeparator
+        'ToolStripSeparator2
         '
-        Me.SecondSeparator.Name = "ToolStripSeparator2"
-        Me.SecondSeparator.Size = New System.Drawing.Size(140, 6)
+        Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(140, 6)
         '
         'cmdRecentTasks
         '
@@ -269,20 +269,20 @@ Partial Class TaskManagerForm
         Me.cmdRecentTasks.Size = New System.Drawing.Size(140, 20)
         Me.cmdRecentTasks.Text = "Tas&k Status         "
         '
-        'MainToolStrip
+        'TaskActionsToolStrip
         '
-        Me.MainToolStrip.AutoSize = False
-        Me.MainToolStrip.BackColor = System.Drawing.SystemColors.Window
-        Me.MainToolStrip.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.MainToolStrip.Dock = System.Windows.Forms.DockStyle.None
-        Me.MainToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.MainToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewTaskButton, Me.EditTaskButton, Me.CopyTaskButton, Me.DeleteTaskButton, Me.CleanUpHistoryButton, Me.ThirdSeparator, Me.RunNowButton, Me.FirstSeparator, Me.CreateWindowsTaskButton})
-        Me.MainToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
-        Me.MainToolStrip.Location = New System.Drawing.Point(7, 48)
-        Me.MainToolStrip.Name = "TaskActionsToolStrip"
-        Me.MainToolStrip.RenderMode = System.Windows.Forms.ToolStripRenderMode.Professional
-        Me.MainToolStrip.Size = New System.Drawing.Size(143, 190)
-        Me.MainToolStrip.TabIndex = 3
+        Me.TaskActionsToolStrip.AutoSize = False
+        Me.TaskActionsToolStrip.BackColor = System.Drawing.SystemColors.Window
+        Me.TaskActionsToolStrip.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.TaskActionsToolStrip.Dock = System.Windows.Forms.DockStyle.None
+        Me.TaskActionsToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.TaskActionsToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewTaskButton, Me.EditTaskButton, Me.CopyTaskButton, Me.DeleteTaskButton, Me.CleanUpHistoryButton, Me.ToolStripSeparator4, Me.RunNowButton, Me.ToolStripSeparator1, Me.CreateWindowsTaskButton})
+        Me.TaskActionsToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
+        Me.TaskActionsToolStrip.Location = New System.Drawing.Point(7, 48)
+        Me.TaskActionsToolStrip.Name = "TaskActionsToolStrip"
+        Me.TaskActionsToolStrip.RenderMode = System.Windows.Forms.ToolStripRenderMode.Professional
+        Me.TaskActionsToolStrip.Size = New System.Drawing.Size(143, 190)
+        Me.TaskActionsToolStrip.TabIndex = 3
         '
         'NewTaskButton
         '
@@ -329,10 +329,10 @@ Partial Class TaskManagerForm
         Me.CleanUpHistoryButton.Text = "Clean&Up History"
         Me.CleanUpHistoryButton.ToolTipText = "CleanUp The Task History"
         '
-        'ThirdSeparator
+        'ToolStripSeparator4
         '
-        Me.ThirdSeparator.Name = "ToolStripSeparator4"
-        Me.ThirdSeparator.Size = New System.Drawing.Size(141, 6)
+        Me.ToolStripSeparator4.Name = "ToolStripSeparator4"
+        Me.ToolStripSeparator4.Size = New System.Drawing.Size(141, 6)
         '
         'RunNowButton
         '
@@ -342,10 +342,10 @@ Partial Class TaskManagerForm
         Me.RunNowButton.Size = New System.Drawing.Size(141, 20)
         Me.RunNowButton.Text = "&Run Now             "
         '
-        'FirstSeparator
+        'ToolStripSeparator1
         '
-        Me.FirstSeparator.Name = "ToolStripSeparator1"
-        Me.FirstSeparator.Size = New System.Drawing.Size(141, 6)
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(141, 6)
         '
         'CreateWindowsTaskButton
         '
@@ -357,227 +357,227 @@ Partial Class TaskManagerForm
         Me.CreateWindowsTaskButton.Text = "Create &Windows Task..."
         Me.CreateWindowsTaskButton.ToolTipText = "Create Windows Task"
         '
-        'MainMenu
+        'MenuStrip1
         '
-        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenuItem})
-        Me.MainMenu.Location = New System.Drawing.Point(0, 0)
-        Me.MainMenu.Name = "MenuStrip1"
-        Me.MainMenu.Size = New System.Drawing.Size(1046, 24)
-        Me.MainMenu.TabIndex = 17
-        Me.MainMenu.Text = "MenuStrip1"
-        Me.MainMenu.Visible = False
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TasksMenuItem})
+        Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.MenuStrip1.Name = "MenuStrip1"
+        Me.MenuStrip1.Size = New System.Drawing.Size(1046, 24)
+        Me.MenuStrip1.TabIndex = 17
+        Me.MenuStrip1.Text = "MenuStrip1"
+        Me.MenuStrip1.Visible = False
         '
-        'FileMenuItem
+        'TasksMenuItem
         '
-        Me.FileMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditMenuItem, Me.ViewMenuItem, Me.HelpMenuItem, Me.ToolsMenuItem})
-        Me.FileMenuItem.Name = "TasksMenuItem"
-        Me.FileMenuItem.Size = New System.Drawing.Size(53, 20)
-        Me.FileMenuItem.Text = "Tasks"
-        Me.FileMenuItem.Visible = False
+        Me.TasksMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddToolStripMenuItem, Me.EditToolStripMenuItem, Me.DeleteToolStripMenuItem, Me.RunNowToolStripMenuItem})
+        Me.TasksMenuItem.Name = "TasksMenuItem"
+        Me.TasksMenuItem.Size = New System.Drawing.Size(53, 20)
+        Me.TasksMenuItem.Text = "Tasks"
+        Me.TasksMenuItem.Visible = False
         '
-        'EditMenuItem
+        'AddToolStripMenuItem
         '
-        Me.EditMenuItem.Name = "AddToolStripMenuItem"
-        Me.EditMenuItem.Size = New System.Drawing.Size(140, 22)
-        Me.EditMenuItem.Text = "Add"
+        Me.AddToolStripMenuItem.Name = "AddToolStripMenuItem"
+        Me.AddToolStripMenuItem.Size = New System.Drawing.Size(140, 22)
+        Me.AddToolStripMenuItem.Text = "Add"
         '
-        'ViewMenuItem
+        'EditToolStripMenuItem
         '
-        Me.ViewMenuItem.Name = "EditToolStripMenuItem"
-        Me.ViewMenuItem.Size = New System.Drawing.Size(140, 22)
-        Me.ViewMenuItem.Text = "Edit"
+        Me.EditToolStripMenuItem.Name = "EditToolStripMenuItem"
+        Me.EditToolStripMenuItem.Size = New System.Drawing.Size(140, 22)
+        Me.EditToolStripMenuItem.Text = "Edit"
         '
-        'HelpMenuItem
+        'DeleteToolStripMenuItem
         '
-        Me.HelpMenuItem.Name = "DeleteToolStripMenuItem"
-        Me.HelpMenuItem.Size = New System.Drawing.Size(140, 22)
-        Me.HelpMenuItem.Text = "Delete"
+        Me.DeleteToolStripMenuItem.Name = "DeleteToolStripMenuItem"
+        Me.DeleteToolStripMenuItem.Size = New System.Drawing.Size(140, 22)
+        Me.DeleteToolStripMenuItem.Text = "Delete"
         '
-        'ToolsMenuItem
+        'RunNowToolStripMenuItem
         '
-        Me.ToolsMenuItem.Name = "RunNowToolStripMenuItem"
-        Me.ToolsMenuItem.Size = New System.Drawing.Size(140, 22)
-        Me.ToolsMenuItem.Text = "Run Now"
+        Me.RunNowToolStripMenuItem.Name = "RunNowToolStripMenuItem"
+        Me.RunNowToolStripMenuItem.Size = New System.Drawing.Size(140, 22)
+        Me.RunNowToolStripMenuItem.Text = "Run Now"
         '
-        'OuterSplitter
+        'HSplitter
         '
-        Me.OuterSplitter.Dock = System.Windows.Forms.DockStyle.Left
-        Me.OuterSplitter.Location = New System.Drawing.Point(0, 0)
-        Me.OuterSplitter.Name = "HSplitter"
+        Me.HSplitter.Dock = System.Windows.Forms.DockStyle.Left
+        Me.HSplitter.Location = New System.Drawing.Point(0, 0)
+        Me.HSplitter.Name = "HSplitter"
         '
-        'OuterSplitter.Panel1
+        'HSplitter.Panel1
         '
-        Me.OuterSplitter.Panel1.Controls.Add(Me.InnerSplitter)
+        Me.HSplitter.Panel1.Controls.Add(Me.VSplitter1)
         '
-        'OuterSplitter.Panel2
+        'HSplitter.Panel2
         '
-        Me.OuterSplitter.Panel2.Controls.Add(Me.ListSplitter)
-        Me.OuterSplitter.Size = New System.Drawing.Size(891, 721)
-        Me.OuterSplitter.SplitterDistance = 159
-        Me.OuterSplitter.SplitterWidth = 1
-        Me.OuterSplitter.TabIndex = 3
+        Me.HSplitter.Panel2.Controls.Add(Me.VSplitter2)
+        Me.HSplitter.Size = New System.Drawing.Size(891, 721)
+        Me.HSplitter.SplitterDistance = 159
+        Me.HSplitter.SplitterWidth = 1
+        Me.HSplitter.TabIndex = 3
         '
-        'InnerSplitter
+        'VSplitter1
         '
-        Me.InnerSplitter.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.InnerSplitter.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.InnerSplitter.Location = New System.Drawing.Point(0, 0)
-        Me.InnerSplitter.Name = "VSplitter1"
-        Me.InnerSplitter.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.VSplitter1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.VSplitter1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.VSplitter1.Location = New System.Drawing.Point(0, 0)
+        Me.VSplitter1.Name = "VSplitter1"
+        Me.VSplitter1.Orientation = System.Windows.Forms.Orientation.Horizontal
         '
-        'InnerSplitter.Panel1
+        'VSplitter1.Panel1
         '
-        Me.InnerSplitter.Panel1.Controls.Add(Me.FooterPanel)
-        Me.InnerSplitter.Panel1.Controls.Add(Me.TaskTree)
+        Me.VSplitter1.Panel1.Controls.Add(Me.TasksPanel)
+        Me.VSplitter1.Panel1.Controls.Add(Me.TasksTree)
         '
-        'InnerSplitter.Panel2
+        'VSplitter1.Panel2
         '
-        Me.InnerSplitter.Panel2.Controls.Add(Me.DetailsBox)
-        Me.InnerSplitter.Panel2.Controls.Add(Me.StatusPanel)
-        Me.InnerSplitter.Size = New System.Drawing.Size(159, 721)
-        Me.InnerSplitter.SplitterDistance = 285
-        Me.InnerSplitter.SplitterWidth = 1
-        Me.InnerSplitter.TabIndex = 0
+        Me.VSplitter1.Panel2.Controls.Add(Me.RTextBox)
+        Me.VSplitter1.Panel2.Controls.Add(Me.SchedulePanel)
+        Me.VSplitter1.Size = New System.Drawing.Size(159, 721)
+        Me.VSplitter1.SplitterDistance = 285
+        Me.VSplitter1.SplitterWidth = 1
+        Me.VSplitter1.TabIndex = 0
         '
-        'FooterPanel
+        'TasksPanel
         '
-        Me.FooterPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.FooterPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.FooterPanel.Controls.Add(Me.StatusLabel)
-        Me.FooterPanel.Dock = System.Windows.Forms.DockStyle.Top
-        Me.FooterPanel.Location = New System.Drawing.Point(0, 0)
-        Me.FooterPanel.Name = "TasksPanel"
-        Me.FooterPanel.Size = New System.Drawing.Size(155, 22)
-        Me.FooterPanel.TabIndex = 0
+        Me.TasksPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.TasksPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TasksPanel.Controls.Add(Me.lblTasks)
+        Me.TasksPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.TasksPanel.Location = New System.Drawing.Point(0, 0)
+        Me.TasksPanel.Name = "TasksPanel"
+        Me.TasksPanel.Size = New System.Drawing.Size(155, 22)
+        Me.TasksPanel.TabIndex = 0
         '
-        'StatusLabel
+        'lblTasks
         '
-        Me.StatusLabel.AutoSize = True
-        Me.StatusLabel.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.StatusLabel.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.StatusLabel.Location = New System.Drawing.Point(10, 3)
-        Me.StatusLabel.Name = "lblTasks"
-        Me.StatusLabel.Size = New System.Drawing.Size(40, 14)
-        Me.StatusLabel.TabIndex = 0
-        Me.StatusLabel.Text = "Tasks"
+        Me.lblTasks.AutoSize = True
+        Me.lblTasks.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.lblTasks.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTasks.Location = New System.Drawing.Point(10, 3)
+        Me.lblTasks.Name = "lblTasks"
+        Me.lblTasks.Size = New System.Drawing.Size(40, 14)
+        Me.lblTasks.TabIndex = 0
+        Me.lblTasks.Text = "Tasks"
         '
-        'TaskTree
+        'TasksTree
         '
-        Me.TaskTree.BackColor = System.Drawing.Color.White
-        Me.TaskTree.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.TaskTree.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.TaskTree.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TaskTree.HideSelection = False
-        Me.TaskTree.ImageIndex = 0
-        Me.TaskTree.ImageList = Me.IconList
-        Me.TaskTree.Indent = 19
-        Me.TaskTree.ItemHeight = 21
-        Me.TaskTree.Location = New System.Drawing.Point(0, 4)
-        Me.TaskTree.Name = "TasksTree"
-        Me.TaskTree.SelectedImageIndex = 0
-        Me.TaskTree.ShowLines = False
-        Me.TaskTree.ShowPlusMinus = False
-        Me.TaskTree.ShowRootLines = False
-        Me.TaskTree.Size = New System.Drawing.Size(155, 277)
-        Me.TaskTree.TabIndex = 1
+        Me.TasksTree.BackColor = System.Drawing.Color.White
+        Me.TasksTree.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.TasksTree.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.TasksTree.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TasksTree.HideSelection = False
+        Me.TasksTree.ImageIndex = 0
+        Me.TasksTree.ImageList = Me.IconList
+        Me.TasksTree.Indent = 19
+        Me.TasksTree.ItemHeight = 21
+        Me.TasksTree.Location = New System.Drawing.Point(0, 4)
+        Me.TasksTree.Name = "TasksTree"
+        Me.TasksTree.SelectedImageIndex = 0
+        Me.TasksTree.ShowLines = False
+        Me.TasksTree.ShowPlusMinus = False
+        Me.TasksTree.ShowRootLines = False
+        Me.TasksTree.Size = New System.Drawing.Size(155, 277)
+        Me.TasksTree.TabIndex = 1
         '
-        'DetailsBox
+        'RTextBox
         '
-        Me.DetailsBox.BackColor = System.Drawing.Color.White
-        Me.DetailsBox.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.DetailsBox.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.DetailsBox.Location = New System.Drawing.Point(0, 23)
-        Me.DetailsBox.Name = "RTextBox"
-        Me.DetailsBox.ReadOnly = True
-        Me.DetailsBox.Size = New System.Drawing.Size(155, 408)
-        Me.DetailsBox.TabIndex = 0
-        Me.DetailsBox.TabStop = False
-        Me.DetailsBox.Text = ""
+        Me.RTextBox.BackColor = System.Drawing.Color.White
+        Me.RTextBox.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.RTextBox.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.RTextBox.Location = New System.Drawing.Point(0, 23)
+        Me.RTextBox.Name = "RTextBox"
+        Me.RTextBox.ReadOnly = True
+        Me.RTextBox.Size = New System.Drawing.Size(155, 408)
+        Me.RTextBox.TabIndex = 0
+        Me.RTextBox.TabStop = False
+        Me.RTextBox.Text = ""
         '
-        'StatusPanel
+        'SchedulePanel
         '
-        Me.StatusPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.StatusPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.StatusPanel.Controls.Add(Me.TitleLabel)
-        Me.StatusPanel.Dock = System.Windows.Forms.DockStyle.Top
-        Me.StatusPanel.Location = New System.Drawing.Point(0, 0)
-        Me.StatusPanel.Name = "SchedulePanel"
-        Me.StatusPanel.Size = New System.Drawing.Size(155, 22)
-        Me.StatusPanel.TabIndex = 0
+        Me.SchedulePanel.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.SchedulePanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.SchedulePanel.Controls.Add(Me.lblTaskProperties)
+        Me.SchedulePanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.SchedulePanel.Location = New System.Drawing.Point(0, 0)
+        Me.SchedulePanel.Name = "SchedulePanel"
+        Me.SchedulePanel.Size = New System.Drawing.Size(155, 22)
+        Me.SchedulePanel.TabIndex = 0
         '
-        'TitleLabel
+        'lblTaskProperties
         '
-        Me.TitleLabel.AutoSize = True
-        Me.TitleLabel.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.TitleLabel.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TitleLabel.Location = New System.Drawing.Point(10, 3)
-        Me.TitleLabel.Name = "lblTaskProperties"
-        Me.TitleLabel.Size = New System.Drawing.Size(129, 14)
-        Me.TitleLabel.TabIndex = 0
-        Me.TitleLabel.Text = "Schedule Properties"
+        Me.lblTaskProperties.AutoSize = True
+        Me.lblTaskProperties.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.lblTaskProperties.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTaskProperties.Location = New System.Drawing.Point(10, 3)
+        Me.lblTaskProperties.Name = "lblTaskProperties"
+        Me.lblTaskProperties.Size = New System.Drawing.Size(129, 14)
+        Me.lblTaskProperties.TabIndex = 0
+        Me.lblTaskProperties.Text = "Schedule Properties"
         '
-        'ListSplitter
+        'VSplitter2
         '
-        Me.ListSplitter.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.ListSplitter.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.ListSplitter.Location = New System.Drawing.Point(0, 0)
-        Me.ListSplitter.Name = "VSplitter2"
-        Me.ListSplitter.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.VSplitter2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.VSplitter2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.VSplitter2.Location = New System.Drawing.Point(0, 0)
+        Me.VSplitter2.Name = "VSplitter2"
+        Me.VSplitter2.Orientation = System.Windows.Forms.Orientation.Horizontal
         '
-        'ListSplitter.Panel1
+        'VSplitter2.Panel1
         '
-        Me.ListSplitter.Panel1.Controls.Add(Me.DetailPanel)
-        Me.ListSplitter.Panel1.Controls.Add(Me.TaskGrid)
+        Me.VSplitter2.Panel1.Controls.Add(Me.ReportsPanel)
+        Me.VSplitter2.Panel1.Controls.Add(Me.SettingsGrid)
         '
-        'ListSplitter.Panel2
+        'VSplitter2.Panel2
         '
-        Me.ListSplitter.Panel2.Controls.Add(Me.ListPanel)
-        Me.ListSplitter.Panel2.Controls.Add(Me.HistoryGrid)
-        Me.ListSplitter.Size = New System.Drawing.Size(731, 721)
-        Me.ListSplitter.SplitterDistance = 286
-        Me.ListSplitter.SplitterWidth = 1
-        Me.ListSplitter.TabIndex = 0
+        Me.VSplitter2.Panel2.Controls.Add(Me.HistoryPanel)
+        Me.VSplitter2.Panel2.Controls.Add(Me.HistoryGrid)
+        Me.VSplitter2.Size = New System.Drawing.Size(731, 721)
+        Me.VSplitter2.SplitterDistance = 286
+        Me.VSplitter2.SplitterWidth = 1
+        Me.VSplitter2.TabIndex = 0
         '
-        'DetailPanel
+        'ReportsPanel
         '
-        Me.DetailPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.DetailPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.DetailPanel.Controls.Add(Me.DetailLabel)
-        Me.DetailPanel.Dock = System.Windows.Forms.DockStyle.Top
-        Me.DetailPanel.Location = New System.Drawing.Point(0, 0)
-        Me.DetailPanel.Name = "ReportsPanel"
-        Me.DetailPanel.Size = New System.Drawing.Size(727, 22)
-        Me.DetailPanel.TabIndex = 0
+        Me.ReportsPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.ReportsPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.ReportsPanel.Controls.Add(Me.Label1)
+        Me.ReportsPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ReportsPanel.Location = New System.Drawing.Point(0, 0)
+        Me.ReportsPanel.Name = "ReportsPanel"
+        Me.ReportsPanel.Size = New System.Drawing.Size(727, 22)
+        Me.ReportsPanel.TabIndex = 0
         '
-        'DetailLabel
+        'Label1
         '
-        Me.DetailLabel.AutoSize = True
-        Me.DetailLabel.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.DetailLabel.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.DetailLabel.Location = New System.Drawing.Point(10, 3)
-        Me.DetailLabel.Name = "Label1"
-        Me.DetailLabel.Size = New System.Drawing.Size(56, 14)
-        Me.DetailLabel.TabIndex = 0
-        Me.DetailLabel.Text = "Reports"
+        Me.Label1.AutoSize = True
+        Me.Label1.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.Label1.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(10, 3)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(56, 14)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Reports"
         '
-        'TaskGrid
+        'SettingsGrid
         '
-        Me.TaskGrid.AllowUserToAddRows = False
-        Me.TaskGrid.AllowUserToDeleteRows = False
-        Me.TaskGrid.AllowUserToResizeColumns = False
-        Me.TaskGrid.AllowUserToResizeRows = False
-        Me.TaskGrid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
-        Me.TaskGrid.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
-        Me.TaskGrid.BackgroundColor = System.Drawing.Color.White
-        Me.TaskGrid.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.TaskGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.TaskGrid.ColumnHeadersVisible = False
-        Me.TaskGrid.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.TitleColumn, Me.DateColumn})
-        Me.TaskGrid.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.TaskGrid.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
-        Me.TaskGrid.Location = New System.Drawing.Point(0, -260)
-        Me.TaskGrid.MultiSelect = False
-        Me.TaskGrid.Name = "SettingsGrid"
+        Me.SettingsGrid.AllowUserToAddRows = False
+        Me.SettingsGrid.AllowUserToDeleteRows = False
+        Me.SettingsGrid.AllowUserToResizeColumns = False
+        Me.SettingsGrid.AllowUserToResizeRows = False
+        Me.SettingsGrid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
+        Me.SettingsGrid.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
+        Me.SettingsGrid.BackgroundColor = System.Drawing.Color.White
+        Me.SettingsGrid.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.SettingsGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.SettingsGrid.ColumnHeadersVisible = False
+        Me.SettingsGrid.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column5, Me.Column6})
+        Me.SettingsGrid.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.SettingsGrid.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.SettingsGrid.Location = New System.Drawing.Point(0, -260)
+        Me.SettingsGrid.MultiSelect = False
+        Me.SettingsGrid.Name = "SettingsGrid"
         DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Control
         DataGridViewCellStyle1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -585,47 +585,47 @@ Partial Class TaskManagerForm
         DataGridViewCellStyle1.SelectionBackColor = System.Drawing.SystemColors.GradientInactiveCaption
         DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.TaskGrid.RowHeadersDefaultCellStyle = DataGridViewCellStyle1
-        Me.TaskGrid.RowHeadersVisible = False
-        Me.TaskGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.TaskGrid.ShowCellErrors = False
-        Me.TaskGrid.Size = New System.Drawing.Size(727, 542)
-        Me.TaskGrid.TabIndex = 0
-        Me.TaskGrid.TabStop = False
+        Me.SettingsGrid.RowHeadersDefaultCellStyle = DataGridViewCellStyle1
+        Me.SettingsGrid.RowHeadersVisible = False
+        Me.SettingsGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.SettingsGrid.ShowCellErrors = False
+        Me.SettingsGrid.Size = New System.Drawing.Size(727, 542)
+        Me.SettingsGrid.TabIndex = 0
+        Me.SettingsGrid.TabStop = False
         '
-        'TitleColumn
+        'Column5
         '
-        Me.TitleColumn.HeaderText = ""
-        Me.TitleColumn.Name = "Column5"
-        Me.TitleColumn.Width = 5
+        Me.Column5.HeaderText = ""
+        Me.Column5.Name = "Column5"
+        Me.Column5.Width = 5
         '
-        'DateColumn
+        'Column6
         '
-        Me.DateColumn.HeaderText = ""
-        Me.DateColumn.Name = "Column6"
-        Me.DateColumn.Width = 5
+        Me.Column6.HeaderText = ""
+        Me.Column6.Name = "Column6"
+        Me.Column6.Width = 5
         '
-        'ListPanel
+        'HistoryPanel
         '
-        Me.ListPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.ListPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.ListPanel.Controls.Add(Me.CountLabel)
-        Me.ListPanel.Dock = System.Windows.Forms.DockStyle.Top
-        Me.ListPanel.Location = New System.Drawing.Point(0, 0)
-        Me.ListPanel.Name = "HistoryPanel"
-        Me.ListPanel.Size = New System.Drawing.Size(727, 22)
-        Me.ListPanel.TabIndex = 0
+        Me.HistoryPanel.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.HistoryPanel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.HistoryPanel.Controls.Add(Me.Label2)
+        Me.HistoryPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.HistoryPanel.Location = New System.Drawing.Point(0, 0)
+        Me.HistoryPanel.Name = "HistoryPanel"
+        Me.HistoryPanel.Size = New System.Drawing.Size(727, 22)
+        Me.HistoryPanel.TabIndex = 0
         '
-        'CountLabel
+        'Label2
         '
-        Me.CountLabel.AutoSize = True
-        Me.CountLabel.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.CountLabel.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.CountLabel.Location = New System.Drawing.Point(10, 3)
-        Me.CountLabel.Name = "Label2"
-        Me.CountLabel.Size = New System.Drawing.Size(96, 14)
-        Me.CountLabel.TabIndex = 0
-        Me.CountLabel.Text = "History Details"
+        Me.Label2.AutoSize = True
+        Me.Label2.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        Me.Label2.Font = New System.Drawing.Font("Tahoma", 8.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(10, 3)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(96, 14)
+        Me.Label2.TabIndex = 0
+        Me.Label2.Text = "History Details"
         '
         'HistoryGrid
         '
@@ -636,7 +636,7 @@ Partial Class TaskManagerForm
         Me.HistoryGrid.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.HistoryGrid.ColumnHeadersHeight = 20
         Me.HistoryGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing
-        Me.HistoryGrid.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.NameColumn, Me.StatusColumn, Me.ModifiedColumn, Me.LinkColumn})
+        Me.HistoryGrid.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.StartTimeColumn, Me.EndTimeColumn, Me.StatusColumn, Me.Column3})
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle2.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle2.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -658,66 +658,66 @@ Partial Class TaskManagerForm
         Me.HistoryGrid.Size = New System.Drawing.Size(727, 409)
         Me.HistoryGrid.TabIndex = 2
         '
-        'NameColumn
+        'StartTimeColumn
         '
-        Me.NameColumn.HeaderText = "Start Time"
-        Me.NameColumn.Name = "StartTimeColumn"
-        Me.NameColumn.ReadOnly = True
-        Me.NameColumn.Width = 150
+        Me.StartTimeColumn.HeaderText = "Start Time"
+        Me.StartTimeColumn.Name = "StartTimeColumn"
+        Me.StartTimeColumn.ReadOnly = True
+        Me.StartTimeColumn.Width = 150
+        '
+        'EndTimeColumn
+        '
+        Me.EndTimeColumn.HeaderText = "End Time"
+        Me.EndTimeColumn.Name = "EndTimeColumn"
+        Me.EndTimeColumn.ReadOnly = True
+        Me.EndTimeColumn.Width = 150
         '
         'StatusColumn
         '
-        Me.StatusColumn.HeaderText = "End Time"
-        Me.StatusColumn.Name = "EndTimeColumn"
-        Me.StatusColumn.ReadOnly = True
-        Me.StatusColumn.Width = 150
+        Me.StatusColumn.HeaderText = "Status"
+        Me.StatusColumn.Name = "StatusColumn"
+        Me.StatusColumn.Width = 190
         '
-        'ModifiedColumn
+        'Column3
         '
-        Me.ModifiedColumn.HeaderText = "Status"
-        Me.ModifiedColumn.Name = "StatusColumn"
-        Me.ModifiedColumn.Width = 190
+        Me.Column3.HeaderText = "View Log"
+        Me.Column3.Name = "Column3"
+        Me.Column3.ReadOnly = True
+        Me.Column3.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.Column3.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.Column3.Width = 237
         '
-        'LinkColumn
+        'BottomToolStripPanel
         '
-        Me.LinkColumn.HeaderText = "View Log"
-        Me.LinkColumn.Name = "Column3"
-        Me.LinkColumn.ReadOnly = True
-        Me.LinkColumn.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.LinkColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
-        Me.LinkColumn.Width = 237
+        Me.BottomToolStripPanel.Location = New System.Drawing.Point(0, 0)
+        Me.BottomToolStripPanel.Name = "BottomToolStripPanel"
+        Me.BottomToolStripPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.BottomToolStripPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
+        Me.BottomToolStripPanel.Size = New System.Drawing.Size(0, 0)
         '
-        'TopToolPanel
+        'TopToolStripPanel
         '
-        Me.TopToolPanel.Location = New System.Drawing.Point(0, 0)
-        Me.TopToolPanel.Name = "BottomToolStripPanel"
-        Me.TopToolPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
-        Me.TopToolPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
-        Me.TopToolPanel.Size = New System.Drawing.Size(0, 0)
+        Me.TopToolStripPanel.Location = New System.Drawing.Point(0, 0)
+        Me.TopToolStripPanel.Name = "TopToolStripPanel"
+        Me.TopToolStripPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.TopToolStripPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
+        Me.TopToolStripPanel.Size = New System.Drawing.Size(0, 0)
         '
-        'LeftToolPanel
+        'RightToolStripPanel
         '
-        Me.LeftToolPanel.Location = New System.Drawing.Point(0, 0)
-        Me.LeftToolPanel.Name = "TopToolStripPanel"
-        Me.LeftToolPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
-        Me.LeftToolPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
-        Me.LeftToolPanel.Size = New System.Drawing.Size(0, 0)
+        Me.RightToolStripPanel.Location = New System.Drawing.Point(0, 0)
+        Me.RightToolStripPanel.Name = "RightToolStripPanel"
+        Me.RightToolStripPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.RightToolStripPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
+        Me.RightToolStripPanel.Size = New System.Drawing.Size(0, 0)
         '
-        'RightToolPanel
+        'LeftToolStripPanel
         '
-        Me.RightToolPanel.Location = New System.Drawing.Point(0, 0)
-        Me.RightToolPanel.Name = "RightToolStripPanel"
-        Me.RightToolPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
-        Me.RightToolPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
-        Me.RightToolPanel.Size = New System.Drawing.Size(0, 0)
-        '
-        'BottomToolPanel
-        '
-        Me.BottomToolPanel.Location = New System.Drawing.Point(0, 0)
-        Me.BottomToolPanel.Name = "LeftToolStripPanel"
-        Me.BottomToolPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
-        Me.BottomToolPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
-        Me.BottomToolPanel.Size = New System.Drawing.Size(0, 0)
+        Me.LeftToolStripPanel.Location = New System.Drawing.Point(0, 0)
+        Me.LeftToolStripPanel.Name = "LeftToolStripPanel"
+        Me.LeftToolStripPanel.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.LeftToolStripPanel.RowMargin = New System.Windows.Forms.Padding(3, 0, 0, 0)
+        Me.LeftToolStripPanel.Size = New System.Drawing.Size(0, 0)
         '
         'ContentToolPanel
         '
@@ -728,46 +728,46 @@ Partial Class TaskManagerForm
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1046, 721)
-        Me.Controls.Add(Me.OuterSplitter)
-        Me.Controls.Add(Me.MainPanel)
-        Me.Controls.Add(Me.MainMenu)
+        Me.Controls.Add(Me.HSplitter)
+        Me.Controls.Add(Me.BottomPanel)
+        Me.Controls.Add(Me.MenuStrip1)
         Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
-        Me.MainMenuStrip = Me.MainMenu
+        Me.MainMenuStrip = Me.MenuStrip1
         Me.Name = "PRTaskManager"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Power Reports - Task Manager"
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         ToolStrip1.ResumeLayout(False)
         ToolStrip1.PerformLayout()
-        Me.MainPanel.ResumeLayout(False)
-        Me.SearchPanel.ResumeLayout(False)
-        Me.ProgressPanel.ResumeLayout(False)
-        Me.FilterPanel.ResumeLayout(False)
-        Me.SecondaryToolStrip.ResumeLayout(False)
-        Me.SecondaryToolStrip.PerformLayout()
-        Me.MainToolStrip.ResumeLayout(False)
-        Me.MainToolStrip.PerformLayout()
-        Me.MainMenu.ResumeLayout(False)
-        Me.MainMenu.PerformLayout()
-        Me.OuterSplitter.Panel1.ResumeLayout(False)
-        Me.OuterSplitter.Panel2.ResumeLayout(False)
-        Me.OuterSplitter.ResumeLayout(False)
-        Me.InnerSplitter.Panel1.ResumeLayout(False)
-        Me.InnerSplitter.Panel2.ResumeLayout(False)
-        Me.InnerSplitter.ResumeLayout(False)
-        Me.FooterPanel.ResumeLayout(False)
-        Me.FooterPanel.PerformLayout()
-        Me.StatusPanel.ResumeLayout(False)
-        Me.StatusPanel.PerformLayout()
-        Me.ListSplitter.Panel1.ResumeLayout(False)
-        Me.ListSplitter.Panel2.ResumeLayout(False)
-        Me.ListSplitter.ResumeLayout(False)
-        Me.DetailPanel.ResumeLayout(False)
-        Me.DetailPanel.PerformLayout()
-        CType(Me.TaskGrid, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.ListPanel.ResumeLayout(False)
-        Me.ListPanel.PerformLayout()
+        Me.BottomPanel.ResumeLayout(False)
+        Me.ActionsPanel.ResumeLayout(False)
+        Me.HistoryActionsPanel.ResumeLayout(False)
+        Me.TaskActionsPanel.ResumeLayout(False)
+        Me.HistoryActionsToolStrip.ResumeLayout(False)
+        Me.HistoryActionsToolStrip.PerformLayout()
+        Me.TaskActionsToolStrip.ResumeLayout(False)
+        Me.TaskActionsToolStrip.PerformLayout()
+        Me.MenuStrip1.ResumeLayout(False)
+        Me.MenuStrip1.PerformLayout()
+        Me.HSplitter.Panel1.ResumeLayout(False)
+        Me.HSplitter.Panel2.ResumeLayout(False)
+        Me.HSplitter.ResumeLayout(False)
+        Me.VSplitter1.Panel1.ResumeLayout(False)
+        Me.VSplitter1.Panel2.ResumeLayout(False)
+        Me.VSplitter1.ResumeLayout(False)
+        Me.TasksPanel.ResumeLayout(False)
+        Me.TasksPanel.PerformLayout()
+        Me.SchedulePanel.ResumeLayout(False)
+        Me.SchedulePanel.PerformLayout()
+        Me.VSplitter2.Panel1.ResumeLayout(False)
+        Me.VSplitter2.Panel2.ResumeLayout(False)
+        Me.VSplitter2.ResumeLayout(False)
+        Me.ReportsPanel.ResumeLayout(False)
+        Me.ReportsPanel.PerformLayout()
+        CType(Me.SettingsGrid, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.HistoryPanel.ResumeLayout(False)
+        Me.HistoryPanel.PerformLayout()
         CType(Me.HistoryGrid, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()

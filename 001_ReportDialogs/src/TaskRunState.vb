@@ -12,7 +12,7 @@ Partial Public Class TaskManagerForm
     End Property
     Public ReadOnly Property TaskTreeView() As TreeView
         Get
-            Return TaskTree
+            Return TasksTree
         End Get
     End Property
     Public Function IsProcessRunningNow(ByVal silent As Boolean) As Boolean
