@@ -90,9 +90,9 @@ Public Class TaskManagerTests
                                                            f.DialogResult = DialogResult.OK
                                                            Return True
                                                        End Function
-            editor.BrowseButton.PerformClick()
+            editor.AddButton.PerformClick()
         Next
-        editor.OptionsButton.PerformClick()
+        editor.OkButton.PerformClick()
         Return editor
     End Function
 
@@ -159,7 +159,7 @@ Public Class TaskManagerTests
                                                       editor.DailyIntervalUpDown.Value = 3
                                                       editor.RunAsCredentials.Password = "secret"
                                                       Later(editor, Sub()
-                                                                        editor.OptionsButton.PerformClick()
+                                                                        editor.OkButton.PerformClick()
                                                                         If editor.DialogResult <> DialogResult.OK Then editor.DialogResult = DialogResult.Cancel
                                                                     End Sub)
                                                       Return True
@@ -342,7 +342,7 @@ Public Class TaskManagerTests
                                                   If cancelled.Add(f) Then
                                                       If editor.TaskNameTextBox.Text = "" Then editor.TaskNameTextBox.Text = "Dropped"
                                                       reports.Add(String.Join(", ", editor.TaskGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ReportName").Value))))
-                                                      Later(editor, Sub() editor.AddButton.PerformClick())
+                                                      Later(editor, Sub() editor.CancelTaskButton.PerformClick())
                                                       Return False
                                                   End If
                                                   If Application.OpenForms.Cast(Of Form).Any(Function(o) o.GetType().Name = "MessageBoxForm") Then Return False
@@ -365,7 +365,7 @@ Public Class TaskManagerTests
         UseSqlServer()
         NewTask("Origin", "Site Summary").Dispose()
         handlers(GetType(TaskScheduleForm)) = Function(f As Form)
-                                                  Later(f, Sub() CType(f, TaskScheduleForm).AddButton.PerformClick())
+                                                  Later(f, Sub() CType(f, TaskScheduleForm).CancelTaskButton.PerformClick())
                                                   Return True
                                               End Function
         handlers(GetType(CopyTaskForm)) = CopyAs("Origin copy")
@@ -456,7 +456,7 @@ Public Class TaskManagerTests
                                                            f.DialogResult = DialogResult.OK
                                                            Return True
                                                        End Function
-            editor.BrowseButton.PerformClick()
+            editor.AddButton.PerformClick()
             Dim edited As String = ""
             handlers(GetType(ReportPropertiesDialog)) = Function(f As Form)
                                                             edited = ReportManager.CurrentReport.ReportPath
@@ -494,8 +494,8 @@ Public Class TaskManagerTests
                                                     Return True
                                                 End Function
             editor.TaskGrid.Rows(0).Selected = True
-            editor.ScheduleButton.Enabled = True
-            editor.ScheduleButton.PerformClick()
+            editor.ViewReportButton.Enabled = True
+            editor.ViewReportButton.PerformClick()
             Assert.Contains("Site Summary", summary)
             Assert.Contains("http://localhost", summary)
         End Using

@@ -12,7 +12,7 @@ Partial Public Class TaskManagerTests
                                                       editor.RunAsCredentials.Password = "secret"
                                                       Later(editor, Sub()
                                                                         If throughAdvanced Then editor.AdvancedButton.PerformClick()
-                                                                        editor.OptionsButton.PerformClick()
+                                                                        editor.OkButton.PerformClick()
                                                                         If editor.DialogResult <> DialogResult.OK Then editor.DialogResult = DialogResult.Cancel
                                                                     End Sub)
                                                       Return True

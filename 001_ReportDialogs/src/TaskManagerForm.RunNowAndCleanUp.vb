@@ -173,7 +173,7 @@ Partial Public Class TaskManagerForm
             End If
             If odt.ShowDialog() = DialogResult.OK Then
                 AppGlobals.AppInfo.InitializeTaskGrid(t.TaskGrid)
-                t.DetailsTextBox.Text = odt.SharePointUserName
+                t.RunAsTextBox.Text = odt.SharePointUserName
                 t.TaskNameTextBox.Text = AppGlobals.AppInfo.CurrentTaskName
                 t.RunAsCredentials.Password = odt.SharePointPassword
                 t.FrequencyComboBox.Text = "Once"

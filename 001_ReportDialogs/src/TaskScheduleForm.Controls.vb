@@ -7,12 +7,12 @@ Partial Public Class TaskScheduleForm
 
     Friend WithEvents MainPanel As System.Windows.Forms.Panel
     Friend WithEvents FrequencyGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents TaskNameLabel As System.Windows.Forms.Label
+    Friend WithEvents RunAsLabel As System.Windows.Forms.Label
     Friend WithEvents TaskNameTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents ScheduleLabel As System.Windows.Forms.Label
-    Friend WithEvents DetailsTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents SecondaryButton As System.Windows.Forms.Button
-    Friend WithEvents RecurrenceLabel As System.Windows.Forms.Label
+    Friend WithEvents TaskNameLabel As System.Windows.Forms.Label
+    Friend WithEvents RunAsTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SetPasswordButton As System.Windows.Forms.Button
+    Friend WithEvents RunAsExampleLabel As System.Windows.Forms.Label
     Friend WithEvents ContentPanel As System.Windows.Forms.Panel
     Friend WithEvents InfoIcon As System.Windows.Forms.PictureBox
     Friend WithEvents WarningIcon As System.Windows.Forms.PictureBox
@@ -20,17 +20,17 @@ Partial Public Class TaskScheduleForm
     Private Sub IgnoreClick(ByVal sender As Object, ByVal e As System.EventArgs)
 
     End Sub
-    Friend WithEvents BrowseButton As System.Windows.Forms.Button
+    Friend WithEvents AddButton As System.Windows.Forms.Button
     Friend WithEvents EditButton As System.Windows.Forms.Button
     Friend WithEvents RemoveButton As System.Windows.Forms.Button
-    Friend WithEvents AddButton As System.Windows.Forms.Button
-    Friend WithEvents OptionsButton As System.Windows.Forms.Button
-    Friend WithEvents FrequencyLabel As System.Windows.Forms.Label
-    Friend WithEvents StartDateLabel As System.Windows.Forms.Label
+    Friend WithEvents CancelTaskButton As System.Windows.Forms.Button
+    Friend WithEvents OkButton As System.Windows.Forms.Button
+    Friend WithEvents DescriptionLabel As System.Windows.Forms.Label
+    Friend WithEvents ReportSettingsLabel As System.Windows.Forms.Label
     Friend WithEvents SettingsGroup As System.Windows.Forms.GroupBox
     Friend WithEvents TimeGroup As System.Windows.Forms.GroupBox
     Public WithEvents TaskGrid As System.Windows.Forms.DataGridView
-    Friend WithEvents ScheduleButton As System.Windows.Forms.Button
+    Friend WithEvents ViewReportButton As System.Windows.Forms.Button
     Friend WithEvents DailyGroup As System.Windows.Forms.GroupBox
     Friend WithEvents DailyIntervalUpDown As System.Windows.Forms.NumericUpDown
     Friend WithEvents IntervalLabel As System.Windows.Forms.Label
@@ -44,13 +44,13 @@ Partial Public Class TaskScheduleForm
     Friend WithEvents OnceDatePicker As System.Windows.Forms.DateTimePicker
     Friend WithEvents WeeklyGroup As System.Windows.Forms.GroupBox
     Friend WithEvents WeeksUpDown As System.Windows.Forms.NumericUpDown
-    Friend WithEvents MondayCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents TuesdayCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents WednesdayCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents ThursdayCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents FridayCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents SaturdayCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents SundayCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents MondayCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents WeekdayLabel As System.Windows.Forms.Label
     Friend WithEvents DayOfMonthLabel As System.Windows.Forms.Label
     Friend WithEvents MonthlyGroup As System.Windows.Forms.GroupBox
@@ -65,7 +65,7 @@ Partial Public Class TaskScheduleForm
     Friend WithEvents StartDatePicker As System.Windows.Forms.DateTimePicker
     Friend WithEvents StartLabel As System.Windows.Forms.Label
     Friend WithEvents FrequencyComboBox As System.Windows.Forms.ComboBox
-    Friend WithEvents EndLabel As System.Windows.Forms.Label
+    Friend WithEvents ScheduleTaskLabel As System.Windows.Forms.Label
     Friend WithEvents AdvancedButton As System.Windows.Forms.Button
     Friend WithEvents NoteLabel As System.Windows.Forms.Label
 

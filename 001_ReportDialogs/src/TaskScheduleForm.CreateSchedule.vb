@@ -97,8 +97,8 @@ Partial Public Class TaskScheduleForm
                         ' Account and runner settings are written only when both the user name and
                         ' the password are non-empty. Otherwise the task keeps whatever account it
                         ' already has.
-                        If DetailsTextBox.Text <> "" And ScheduleOptions.Password <> "" Then
-                            task.account = DetailsTextBox.Text
+                        If RunAsTextBox.Text <> "" And ScheduleOptions.Password <> "" Then
+                            task.account = RunAsTextBox.Text
                             task.Password = ScheduleOptions.Password
                             task.ApplicationName = """" & runnerPath & """"
                             If runNow = False Then
@@ -188,8 +188,8 @@ Partial Public Class TaskScheduleForm
                             End Select
                             ' These settings are written again after the schedule changes so that
                             ' the final save carries them too.
-                            If DetailsTextBox.Text <> "" And ScheduleOptions.Password <> "" Then
-                                task.account = DetailsTextBox.Text
+                            If RunAsTextBox.Text <> "" And ScheduleOptions.Password <> "" Then
+                                task.account = RunAsTextBox.Text
                                 task.Password = ScheduleOptions.Password
                                 task.ApplicationName = """" & runnerPath & """"
                                 If runNow = False Then
@@ -254,12 +254,12 @@ ErrorHandler:
             End If
 
             If isValid = True Then
-                If DetailsTextBox.Text = "" Then
+                If RunAsTextBox.Text = "" Then
                     MsgBox("User Name should not be empty.", MsgBoxStyle.Information, AppGlobals.AppInfo.Title)
                     isValid = False
                 ElseIf ScheduleOptions.Password = "" Then
                     If _isEditing Then
-                        If _accountName <> DetailsTextBox.Text Then
+                        If _accountName <> RunAsTextBox.Text Then
                             If ShowPasswordDialog() = DialogResult.Cancel Then
                                 isValid = False
                             End If

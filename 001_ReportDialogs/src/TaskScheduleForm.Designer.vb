@@ -15,17 +15,17 @@ Partial Class TaskScheduleForm
         Me.StartDatePicker = New System.Windows.Forms.DateTimePicker
         Me.StartLabel = New System.Windows.Forms.Label
         Me.FrequencyComboBox = New System.Windows.Forms.ComboBox
-        Me.EndLabel = New System.Windows.Forms.Label
+        Me.ScheduleTaskLabel = New System.Windows.Forms.Label
         Me.AdvancedButton = New System.Windows.Forms.Button
         Me.TimeGroup = New System.Windows.Forms.GroupBox
-        Me.StartDateLabel = New System.Windows.Forms.Label
+        Me.ReportSettingsLabel = New System.Windows.Forms.Label
         Me.FrequencyGroup = New System.Windows.Forms.GroupBox
-        Me.TaskNameLabel = New System.Windows.Forms.Label
+        Me.RunAsLabel = New System.Windows.Forms.Label
         Me.TaskNameTextBox = New System.Windows.Forms.TextBox
-        Me.ScheduleLabel = New System.Windows.Forms.Label
-        Me.DetailsTextBox = New System.Windows.Forms.TextBox
-        Me.SecondaryButton = New System.Windows.Forms.Button
-        Me.RecurrenceLabel = New System.Windows.Forms.Label
+        Me.TaskNameLabel = New System.Windows.Forms.Label
+        Me.RunAsTextBox = New System.Windows.Forms.TextBox
+        Me.SetPasswordButton = New System.Windows.Forms.Button
+        Me.RunAsExampleLabel = New System.Windows.Forms.Label
         Me.WhenIdleGroup = New System.Windows.Forms.GroupBox
         Me.IdleMinutesUpDown = New System.Windows.Forms.NumericUpDown
         Me.IdleLabel = New System.Windows.Forms.Label
@@ -35,13 +35,13 @@ Partial Class TaskScheduleForm
         Me.OnceDatePicker = New System.Windows.Forms.DateTimePicker
         Me.WeeklyGroup = New System.Windows.Forms.GroupBox
         Me.WeeksUpDown = New System.Windows.Forms.NumericUpDown
-        Me.MondayCheckBox = New System.Windows.Forms.CheckBox
         Me.TuesdayCheckBox = New System.Windows.Forms.CheckBox
         Me.WednesdayCheckBox = New System.Windows.Forms.CheckBox
         Me.ThursdayCheckBox = New System.Windows.Forms.CheckBox
         Me.FridayCheckBox = New System.Windows.Forms.CheckBox
         Me.SaturdayCheckBox = New System.Windows.Forms.CheckBox
         Me.SundayCheckBox = New System.Windows.Forms.CheckBox
+        Me.MondayCheckBox = New System.Windows.Forms.CheckBox
         Me.WeekdayLabel = New System.Windows.Forms.Label
         Me.DayOfMonthLabel = New System.Windows.Forms.Label
         Me.MonthlyGroup = New System.Windows.Forms.GroupBox
@@ -58,18 +58,18 @@ Partial Class TaskScheduleForm
         Me.IntervalLabel = New System.Windows.Forms.Label
         Me.DaysLabel = New System.Windows.Forms.Label
         Me.ContentPanel = New System.Windows.Forms.Panel
-        Me.FrequencyLabel = New System.Windows.Forms.Label
+        Me.DescriptionLabel = New System.Windows.Forms.Label
         Me.InfoIcon = New System.Windows.Forms.PictureBox
         Me.WarningIcon = New System.Windows.Forms.PictureBox
         Me.ButtonPanel = New System.Windows.Forms.Panel
         Me.SettingsGroup = New System.Windows.Forms.GroupBox
-        Me.AddButton = New System.Windows.Forms.Button
-        Me.OptionsButton = New System.Windows.Forms.Button
+        Me.CancelTaskButton = New System.Windows.Forms.Button
+        Me.OkButton = New System.Windows.Forms.Button
         Me.TaskGrid = New System.Windows.Forms.DataGridView
-        Me.BrowseButton = New System.Windows.Forms.Button
+        Me.AddButton = New System.Windows.Forms.Button
         Me.EditButton = New System.Windows.Forms.Button
         Me.RemoveButton = New System.Windows.Forms.Button
-        Me.ScheduleButton = New System.Windows.Forms.Button
+        Me.ViewReportButton = New System.Windows.Forms.Button
         Me.MainPanel.SuspendLayout()
         Me.WhenIdleGroup.SuspendLayout()
         CType(Me.IdleMinutesUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -93,17 +93,17 @@ Partial Class TaskScheduleForm
         Me.MainPanel.Controls.Add(Me.StartDatePicker)
         Me.MainPanel.Controls.Add(Me.StartLabel)
         Me.MainPanel.Controls.Add(Me.FrequencyComboBox)
-        Me.MainPanel.Controls.Add(Me.EndLabel)
+        Me.MainPanel.Controls.Add(Me.ScheduleTaskLabel)
         Me.MainPanel.Controls.Add(Me.AdvancedButton)
         Me.MainPanel.Controls.Add(Me.TimeGroup)
-        Me.MainPanel.Controls.Add(Me.StartDateLabel)
+        Me.MainPanel.Controls.Add(Me.ReportSettingsLabel)
         Me.MainPanel.Controls.Add(Me.FrequencyGroup)
-        Me.MainPanel.Controls.Add(Me.TaskNameLabel)
+        Me.MainPanel.Controls.Add(Me.RunAsLabel)
         Me.MainPanel.Controls.Add(Me.TaskNameTextBox)
-        Me.MainPanel.Controls.Add(Me.ScheduleLabel)
-        Me.MainPanel.Controls.Add(Me.DetailsTextBox)
-        Me.MainPanel.Controls.Add(Me.SecondaryButton)
-        Me.MainPanel.Controls.Add(Me.RecurrenceLabel)
+        Me.MainPanel.Controls.Add(Me.TaskNameLabel)
+        Me.MainPanel.Controls.Add(Me.RunAsTextBox)
+        Me.MainPanel.Controls.Add(Me.SetPasswordButton)
+        Me.MainPanel.Controls.Add(Me.RunAsExampleLabel)
         Me.MainPanel.Controls.Add(Me.WhenIdleGroup)
         Me.MainPanel.Controls.Add(Me.OnceGroup)
         Me.MainPanel.Controls.Add(Me.WeeklyGroup)
@@ -165,19 +165,19 @@ Partial Class TaskScheduleForm
         Me.FrequencyComboBox.Size = New System.Drawing.Size(162, 22)
         Me.FrequencyComboBox.TabIndex = 7
         '
-        'EndLabel
+        'ScheduleTaskLabel
         '
-        Me.EndLabel.AutoSize = True
-        Me.EndLabel.BackColor = System.Drawing.Color.Transparent
-        Me.EndLabel.Cursor = System.Windows.Forms.Cursors.Default
-        Me.EndLabel.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.EndLabel.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.EndLabel.Location = New System.Drawing.Point(15, 79)
-        Me.EndLabel.Name = "Label9"
-        Me.EndLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.EndLabel.Size = New System.Drawing.Size(78, 14)
-        Me.EndLabel.TabIndex = 6
-        Me.EndLabel.Text = "&Schedule task:"
+        Me.ScheduleTaskLabel.AutoSize = True
+        Me.ScheduleTaskLabel.BackColor = System.Drawing.Color.Transparent
+        Me.ScheduleTaskLabel.Cursor = System.Windows.Forms.Cursors.Default
+        Me.ScheduleTaskLabel.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ScheduleTaskLabel.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.ScheduleTaskLabel.Location = New System.Drawing.Point(15, 79)
+        Me.ScheduleTaskLabel.Name = "Label9"
+        Me.ScheduleTaskLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.ScheduleTaskLabel.Size = New System.Drawing.Size(78, 14)
+        Me.ScheduleTaskLabel.TabIndex = 6
+        Me.ScheduleTaskLabel.Text = "&Schedule task:"
         '
         'AdvancedButton
         '
@@ -202,19 +202,19 @@ Partial Class TaskScheduleForm
         Me.TimeGroup.TabIndex = 0
         Me.TimeGroup.TabStop = False
         '
-        'StartDateLabel
+        'ReportSettingsLabel
         '
-        Me.StartDateLabel.AutoSize = True
-        Me.StartDateLabel.BackColor = System.Drawing.Color.Transparent
-        Me.StartDateLabel.Cursor = System.Windows.Forms.Cursors.Default
-        Me.StartDateLabel.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.StartDateLabel.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.StartDateLabel.Location = New System.Drawing.Point(11, 207)
-        Me.StartDateLabel.Name = "lblReportSettings"
-        Me.StartDateLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.StartDateLabel.Size = New System.Drawing.Size(96, 14)
-        Me.StartDateLabel.TabIndex = 14
-        Me.StartDateLabel.Text = "Report Settings:"
+        Me.ReportSettingsLabel.AutoSize = True
+        Me.ReportSettingsLabel.BackColor = System.Drawing.Color.Transparent
+        Me.ReportSettingsLabel.Cursor = System.Windows.Forms.Cursors.Default
+        Me.ReportSettingsLabel.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ReportSettingsLabel.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.ReportSettingsLabel.Location = New System.Drawing.Point(11, 207)
+        Me.ReportSettingsLabel.Name = "lblReportSettings"
+        Me.ReportSettingsLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.ReportSettingsLabel.Size = New System.Drawing.Size(96, 14)
+        Me.ReportSettingsLabel.TabIndex = 14
+        Me.ReportSettingsLabel.Text = "Report Settings:"
         '
         'FrequencyGroup
         '
@@ -225,15 +225,15 @@ Partial Class TaskScheduleForm
         Me.FrequencyGroup.TabIndex = 7
         Me.FrequencyGroup.TabStop = False
         '
-        'TaskNameLabel
+        'RunAsLabel
         '
-        Me.TaskNameLabel.AutoSize = True
-        Me.TaskNameLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TaskNameLabel.Location = New System.Drawing.Point(15, 32)
-        Me.TaskNameLabel.Name = "lblRunAs"
-        Me.TaskNameLabel.Size = New System.Drawing.Size(44, 13)
-        Me.TaskNameLabel.TabIndex = 3
-        Me.TaskNameLabel.Text = "&Run as:"
+        Me.RunAsLabel.AutoSize = True
+        Me.RunAsLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RunAsLabel.Location = New System.Drawing.Point(15, 32)
+        Me.RunAsLabel.Name = "lblRunAs"
+        Me.RunAsLabel.Size = New System.Drawing.Size(44, 13)
+        Me.RunAsLabel.TabIndex = 3
+        Me.RunAsLabel.Text = "&Run as:"
         '
         'TaskNameTextBox
         '
@@ -249,62 +249,62 @@ Partial Class TaskScheduleForm
         Me.TaskNameTextBox.Size = New System.Drawing.Size(332, 20)
         Me.TaskNameTextBox.TabIndex = 2
         '
-        'ScheduleLabel
+        'TaskNameLabel
         '
-        Me.ScheduleLabel.AutoSize = True
-        Me.ScheduleLabel.BackColor = System.Drawing.Color.Transparent
-        Me.ScheduleLabel.Cursor = System.Windows.Forms.Cursors.Default
-        Me.ScheduleLabel.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ScheduleLabel.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.ScheduleLabel.Location = New System.Drawing.Point(14, 9)
-        Me.ScheduleLabel.Name = "LblTaskName"
-        Me.ScheduleLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.ScheduleLabel.Size = New System.Drawing.Size(74, 14)
-        Me.ScheduleLabel.TabIndex = 1
-        Me.ScheduleLabel.Text = "Tas&k name: "
+        Me.TaskNameLabel.AutoSize = True
+        Me.TaskNameLabel.BackColor = System.Drawing.Color.Transparent
+        Me.TaskNameLabel.Cursor = System.Windows.Forms.Cursors.Default
+        Me.TaskNameLabel.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TaskNameLabel.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.TaskNameLabel.Location = New System.Drawing.Point(14, 9)
+        Me.TaskNameLabel.Name = "LblTaskName"
+        Me.TaskNameLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.TaskNameLabel.Size = New System.Drawing.Size(74, 14)
+        Me.TaskNameLabel.TabIndex = 1
+        Me.TaskNameLabel.Text = "Tas&k name: "
         '
-        'DetailsTextBox
+        'RunAsTextBox
         '
-        Me.DetailsTextBox.AcceptsReturn = True
-        Me.DetailsTextBox.BackColor = System.Drawing.SystemColors.Window
-        Me.DetailsTextBox.Cursor = System.Windows.Forms.Cursors.IBeam
-        Me.DetailsTextBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.DetailsTextBox.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.DetailsTextBox.Location = New System.Drawing.Point(88, 30)
-        Me.DetailsTextBox.MaxLength = 0
-        Me.DetailsTextBox.Name = "txtRunas"
-        Me.DetailsTextBox.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.DetailsTextBox.Size = New System.Drawing.Size(332, 20)
-        Me.DetailsTextBox.TabIndex = 4
-        Me.DetailsTextBox.Text = "EXAMPLE\Administrator"
+        Me.RunAsTextBox.AcceptsReturn = True
+        Me.RunAsTextBox.BackColor = System.Drawing.SystemColors.Window
+        Me.RunAsTextBox.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.RunAsTextBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RunAsTextBox.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.RunAsTextBox.Location = New System.Drawing.Point(88, 30)
+        Me.RunAsTextBox.MaxLength = 0
+        Me.RunAsTextBox.Name = "txtRunas"
+        Me.RunAsTextBox.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.RunAsTextBox.Size = New System.Drawing.Size(332, 20)
+        Me.RunAsTextBox.TabIndex = 4
+        Me.RunAsTextBox.Text = "EXAMPLE\Administrator"
         '
-        'SecondaryButton
+        'SetPasswordButton
         '
-        Me.SecondaryButton.BackColor = System.Drawing.SystemColors.Control
-        Me.SecondaryButton.Cursor = System.Windows.Forms.Cursors.Default
-        Me.SecondaryButton.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.SecondaryButton.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.SecondaryButton.Location = New System.Drawing.Point(426, 30)
-        Me.SecondaryButton.Name = "cmdSetpassword"
-        Me.SecondaryButton.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.SecondaryButton.Size = New System.Drawing.Size(99, 24)
-        Me.SecondaryButton.TabIndex = 5
-        Me.SecondaryButton.Text = "Set &Password..."
-        Me.SecondaryButton.UseVisualStyleBackColor = False
+        Me.SetPasswordButton.BackColor = System.Drawing.SystemColors.Control
+        Me.SetPasswordButton.Cursor = System.Windows.Forms.Cursors.Default
+        Me.SetPasswordButton.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.SetPasswordButton.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.SetPasswordButton.Location = New System.Drawing.Point(426, 30)
+        Me.SetPasswordButton.Name = "cmdSetpassword"
+        Me.SetPasswordButton.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.SetPasswordButton.Size = New System.Drawing.Size(99, 24)
+        Me.SetPasswordButton.TabIndex = 5
+        Me.SetPasswordButton.Text = "Set &Password..."
+        Me.SetPasswordButton.UseVisualStyleBackColor = False
         '
-        'RecurrenceLabel
+        'RunAsExampleLabel
         '
-        Me.RecurrenceLabel.AutoSize = True
-        Me.RecurrenceLabel.BackColor = System.Drawing.SystemColors.Control
-        Me.RecurrenceLabel.Cursor = System.Windows.Forms.Cursors.Default
-        Me.RecurrenceLabel.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.RecurrenceLabel.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.RecurrenceLabel.Location = New System.Drawing.Point(82, 52)
-        Me.RecurrenceLabel.Name = "Label17"
-        Me.RecurrenceLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.RecurrenceLabel.Size = New System.Drawing.Size(139, 14)
-        Me.RecurrenceLabel.TabIndex = 6
-        Me.RecurrenceLabel.Text = "(Domain Name\ User Name)"
+        Me.RunAsExampleLabel.AutoSize = True
+        Me.RunAsExampleLabel.BackColor = System.Drawing.SystemColors.Control
+        Me.RunAsExampleLabel.Cursor = System.Windows.Forms.Cursors.Default
+        Me.RunAsExampleLabel.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RunAsExampleLabel.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.RunAsExampleLabel.Location = New System.Drawing.Point(82, 52)
+        Me.RunAsExampleLabel.Name = "Label17"
+        Me.RunAsExampleLabel.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.RunAsExampleLabel.Size = New System.Drawing.Size(139, 14)
+        Me.RunAsExampleLabel.TabIndex = 6
+        Me.RunAsExampleLabel.Text = "(Domain Name\ User Name)"
         '
         'WhenIdleGroup
         '
@@ -404,13 +404,13 @@ Partial Class TaskScheduleForm
         '
         Me.WeeklyGroup.BackColor = System.Drawing.SystemColors.Control
         Me.WeeklyGroup.Controls.Add(Me.WeeksUpDown)
-        Me.WeeklyGroup.Controls.Add(Me.MondayCheckBox)
         Me.WeeklyGroup.Controls.Add(Me.TuesdayCheckBox)
         Me.WeeklyGroup.Controls.Add(Me.WednesdayCheckBox)
         Me.WeeklyGroup.Controls.Add(Me.ThursdayCheckBox)
         Me.WeeklyGroup.Controls.Add(Me.FridayCheckBox)
         Me.WeeklyGroup.Controls.Add(Me.SaturdayCheckBox)
         Me.WeeklyGroup.Controls.Add(Me.SundayCheckBox)
+        Me.WeeklyGroup.Controls.Add(Me.MondayCheckBox)
         Me.WeeklyGroup.Controls.Add(Me.WeekdayLabel)
         Me.WeeklyGroup.Controls.Add(Me.DayOfMonthLabel)
         Me.WeeklyGroup.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -434,32 +434,18 @@ Partial Class TaskScheduleForm
         Me.WeeksUpDown.TabIndex = 18
         Me.WeeksUpDown.Value = New Decimal(New Integer() {1, 0, 0, 0})
         '
-        'MondayCheckBox
-        '
-        Me.MondayCheckBox.BackColor = System.Drawing.SystemColors.Control
-        Me.MondayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
-        Me.MondayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MondayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.MondayCheckBox.Location = New System.Drawing.Point(189, 40)
-        Me.MondayCheckBox.Name = "chkTuesday"
-        Me.MondayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.MondayCheckBox.Size = New System.Drawing.Size(51, 16)
-        Me.MondayCheckBox.TabIndex = 20
-        Me.MondayCheckBox.Text = "Tue"
-        Me.MondayCheckBox.UseVisualStyleBackColor = False
-        '
         'TuesdayCheckBox
         '
         Me.TuesdayCheckBox.BackColor = System.Drawing.SystemColors.Control
         Me.TuesdayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
         Me.TuesdayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TuesdayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.TuesdayCheckBox.Location = New System.Drawing.Point(189, 58)
-        Me.TuesdayCheckBox.Name = "chkWednessday"
+        Me.TuesdayCheckBox.Location = New System.Drawing.Point(189, 40)
+        Me.TuesdayCheckBox.Name = "chkTuesday"
         Me.TuesdayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.TuesdayCheckBox.Size = New System.Drawing.Size(51, 15)
-        Me.TuesdayCheckBox.TabIndex = 21
-        Me.TuesdayCheckBox.Text = "Wed"
+        Me.TuesdayCheckBox.Size = New System.Drawing.Size(51, 16)
+        Me.TuesdayCheckBox.TabIndex = 20
+        Me.TuesdayCheckBox.Text = "Tue"
         Me.TuesdayCheckBox.UseVisualStyleBackColor = False
         '
         'WednesdayCheckBox
@@ -468,12 +454,12 @@ Partial Class TaskScheduleForm
         Me.WednesdayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
         Me.WednesdayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.WednesdayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.WednesdayCheckBox.Location = New System.Drawing.Point(253, 22)
-        Me.WednesdayCheckBox.Name = "chkThursday"
+        Me.WednesdayCheckBox.Location = New System.Drawing.Point(189, 58)
+        Me.WednesdayCheckBox.Name = "chkWednessday"
         Me.WednesdayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.WednesdayCheckBox.Size = New System.Drawing.Size(51, 16)
-        Me.WednesdayCheckBox.TabIndex = 22
-        Me.WednesdayCheckBox.Text = "Thu"
+        Me.WednesdayCheckBox.Size = New System.Drawing.Size(51, 15)
+        Me.WednesdayCheckBox.TabIndex = 21
+        Me.WednesdayCheckBox.Text = "Wed"
         Me.WednesdayCheckBox.UseVisualStyleBackColor = False
         '
         'ThursdayCheckBox
@@ -482,12 +468,12 @@ Partial Class TaskScheduleForm
         Me.ThursdayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
         Me.ThursdayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ThursdayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.ThursdayCheckBox.Location = New System.Drawing.Point(253, 40)
-        Me.ThursdayCheckBox.Name = "chkFriday"
+        Me.ThursdayCheckBox.Location = New System.Drawing.Point(253, 22)
+        Me.ThursdayCheckBox.Name = "chkThursday"
         Me.ThursdayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ThursdayCheckBox.Size = New System.Drawing.Size(51, 16)
-        Me.ThursdayCheckBox.TabIndex = 23
-        Me.ThursdayCheckBox.Text = "Fri"
+        Me.ThursdayCheckBox.TabIndex = 22
+        Me.ThursdayCheckBox.Text = "Thu"
         Me.ThursdayCheckBox.UseVisualStyleBackColor = False
         '
         'FridayCheckBox
@@ -496,12 +482,12 @@ Partial Class TaskScheduleForm
         Me.FridayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
         Me.FridayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.FridayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.FridayCheckBox.Location = New System.Drawing.Point(253, 58)
-        Me.FridayCheckBox.Name = "chkSaturday"
+        Me.FridayCheckBox.Location = New System.Drawing.Point(253, 40)
+        Me.FridayCheckBox.Name = "chkFriday"
         Me.FridayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.FridayCheckBox.Size = New System.Drawing.Size(51, 15)
-        Me.FridayCheckBox.TabIndex = 24
-        Me.FridayCheckBox.Text = "Sat"
+        Me.FridayCheckBox.Size = New System.Drawing.Size(51, 16)
+        Me.FridayCheckBox.TabIndex = 23
+        Me.FridayCheckBox.Text = "Fri"
         Me.FridayCheckBox.UseVisualStyleBackColor = False
         '
         'SaturdayCheckBox
@@ -510,29 +496,43 @@ Partial Class TaskScheduleForm
         Me.SaturdayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
         Me.SaturdayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.SaturdayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.SaturdayCheckBox.Location = New System.Drawing.Point(317, 23)
-        Me.SaturdayCheckBox.Name = "chkSunday"
+        Me.SaturdayCheckBox.Location = New System.Drawing.Point(253, 58)
+        Me.SaturdayCheckBox.Name = "chkSaturday"
         Me.SaturdayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.SaturdayCheckBox.Size = New System.Drawing.Size(51, 16)
-        Me.SaturdayCheckBox.TabIndex = 25
-        Me.SaturdayCheckBox.Text = "Sun"
+        Me.SaturdayCheckBox.Size = New System.Drawing.Size(51, 15)
+        Me.SaturdayCheckBox.TabIndex = 24
+        Me.SaturdayCheckBox.Text = "Sat"
         Me.SaturdayCheckBox.UseVisualStyleBackColor = False
         '
         'SundayCheckBox
         '
         Me.SundayCheckBox.BackColor = System.Drawing.SystemColors.Control
-        Me.SundayCheckBox.Checked = True
-        Me.SundayCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
         Me.SundayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
         Me.SundayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.SundayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.SundayCheckBox.Location = New System.Drawing.Point(189, 22)
-        Me.SundayCheckBox.Name = "chkMonday"
+        Me.SundayCheckBox.Location = New System.Drawing.Point(317, 23)
+        Me.SundayCheckBox.Name = "chkSunday"
         Me.SundayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.SundayCheckBox.Size = New System.Drawing.Size(51, 16)
-        Me.SundayCheckBox.TabIndex = 19
-        Me.SundayCheckBox.Text = "Mon"
+        Me.SundayCheckBox.TabIndex = 25
+        Me.SundayCheckBox.Text = "Sun"
         Me.SundayCheckBox.UseVisualStyleBackColor = False
+        '
+        'MondayCheckBox
+        '
+        Me.MondayCheckBox.BackColor = System.Drawing.SystemColors.Control
+        Me.MondayCheckBox.Checked = True
+        Me.MondayCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.MondayCheckBox.Cursor = System.Windows.Forms.Cursors.Default
+        Me.MondayCheckBox.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.MondayCheckBox.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.MondayCheckBox.Location = New System.Drawing.Point(189, 22)
+        Me.MondayCheckBox.Name = "chkMonday"
+        Me.MondayCheckBox.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.MondayCheckBox.Size = New System.Drawing.Size(51, 16)
+        Me.MondayCheckBox.TabIndex = 19
+        Me.MondayCheckBox.Text = "Mon"
+        Me.MondayCheckBox.UseVisualStyleBackColor = False
         '
         'WeekdayLabel
         '
@@ -755,7 +755,7 @@ Partial Class TaskScheduleForm
         '
         'ContentPanel
         '
-        Me.ContentPanel.Controls.Add(Me.FrequencyLabel)
+        Me.ContentPanel.Controls.Add(Me.DescriptionLabel)
         Me.ContentPanel.Controls.Add(Me.InfoIcon)
         Me.ContentPanel.Controls.Add(Me.WarningIcon)
         Me.ContentPanel.Dock = System.Windows.Forms.DockStyle.Top
@@ -764,15 +764,15 @@ Partial Class TaskScheduleForm
         Me.ContentPanel.Size = New System.Drawing.Size(654, 42)
         Me.ContentPanel.TabIndex = 0
         '
-        'FrequencyLabel
+        'DescriptionLabel
         '
-        Me.FrequencyLabel.BackColor = System.Drawing.Color.White
-        Me.FrequencyLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.FrequencyLabel.Location = New System.Drawing.Point(51, 7)
-        Me.FrequencyLabel.Name = "lblDescription"
-        Me.FrequencyLabel.Size = New System.Drawing.Size(581, 30)
-        Me.FrequencyLabel.TabIndex = 0
-        Me.FrequencyLabel.Text = resources.GetString("lblDescription.Text")
+        Me.DescriptionLabel.BackColor = System.Drawing.Color.White
+        Me.DescriptionLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DescriptionLabel.Location = New System.Drawing.Point(51, 7)
+        Me.DescriptionLabel.Name = "lblDescription"
+        Me.DescriptionLabel.Size = New System.Drawing.Size(581, 30)
+        Me.DescriptionLabel.TabIndex = 0
+        Me.DescriptionLabel.Text = resources.GetString("lblDescription.Text")
         '
         'InfoIcon
         '
@@ -800,8 +800,8 @@ Partial Class TaskScheduleForm
         'ButtonPanel
         '
         Me.ButtonPanel.Controls.Add(Me.SettingsGroup)
-        Me.ButtonPanel.Controls.Add(Me.AddButton)
-        Me.ButtonPanel.Controls.Add(Me.OptionsButton)
+        Me.ButtonPanel.Controls.Add(Me.CancelTaskButton)
+        Me.ButtonPanel.Controls.Add(Me.OkButton)
         Me.ButtonPanel.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.ButtonPanel.Location = New System.Drawing.Point(0, 460)
         Me.ButtonPanel.Name = "BottonPanel"
@@ -817,23 +817,23 @@ Partial Class TaskScheduleForm
         Me.SettingsGroup.TabIndex = 0
         Me.SettingsGroup.TabStop = False
         '
-        'AddButton
+        'CancelTaskButton
         '
-        Me.AddButton.Location = New System.Drawing.Point(574, 9)
-        Me.AddButton.Name = "cmdCancel"
-        Me.AddButton.Size = New System.Drawing.Size(75, 23)
-        Me.AddButton.TabIndex = 101
-        Me.AddButton.Text = "&Cancel"
-        Me.AddButton.UseVisualStyleBackColor = True
+        Me.CancelTaskButton.Location = New System.Drawing.Point(574, 9)
+        Me.CancelTaskButton.Name = "cmdCancel"
+        Me.CancelTaskButton.Size = New System.Drawing.Size(75, 23)
+        Me.CancelTaskButton.TabIndex = 101
+        Me.CancelTaskButton.Text = "&Cancel"
+        Me.CancelTaskButton.UseVisualStyleBackColor = True
         '
-        'OptionsButton
+        'OkButton
         '
-        Me.OptionsButton.Location = New System.Drawing.Point(493, 9)
-        Me.OptionsButton.Name = "cmdOK"
-        Me.OptionsButton.Size = New System.Drawing.Size(75, 23)
-        Me.OptionsButton.TabIndex = 100
-        Me.OptionsButton.Text = "&OK"
-        Me.OptionsButton.UseVisualStyleBackColor = True
+        Me.OkButton.Location = New System.Drawing.Point(493, 9)
+        Me.OkButton.Name = "cmdOK"
+        Me.OkButton.Size = New System.Drawing.Size(75, 23)
+        Me.OkButton.TabIndex = 100
+        Me.OkButton.Text = "&OK"
+        Me.OkButton.UseVisualStyleBackColor = True
         '
         'TaskGrid
         '
@@ -879,16 +879,16 @@ Partial Class TaskScheduleForm
         Me.TaskGrid.Size = New System.Drawing.Size(619, 159)
         Me.TaskGrid.TabIndex = 32
         '
-        'BrowseButton
+        'AddButton
         '
-        Me.BrowseButton.Image = CType(resources.GetObject("cmdAdd.Image"), System.Drawing.Image)
-        Me.BrowseButton.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        Me.BrowseButton.Location = New System.Drawing.Point(430, 431)
-        Me.BrowseButton.Name = "cmdAdd"
-        Me.BrowseButton.Size = New System.Drawing.Size(66, 23)
-        Me.BrowseButton.TabIndex = 34
-        Me.BrowseButton.Text = " &Add"
-        Me.BrowseButton.UseVisualStyleBackColor = True
+        Me.AddButton.Image = CType(resources.GetObject("cmdAdd.Image"), System.Drawing.Image)
+        Me.AddButton.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.AddButton.Location = New System.Drawing.Point(430, 431)
+        Me.AddButton.Name = "cmdAdd"
+        Me.AddButton.Size = New System.Drawing.Size(66, 23)
+        Me.AddButton.TabIndex = 34
+        Me.AddButton.Text = " &Add"
+        Me.AddButton.UseVisualStyleBackColor = True
         '
         'EditButton
         '
@@ -914,29 +914,29 @@ Partial Class TaskScheduleForm
         Me.RemoveButton.Text = "  &Delete"
         Me.RemoveButton.UseVisualStyleBackColor = True
         '
-        'ScheduleButton
+        'ViewReportButton
         '
-        Me.ScheduleButton.Enabled = False
-        Me.ScheduleButton.Image = CType(resources.GetObject("cmdViewReport.Image"), System.Drawing.Image)
-        Me.ScheduleButton.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        Me.ScheduleButton.Location = New System.Drawing.Point(16, 431)
-        Me.ScheduleButton.Name = "cmdViewReport"
-        Me.ScheduleButton.Size = New System.Drawing.Size(135, 23)
-        Me.ScheduleButton.TabIndex = 33
-        Me.ScheduleButton.Text = "Vie&w Report Settings"
-        Me.ScheduleButton.TextAlign = System.Drawing.ContentAlignment.MiddleRight
-        Me.ScheduleButton.UseVisualStyleBackColor = True
+        Me.ViewReportButton.Enabled = False
+        Me.ViewReportButton.Image = CType(resources.GetObject("cmdViewReport.Image"), System.Drawing.Image)
+        Me.ViewReportButton.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.ViewReportButton.Location = New System.Drawing.Point(16, 431)
+        Me.ViewReportButton.Name = "cmdViewReport"
+        Me.ViewReportButton.Size = New System.Drawing.Size(135, 23)
+        Me.ViewReportButton.TabIndex = 33
+        Me.ViewReportButton.Text = "Vie&w Report Settings"
+        Me.ViewReportButton.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.ViewReportButton.UseVisualStyleBackColor = True
         '
         'TaskScheduleForm
         '
-        Me.AcceptButton = Me.OptionsButton
+        Me.AcceptButton = Me.OkButton
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(654, 497)
-        Me.Controls.Add(Me.ScheduleButton)
+        Me.Controls.Add(Me.ViewReportButton)
         Me.Controls.Add(Me.RemoveButton)
         Me.Controls.Add(Me.EditButton)
-        Me.Controls.Add(Me.BrowseButton)
+        Me.Controls.Add(Me.AddButton)
         Me.Controls.Add(Me.TaskGrid)
         Me.Controls.Add(Me.ButtonPanel)
         Me.Controls.Add(Me.ContentPanel)

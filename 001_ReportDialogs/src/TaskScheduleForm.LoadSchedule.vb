@@ -29,7 +29,7 @@ Partial Public Class TaskScheduleForm
         Dim MonthlyDate As Object = Nothing
 
 
-        DetailsTextBox.Text = ""
+        RunAsTextBox.Text = ""
         TaskNameTextBox.ReadOnly = True
         TaskNameTextBox.BackColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.Control)
         ' Cleared so the check below reflects only the scheduler object creation.
@@ -67,9 +67,9 @@ Partial Public Class TaskScheduleForm
                     ' If the account read failed, this is empty. _accountName keeps that raw
                     ' value, while the text box falls back to the current user's domain and user
                     ' name.
-                    DetailsTextBox.Text = getACCOUNT_NAME
+                    RunAsTextBox.Text = getACCOUNT_NAME
                     _accountName = getACCOUNT_NAME
-                    If DetailsTextBox.Text = "" Then DetailsTextBox.Text = Environ("USERDOMAIN") & "\" & Environ("USERNAME")
+                    If RunAsTextBox.Text = "" Then RunAsTextBox.Text = Environ("USERDOMAIN") & "\" & Environ("USERNAME")
                     ' Schedule types 2 and 3 both map to combo index 2, the "Monthly" entry, and
                     ' the branch below tells them apart. Higher types shift down one, so type 4
                     ' gives index 3 and type 5 gives index 4.
@@ -175,13 +175,13 @@ Partial Public Class TaskScheduleForm
     '''  
     Private Sub CheckWeekdays(ByVal e As String)
         ' All boxes are cleared first so that days from an earlier load do not stay checked.
-        SaturdayCheckBox.Checked = False
         SundayCheckBox.Checked = False
         MondayCheckBox.Checked = False
         TuesdayCheckBox.Checked = False
         WednesdayCheckBox.Checked = False
         ThursdayCheckBox.Checked = False
         FridayCheckBox.Checked = False
+        SaturdayCheckBox.Checked = False
         ' One trailing space is removed so the last day name matches. For example, " | SUNDAY |
         ' MONDAY " splits into "", "SUNDAY" and "MONDAY", and the empty token matches nothing.
         If e.EndsWith(" ") Then e = Mid(e, 1, Len(e) - 1)
@@ -191,19 +191,19 @@ Partial Public Class TaskScheduleForm
         For index As Integer = 0 To UBound(splitarr)
             SplitItem = splitarr(index).ToString
             If SplitItem = "SUNDAY" Then
-                SaturdayCheckBox.Checked = True
-            ElseIf SplitItem = "MONDAY" Then
                 SundayCheckBox.Checked = True
-            ElseIf SplitItem = "TUESDAY" Then
+            ElseIf SplitItem = "MONDAY" Then
                 MondayCheckBox.Checked = True
-            ElseIf SplitItem = "WEDNESDAY" Then
+            ElseIf SplitItem = "TUESDAY" Then
                 TuesdayCheckBox.Checked = True
-            ElseIf SplitItem = "THURSDAY" Then
+            ElseIf SplitItem = "WEDNESDAY" Then
                 WednesdayCheckBox.Checked = True
-            ElseIf SplitItem = "FRIDAY" Then
+            ElseIf SplitItem = "THURSDAY" Then
                 ThursdayCheckBox.Checked = True
-            ElseIf SplitItem = "SATURDAY" Then
+            ElseIf SplitItem = "FRIDAY" Then
                 FridayCheckBox.Checked = True
+            ElseIf SplitItem = "SATURDAY" Then
+                SaturdayCheckBox.Checked = True
             End If
         Next
     End Sub
@@ -268,13 +268,13 @@ Partial Public Class TaskScheduleForm
     ''' Return Value:    none
     ''' Exceptions:      none
     ''' </summary>
-    Private Sub HandleCancelClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
+    Private Sub HandleCancelClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelTaskButton.Click
         ' When the form is shown as a dialog, this closes it through HandleFormClosing, which may
         ' ask for confirmation.
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
-    Private Sub HandleAddClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
+    Private Sub HandleAddClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
         ' Reset so that rows are copied back below only if the criteria dialog sets Result.
         AppState.Result = False
         Dim ObjCriteriaView As ArsCriteriaProperties
@@ -319,7 +319,7 @@ Partial Public Class TaskScheduleForm
         If TaskGrid.Rows.Count > 0 Then
             EditButton.Enabled = True
             RemoveButton.Enabled = True
-            ScheduleButton.Enabled = True
+            ViewReportButton.Enabled = True
         End If
 
     End Sub
@@ -332,7 +332,7 @@ Partial Public Class TaskScheduleForm
     ''' <summary>
     ''' Description:    This methid is used to prepare report in the task editor and jump to the reporting editor to view the report
     ''' </summary>
-    Private Sub HandleViewReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScheduleButton.Click
+    Private Sub HandleViewReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewReportButton.Click
         Try
             Dim obj_criteria_view As New TaskReportForm
 

@@ -15,11 +15,11 @@ Partial Public Class TaskScheduleForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnOkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionsButton.Click
+    Private Sub OnOkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
         Dim userName As String = ""
         Dim password As String = ""
         Dim databaseConnectionType As String = ""
-        Dim userAccount As String = Trim(DetailsTextBox.Text)
+        Dim userAccount As String = Trim(RunAsTextBox.Text)
         Dim connectionType As String = ""
         Dim windowsUsername As String = ""
         Dim Domain As String = ""
@@ -66,7 +66,7 @@ Partial Public Class TaskScheduleForm
             If (_isEditing = True) Then
                 ' The stored account name is compared with the untrimmed text box value, while
                 ' userAccount above is trimmed.
-                If _accountName <> DetailsTextBox.Text Then
+                If _accountName <> RunAsTextBox.Text Then
                     isDirty = True
                 Else
                     isDirty = False
@@ -149,7 +149,7 @@ Partial Public Class TaskScheduleForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnPasswordClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SecondaryButton.Click
+    Private Sub OnPasswordClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SetPasswordButton.Click
         ShowPasswordDialog()
     End Sub
 
@@ -489,7 +489,7 @@ Partial Public Class TaskScheduleForm
         EditButton.Enabled = enableFlag
         RemoveButton.Enabled = enableFlag
         ' The schedule button follows the same enabled state as edit and remove.
-        ScheduleButton.Enabled = enableFlag
+        ViewReportButton.Enabled = enableFlag
     End Sub
 
 #End Region

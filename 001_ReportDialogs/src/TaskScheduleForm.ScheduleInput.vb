@@ -59,25 +59,25 @@ Partial Public Class TaskScheduleForm
         Dim lDayString As String
         lDayString = ""
 
-        If SaturdayCheckBox.Checked Then
+        If SundayCheckBox.Checked Then
             lDayString &= "SUNDAY | "
         End If
-        If SundayCheckBox.Checked Then
+        If MondayCheckBox.Checked Then
             lDayString &= "MONDAY | "
         End If
-        If MondayCheckBox.Checked Then
+        If TuesdayCheckBox.Checked Then
             lDayString &= "TUESDAY | "
         End If
-        If TuesdayCheckBox.Checked Then
+        If WednesdayCheckBox.Checked Then
             lDayString &= "WEDNESDAY | "
         End If
-        If WednesdayCheckBox.Checked Then
+        If ThursdayCheckBox.Checked Then
             lDayString &= "THURSDAY | "
         End If
-        If ThursdayCheckBox.Checked Then
+        If FridayCheckBox.Checked Then
             lDayString &= "FRIDAY | "
         End If
-        If FridayCheckBox.Checked Then
+        If SaturdayCheckBox.Checked Then
             lDayString &= "SATURDAY | "
         End If
         ' Drops the trailing separator. For example, "SUNDAY | MONDAY | " becomes "SUNDAY |
@@ -160,13 +160,13 @@ Partial Public Class TaskScheduleForm
 
     Private Sub SetDefaultSchedule2()
         Try
-            DetailsTextBox.Text = Environ("USERDOMAIN") & "\" & Environ("USERNAME")
+            RunAsTextBox.Text = Environ("USERDOMAIN") & "\" & Environ("USERNAME")
             ' Starts five minutes ahead so the first run time is not already past when saved.
             StartDatePicker.Value = Now.AddMinutes(5)
             FrequencyComboBox.SelectedIndex = 0
             DailyIntervalUpDown.Value = 1
             WeeksUpDown.Value = 1
-            SundayCheckBox.CheckState = CheckState.Checked
+            MondayCheckBox.CheckState = CheckState.Checked
             DayOfMonthRadio.Checked = True
             DayNumberUpDown.Value = 1
             PeriodComboBox.SelectedIndex = 0
