@@ -293,6 +293,18 @@ Public Class CustomReportsTests
     End Sub
 
     <Fact>
+    Public Sub CheckNamesWarnsAndStaysOpenWhenChangeHasNoNamePicked()
+        Using dialog As New ReportDialogs.CheckNamesDialog("Ann Lee [ann@example.com];Anna Lee [anna@example.com];", "ann")
+            dialog.Show()
+            Find(Of ListBox)(dialog, "NameList").ClearSelected()
+            Find(Of RadioButton)(dialog, "ChangeOption").Checked = True
+            Find(Of Button)(dialog, "OkButton").PerformClick()
+            Assert.Equal({"You must select a name if you want to choose from the list below."}, messages)
+            Assert.NotEqual(DialogResult.OK, dialog.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScreensNothingElseOpensOpenWithTheirResources()
         For Each screen As Form In New Form() {New EmailSettingsForm(), New ReportDialogs.CheckNamesDialog("Ann Lee [ann@example.com];Anna Lee [anna@example.com]", "ann"), New EmailServerSettingsForm(),
                                                New DirectoryServerSettingsForm(), New LogFilePathSettingsForm(), New AuditSettingsForm()}

@@ -83,9 +83,9 @@ Public Class CheckNamesDialog
                         End If
                     End If
                 Else
-                    ' Execution continues after this message. The dialog still closes with OK,
-                    ' with UseChange True and ResolvedName left empty.
+                    ' Leaves the dialog open with no result so the user can pick a name.
                     MessageBox.Show("You must select a name if you want to choose from the list below.", AppPaths.AppPaths.GetAppIdentity().ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Exit Sub
                 End If
             ElseIf DeleteOption.Checked = True Then
                 'sets flag to false which indicates change to option is not selected
