@@ -159,6 +159,15 @@ Public Class QuickReportsTests
             groupBy.SelectedItem = "List Name"
             Assert.Equal("List Name", grid.Columns.Cast(Of DataGridViewColumn)().OrderBy(Function(c) c.DisplayIndex).First().Name)
         End Using
+        ' The workflow settings report shows the group-by panel too; its grouped column leads.
+        Using window As New ListForm()
+            window.ReportContext = ChooseReport(main, "LIST", "List Workflow Settings", 2, "http://localhost")
+            window.Show()
+            Pump(40)
+            Dim grid = Find(Of DataGridView)(window, "ListGrid")
+            Dim groupBy = Find(Of ComboBox)(window, "CmbGrpBy")
+            Assert.Equal(groupBy.Text, grid.Columns.Cast(Of DataGridViewColumn)().OrderBy(Function(c) c.DisplayIndex).First().Name)
+        End Using
     End Sub
 
     <Fact>

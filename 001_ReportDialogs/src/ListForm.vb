@@ -551,7 +551,7 @@ err1:
                              "Audit – Checked-In Items", "Audit – Checked-Out Items", _
                              "Audit – Deleted Items", "Audit – Restored Items", _
                              "Audit – Profile Changed", "List Activity", _
-                             "List Transaction", "List Workflow Status - Completed", _
+                             "List Transaction", "List Workflow Settings", "List Workflow Status - Completed", _
                              "List Workflow Status - In Progress", "List Workflow Status - Not Started", _
                             "List Workflow Status - Failed", "List Workflow Status - Error Occurred", _
                             "List Workflow Status - Canceled"
