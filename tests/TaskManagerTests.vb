@@ -176,6 +176,11 @@ Public Class TaskManagerTests
     <Fact>
     Public Sub CopyMakesASecondTaskWithTheSameReportsAndDeleteRemovesTaskSettingsAndJob()
         NewTask("Source", "Site Summary", "List Summary").Dispose()
+        ' Run when idle: 10 idle minutes, waiting up to 20, as the scheduler can set them.
+        Dim scheduler As Object = CreateObject("VSSSCHEDULEMGR.JobScheduler")
+        scheduler.EditTask("Source").EditSchedule(1).ScheduleType = 7
+        scheduler.EditTask("Source").SetTaskIdleTime(10, 20)
+        scheduler.SaveTask()
         Using manager As TaskManagerForm = OpenManager("Source")
             handlers(GetType(CopyTaskForm)) = CopyAs("Source copy", "CONTOSO\copier")
             ' The button that shows "Copy".
@@ -184,6 +189,9 @@ Public Class TaskManagerTests
             Assert.Equal(2, Rows("Source copy"))
             Assert.Contains("Source copy.job", Jobs())
             Assert.Equal("CONTOSO\copier", CStr(Job("Source copy").Account))
+            Dim minutes As Object = Nothing, deadline As Object = Nothing
+            Job("Source copy").GetTaskIdleTime(minutes, deadline)
+            Assert.Equal({10, 20}, {CInt(minutes), CInt(deadline)})
 
             ' The button that shows "Delete", on the selected task.
             manager.TasksTree.SelectedNode = manager.TasksTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Source")

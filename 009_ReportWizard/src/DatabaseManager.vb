@@ -524,6 +524,7 @@ Public Module DatabaseManager
                 End If
             End If
         Catch exp As Exception
+            retVal = False
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName, "SetTasksReportsExportSettings()", exp.Message)
         End Try
         Return retVal
@@ -1306,7 +1307,7 @@ Public Module DatabaseManager
                     Case 7
                         scheduleObj.ScheduleType = 7
                         val4 = icmObj.Action
-                        scheduleTask.SetTaskIdleTime(val4, val4)
+                        scheduleTask.SetTaskIdleTime(val4, icmObj.Target)
                 End Select
 
                 Select Case icmObj.StartTicks
