@@ -91,6 +91,27 @@ Public Class CollectorTests
         Assert.Equal(expected, Pairs(Rows(database, "LIST", "List Views"), "List Name", "View Name"))
     End Sub
 
+    ' A list's hits are those under its own folder, not under a folder whose name extends it.
+    <Fact>
+    Public Sub ListHitsCountTheHitsUnderEachListsOwnFolder()
+        UseFarm()
+        Dim archive As New XElement(RootWeb().Elements("List").Single(Function(l) CStr(l.Attribute("Title")) = "Announcements"))
+        archive.SetAttributeValue("ID", Guid.NewGuid().ToString())
+        archive.SetAttributeValue("Title", "Announcements Archive")
+        archive.SetAttributeValue("Url", "Lists/AnnouncementsArchive")
+        RootWeb().Add(archive)
+        For Each page As String In {"Lists/Announcements/AllItems.aspx", "Lists/AnnouncementsArchive/AllItems.aspx"}
+            RootWeb().Add(New XElement("Hit", New XAttribute("Url", page), New XAttribute("User", "CONTOSO\jane"), New XAttribute("Time", DateTime.UtcNow.AddDays(-1).ToString("s") & "Z")))
+        Next
+        _farm.Save(Environment.GetEnvironmentVariable("SHAREPOINT_FARM_FILE"))
+        Dim database As String = NewDatabase("LIST", "List Hits")
+        Collect(New ListReport(database, "LIST", 2, "http://localhost", "All", 30, True, False, "Task"), "List Hits")
+
+        Dim hits = Rows(database, "LIST", "List Hits").Rows.Cast(Of DataRow)().ToDictionary(Function(r) CStr(r("List Name")), Function(r) CInt(r("Total Hits")))
+        Assert.Equal(RootWeb().Elements("Hit").Count(Function(h) CStr(h.Attribute("Url")).StartsWith("Lists/Announcements/")), hits("Announcements"))
+        Assert.Equal(1, hits("Announcements Archive"))
+    End Sub
+
     <Fact>
     Public Sub SiteCollectorWritesEachGroupMemberWithTheGroupsPermissionLevel()
         UseFarm()

@@ -466,9 +466,9 @@ ErrLine:
         End If
 
 
-        ' Only entries whose decoded URL begins with the current list's root folder URL are
+        ' Only entries whose decoded URL is the current list's root folder URL or lies under it are
         ' stored. The comparison is case-sensitive, and all other entries are ignored.
-        If System.Web.HttpUtility.UrlDecode(CStr(SharePointHelper.ReplaceDbNullWithValue(url, True))).ToString.StartsWith(_currentList.RootFolder.ServerRelativeUrl) Then
+        If (System.Web.HttpUtility.UrlDecode(CStr(SharePointHelper.ReplaceDbNullWithValue(url, True))).ToString & "/").StartsWith(_currentList.RootFolder.ServerRelativeUrl & "/") Then
 
             Dim dr As DataRow
             dr = _reportTable.NewRow

@@ -310,8 +310,8 @@ ErrorHandler:
                 webTitle = String.Concat(currentItem.Item(1).ToString, "/", currentItem.Item(0).ToString)
                 webTitle = webTitle.ToLower()
                 ' The prefix match is case-insensitive. Root folder "Lists/Tasks" matches
-                ' "lists/tasks/allitems.aspx".
-                If webTitle.StartsWith(currentList.RootFolder.Url.ToLower()) Then
+                ' "lists/tasks/allitems.aspx" but not "lists/tasks2/allitems.aspx".
+                If webTitle.StartsWith(currentList.RootFolder.Url.ToLower() & "/") Then
                     Dim isRecentMonthItem As Boolean = False
                     ' There are two window modes: a rolling number of days, or the fixed MINDATE
                     ' to MAXDATE range. The default day count is used only when settings were not
