@@ -74,7 +74,7 @@ Public Class ServerSettingsForm
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ServerSettings", "cmdOK_Click()", ex.Message)
             processStatusUpdater.MarqueeStyle = False
-            processStatusUpdater = Nothing
+            processStatusUpdater = New ProcessStatusUpdater(False)
         End Try
     End Sub
 #End Region

@@ -125,7 +125,7 @@ Public Class SqlServerSettingsPage
         Catch ex As Exception
             Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SQLServerSettingsView", "Validate()", ex.Message)
             processStatusUpdater.MarqueeStyle = False
-            processStatusUpdater = Nothing
+            processStatusUpdater = New Pelvera.Office.Application.UI.ProcessStatusUpdater(False)
             Return False
         End Try
         Return True
