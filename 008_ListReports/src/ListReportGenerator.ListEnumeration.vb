@@ -62,8 +62,8 @@ Partial Public Class ListReportGenerator
                                 Case "List Visits"
                                     ' The web held from the previous list is closed and disposed
                                     ' before the current one replaces it, so only one web is kept
-                                    ' in _currentWeb at a time.
-                                    If Not (_currentWeb Is Nothing) Then
+                                    ' in _currentWeb at a time; the web being walked stays open.
+                                    If Not (_currentWeb Is Nothing) AndAlso _currentWeb IsNot myWeb Then
                                         _currentWeb.Close()
                                         _currentWeb.Dispose()
                                         _currentWeb = Nothing
@@ -166,7 +166,7 @@ Partial Public Class ListReportGenerator
                                             Case "List Hits"
                                                 WriteListHits(myWeb, myList)
                                             Case "List Visits"
-                                                If Not (_currentWeb Is Nothing) Then
+                                                If Not (_currentWeb Is Nothing) AndAlso _currentWeb IsNot myWeb Then
                                                     _currentWeb.Close()
                                                     _currentWeb.Dispose()
                                                     _currentWeb = Nothing
@@ -281,13 +281,6 @@ ErrorHandler:
             myList = myListEnum.Current
             If String.Compare(myList.RootFolder.Name, strListInternalName, True) = 0 Then
                 mySPListCollection = Nothing
-                ' When a match is found, the web passed in is closed and disposed before the list
-                ' is returned, so the caller must not use that web again.
-                If Not (myWeb Is Nothing) Then
-                    myWeb.Close()
-                    myWeb.Dispose()
-                    myWeb = Nothing
-                End If
                 Return myList
             End If
         End While
