@@ -291,9 +291,9 @@ Partial Public Class TaskManagerForm
 
 
     ''' <summary>
-    ''' Both times are reformatted as yyyyMMddHHmmss before filtering, so 14:05:09 contributes
-    ''' "140509". A blank end time falls back to LastRun. Text that does not parse as a date throws,
-    ''' is logged, and returns False.
+    ''' The run's history file is found by its start time, as the history grid finds it. Both times
+    ''' are written in the sortable form for the filter's date literals. A blank end time falls back
+    ''' to LastRun. Text that does not parse as a date throws, is logged, and returns False.
     ''' </summary>
     Private Function IsTaskActivityDetailsAvailable2(ByVal startTime As String, ByVal endTime As String) As Boolean
         Dim ds As DataSet = New DataSet()
@@ -301,21 +301,22 @@ Partial Public Class TaskManagerForm
         Dim Res As Boolean = False
         Try
             Dim parsedTime As Date = startTime
-            startTime = parsedTime.ToString("yyyyMMddHHmmss")
+            Dim historyFile As String = TaskHistoryPath & "\" & parsedTime.ToString("yyyyMMddhhmmss") & "\TaskHistory.xml"
+            startTime = parsedTime.ToString("s")
             If Trim(endTime) = "" Then
                 parsedTime = LastRun
             Else
                 parsedTime = endTime
             End If
-            endTime = parsedTime.ToString("yyyyMMddHHmmss")
+            endTime = parsedTime.ToString("s")
             ds.Tables.Add(TempTableHistory)
-            If File.Exists(TaskHistoryPath) Then
+            If File.Exists(historyFile) Then
                 AppPaths.DataTableSchemas.CreateTaskHistorySchema(TempTableHistory)
-                ds.ReadXml(TaskHistoryPath)
+                ds.ReadXml(historyFile)
                 TempTableHistory = ds.Tables("TaskHistory")
                 ' Single quotes in the task name are doubled so the name stays one literal inside
                 ' the Select filter.
-                For Each Rec As DataRow In TempTableHistory.Select("[Task Name] = '" & Replace(AppGlobals.AppInfo.CurrentTaskName, "'", "''") & "' AND CONVERT(varchar(25), [Start Time], 20) ='#" & startTime & "#' AND CONVERT(varchar(25), [End Time], 20) = '#" & endTime & "#'")
+                For Each Rec As DataRow In TempTableHistory.Select("[Task Name] = '" & Replace(AppGlobals.AppInfo.CurrentTaskName, "'", "''") & "' AND [Start Time] = #" & startTime & "# AND [End Time] = #" & endTime & "#")
                     ' Stops at the first matching row that has a report name. With no history file
                     ' the result stays False.
                     If Not IsDBNull(Rec("Report Name")) Then
