@@ -261,7 +261,7 @@ Public Class CustomReportWizard
     End Sub
 
     Public Sub UpdateNavigationAfterMove(ByVal canGoBack As Boolean, ByVal canGoNext As Boolean, ByVal ec As PageState) Handles currentPage.PageMoved
-        BackButton.Enabled = Not canGoNext
+        BackButton.Enabled = canGoBack
         NextButton.Enabled = canGoNext
     End Sub
 
