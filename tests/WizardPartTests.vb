@@ -269,6 +269,38 @@ Public Class WizardPartTests
     End Sub
 
     <Fact>
+    Public Sub ATaskNamedWithAnApostropheLoadsSavesAndDeletesOnlyItsOwnSettings()
+        AddReportTask("Jane's weekly")
+        Dim file As String = Path.Combine(root, "ARKSPSettings", "ReportSettings.xml")
+        Dim reports As DataSet = New DataSet()
+        reports.ReadXml(file)
+        reports.Tables("ReportSettings").Rows(1)("Criteria") = DBNull.Value
+        reports.WriteXml(file)
+
+        ' Load: the second URL has no filter of its own and takes none from the first.
+        Dim grid As DataGridView = TaskGrid()
+        DatabaseManager.CurrentTaskName = "Jane's weekly"
+        Assert.True(DatabaseManager.GetTaskDetailsFromDB2(grid))
+        Assert.Equal(2, grid.RowCount)
+        Assert.Equal("", grid.Rows(1).Cells("Criteria").Value)
+        ' Save, with a cell that holds a database null.
+        grid.Rows(1).Cells("GroupBy").Value = DBNull.Value
+        ReportManager.ReportTitle = "Jane's weekly"
+        ReportManager.TaskDetailsWritten = True
+        Assert.True(ReportManager.WriteTaskDetailsToDatabase(1))
+        Assert.Equal(2, Settings("ReportSettings.xml", "ReportSettings").Select("[Task Name] = 'Jane''s weekly'").Length)
+
+        ' Delete: an empty name leaves every task's history, the task's own name removes its own.
+        Dim history As String = Path.Combine(root, "ARKSPSettings", "TaskHistory")
+        Directory.CreateDirectory(Path.Combine(history, "Jane's weekly"))
+        Directory.CreateDirectory(Path.Combine(history, "Daily"))
+        DatabaseManager.DeleteTaskSettings("")
+        Assert.True(Directory.Exists(Path.Combine(history, "Jane's weekly")))
+        Assert.True(DatabaseManager.DeleteTaskSettings("Jane's weekly"))
+        Assert.Equal({Path.Combine(history, "Daily")}, Directory.GetDirectories(history))
+    End Sub
+
+    <Fact>
     Public Sub EmptyUrlAndMissingDeliveryOptionAreRefused()
         ReportManager.ReportGrid = TaskGrid()
         Using wizard As New NewReportForm(ReportManager.ReportGrid, False, False)

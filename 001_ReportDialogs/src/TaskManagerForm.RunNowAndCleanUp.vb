@@ -225,10 +225,9 @@ Partial Public Class TaskManagerForm
         Dim stFiles2() As String = Nothing
 
         Try
-            ' An empty taskName makes this the PowerReports folder itself, so the whole folder
-            ' would be deleted.
+            ' An empty taskName would make this the PowerReports folder itself, so it is left alone.
             opFolder = AppPaths.AppPaths.DataFolder & "\PowerReports\" & taskName
-            If Directory.Exists(opFolder) Then
+            If taskName <> "" AndAlso Directory.Exists(opFolder) Then
                 Directory.Delete(opFolder, True)
             End If
 

@@ -350,7 +350,7 @@ Partial Public Class TaskManagerForm
                     Dim strFilePath As String = ""
                     ' The per-task details folder is removed with all its contents.
                     strFilePath = System.IO.Path.Combine(AppPaths.AppPaths.AppDataPath, "ARKSPSettings\Scheduled Tasks Details\" & AppGlobals.AppInfo.TaskName)
-                    If System.IO.Directory.Exists(strFilePath) Then
+                    If AppGlobals.AppInfo.TaskName <> "" AndAlso System.IO.Directory.Exists(strFilePath) Then
                         System.IO.Directory.Delete(strFilePath, True)
                     End If
 

@@ -332,9 +332,8 @@ ErrorHandler:
                             isRecentMonthItem = True
                         End If
                     End If
-                    ' Each matching URL overwrites this flag, so the last matching usage row
-                    ' decides whether a report row is written for the list.
-                    isItemInHitsInfo = isRecentMonthItem
+                    ' Any matching URL inside the date window writes a report row for the list.
+                    If isRecentMonthItem Then isItemInHitsInfo = True
                     Dim i As Integer = 0
                     ' The hit totals add up every matching URL whatever its date; the date window
                     ' only decides whether the row is written.

@@ -496,11 +496,11 @@ L0:
     ''' <summary>
     ''' Returns the catalogs under fixed keys 1 to 37 in the order below. Callers find a list by its
     ''' number, so inserting a type renumbers every later one. obj is left as Nothing on return.
-    ''' With no error handling here, a failing GetCatalog call reaches the caller and no table is
-    ''' returned.
+    ''' GetCatalog takes gallery types only; a type it refuses is held as Nothing under its key.
     ''' </summary>
     Private Function GetCatalogs(ByRef web As SPWeb, ByRef obj As SPList) As Hashtable
         Dim objtable As Hashtable
+        On Error Resume Next
 
         objtable = New Hashtable
 

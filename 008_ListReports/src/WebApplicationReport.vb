@@ -1665,9 +1665,9 @@ StopExecution:
     End Sub
 
     ''' <summary>
-    ''' Returns the Name attribute of the child node at timeZoneIndex under the first TimeZones
-    ''' element of timezone.xml. The index therefore selects by position. Any failure, including
-    ''' an index past the last node or an empty install path, is logged and returns "".
+    ''' Returns the Name attribute of the time zone whose ID is timeZoneIndex under the first
+    ''' TimeZones element of timezone.xml. Any failure, including an ID the file doesn't hold or
+    ''' an empty install path, is logged and returns "".
     ''' </summary>
     Private Function GetTimeZone(ByVal timeZoneIndex As Short, ByVal shredpointInstallpath As String, ByVal objWebApplication As SPWebApplication) As String
         Dim timeZoneDoc As New System.Xml.XmlDataDocument
@@ -1679,8 +1679,8 @@ StopExecution:
             timeZoneDoc.Load(shredpointInstallpath & "\Program Files\Common Files\Microsoft Shared\web server extensions\12\CONFIG\timezone.xml")
             Dim oNodeList As System.Xml.XmlNodeList = timeZoneDoc.DocumentElement.GetElementsByTagName("TimeZones")
             timeZoneNode = oNodeList(0)
-            ' The index is a position among the child nodes, not an identifier.
-            oNode = timeZoneNode.ChildNodes(timeZoneIndex)
+            ' The web application's default time zone is the ID attribute of a TimeZone node.
+            oNode = timeZoneNode.SelectSingleNode("TimeZone[@ID='" & timeZoneIndex & "']")
             Return oNode.Attributes("Name").Value
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("WebApplicationReportCategory", "GetTimeZone()", ex.Message & " - " & objWebApplication.GetResponseUri(SPUrlZone.Default).ToString)

@@ -40,7 +40,7 @@ Public Module DatabaseManager
             If (File.Exists(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\CustomReportSettings.xml")) Then
                 dsSettings.ReadXml(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\CustomReportSettings.xml")
                 dtSettings = dsSettings.Tables("CustomReportSettings")
-                Dim sortedDataRow As DataRow() = dtSettings.Select("[Custom Report Name]='" & templateName & "'")
+                Dim sortedDataRow As DataRow() = dtSettings.Select("[Custom Report Name]='" & Replace(templateName, "'", "''") & "'")
                 If Not sortedDataRow Is Nothing Then
                     If sortedDataRow.Length = 0 Then ' row is not exist
                         retVal = False
@@ -95,7 +95,7 @@ Public Module DatabaseManager
                 dsSettings.ReadXml(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\CustomReportSettings.xml")
                 dtSettings = dsSettings.Tables("CustomReportSettings")
                 If (dtSettings IsNot Nothing) Then
-                    Dim sortedDataRow As DataRow() = dtSettings.Select("[Custom Report Name]='" & customReportName & "'")
+                    Dim sortedDataRow As DataRow() = dtSettings.Select("[Custom Report Name]='" & Replace(customReportName, "'", "''") & "'")
                     For Each row As DataRow In sortedDataRow
                         If Not IsDBNull(row("Description")) Then
                             description = CType(row("Description"), String)
@@ -201,7 +201,7 @@ Public Module DatabaseManager
                         ' Refresh of an existing task: every row with the current title gets
                         ' the current user as owner and a new Last Modified Date, while Task
                         ' Name and Created Date are written back unchanged.
-                        Dim sortedDataRow As DataRow() = dtTaskProperties.Select("[Task Name] = '" & ReportManager.ReportTitle & "'")
+                        Dim sortedDataRow As DataRow() = dtTaskProperties.Select("[Task Name] = '" & Replace(ReportManager.ReportTitle, "'", "''") & "'")
                         For Each dataSortedDataRow In sortedDataRow
                             tempCreatedDate = dataSortedDataRow("Created Date")
                             tempName = dataSortedDataRow("Task Name")
@@ -358,7 +358,7 @@ Public Module DatabaseManager
                 If File.Exists(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\ReportSettings.xml") Then
                     dsSettings.ReadXml(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\ReportSettings.xml")
                     dtSettings = dsSettings.Tables("ReportSettings")
-                    Dim sortedDataRow As DataRow() = dtSettings.Select("[Task Name] = '" & ReportManager.ReportTitle & "'")
+                    Dim sortedDataRow As DataRow() = dtSettings.Select("[Task Name] = '" & Replace(ReportManager.ReportTitle, "'", "''") & "'")
                     For Each data As DataRow In sortedDataRow
                         dtSettings.Rows.Remove(data)
                     Next
@@ -387,28 +387,28 @@ Public Module DatabaseManager
                         If ReportManager.ReportTitle <> "" Then
                             dataNewRow("Task Name") = ReportManager.ReportTitle
                         End If
-                        If row1.Cells("ReportName").Value <> "" And Not IsDBNull(row1.Cells("ReportName").Value) Then
+                        If Not IsDBNull(row1.Cells("ReportName").Value) AndAlso row1.Cells("ReportName").Value <> "" Then
                             dataNewRow("Report Name") = CType(row1.Cells("ReportName").Value, String)
                         End If
-                        If row1.Cells("URL").Value <> "" And Not IsDBNull(row1.Cells("URL").Value) Then
+                        If Not IsDBNull(row1.Cells("URL").Value) AndAlso row1.Cells("URL").Value <> "" Then
                             dataNewRow("URL") = CType(row1.Cells("URL").Value, String)
                         End If
-                        If row1.Cells("Scope").Value <> "" And Not IsDBNull(row1.Cells("Scope").Value) Then
+                        If Not IsDBNull(row1.Cells("Scope").Value) AndAlso row1.Cells("Scope").Value <> "" Then
                             dataNewRow("Scope") = CType(row1.Cells("Scope").Value, String)
                         End If
-                        If row1.Cells("Criteria").Value <> "" And Not IsDBNull(row1.Cells("Criteria").Value) Then
+                        If Not IsDBNull(row1.Cells("Criteria").Value) AndAlso row1.Cells("Criteria").Value <> "" Then
                             dataNewRow("Criteria") = CType(row1.Cells("Criteria").Value, String)
                         End If
-                        If row1.Cells("GroupBy").Value <> "" And Not IsDBNull(row1.Cells("GroupBy").Value) Then
+                        If Not IsDBNull(row1.Cells("GroupBy").Value) AndAlso row1.Cells("GroupBy").Value <> "" Then
                             dataNewRow("Group By") = CType(row1.Cells("GroupBy").Value, String)
                         End If
                         ' A blank Days cell, or one holding a single space, is stored as 0.
-                        If row1.Cells("Days").Value <> "" And Not IsDBNull(row1.Cells("Days").Value) And row1.Cells("Days").Value <> " " Then
+                        If Not IsDBNull(row1.Cells("Days").Value) AndAlso row1.Cells("Days").Value <> "" AndAlso row1.Cells("Days").Value <> " " Then
                             dataNewRow("Days") = CType(row1.Cells("Days").Value, String)
                         Else
                             dataNewRow("Days") = 0
                         End If
-                        If row1.Cells("ListTemplate").Value <> "" And Not IsDBNull(row1.Cells("ListTemplate").Value) Then
+                        If Not IsDBNull(row1.Cells("ListTemplate").Value) AndAlso row1.Cells("ListTemplate").Value <> "" Then
                             dataNewRow("List Template") = CType(row1.Cells("ListTemplate").Value, String)
                         End If
                         dtSettings.Rows.Add(dataNewRow)
@@ -449,7 +449,7 @@ Public Module DatabaseManager
                 ' then the file is read again and the grid rows are appended. Without the
                 ' file, nothing is removed and a new file is created from the grid.
                 If isEdit = True Then
-                    sortedDataRow = dtSettings.Select("[Task Name]='" & ReportManager.ReportTitle & "'")
+                    sortedDataRow = dtSettings.Select("[Task Name]='" & Replace(ReportManager.ReportTitle, "'", "''") & "'")
                     For Each dataSortedDataRow In sortedDataRow
                         dtSettings.Rows.Remove(dataSortedDataRow)
                     Next
@@ -610,9 +610,11 @@ Public Module DatabaseManager
                             dtReportSettings = dsTaskSettings.Tables("ReportSettings")
                             ' Rows match on both CurrentTaskName and the report name, so
                             ' CurrentTaskName must be set before this method is called.
-                            sortedDataRowTask = dtReportSettings.Select("[Task Name] = '" & CurrentTaskName & "' AND [Report Name] = '" & strCustomReportName & "'")
+                            sortedDataRowTask = dtReportSettings.Select("[Task Name] = '" & Replace(CurrentTaskName, "'", "''") & "' AND [Report Name] = '" & Replace(strCustomReportName, "'", "''") & "'")
                             For Each dataRowTask In sortedDataRowTask
                                 ds1 = finalSummary.ReportData.NewRow
+                                ' A field that this row leaves null stays empty instead of keeping the previous row's value.
+                                scope = Nothing : url = Nothing : listTemplateName = Nothing : groupByField = Nothing : days = Nothing : strCriteria = Nothing
                                 If Not IsDBNull(dataRowTask("Scope")) Then
                                     scope = dataRowTask("Scope").ToString()
                                 End If
@@ -654,12 +656,15 @@ Public Module DatabaseManager
                     If File.Exists(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\ReportExportSettings.xml") Then
                         dsExportSettings.ReadXml(AppCore.AppEnvironment.LocalRootFolderPath & "\ARKSPSettings\ReportExportSettings.xml")
                         dtSettings = dsExportSettings.Tables("ReportExportSettings")
-                        sortedDataRowReportExport = dtSettings.Select("[Task Name] = '" & CurrentTaskName & "' AND [Report Name] = '" & strCustomReportName & "'")
+                        sortedDataRowReportExport = dtSettings.Select("[Task Name] = '" & Replace(CurrentTaskName, "'", "''") & "' AND [Report Name] = '" & Replace(strCustomReportName, "'", "''") & "'")
                         ' Only the first matching export row is used. If the task has no
                         ' export row for this report, indexing the empty array throws. The
                         ' outer Catch then ends the whole loop, so later reports are not
                         ' loaded into the grid.
                         dataRowReportExport = sortedDataRowReportExport(0)
+                        ' Likewise, a null export value stays empty instead of keeping the previous report's value.
+                        exportPath = Nothing : exportFormat = Nothing : strPublishPath = Nothing : strPublishFormat = Nothing : strPublishOption = Nothing : fileOptions = Nothing : printSettings = Nothing : fileNameMask = Nothing : headerNameMasks = Nothing
+                        smtpServerName = "" : emailSenderAddress = "" : emailOutboundAddress = "" : emailSubject = "" : emailBodyText = "" : emailAttachmentFormat = "" : zip = False
 
                         'For Export Path
 
@@ -970,7 +975,7 @@ Public Module DatabaseManager
                 dtReportExportSettings = dsTaskSettings.Tables("ReportExportSettings")
                 ' Report names come from the export settings file, so a report with no export
                 ' row is not listed for the task.
-                reportColl = dtReportExportSettings.Select("[Task Name] = '" & CurrentTaskName & "'")
+                reportColl = dtReportExportSettings.Select("[Task Name] = '" & Replace(CurrentTaskName, "'", "''") & "'")
                 For Each row In reportColl
                     If Not IsDBNull(row("Report Name")) Then
                         ReportName = CType(row("Report Name"), String)
@@ -1049,7 +1054,7 @@ Public Module DatabaseManager
                     ' Select returns a snapshot array, so rows added inside the loop are not
                     ' visited again. This holds even when the new name equals the existing
                     ' one.
-                    sortedDataRowTask = dtSettings.Select("[Task Name] = '" & existingTaskName & "'")
+                    sortedDataRowTask = dtSettings.Select("[Task Name] = '" & Replace(existingTaskName, "'", "''") & "'")
                     For Each dataRowTask In sortedDataRowTask
                         newNewRowTask = dtSettings.NewRow()
                         newNewRowTask("Task Name") = newTaskName
@@ -1093,7 +1098,7 @@ Public Module DatabaseManager
                 dtSettings = dsSettings.Tables("ReportExportSettings")
 
                 If Not dtSettings Is Nothing Then
-                    sortedDataRowTask = dtSettings.Select("[Task Name] = '" & existingTaskName & "'")
+                    sortedDataRowTask = dtSettings.Select("[Task Name] = '" & Replace(existingTaskName, "'", "''") & "'")
                     For Each dataRowTask In sortedDataRowTask
                         newNewRowTask = dtSettings.NewRow()
                         newNewRowTask("Task Name") = newTaskName
@@ -1391,7 +1396,7 @@ Public Module DatabaseManager
             AppCore.ReportCatalog.GetTaskPropertiesTableStructure(dtTaskSettings)
             dsTaskSettings.ReadXml(taskPropertiesPath)
             dtTaskSettings = dsTaskSettings.Tables("TaskProperties")
-            For Each taskRow In dtTaskSettings.Select("[Task Name] = '" & taskname & "'")
+            For Each taskRow In dtTaskSettings.Select("[Task Name] = '" & Replace(taskname, "'", "''") & "'")
                 dtTaskSettings.Rows.Remove(taskRow)
             Next
             dsTaskSettings.Tables(0).WriteXml(taskPropertiesPath)
@@ -1410,7 +1415,7 @@ Public Module DatabaseManager
             AppCore.ReportCatalog.GetReportSettingsStructure(dtReportSettings)
             dsTaskSettings.ReadXml(reportSettingsPath)
             dtReportSettings = dsTaskSettings.Tables("ReportSettings")
-            For Each reportRow In dtReportSettings.Select("[Task Name] = '" & taskname & "'")
+            For Each reportRow In dtReportSettings.Select("[Task Name] = '" & Replace(taskname, "'", "''") & "'")
                 dtReportSettings.Rows.Remove(reportRow)
             Next
             dsTaskSettings.Tables(0).WriteXml(reportSettingsPath)
@@ -1426,7 +1431,7 @@ Public Module DatabaseManager
             AppCore.ReportCatalog.GetReportExportSettingsStructure(dtTaskExportSettings)
             dsTaskSettings.ReadXml(taskExportSettingsPath)
             dtTaskExportSettings = dsTaskSettings.Tables("ReportExportSettings")
-            For Each exportRow In dtTaskExportSettings.Select("[Task Name] = '" & taskname & "'")
+            For Each exportRow In dtTaskExportSettings.Select("[Task Name] = '" & Replace(taskname, "'", "''") & "'")
                 dtTaskExportSettings.Rows.Remove(exportRow)
             Next
             dsTaskSettings.Tables(0).WriteXml(taskExportSettingsPath)
@@ -1436,7 +1441,8 @@ Public Module DatabaseManager
         End If
 
         '****task history folder 
-        If (Directory.Exists(taskHistoryPath)) Then
+        ' An empty task name would make this the whole TaskHistory folder, so it is left alone.
+        If taskname <> "" AndAlso Directory.Exists(taskHistoryPath) Then
             'To Check PR datases are exist or not
             CheckAndDeletePRDatabases2(taskHistoryPath)
             ' This runs only after the databases are dropped, because their names are read
